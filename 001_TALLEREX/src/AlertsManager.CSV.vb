@@ -1,0 +1,7 @@
+Module StartupHooks
+
+    Public Sub Initialize()
+    End Sub
+
+
+End Module

@@ -1,0 +1,17 @@
+Public Module CustomErrors
+
+    Friend NotInheritable Class ReservedMarker
+    End Class
+
+    ''' <summary>
+    ''' Exception that carries only a message text.
+    ''' </summary>
+    Friend NotInheritable Class AppException
+        Inherits Exception
+
+        Public Sub New(ByVal message As String)
+            MyBase.New(message)
+        End Sub
+    End Class
+
+End Module

@@ -1,0 +1,296 @@
+Imports AdvantageControls
+Imports TALLEREX.LedgerDocumentFunctions
+Imports TALLEREX.LineItemFunctions
+
+Partial Public NotInheritable Class LedgerDocumentForm
+    Inherits FrmAdvantageBaseForm
+
+    Friend WithEvents _labelHeaderOne As Label
+    Friend WithEvents _labelHeaderTwo As Label
+    Friend WithEvents _supplierTextBox As TextBox
+    Friend WithEvents _labelHeaderThree As Label
+    Friend WithEvents _dateLabel As Label
+    Friend WithEvents _labelHeaderFive As Label
+    Friend WithEvents _comboBoxPaymentMethod As ComboBox
+    Friend WithEvents _comboBoxPeriod As ComboBox
+    Friend WithEvents _categoryComboBox As ComboBox
+    Friend WithEvents _categoryLabel As Label
+    Friend WithEvents _panelGrid As Panel
+    Friend WithEvents _actionButton As Button
+    Friend WithEvents _columnLineType As DataGridViewComboBoxColumn
+    Friend WithEvents _columnLineDescription As DataGridViewTextBoxColumn
+    Friend WithEvents _columnLineQuantity As DataGridViewTextBoxColumn
+    Friend WithEvents _columnLineUnitPrice As DataGridViewTextBoxColumn
+    Friend WithEvents _columnLineAmount As DataGridViewTextBoxColumn
+    Friend WithEvents _columnLineTax As DataGridViewTextBoxColumn
+    Friend WithEvents _accountCodeColumn As DataGridViewTextBoxColumn
+    Friend WithEvents _columnLineAccount As DataGridViewComboBoxColumn
+    Friend WithEvents _contextMenuLines As ContextMenuStrip
+    Friend WithEvents _commentTextBox As TextBox
+    Friend WithEvents _commentLabel As Label
+    Friend WithEvents _panelStatus As Panel
+    Friend WithEvents _approvalTextBox As TextBox
+    Friend WithEvents _approvalLabel As Label
+    Friend WithEvents _dueDateTextBox As TextBox
+    Friend WithEvents _dueDateLabel As Label
+    Friend WithEvents _textBoxStatusThree As TextBox
+    Friend WithEvents _labelStatusThree As Label
+    Friend WithEvents _headerLayoutPanel As AdvantageTableLayoutPanel
+    Friend WithEvents _numberTextBox As TextBox
+    Friend WithEvents _footerLayoutPanel As AdvantageTableLayoutPanel
+    Friend WithEvents _footerLabel As Label
+
+    ' Sage related variables
+
+    ' Accessors
+    ' =========
+    Private Function GetDocumentType() As SageDocumentType
+        Return _documentType
+    End Function
+
+    Private Sub SetDocumentType(ByVal newDocumentType As SageDocumentType)
+        Me._documentType = newDocumentType
+    End Sub
+
+    Private Function GetParentDocument() As LedgerDocument
+        Return _currentDocument2
+    End Function
+
+    Private Sub SetParentDocument(ByVal newSageDocument As LedgerDocument)
+        Me._currentDocument2 = newSageDocument
+    End Sub
+
+    ' Ensure each line item refers back to the current document
+    Private Sub AttachLineItems()
+        ' Only items with no parent are relinked and logged. An item already pointing at a
+        ' different document is left as it is. An empty list does nothing.
+        For Each item As LineItem In _currentDocument.lineItems
+            If item.parentDocument Is Nothing Then
+                ' One warning is written for each detached item, so a large disconnected list logs
+                ' once per line.
+                Logger.WriteLog(Logger.LogLevel.WARNING, "internal document object is disconnected", 48099, 0, 0)
+                item.parentDocument = _currentDocument
+            End If
+        Next
+    End Sub
+
+    Friend Function GetDocument() As LedgerDocument
+        ' Returns the value stored by SetParentDocument, not _currentDocument. The two fields are
+        ' not kept in step here.
+        Return GetParentDocument()
+    End Function
+
+    ' This will finalise most of the form during the form's initialisation
+    ' ====================================================================
+    Friend Sub ApplyDocumentState(ByVal readOnlyMode As Boolean, ByVal customNominalLedgersMode As Boolean, ByVal copyMode As Boolean, ByVal sageDocType As SageDocumentType, ByVal documentMode As DocumentMode)
+
+        ' Store the info received at initialisation in the class variables
+        ' ----------------------------------------------------------------
+        Me.CurrentDocumentState.ReadOnlyMode = readOnlyMode
+        ' The state must be stored first, because every later step reads CurrentDocumentState
+        ' rather than the parameters.
+        Me.CurrentDocumentState.HasCustomNominalLedgers = customNominalLedgersMode
+        Me.CurrentDocumentState.CopyMode = copyMode
+        SetDocumentType(sageDocType)
+        Me.CurrentDocumentState.Mode = documentMode
+
+        ' The flag is True only for a read-only purchase order. Every other document type, and
+        ' every editable form, loads the dropdowns with False.
+        LoadDropdowns(CurrentDocumentState.ReadOnlyMode And sageDocType = SageDocumentType.PURCHASE_ORDER)
+
+        ' Set the form's title
+        ' --------------------
+        If CurrentDocumentState.ReadOnlyMode Then
+            ' The read-only title takes precedence over the document type. A document type outside
+            ' the three cases leaves the title unchanged, since there is no Case Else.
+            Me.Text = "Viewing Customer Account"
+        Else
+            Select Case sageDocType
+
+                Case SageDocumentType.PURCHASE_ORDER
+                    Me.Text = "Editing Development Cost"
+
+                Case SageDocumentType.INVOICE
+                    Me.Text = "Editing Invoice"
+
+                Case SageDocumentType.SALES_ORDER
+                    Me.Text = "Editing Client Account"
+            End Select
+        End If
+
+        ' Enable/Disable editing
+        ' ----------------------
+        Me._numberTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+        ' Each control's Enabled tracks ReadOnlyMode directly, so changing one of these lines
+        ' affects both modes at once.
+        Me.cboPrintTemplate.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.lblProduct.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.cboProductList.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.lblPrice.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.cboPriceList.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.lblQty.Enabled = CurrentDocumentState.ReadOnlyMode
+        CType(Me.txtQuantity, Control).Enabled = CurrentDocumentState.ReadOnlyMode
+        CType(Me.cboNominalLedger, Control).Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.txtNetAmount.Enabled = CurrentDocumentState.ReadOnlyMode
+        CType(Me.txtVatAmount, Control).Enabled = CurrentDocumentState.ReadOnlyMode
+        CType(Me.txtGrossAmount, Control).Enabled = CurrentDocumentState.ReadOnlyMode
+        Me._commentTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.txtSageCustomerName.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.txtSageCustomerAddressLine1.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.txtSageCustomerAddressLine2.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.txtSageCustomerAddressLine3.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.txtSageCustomerAddressLine4.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.btnCancelled.Visible = CurrentDocumentState.ReadOnlyMode
+
+        ' When the setting is off, both notes boxes stay disabled in every mode. ApplyBackColour
+        ' greys them only under the same setting.
+        If PurchaseOrderModule.GetSystemSettings().allowNotes1And2ToBeUsable Then
+            Me.txtNotes1.Enabled = CurrentDocumentState.ReadOnlyMode
+            Me.txtNotes2.Enabled = CurrentDocumentState.ReadOnlyMode
+        Else
+            ' Notes 1 & 2
+            txtNotes1.Enabled = False
+            txtNotes2.Enabled = False
+        End If
+
+        Me.cboSageDelAct1.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me._textBoxStatusThree.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me._dueDateTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me._approvalTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.txtSageDeliveryAddressLine1.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.txtSageDeliveryAddressLine2.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.txtSageDeliveryAddressLine3.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.dtpDateOrdered.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.txtLiftAndAccessories.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me._referenceTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me._comboBoxPeriod.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me._categoryComboBox.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me._comboBoxPaymentMethod.Enabled = CurrentDocumentState.ReadOnlyMode
+
+        If CurrentDocumentState.ReadOnlyMode Then
+            ' ApplyBackColour runs only in this branch, so the grey background appears only in
+            ' this mode.
+            ApplyBackColour()
+            Me.btnSaveOrCopy.Visible = False
+            Me.btnCancelOrRevise.Visible = False
+            Me.cmdRaiseInOtherGroup.Visible = True
+            Me.btnSaveOrClose.Visible = True
+            Me.btnCopyToNewDoc.Visible = True
+            Me.btnSaveAsPendingDevelopment.Visible = True
+            Me.btnSaveAsConfirmed.Visible = True
+            ' The buttons share one row at Top 18, 148 px apart: 27, 175, 323. The close button at
+            ' 619 is 323 + 2 × 148, so one slot is left empty between them.
+            Me.btnCopyToNewDoc.Left = 27
+            Me.btnCopyToNewDoc.Top = 18
+            Me.btnSaveAsPendingDevelopment.Left = 175
+            Me.btnSaveAsPendingDevelopment.Top = 18
+            Me.btnSaveAsConfirmed.Left = 323
+            Me.btnSaveAsConfirmed.Top = 18
+            Me.btnSaveOrClose.Left = 619
+            Me.btnSaveOrClose.Top = 18
+
+            If sageDocType = SageDocumentType.PURCHASE_ORDER Then
+                ' Both conditions are required: the user right, and a parent group id other than
+                ' -1. If either fails, no authorisation menu is built.
+                If (PurchaseOrderModule.GetUserRights().canRaiseInOtherGroup And Not PurchaseOrderModule.GetUserRights().authorisationGroupParentId = -1) Then
+                    ' If the user can raise the doc for other group(s), allow him/her
+                    ' to select that other grp
+                    btnSaveOrClose.ContextMenuStrip = _contextMenuLines
+                    BuildAuthorisationMenu()
+                End If
+            End If
+
+            ' Pending development
+            If Not (customNominalLedgersMode Or copyMode) Then
+                lblPendingDevelopment.Text = "Pending Development: " & "No"
+            ElseIf Not customNominalLedgersMode Then
+                lblPendingDevelopment.Text = "Pending Development: " & "No"
+
+            Else
+                ' This reads _currentDocument.id, so _currentDocument must already be set before
+                ' calling in this mode.
+                lblPendingDevelopment.Text = "Pending Development:  " & "Yes: " & CStr(_currentDocument.id)
+            End If
+            ' Save As
+            ToolTip1.ToolTipTitle = "Save As..."
+            ' AddHandler attaches again on every call. Calling this method twice would make each
+            ' filter run twice per keystroke or focus.
+            AddHandler Me.txtLiftAndAccessories.KeyPress, AddressOf NumericInputHelpers.FilterAmountKeyPress
+            AddHandler Me._referenceTextBox.KeyPress, AddressOf NumericInputHelpers.FilterAmountKeyPress
+            AddHandler Me.txtLiftAndAccessories.Enter, AddressOf NumericInputHelpers.StripSeparatorsAndSelect
+            AddHandler Me._referenceTextBox.Enter, AddressOf NumericInputHelpers.StripSeparatorsAndSelect
+        Else
+            Me.btnSaveOrClose.Visible = False
+            Me.btnCopyToNewDoc.Visible = False
+            Me.btnSaveAsPendingDevelopment.Visible = False
+            Me.btnSaveAsConfirmed.Visible = False
+            ' Exactly one of btnCancelOrRevise and btnSaveOrCopy is visible, and copyMode decides
+            ' which.
+            If copyMode Then
+                Me.btnCancelOrRevise.Visible = True
+                Me.btnSaveOrCopy.Visible = False
+            Else
+                Me.btnCancelOrRevise.Visible = False
+                Me.btnSaveOrCopy.Visible = True
+            End If
+
+            Me.btnSaveOrCopy.Left = 27
+            Me.btnCancelOrRevise.Top = 18
+            Me.btnSaveOrCopy.Left = 603
+            Me.btnSaveOrCopy.Top = 18
+        End If
+
+        ' This applies in both modes, after visibility is settled. The text changes even on
+        ' buttons hidden above.
+        If customNominalLedgersMode Then
+            Me.btnCancelOrRevise.Text = "Cancel"
+            Me.btnSaveOrClose.Text = "Save"
+        End If
+
+        SaveTabVisibility()
+    End Sub
+
+
+    ' Give the fields a gray background
+    ' =================================
+    Private Sub ApplyBackColour()
+
+        ' An RGB value of 240, 240, 240 gives a light grey. The fields listed here are not the
+        ' same set as those whose Enabled is set in ApplyDocumentState.
+        Dim grayColor As Color = Color.FromArgb(240, 240, 240)
+
+        Me._numberTextBox.BackColor = grayColor
+        Me.cboPrintTemplate.BackColor = grayColor
+        Me.lblProduct.BackColor = grayColor
+        Me.cboProductList.BackColor = grayColor
+        Me.lblPrice.BackColor = grayColor
+        Me.cboPriceList.BackColor = grayColor
+        Me.txtNetAmount.BackColor = grayColor
+        Me._commentTextBox.BackColor = grayColor
+        Me.txtSageCustomerName.BackColor = grayColor
+        Me.txtSageCustomerAddressLine1.BackColor = grayColor
+        Me.txtSageCustomerAddressLine2.BackColor = grayColor
+        Me.txtSageCustomerAddressLine3.BackColor = grayColor
+        Me.txtSageCustomerAddressLine4.BackColor = grayColor
+
+        If PurchaseOrderModule.GetSystemSettings().allowNotes1And2ToBeUsable Then
+            ' NOTES 1 & 2
+            Me.txtNotes1.BackColor = grayColor
+            Me.txtNotes2.BackColor = grayColor
+        End If
+
+        Me.cboSageDelAct1.BackColor = grayColor
+        Me._textBoxStatusThree.BackColor = grayColor
+        Me._dueDateTextBox.BackColor = grayColor
+        Me._approvalTextBox.BackColor = grayColor
+        Me.txtSageCustomerOrderNumber.BackColor = grayColor
+        Me.txtSageDeliveryAddressLine1.BackColor = grayColor
+        Me.txtSageDeliveryAddressLine2.BackColor = grayColor
+        Me.txtSageDeliveryAddressLine3.BackColor = grayColor
+        Me.dtpDateOrdered.BackColor = grayColor
+        Me.txtLiftAndAccessories.BackColor = grayColor
+        Me._referenceTextBox.BackColor = grayColor
+
+    End Sub
+
+End Class

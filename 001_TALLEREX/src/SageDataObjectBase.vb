@@ -1,0 +1,3 @@
+Public MustInherit Class SageDataObjectBase
+    Inherits TALLEREX.SageDataObject
+End Class
