@@ -1,0 +1,84 @@
+' Stand-in for the maker's common dialogs (not served): the settings dialog over the registered
+' parameters, the About dialog (version and licence state) and the Logs dialog.
+Imports System.IO
+
+Namespace AdvantageCommonCode
+
+    Public NotInheritable Class AdvantageCommonCodeLibrary
+
+        Public NotInheritable Class SettingsFormResult
+            Public Property accountsDisconnectionRequired As Boolean
+        End Class
+
+        Private ReadOnly programName As String
+
+        Public Sub New(programName As String)
+            Me.programName = programName
+        End Sub
+
+        ''' <summary>
+        ''' Lists the section's parameters (or, for an operation, the parameters registered for it) in
+        ''' an editable grid. OK stores and saves the changes; a changed accounts (SageApi) setting asks
+        ''' for the accounts session to be disconnected.
+        ''' </summary>
+        Public Function showSettingsForm(section As Settings.SettingsSection, tab As Licencing.ProgramTab, operation As Licencing.Operation) As SettingsFormResult
+            Dim shown = Settings.Parameters.Values.Where(Function(p) If(operation IsNot Nothing AndAlso operation.id <> 0, p.Operations.Contains(operation.id), p.Section = section)).ToList()
+            Dim result As New SettingsFormResult
+            Using form As New Form With {.Text = programName, .Width = 640, .Height = 480, .Name = "SettingsForm"}
+                Dim grid As New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToAddRows = False, .Name = "SettingsGrid"}
+                grid.Columns.Add("Key", "Key")
+                grid.Columns.Add("Value", "Value")
+                grid.Columns(0).ReadOnly = True
+                For Each p In shown
+                    grid.Rows.Add(p.Key, Settings.getValue(p.Key))
+                Next
+                Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Dock = DockStyle.Bottom}
+                form.Controls.Add(grid)
+                form.Controls.Add(ok)
+                form.AcceptButton = ok
+                If form.ShowDialog() = DialogResult.OK Then
+                    For Each row As DataGridViewRow In grid.Rows
+                        Dim key = CStr(row.Cells(0).Value)
+                        Dim value = If(CStr(row.Cells(1).Value), String.Empty)
+                        If value <> Settings.getValue(key) Then
+                            Settings.setValue(key, value)
+                            If Settings.Parameters(key).Section = Settings.SettingsSection.SageApi Then result.accountsDisconnectionRequired = True
+                        End If
+                    Next
+                    Settings.saveSettings()
+                End If
+            End Using
+            Return result
+        End Function
+
+        ''' <summary>Shows the version and licence state; True when the user asks to clear the save directory.</summary>
+        Public Function showAboutForm(caption As String, version As String, website As String, support As String, showClear As Boolean) As Boolean
+            Dim licence = Licencing.Licence.getLicence()
+            Dim state = If(licence Is Nothing OrElse licence.isDemo, "Demo licence", "Licensed to " & licence.company)
+            Using form As New Form With {.Text = caption, .Width = 400, .Height = 220, .Name = "AboutForm"}
+                form.Controls.Add(New Label With {.Text = programName & " " & version & vbNewLine & state & vbNewLine & website & vbNewLine & support, .Dock = DockStyle.Fill})
+                Dim clear As New Button With {.Text = "Clear Save Directory", .DialogResult = DialogResult.Yes, .Dock = DockStyle.Bottom, .Visible = showClear}
+                Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Dock = DockStyle.Bottom}
+                form.Controls.Add(clear)
+                form.Controls.Add(ok)
+                Return form.ShowDialog() = DialogResult.Yes
+            End Using
+        End Function
+
+        ''' <summary>Lists the registered log files and shows the chosen one's text.</summary>
+        Public Sub showLogsForm()
+            Using form As New Form With {.Text = programName, .Width = 800, .Height = 500, .Name = "LogsForm"}
+                Dim text As New TextBox With {.Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Both, .Dock = DockStyle.Fill}
+                Dim files As New ListBox With {.Dock = DockStyle.Left, .Width = 250}
+                files.Items.AddRange(CommonCodeLoggingUI.logFiles.Cast(Of Object).ToArray())
+                AddHandler files.SelectedIndexChanged, Sub() text.Text = If(File.Exists(CStr(files.SelectedItem)), File.ReadAllText(CStr(files.SelectedItem)), String.Empty)
+                form.Controls.Add(text)
+                form.Controls.Add(files)
+                If files.Items.Count > 0 Then files.SelectedIndex = 0
+                form.ShowDialog()
+            End Using
+        End Sub
+
+    End Class
+
+End Namespace

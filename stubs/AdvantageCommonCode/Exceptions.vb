@@ -1,0 +1,23 @@
+' Stand-in for the maker's AdvantageCommonCode exception types (not served).
+Namespace AdvantageCommonCode
+
+    ''' <summary>An error that ends the start.</summary>
+    Public Class FatalException
+        Inherits Exception
+        Public Sub New(message As String)
+            MyBase.New(message)
+        End Sub
+    End Class
+
+    ''' <summary>An error the caller recovers from, such as a cancelled dialog.</summary>
+    Public Class RecoverableException
+        Inherits Exception
+        Public Sub New()
+            MyBase.New()
+        End Sub
+        Public Sub New(message As String)
+            MyBase.New(message)
+        End Sub
+    End Class
+
+End Namespace

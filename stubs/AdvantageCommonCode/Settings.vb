@@ -1,0 +1,199 @@
+' Stand-in for the maker's AdvantageCommonCode settings store (not served): registered
+' parameters with defaults, and their values kept in a tab-separated file in the data folder.
+Imports System.IO
+
+Namespace AdvantageCommonCode
+
+    Public NotInheritable Class Settings
+
+        Public Enum ParameterType
+            StringValue = 0
+            TrueFalse = 1
+            DropDown = 2
+            Button = 3
+            Options = 4
+            Checkbox = 5
+            Numeric = 6
+            Number = 7
+            [String] = 8
+            Text = 9
+            List = 10
+            Choice = 11
+            [Boolean] = 12
+            [Decimal] = 13
+        End Enum
+
+        Public Enum SettingsSection
+            General = 0
+            Preference = 1
+            LineItem = 2
+            Operations = 3
+            Integration = 4
+            SageApi = 5
+            CrmSoftware = 6
+            BusinessPermit = 7
+            CompanyControls = 8
+            MachineCalendar = 9
+            WorkOrders = 10
+            Custom = 11
+            Other = 12
+            Scheduling = 13
+            SharedSettings = 14
+            fileParameter = 15
+            pathParameter = 16
+            userParameter = 17
+            PopularSettings = 18
+            Products = 19
+            SALESORDERS = 20
+            Settings = 21
+            USER_SETTINGS = 22
+            __General = 23
+        End Enum
+
+        Public Enum AdvantageParameterName
+            AutomationTasks
+        End Enum
+
+        Public NotInheritable Class ConsolidatedBillingOptions
+            Public Const DO_NOT_SAVE As String = "DO_NOT_SAVE"
+            Public Const SAVE_IN_ANALYSIS_1 As String = "SAVE_IN_ANALYSIS_1"
+            Public Const SAVE_IN_ANALYSIS_2 As String = "SAVE_IN_ANALYSIS_2"
+            Public Const SAVE_IN_ANALYSIS_3 As String = "SAVE_IN_ANALYSIS_3"
+            Public Const SAVE_IN_COMMENT_1 As String = "SAVE_IN_COMMENT_1"
+            Public Const SAVE_IN_COMMENT_2 As String = "SAVE_IN_COMMENT_2"
+            Public Const SAVE_IN_JOB_REFERENCE As String = "SAVE_IN_JOB_REFERENCE"
+        End Class
+
+        Public NotInheritable Class ConsolidatedBillingSortOptions
+            Public Const NONE As String = "NONE"
+            Public Const ASCENDING As String = "ASCENDING"
+            Public Const DESCENDING As String = "DESCENDING"
+        End Class
+
+        ''' <summary>One registered setting: its default, where it is shown and the operations it belongs to.</summary>
+        Public NotInheritable Class Parameter
+            Public Key As String
+            Public Label As String
+            Public DefaultValue As String
+            Public Description As String
+            Public Type As ParameterType
+            Public Section As SettingsSection
+            Public Handler As EventHandler
+            Public Choices As List(Of String)
+            Public Operations As New List(Of Integer)
+        End Class
+
+        Public Shared ReadOnly Parameters As New Dictionary(Of String, Parameter)(StringComparer.OrdinalIgnoreCase)
+        Public Shared ReadOnly ServerParameters As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
+        Private Shared ReadOnly values As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        Private Shared ReadOnly globals As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        Private Shared dataFolder As String = String.Empty
+
+        Public Shared ReadOnly Property SettingsFile As String
+            Get
+                Return Path.Combine(dataFolder, "settings.txt")
+            End Get
+        End Property
+
+        Public Shared Sub createEmptySettingsInstance(folder As String, message As String, name As String, programName As String)
+            dataFolder = folder
+            Parameters.Clear()
+            ServerParameters.Clear()
+            values.Clear()
+            globals.Clear()
+        End Sub
+
+        Public Shared Sub addParameter(key As String, label As String, defaultValue As String, description As String, type As ParameterType,
+                                       visible As Boolean, advanced As Boolean, section As SettingsSection, isPassword As Boolean, group As String,
+                                       Optional handler As EventHandler = Nothing, Optional choices As List(Of String) = Nothing,
+                                       Optional dependsOn As String() = Nothing, Optional dependsOnValues As String() = Nothing)
+            Parameters(key) = New Parameter With {.Key = key, .Label = label, .DefaultValue = defaultValue, .Description = description,
+                                                  .Type = type, .Section = section, .Handler = handler, .Choices = choices}
+        End Sub
+
+        Public Shared Sub registerOperation(key As String, operation As Integer)
+            If Parameters.ContainsKey(key) Then Parameters(key).Operations.Add(operation)
+        End Sub
+
+        Public Shared Sub registerServerParamForOperation(operation As Integer, name As String, serverSide As Boolean)
+            ServerParameters(name) = operation
+        End Sub
+
+        Public Shared Sub loadSettings(logPath As String)
+            If Not File.Exists(SettingsFile) Then Return
+            For Each line In File.ReadAllLines(SettingsFile)
+                Dim parts = line.Split(ControlChars.Tab)
+                If parts.Length < 3 Then Continue For
+                Dim target = If(parts(0) = "G", globals, values)
+                target(Unescape(parts(1))) = Unescape(parts(2))
+            Next
+        End Sub
+
+        Public Shared Sub saveSettings()
+            Directory.CreateDirectory(dataFolder)
+            Dim lines As New List(Of String)
+            For Each kv In values
+                lines.Add("V" & ControlChars.Tab & Escape(kv.Key) & ControlChars.Tab & Escape(kv.Value))
+            Next
+            For Each kv In globals
+                lines.Add("G" & ControlChars.Tab & Escape(kv.Key) & ControlChars.Tab & Escape(kv.Value))
+            Next
+            File.WriteAllLines(SettingsFile, lines)
+        End Sub
+
+        Public Shared Sub backupSettingsFile()
+            If File.Exists(SettingsFile) Then File.Copy(SettingsFile, SettingsFile & ".bak", True)
+        End Sub
+
+        Public Shared Sub restoreSettingsFile()
+            If File.Exists(SettingsFile & ".bak") Then File.Copy(SettingsFile & ".bak", SettingsFile, True)
+        End Sub
+
+        Public Shared Function getValue(key As String) As String
+            Dim value As String = Nothing
+            If values.TryGetValue(key, value) Then Return value
+            If Parameters.ContainsKey(key) AndAlso Parameters(key).DefaultValue IsNot Nothing Then Return Parameters(key).DefaultValue
+            Return String.Empty
+        End Function
+
+        Public Shared Function getBooleanValue(key As String) As Boolean
+            Dim result As Boolean
+            Return Boolean.TryParse(getValue(key), result) AndAlso result
+        End Function
+
+        Public Shared Function getNumericValue(key As String) As Decimal
+            Dim result As Decimal
+            Decimal.TryParse(getValue(key), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, result)
+            Return result
+        End Function
+
+        Public Shared Function getDateValue(key As String) As Date
+            Dim result As Date
+            Date.TryParse(getValue(key), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, result)
+            Return result
+        End Function
+
+        Public Shared Sub setValue(key As String, value As String)
+            values(key) = If(value, String.Empty)
+        End Sub
+
+        Public Shared Function getGlobalParameter(name As Object) As String
+            Dim value As String = Nothing
+            Return If(globals.TryGetValue(name.ToString(), value), value, String.Empty)
+        End Function
+
+        Public Shared Sub setGlobalParameter(name As Object, value As String)
+            globals(name.ToString()) = If(value, String.Empty)
+        End Sub
+
+        Private Shared Function Escape(text As String) As String
+            Return text.Replace("\", "\\").Replace(ControlChars.Tab, "\t").Replace(vbCr, "\r").Replace(vbLf, "\n")
+        End Function
+
+        Private Shared Function Unescape(text As String) As String
+            Return System.Text.RegularExpressions.Regex.Replace(text, "\\(.)", Function(m) If(m.Groups(1).Value = "t", ControlChars.Tab, If(m.Groups(1).Value = "r", vbCr, If(m.Groups(1).Value = "n", vbLf, m.Groups(1).Value))))
+        End Function
+
+    End Class
+
+End Namespace
