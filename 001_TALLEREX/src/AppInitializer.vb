@@ -95,8 +95,8 @@ Module AppInitializer
 
             ' Reading My.Forms.FrmMain creates its default instance if none exists yet.
             ProgressReporter2.ProgressForm = My.Forms.FrmMain
-            ProgressReporter2.StatusProgressBar = My.Forms.FrmMain.ToolStripProgressBar1.ProgressBar
-            ProgressReporter2.StatusLabel = My.Forms.FrmMain.lblStatus
+            ProgressReporter2.StatusProgressBar = My.Forms.FrmMain.ProgressBar.ProgressBar
+            ProgressReporter2.StatusLabel = My.Forms.FrmMain.StatusText
 
 
         Catch ex As Exception

@@ -348,7 +348,7 @@ Public Class FrmMain
         If LicenceToggleButton.Tag = "REQUEST NEW LICENCE" Then
             Settings.restoreSettingsFile()
             Settings.loadSettings(Logger.CurrentLogPath)
-            Licence.setupLicence(LicenceKeyReader.ReadKey(Settings.getGlobalParameter("License"), False, True), AppEnvironment.DefaultCaption, False, Nothing, False)
+            Licence.setupLicence(LicenceKeyReader.ReadLicenceKey(Settings.getGlobalParameter("License"), False, True), AppEnvironment.DefaultCaption, False, Nothing, False)
             LicenceToggleButton.Text = "Request New Licence"
             LicenceToggleButton.Tag = String.Empty
         Else
@@ -393,7 +393,7 @@ Public Class FrmMain
         Dim fr As New FrmRestrictProduct
 
         If fr.ShowDialog = DialogResult.OK Then
-            Return SageDataObject.getStringList(fr.getSage)
+            Return SageDataObject.getStringList(fr.getAllowedAccounts())
         Else
             Throw New RecoverableException()
         End If
@@ -420,7 +420,7 @@ Public Class FrmMain
     End Sub
 
     ''' <summary>
-    ''' A button's name is a three-character prefix plus an OperationId name. The prefix is dropped
+    ''' A button's name is the operation-button prefix plus an OperationId name. The prefix is dropped
     ''' before Enum.Parse, which throws if the rest isn't a member name. The first click only
     ''' selects the operation; a second click on the selected button runs it.
     ''' </summary>
@@ -429,7 +429,7 @@ Public Class FrmMain
         'Convert the button image based on name to operation id
 
         Dim newOperation As Operation = Operation.getOperationById(
-            CType(System.Enum.Parse(GetType(OperationId), sender.Name.ToString.Substring(3)), OperationId))
+            CType(System.Enum.Parse(GetType(OperationId), sender.Name.ToString.Substring(StringTable.Lookup(-1251647004).Length)), OperationId))
 
         Dim selectedTab As ProgramTab = newOperation.tab
 

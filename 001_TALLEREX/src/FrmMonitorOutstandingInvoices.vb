@@ -120,7 +120,7 @@ Public Class FrmMonitorOutstandingInvoices : Inherits AdvantageControls.FrmAdvan
             If UpdateRunner.TryRunOperation(Constants.AccountFilter.MSAdmin) Then
                 Cursor.Current = Cursors.WaitCursor
 
-                Dim ChasingItems = TransactionFunctions.GetChasingInvoices(Constants.AccountFilter.Current, TransactionFunctions.TransactionTypes.sdoSI)
+                Dim ChasingItems = TransactionFunctions.GetOutstandingTransactions(Constants.AccountFilter.Current, TransactionFunctions.TransactionTypes.sdoSI)
 
                 ' Now Filter out the supplied One
 
@@ -180,7 +180,7 @@ Public Class FrmMonitorOutstandingInvoices : Inherits AdvantageControls.FrmAdvan
             If UpdateRunner.TryRunOperation(Constants.AccountFilter.MSAdmin) Then
                 Cursor.Current = Cursors.WaitCursor
 
-                Dim ChasingItems = TransactionFunctions.GetChasingInvoices(Constants.AccountFilter.Current, TransactionFunctions.TransactionTypes.sdoSI)
+                Dim ChasingItems = TransactionFunctions.GetOutstandingTransactions(Constants.AccountFilter.Current, TransactionFunctions.TransactionTypes.sdoSI)
                 ' Statements go to every customer, and the account filter is not applied.
                 OutstandingInvoiceJob.SendStatementEmails(ChasingItems, Me.InvoiceCalendar.SelectionStart, True)
 

@@ -12,6 +12,10 @@ Public Class FrmRestrictProduct
 
 #Region "Methods"
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     Private Function getSelectionsFromGrid() As Dictionary(Of String, Boolean)
         Dim selections = New Dictionary(Of String, Boolean)
 

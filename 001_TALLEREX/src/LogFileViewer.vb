@@ -16,7 +16,7 @@ Friend Module LogFileViewer
             last_file_name = AdvantageCommonCode.CommonCodeLoggingUI.logFiles(0)
         End If
 
-        My.Forms.FrmMain.logFilesContainer.Controls.Clear()
+        My.Forms.FrmMain.NavigationPanel.Controls.Clear()
         'first work through the list creating a button for each one
         Dim counter As Integer = 0
         Do While AdvantageCommonCode.CommonCodeLoggingUI.logFiles.Count > counter
@@ -43,7 +43,7 @@ Friend Module LogFileViewer
         Dim fButt As New Button
         fButt.Enabled = True
         ' Subtracting 8 leaves a 4-pixel margin on each side.
-        fButt.Size = New Size(My.Forms.FrmMain.logFilesContainer.Width - 8, button_size)
+        fButt.Size = New Size(My.Forms.FrmMain.NavigationPanel.Width - 8, button_size)
         ' The index in the name lets showContents find the previously selected button again.
         fButt.Name = "fileButt" & counter.ToString
         If fi.Name.Length > 20 Then
@@ -71,11 +71,11 @@ Friend Module LogFileViewer
             OperationMenu.ApplyButtonStyle(fButt, OperationMenu.ButtonStyle.normal_button)
         End If
         AddHandler fButt.Click, AddressOf showContents
-        My.Forms.FrmMain.logFilesContainer.Controls.Add(fButt)
+        My.Forms.FrmMain.NavigationPanel.Controls.Add(fButt)
     End Sub
 
     Private Sub listFileContents(ByVal fi As FileInfo)
-        With My.Forms.FrmMain.logContentContainer
+        With My.Forms.FrmMain.ContentPanel
             .Controls.Clear()
             Dim logContentTxt As New TextBox
             logContentTxt.Location = New System.Drawing.Point(0, 0)

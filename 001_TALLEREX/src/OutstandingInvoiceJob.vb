@@ -87,7 +87,7 @@ Public Module OutstandingInvoiceJob
             Logger.WriteLog(Logger.LogLevel.INFO, StringTable.GetString(-1251755404), 0, 0, 0)
             If Not OperationMenu.ShowDemoWarning() Then
                 BackgroundTaskRegistry.SecondaryTask = New BackgroundTaskRegistry.BackgroundTask(BackgroundTaskRegistry.BackgroundThreadTaskName.MONITOR_OUTSTANDING_INVOICES, New Threading.Thread(AddressOf MonitorThreadEntry))
-                BackgroundTaskRegistry.SecondaryTask.WorkerThread().Start()
+                BackgroundTaskRegistry.SecondaryTask.BackgroundThread.Start()
                 BackgroundTaskRegistry.ActiveTasks.Add(BackgroundTaskRegistry.SecondaryTask)
             End If
         End If
@@ -100,8 +100,8 @@ Public Module OutstandingInvoiceJob
         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.GetString(-1251708093), 0, 0, 0)
         If Not OperationMenu.ShowDemoWarning() Then
             If (Not BackgroundTaskRegistry.SecondaryTask Is Nothing) Then
-                If BackgroundTaskRegistry.SecondaryTask.WorkerThread().IsAlive Then
-                    BackgroundTaskRegistry.SecondaryTask.WorkerThread().Abort()
+                If BackgroundTaskRegistry.SecondaryTask.BackgroundThread.IsAlive Then
+                    BackgroundTaskRegistry.SecondaryTask.BackgroundThread.Abort()
                     BackgroundTaskRegistry.RemoveTasksByName(BackgroundTaskRegistry.BackgroundThreadTaskName.MONITOR_OUTSTANDING_INVOICES)
                     BackgroundTaskRegistry.SecondaryTask = Nothing
                 End If

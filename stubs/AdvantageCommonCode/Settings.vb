@@ -87,16 +87,23 @@ Namespace AdvantageCommonCode
         Public Shared ReadOnly ServerParameters As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
         Private Shared ReadOnly values As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         Private Shared ReadOnly globals As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
-        Private Shared dataFolder As String = String.Empty
+        Private Shared folder As String = String.Empty
 
-        Public Shared ReadOnly Property SettingsFile As String
+        ''' <summary>The program's data folder, where the settings and the server stand-in's data are kept.</summary>
+        Public Shared ReadOnly Property DataFolder As String
             Get
-                Return Path.Combine(dataFolder, "settings.txt")
+                Return folder
             End Get
         End Property
 
-        Public Shared Sub createEmptySettingsInstance(folder As String, message As String, name As String, programName As String)
-            dataFolder = folder
+        Public Shared ReadOnly Property SettingsFile As String
+            Get
+                Return Path.Combine(folder, "settings.txt")
+            End Get
+        End Property
+
+        Public Shared Sub createEmptySettingsInstance(dataFolder As String, message As String, name As String, programName As String)
+            folder = dataFolder
             Parameters.Clear()
             ServerParameters.Clear()
             values.Clear()
@@ -130,7 +137,7 @@ Namespace AdvantageCommonCode
         End Sub
 
         Public Shared Sub saveSettings()
-            Directory.CreateDirectory(dataFolder)
+            Directory.CreateDirectory(folder)
             Dim lines As New List(Of String)
             For Each kv In values
                 lines.Add("V" & ControlChars.Tab & Escape(kv.Key) & ControlChars.Tab & Escape(kv.Value))

@@ -13,7 +13,7 @@ Namespace My
 
       <Global.System.Diagnostics.DebuggerStepThroughAttribute()>
       Protected Overrides Sub OnCreateMainForm()
-         Me.MainForm = My.Forms.frmProductivitySuite
+         Me.MainForm = My.Forms.FrmMain
       End Sub
 
    End Class

@@ -8,7 +8,7 @@ Namespace My
       ''' </summary>
       Private Sub MyApplication_StartupNextInstance(sender As Object, e As Microsoft.VisualBasic.ApplicationServices.StartupNextInstanceEventArgs) Handles Me.StartupNextInstance
          Dim commandLine = e.CommandLine
-         My.Forms.frmProductivitySuite.processCommandLine(commandLine)
+         My.Forms.FrmMain.ShowWithArguments(commandLine)
       End Sub
 
    End Class

@@ -1,0 +1,135 @@
+''' <summary>
+''' The program's shared enumerations and settings keys.
+''' </summary>
+Public NotInheritable Class Constants
+
+    ''' <summary>Which accounts data a session or a list works on.</summary>
+    Public Enum AccountFilter
+        None
+        All
+        Standard
+        __MainProducts
+        Accounts
+        AlternateCompany
+        andExclusiveIfNecessary
+        cinCurrentData
+        cinLog
+        Concurrent
+        Current
+        CurrentCompany
+        Customer
+        DataSearcher
+        DEPARTMENTS
+        email
+        Exclusive
+        EXCLUSIVE_ACCESS
+        InvoiceraIntegration
+        Journal
+        LOCK_FOR_VIEWING_ONLY
+        Main
+        MaterialsForecast
+        Merge
+        MergeAccounts
+        MergeCodes
+        MergeProducts
+        MergeTransactions
+        MetaCodes
+        MSAdmin
+        MULTIPLE
+        NOMINAL_CODES
+        Nominal_Journal
+        NominalMerge
+        nominalParameter
+        Offline
+        OPEN_FOR_MODIFY
+        PRODUCT_TOOLS
+        ProductCodes
+        ProductionLive
+        PURCHASE_ORDER
+        PurchaseLedger
+        RemoveDuplicates
+        ReportConnection
+        Sales
+        SalesLedger
+        SalesTransactions
+        setupNoCheck
+        setupNormal
+        [SINGLE]
+        STK
+        Stock
+        StockItems
+        Supplier
+        Suppliers
+        UserConnection
+        YearEnd
+    End Enum
+
+    Public Enum OpenStatus
+        All
+    End Enum
+
+    Public Enum AuditAction
+        Customer
+        Department
+        DOC_SERVER_01
+        INVOICE_CUSTOMER
+        INVOICE_SUPPLIER
+        NominalCodeAmended
+        product
+        Purchase_Credit
+        Purchase_Invoice
+        Purchase_Order
+        Sales_Credit
+        Sales_Invoice
+        Sales_Order
+        Suppliers
+    End Enum
+
+    ''' <summary>The accounts product edition the data object reports.</summary>
+    Public Enum ValidationFlags
+        Standard
+        Professional
+        Essentials
+        Accountant
+        Plus
+    End Enum
+
+    ''' <summary>How records are looked up and what a change message does.</summary>
+    Public Enum MessageKind
+        None
+        BatchSearch
+        Detail
+        Exact
+        FullScan
+        Header
+        Index
+        IndexedSearch
+        KeyedSearch
+        KeySearch
+        Ledger
+        Merge
+        Multiple
+        Rename
+        RenameAll
+        [Single]
+        Update
+    End Enum
+
+    ''' <summary>How a record's field is reached: by index, key, record or report, alone or split.</summary>
+    Public Enum FieldKind
+        Indexed
+        IndexedSplit
+        Keyed
+        KeyedSplit
+        Record
+        RecordSplit
+        Report
+        ReportSplit
+    End Enum
+
+    ''' <summary>Keys of the program's own settings.</summary>
+    Public NotInheritable Class Settings
+        Public Const LOG_LEVEL As String = "LOG_LEVEL"
+    End Class
+
+End Class

@@ -1,0 +1,27 @@
+Imports TALLEREX.Constants
+
+''' <summary>
+''' The currencies of the accounts.
+''' </summary>
+Public Module CurrencyFunctions
+
+    ''' <summary>A currency.</summary>
+    Public Class Currency
+        Inherits SageDataObject
+
+        Private Shared currencyRecords As New List(Of Currency)
+
+        ''' <summary>The currencies, read from the accounts when none are held or a reload is asked for.</summary>
+        Friend Shared Function getCurrencies(ByVal filter As AccountFilter, ByVal reload As Boolean) As List(Of Currency)
+            If reload OrElse currencyRecords.Count = 0 Then currencyRecords = ReadTable(Of Currency)(StringTable.Lookup(-1251480702))
+            Return currencyRecords
+        End Function
+
+        ''' <summary>Keeps the list the server handed over in place of the one held.</summary>
+        Friend Shared Sub setCurrencies(ByVal list As List(Of Currency))
+            currencyRecords = If(list, New List(Of Currency))
+        End Sub
+
+    End Class
+
+End Module

@@ -1,0 +1,29 @@
+Imports TALLEREX.Constants
+
+''' <summary>
+''' The departments of the accounts.
+''' </summary>
+Public Module DepartmentFunctions
+
+    ''' <summary>A department.</summary>
+    Public Class DepartmentCode
+        Inherits SageDataObject
+
+        Public DEPT_REF_AS_INTEGER As Integer
+
+        Private Shared departmentCodeRecords As New List(Of DepartmentCode)
+
+        ''' <summary>The departments, read from the accounts when none are held or a reload is asked for.</summary>
+        Friend Shared Function getDepartmentCodes(ByVal filter As AccountFilter, ByVal reload As Boolean, ByVal includeInactive As Boolean, ByVal includeRestricted As Boolean, ByVal excluded As List(Of String)) As List(Of DepartmentCode)
+            If reload OrElse departmentCodeRecords.Count = 0 Then departmentCodeRecords = ReadTable(Of DepartmentCode)(StringTable.Lookup(-1251480667))
+            Return departmentCodeRecords
+        End Function
+
+        ''' <summary>Keeps the list the server handed over in place of the one held.</summary>
+        Friend Shared Sub setDepartmentCodes(ByVal list As List(Of DepartmentCode))
+            departmentCodeRecords = If(list, New List(Of DepartmentCode))
+        End Sub
+
+    End Class
+
+End Module

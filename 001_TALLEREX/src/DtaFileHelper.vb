@@ -1,0 +1,113 @@
+Imports AdvantageCommonCode
+
+''' <summary>
+''' Knows the accounts package's data files (.DTA) that the program reads and writes directly:
+''' their record lengths and field offsets, and how text sits in a record. Only the layouts the
+''' program's own code states are known; asking for another one is refused.
+''' </summary>
+Friend Module DtaFileHelper
+
+    Friend Enum Sage50AccountsDtaFile
+        ACCESSDATA
+        BANK
+        BNKINDEX
+        BNKREMDA
+        CHECK_DATA
+        CNTHISDA
+        CNTHISIX
+        COMMUNICATION_ADDRESS
+        COMMUNICATION_ADDRESS_INDEX
+        FINBDG
+        FINBDGIX
+        FINBDGNOMIX
+        HEADER
+        INVITEM
+        INVOICE
+        INVRECIT
+        INVRECUR
+        NOMINAL
+        NOMINDEX
+        PCONTRNS
+        PCONTRNX
+        PCTRANIX
+        PCTRANS
+        PCTRNAIX
+        PCTRNCIX
+        PCTRNPIX
+        PCTRNPOX
+        PCTRNSAX
+        PCTRNSIX
+        POPRECIT
+        POPRECUR
+        PRICE
+        PRICEIDX
+        PUOITEM
+        PUORDER
+        PURCHASE
+        PURCHASEDA_ACCOUNT_INDEX
+        PURDA
+        PURDAIDX
+        PURINDEX
+        QUEUE
+        RECUR
+        SALDA
+        SALDAIDX
+        SALES
+        SALESDA_ACCOUNT_INDEX
+        SALINDEX
+        SAOITEM
+        SAORDER
+        SOPRECIT
+        SOPRECUR
+        SPLIT
+        SPLITIDX
+        STOCK
+        TABLEMETADATA
+        USAGE
+    End Enum
+
+    Friend Enum RecordField
+        AccountReference
+        CommAddress
+        G_NL
+        NominalCode
+        POSTED
+        PUR_DA_ACCOUNT_REF
+        PUR_DA_DEFAULT_FLAG
+        PUR_DA_NAME
+        PURCHASE_DA_FLAG
+        QueueEntryType
+        RECTYPE
+        RecurBankCode
+        RecurNominalCode
+        STATUS
+        TUBMATCH
+    End Enum
+
+    ''' <summary>Record lengths stated by the program's own file classes.</summary>
+    Private ReadOnly recordLengths As New Dictionary(Of Sage50AccountsDtaFile, Integer) From {
+        {Sage50AccountsDtaFile.PCTRANS, 131},
+        {Sage50AccountsDtaFile.PCTRNPOX, 8}}
+
+    Private ReadOnly fieldOffsets As New Dictionary(Of RecordField, Integer)
+
+    Friend Function GetRecordLength(ByVal file As Sage50AccountsDtaFile) As Integer
+        If Not recordLengths.ContainsKey(file) Then
+            Throw New RecoverableException("The record layout of " & file.ToString() & " is not known.")
+        End If
+        Return recordLengths(file)
+    End Function
+
+    Friend Function GetFieldOffset(ByVal field As RecordField) As Integer
+        If Not fieldOffsets.ContainsKey(field) Then
+            Throw New RecoverableException("The position of " & field.ToString() & " is not known.")
+        End If
+        Return fieldOffsets(field)
+    End Function
+
+    ''' <summary>The text held in length bytes from offset, one byte a character.</summary>
+    Friend Function BytesToString(ByVal bytes As Byte(), ByVal offset As Integer, ByVal length As Integer) As String
+        Return Text.Encoding.Default.GetString(bytes, offset, length)
+    End Function
+
+End Module

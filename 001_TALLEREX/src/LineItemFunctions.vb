@@ -1,0 +1,38 @@
+Imports TALLEREX.Constants
+
+''' <summary>
+''' The line items of ledger documents and where imported ones come from.
+''' </summary>
+Public Module LineItemFunctions
+
+    ''' <summary>Where imported line items come from; each origin keeps its own import settings.</summary>
+    Public Enum ImportOrigin
+        Standard
+        Integration
+        LineItems
+        EST_FULL
+    End Enum
+
+    ''' <summary>A line item of a ledger document.</summary>
+    Public Class LineItem
+        Inherits SageDataObject
+
+
+        Private Shared ReadOnly itemTables As New Dictionary(Of LedgerDocumentFunctions.SageDocumentType, Integer) From {
+            {LedgerDocumentFunctions.SageDocumentType.INVOICE, -1251516291},
+            {LedgerDocumentFunctions.SageDocumentType.SALES_ORDER, -1251515879},
+            {LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER, -1251516099}}
+
+        ''' <summary>The line items of one kind of document, read from the accounts.</summary>
+        Friend Shared Function getLineItems(ByVal documentType As LedgerDocumentFunctions.SageDocumentType, ByVal filter As AccountFilter, ByVal reload As Boolean) As List(Of LineItem)
+            Return ReadTable(Of LineItem)(StringTable.Lookup(itemTables(documentType)))
+        End Function
+
+        ''' <summary>The line items of one kind of document from record number start on.</summary>
+        Friend Shared Function loadBatchFromSageFile(ByVal start As Integer, ByVal documentType As LedgerDocumentFunctions.SageDocumentType) As SageDataBatch
+            Return ReadBatch(Of LineItem)(StringTable.Lookup(itemTables(documentType)), start)
+        End Function
+
+    End Class
+
+End Module

@@ -1,0 +1,31 @@
+Imports TALLEREX.Constants
+
+''' <summary>
+''' The nominal (general ledger) accounts.
+''' </summary>
+Public Module NominalFunctions
+
+    ''' <summary>A nominal account.</summary>
+    Public Class NominalCode
+        Inherits SageDataObject
+
+        Private Shared nominalCodeRecords As New List(Of NominalCode)
+
+        ''' <summary>The nominal accounts, read from the accounts when none are held or a reload is asked for.</summary>
+        Friend Shared Function getNominalCodes(ByVal filter As AccountFilter, ByVal reload As Boolean, ByVal includeInactive As Boolean, ByVal excluded As List(Of String)) As List(Of NominalCode)
+            If reload OrElse nominalCodeRecords.Count = 0 Then nominalCodeRecords = ReadTable(Of NominalCode)(StringTable.Lookup(-1251480610))
+            Return nominalCodeRecords
+        End Function
+
+        ''' <summary>Keeps the list the server handed over in place of the one held.</summary>
+        Friend Shared Sub setNominalCodes(ByVal list As List(Of NominalCode))
+            nominalCodeRecords = If(list, New List(Of NominalCode))
+        End Sub
+
+    End Class
+
+    ''' <summary>A range of nominal accounts as a record of the accounts holds it.</summary>
+    Public Class AccountRange
+    End Class
+
+End Module

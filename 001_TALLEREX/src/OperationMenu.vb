@@ -1,0 +1,94 @@
+Imports AdvantageCommonCode
+Imports AdvantageCommonCode.Licencing
+
+''' <summary>
+''' The operation menu: one button per licensed operation on each product tab, the selected
+''' operation's details, and the one place that turns an operation into its job.
+''' </summary>
+Friend Module OperationMenu
+
+    Friend Enum ButtonStyle
+        Selected
+        Enabled
+        Disabled
+        selected_button
+        normal_button
+    End Enum
+
+    Private Const ButtonHeight As Integer = 30
+
+    ''' <summary>
+    ''' Fills the tab's operation panel with a button per operation of the tab, named with the
+    ''' operation-button prefix and the OperationId name, and shows the tab's run, settings and help
+    ''' buttons.
+    ''' </summary>
+    Friend Sub PopulateTabButtons(ByVal tab As ProgramTab, ByVal form As FrmMain)
+        Dim panel As Panel = If(tab = ProgramTab.Vertical, form.ResultsPanel, form.DetailsPanel)
+        panel.Controls.Clear()
+        panel.AutoScroll = True
+        For Each op In operationList.Where(Function(o) o.tab = tab AndAlso Licence.getLicence().isOperationLicensed(o))
+            Dim button As New Button With {
+                .Name = StringTable.Lookup(-1251647004) + op.id.ToString,
+                .Text = op.name,
+                .FlatStyle = FlatStyle.Flat,
+                .Size = New Size(panel.Width - 30, ButtonHeight),
+                .Location = New Point(4, panel.Controls.Count * (ButtonHeight + 4) + 4)}
+            ApplyButtonStyle(button, ButtonStyle.Disabled)
+            AddHandler button.Click, AddressOf form.HandleOperationClick
+            panel.Controls.Add(button)
+        Next
+        If tab = ProgramTab.Vertical Then
+            form.HelpButton.Visible = True
+            form.AboutButton.Visible = True
+            form.FirstHelpButton.Visible = True
+        Else
+            form.OpenButton.Visible = True
+            form.AccountingSettingsButton.Visible = True
+            form.HelpLinkButton.Visible = True
+        End If
+    End Sub
+
+    Friend Sub ApplyButtonStyle(ByVal button As Button, ByVal style As ButtonStyle)
+        Select Case style
+            Case ButtonStyle.Selected, ButtonStyle.selected_button
+                button.BackColor = AppEnvironment.PrimaryColor
+                button.ForeColor = Color.White
+            Case ButtonStyle.Enabled
+                button.BackColor = AppEnvironment.SecondaryColor
+                button.ForeColor = Color.Black
+            Case Else
+                button.BackColor = SystemColors.Control
+                button.ForeColor = Color.Black
+        End Select
+    End Sub
+
+    ''' <summary>Shows the chosen operation's name as the tab's heading.</summary>
+    Friend Sub UpdateTabDetails(ByVal tab As ProgramTab, ByVal op As Operation)
+        If tab = ProgramTab.Vertical Then
+            My.Forms.FrmMain.HeadingLabel.Text = op.name
+        Else
+            My.Forms.FrmMain.ProductHeadingLabel.Text = op.name
+        End If
+    End Sub
+
+    Friend Function IsInDemoMode() As Boolean
+        Return Licence.getLicence() Is Nothing OrElse Licence.getLicence().isDemo
+    End Function
+
+    ''' <summary>True, after telling the user, when demo mode blocks the change about to be made.</summary>
+    Friend Function ShowDemoWarning() As Boolean
+        If IsInDemoMode() Then
+            MessageBox.Show("This change is not made in demo mode.", AppEnvironment.DefaultCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Return True
+        End If
+        Return False
+    End Function
+
+    ''' <summary>Starts the operation's job. An operation with no job here does nothing.</summary>
+    Friend Sub ShowOperation(ByVal op As Operation, ByVal form As FrmMain)
+        Select Case op.id
+            Case Else
+        End Select
+    End Sub
+
+End Module

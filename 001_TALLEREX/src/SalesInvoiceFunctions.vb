@@ -1,0 +1,38 @@
+Imports TALLEREX.Constants
+
+''' <summary>
+''' The sales invoices.
+''' </summary>
+Public Module SalesInvoiceFunctions
+
+    ''' <summary>A sales invoice.</summary>
+    Public Class Invoice
+        Inherits SageDataObject
+
+        Private Shared invoiceRecords As New List(Of Invoice)
+
+        ''' <summary>The invoices, read from the accounts when none are held or a reload is asked for.</summary>
+        Friend Shared Function getInvoices(ByVal filter As AccountFilter, ByVal reload As Boolean, ByVal accountNumber As Integer) As List(Of Invoice)
+            If reload OrElse invoiceRecords.Count = 0 Then invoiceRecords = ReadTable(Of Invoice)(StringTable.Lookup(-1251488687))
+            Return invoiceRecords
+        End Function
+
+        ''' <summary>The Invoice records from record number start on.</summary>
+        Friend Shared Function loadBatchFromSageFile(ByVal start As Integer) As SageDataBatch
+            Return ReadBatch(Of Invoice)(StringTable.Lookup(-1251488687), start)
+        End Function
+
+        ''' <summary>Keeps the list the server handed over in place of the one held.</summary>
+        Friend Shared Sub setInvoices(ByVal list As List(Of Invoice))
+            invoiceRecords = If(list, New List(Of Invoice))
+        End Sub
+
+    End Class
+
+    ''' <summary>A page of invoices, and whether more follow.</summary>
+    Public Class InvoiceList
+        Public invoiceList As List(Of Invoice)
+        Public moreDataAvailable As Boolean
+    End Class
+
+End Module

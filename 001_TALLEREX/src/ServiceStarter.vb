@@ -1,0 +1,19 @@
+''' <summary>
+''' Sets up the accounts session's shared data objects at start, in three stages, so that
+''' OpenSession finds its version lists in place.
+''' </summary>
+Friend Module ServiceStarter
+
+    Friend Sub StartFirstStage()
+        SageAccountsSession.SetAllowedVersions(New List(Of Integer))
+    End Sub
+
+    Friend Sub StartSecondStage()
+        SageAccountsSession.SetUnsupportedVersionCodes(New List(Of Integer))
+    End Sub
+
+    Friend Sub StartThirdStage()
+        SageAccountsSession.SetLoaded(True)
+    End Sub
+
+End Module

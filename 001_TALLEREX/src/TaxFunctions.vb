@@ -1,0 +1,41 @@
+Imports TALLEREX.Constants
+
+''' <summary>
+''' The tax codes and the accounts' control record.
+''' </summary>
+Public Module TaxFunctions
+
+    ''' <summary>A tax code.</summary>
+    Public Class TaxCode
+        Inherits SageDataObject
+
+        Private Shared taxCodeRecords As New List(Of TaxCode)
+
+        ''' <summary>The tax codes, read from the accounts when none are held or a reload is asked for.</summary>
+        Friend Shared Function getTaxCodes(ByVal filter As AccountFilter, ByVal reload As Boolean) As List(Of TaxCode)
+            If reload OrElse taxCodeRecords.Count = 0 Then taxCodeRecords = ReadTable(Of TaxCode)(StringTable.Lookup(-1251514402))
+            Return taxCodeRecords
+        End Function
+
+        ''' <summary>Keeps the list the server handed over in place of the one held.</summary>
+        Friend Shared Sub setTaxCodes(ByVal list As List(Of TaxCode))
+            taxCodeRecords = If(list, New List(Of TaxCode))
+        End Sub
+
+    End Class
+
+    ''' <summary>The accounts' control record.</summary>
+    Public Class ControlData
+        Inherits SageDataObject
+
+        Private Shared controlDataRecords As ControlData
+
+        ''' <summary>The control record, read from the accounts when none is held or a reload is asked for.</summary>
+        Friend Shared Function getControlData(ByVal filter As AccountFilter, ByVal reload As Boolean) As ControlData
+            If reload OrElse controlDataRecords Is Nothing Then controlDataRecords = ReadTable(Of ControlData)(StringTable.Lookup(-1251913185)).FirstOrDefault()
+            Return controlDataRecords
+        End Function
+
+    End Class
+
+End Module

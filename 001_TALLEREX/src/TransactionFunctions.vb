@@ -1,0 +1,49 @@
+Imports TALLEREX.Constants
+
+''' <summary>
+''' The accounts package's transaction types and the program's views over its transactions.
+''' </summary>
+Public Module TransactionFunctions
+
+    ''' <summary>Transaction types, numbered as the accounts package numbers them.</summary>
+    Public Enum TransactionTypes
+        sdoSI = 1
+        sdoSC = 2
+        sdoSR = 3
+        sdoSA = 4
+        sdoSD = 5
+        sdoPI = 6
+        sdoPC = 7
+        sdoPP = 8
+        sdoPA = 9
+        sdoPD = 10
+        sdoBR = 11
+        sdoBP = 12
+        sdoJD = 13
+        sdoJC = 14
+    End Enum
+
+    ''' <summary>A transaction type with its two-letter name, e.g. sdoSI and "SI".</summary>
+    Public Structure TransactionTypeLabel
+        Public type As TransactionTypes
+        Public name As String
+    End Structure
+
+    ''' <summary>
+    ''' The open transactions of one type, outstanding amount not zero, grouped by customer. Headers
+    ''' whose account is not a known customer are left out.
+    ''' </summary>
+    Friend Function GetOutstandingTransactions(ByVal filter As AccountFilter, ByVal type As TransactionTypes) As Dictionary(Of CustomerFunctions.Customer, List(Of HeaderData))
+        Dim customers As Dictionary(Of String, CustomerFunctions.Customer) = CustomerFunctions.Customer.getCustomers(filter, False, True, OpenStatus.All, Nothing).ToDictionary(Function(c) c.ACCOUNT_REF, StringComparer.OrdinalIgnoreCase)
+        Dim outstanding As New Dictionary(Of CustomerFunctions.Customer, List(Of HeaderData))
+        For Each header In TransactionLoader.LoadHeaderData()
+            If header.typeAsSdoInteger = type AndAlso header.outstandingAmount <> 0 AndAlso customers.ContainsKey(header.ACCOUNT_REF) Then
+                Dim customer = customers(header.ACCOUNT_REF)
+                If Not outstanding.ContainsKey(customer) Then outstanding.Add(customer, New List(Of HeaderData))
+                outstanding(customer).Add(header)
+            End If
+        Next
+        Return outstanding
+    End Function
+
+End Module

@@ -1,0 +1,4 @@
+Module BackgroundFileImporter
+    Sub StartBackgroundThread()
+    End Sub
+End Module

@@ -1,0 +1,68 @@
+' Stand-in for the maker's server and its client (AdvantageCommonCode.ServerCommunication, not
+' served). Requests are JSON documents with a command; the server keeps what is saved in
+' server.json in the program's data folder and answers each command from that data.
+Imports System.IO
+Imports Newtonsoft.Json.Linq
+
+Namespace AdvantageCommonCode.ServerCommunication
+
+    Public Class ServerMessage(Of T)
+
+        Private ReadOnly request As Object
+
+        Public Sub New(request As Object, Optional retries As Integer = 1)
+            Me.request = request
+        End Sub
+
+        ''' <summary>Sends the request and reads the answer into the response type.</summary>
+        Public Function sendWithErrorHandler(showErrors As Boolean) As T
+            Return MakerServer.Answer(JObject.FromObject(request)).ToObject(Of T)()
+        End Function
+
+    End Class
+
+    ''' <summary>
+    ''' The server's data: one JSON document of saved objects and answers, keyed by object name or
+    ''' command. A request that carries an objectValue saves it under its objectName; any other
+    ''' request is answered from what is kept under its objectName, or else its command.
+    ''' </summary>
+    Public NotInheritable Class MakerServer
+
+        Private Shared ReadOnly gate As New Object
+
+        Public Shared ReadOnly Property DataFile As String
+            Get
+                Return Path.Combine(Settings.DataFolder, "server.json")
+            End Get
+        End Property
+
+        Private Shared Function Load() As JObject
+            Return If(File.Exists(DataFile), JObject.Parse(File.ReadAllText(DataFile)), New JObject())
+        End Function
+
+        Public Shared Function Answer(request As JObject) As JObject
+            SyncLock gate
+                Dim data = Load()
+                Dim objectName = CStr(request("objectName"))
+                Dim key = If(String.IsNullOrEmpty(objectName), CStr(request("command")), objectName)
+                If request("objectValue") IsNot Nothing AndAlso request("objectValue").Type <> JTokenType.Null Then
+                    data(key) = request("objectValue").ToString(Newtonsoft.Json.Formatting.None)
+                    Directory.CreateDirectory(Settings.DataFolder)
+                    File.WriteAllText(DataFile, data.ToString())
+                    Return New JObject From {{"operationSucceeded", True}}
+                End If
+                Dim stored = data(key)
+                If stored Is Nothing Then
+                    If String.IsNullOrEmpty(objectName) Then Return New JObject From {{"operationSucceeded", False}, {"errorMessage", "The server holds no data for " & key}}
+                    Return New JObject From {{"operationSucceeded", True}}
+                End If
+                If Not String.IsNullOrEmpty(objectName) Then Return New JObject From {{"operationSucceeded", True}, {"objectValue", stored}}
+                Dim reply = JObject.Parse(CStr(stored))
+                reply("operationSucceeded") = True
+                Return reply
+            End SyncLock
+        End Function
+
+    End Class
+
+End Namespace
