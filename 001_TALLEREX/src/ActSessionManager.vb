@@ -106,7 +106,7 @@ Public NotInheritable Class ActSessionManager
         Return Session.Contacts.GetContacts(Nothing, New IFilterCriteria() {New DateFilterCriteria(descriptor, Now.AddMinutes(minutes * -1), FarFuture)})
     End Function
 
-    Friend Shared Function GetCompanyContacts(ByVal targetCompany As Company) As ContactList
+    Friend Shared Function GetCompanyContacts(ByVal targetCompany As Act.Framework.Companies.Company) As ContactList
         Return targetCompany.GetLinkedContacts(Nothing)
     End Function
 

@@ -224,8 +224,8 @@ Friend Module BackgroundTaskRegistry
 #End Region
 
     Friend Enum BackgroundThreadTaskName
-        ACT_NOTE_ADDITION = 0
-        MONITOR_OUTSTANDING_INVOICES = 1
+        ACT_NOTE_ADDITION = 2
+        MONITOR_OUTSTANDING_INVOICES = 4
     End Enum
 
 End Module

@@ -127,6 +127,30 @@ Public NotInheritable Class Constants
         ReportSplit
     End Enum
 
+    ''' <summary>Who a CRM log-on runs for: failures of a batch run (the background shipping import among them) go to its log file, the others to the user.</summary>
+    Public Enum AccessLevel
+        None
+        INTERACTIVE
+        BATCH_PROCESS
+        Shipping = BATCH_PROCESS
+    End Enum
+
+    ''' <summary>Whether matched records are searched again or only reported.</summary>
+    Public Enum ResultKind
+        Search
+        Print
+    End Enum
+
+    ''' <summary>The outstanding-invoice monitor's settings: the invoice day of the month, and the dates the last invoice and statement runs are counted from.</summary>
+    Friend Shared ReadOnly settingInvoiceDayofMonth As String = StringTable.GetString(-1251642061)
+    Friend Shared ReadOnly cJobAttn As String = StringTable.GetString(-1251642218)
+    Friend Shared ReadOnly cJobAttnTo As String = StringTable.GetString(-1251642248)
+
+    ''' <summary>The accounts tables the program queries.</summary>
+    Friend NotInheritable Class Tables
+        Friend Shared ReadOnly Headers As String = StringTable.Lookup(-1251491153)
+    End Class
+
     ''' <summary>Keys of the program's own settings.</summary>
     Public NotInheritable Class Settings
         Public Const LOG_LEVEL As String = "LOG_LEVEL"

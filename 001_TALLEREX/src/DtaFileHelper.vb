@@ -2,8 +2,8 @@ Imports AdvantageCommonCode
 
 ''' <summary>
 ''' Knows the accounts package's data files (.DTA) that the program reads and writes directly:
-''' their record lengths and field offsets, and how text sits in a record. Only the layouts the
-''' program's own code states are known; asking for another one is refused.
+''' their record lengths and field offsets, and how text and numbers sit in a record. Only the
+''' layouts the program's own code states are known; asking for another one is refused.
 ''' </summary>
 Friend Module DtaFileHelper
 
@@ -89,8 +89,6 @@ Friend Module DtaFileHelper
         {Sage50AccountsDtaFile.PCTRANS, 131},
         {Sage50AccountsDtaFile.PCTRNPOX, 8}}
 
-    Private ReadOnly fieldOffsets As New Dictionary(Of RecordField, Integer)
-
     Friend Function GetRecordLength(ByVal file As Sage50AccountsDtaFile) As Integer
         If Not recordLengths.ContainsKey(file) Then
             Throw New RecoverableException("The record layout of " & file.ToString() & " is not known.")
@@ -99,10 +97,39 @@ Friend Module DtaFileHelper
     End Function
 
     Friend Function GetFieldOffset(ByVal field As RecordField) As Integer
-        If Not fieldOffsets.ContainsKey(field) Then
-            Throw New RecoverableException("The position of " & field.ToString() & " is not known.")
-        End If
-        Return fieldOffsets(field)
+        Throw New RecoverableException("The position of " & field.ToString() & " is not known.")
+    End Function
+
+    ''' <summary>The position of a field in a record of the named table.</summary>
+    Friend Function GetFieldOffset(ByVal tableName As String, ByVal fieldName As String) As Integer
+        Throw New RecoverableException("The position of " & fieldName & " in " & tableName & " is not known.")
+    End Function
+
+    ''' <summary>The text held in length bytes from offset.</summary>
+    Friend Function ReadField(ByVal record As Byte(), ByVal offset As Integer, ByVal length As Integer) As String
+        Return BytesToString(record, offset, length)
+    End Function
+
+    ''' <summary>Puts text, cut or padded to length bytes, at offset.</summary>
+    Friend Sub WriteField(ByVal record As Byte(), ByVal text As String, ByVal offset As Integer, ByVal length As Integer)
+        Dim bytes As Byte() = System.Text.Encoding.Default.GetBytes(text.PadRight(length).Substring(0, length))
+        Array.Copy(bytes, 0, record, offset, length)
+    End Sub
+
+    ''' <summary>The four-byte integer at offset, least significant byte first.</summary>
+    Friend Function ReadInteger(ByVal record As Byte(), ByVal offset As Integer) As Integer
+        Return BitConverter.ToInt32(record, offset)
+    End Function
+
+    ''' <summary>The four-byte integer at offset; a record too short for it is refused.</summary>
+    Friend Function secureToInteger(ByVal record As Byte(), ByVal offset As Integer) As Integer
+        If record Is Nothing OrElse record.Length < offset + 4 Then Throw New RecoverableException("The record is too short for an integer at " & offset & ".")
+        Return BitConverter.ToInt32(record, offset)
+    End Function
+
+    ''' <summary>The record number an index record points at, held at offset.</summary>
+    Friend Function ReadRecordIndex(ByVal record As Byte(), ByVal offset As Integer) As Integer
+        Return ReadInteger(record, offset)
     End Function
 
     ''' <summary>The text held in length bytes from offset, one byte a character.</summary>

@@ -10,4 +10,9 @@ Friend Module LateBindingHelper
         Return busy
     End Function
 
+    ''' <summary>How the named data object's records are reached: the accounts' data objects move to a record by its number.</summary>
+    Friend Function GetDataObjectDefinition(ByVal definitionName As String, ByVal dataObject As Object) As FieldDescriptor2
+        Return New FieldDescriptor2(FieldKind.Record)
+    End Function
+
 End Module

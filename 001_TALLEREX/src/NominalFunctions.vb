@@ -26,6 +26,30 @@ Public Module NominalFunctions
 
     ''' <summary>A range of nominal accounts as a record of the accounts holds it.</summary>
     Public Class AccountRange
+        Public RecordNumber As Integer
+        Public FromValue As Integer
+        Public ToValue As Integer
+        Public KeyValue As Integer
+        Public OldFromValue As Integer
+        Public OldToValue As Integer
+        Public nominal_idx As Integer
+
+        Friend Sub SetRecordNumber(ByVal value As Integer)
+            RecordNumber = value
+        End Sub
+
+        Friend Sub SetRangeFrom(ByVal value As Integer)
+            FromValue = value
+        End Sub
+
+        Friend Sub SetRangeTo(ByVal value As Integer)
+            ToValue = value
+        End Sub
+
+        ''' <summary>The range's category is its key.</summary>
+        Friend Sub SetCategory(ByVal value As Integer)
+            KeyValue = value
+        End Sub
     End Class
 
 End Module

@@ -87,7 +87,12 @@ Friend Module OperationMenu
     ''' <summary>Starts the operation's job. An operation with no job here does nothing.</summary>
     Friend Sub ShowOperation(ByVal op As Operation, ByVal form As FrmMain)
         Select Case op.id
-            Case Else
+            Case OperationId.MonitorOutstandingInvoices
+                OutstandingInvoiceJob.ShowMonitorFormSafely()
+            Case OperationId.CrmShippingNotes
+                BackgroundFileImporter.ShowThreadStatus()
+            Case OperationId.FieldNameDump
+                DataExporter.ExportAll()
         End Select
     End Sub
 

@@ -9,25 +9,25 @@ Module ParameterModels
     Private _detailLines As List(Of String)
 
     ''' <summary>
-    ''' Entry without details: HasDetails is False and the title and lines are left unset.
+    ''' Entry without details: HasCompanyFilter is False and the company field and codes are left unset.
     ''' </summary>
     Friend Sub New(ByVal entrySection As String, ByVal entryDescription As String, ByVal entryValue As String)
-      Me.Section = entrySection
-      Me.Description = entryDescription
-      Me.Value = entryValue
-      Me.HasDetails = False
+      Me.FieldName = entrySection
+      Me.OldValue = entryDescription
+      Me.NewValue = entryValue
+      Me.HasCompanyFilter = False
     End Sub
 
     ''' <summary>
-    ''' HasDetails is set True only here, so it tells which constructor built the entry.
+    ''' HasCompanyFilter is set True only here, so it tells which constructor built the entry.
     ''' </summary>
     Friend Sub New(ByVal entrySection As String, ByVal entryDescription As String, ByVal entryValue As String, ByVal entryDetailTitle As String, ByVal entryDetailLines As List(Of String))
-      Me.Section = entrySection
-      Me.Description = entryDescription
-      Me.Value = entryValue
-      Me.HasDetails = True
-      Me.DetailTitle = entryDetailTitle
-      Me.DetailLines = entryDetailLines
+      Me.FieldName = entrySection
+      Me.OldValue = entryDescription
+      Me.NewValue = entryValue
+      Me.HasCompanyFilter = True
+      Me.CompanyField = entryDetailTitle
+      Me.CompanyCodes = entryDetailLines
     End Sub
   End Class
 

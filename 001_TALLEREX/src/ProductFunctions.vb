@@ -19,6 +19,11 @@ Public Module ProductFunctions
             Return productCodeRecords
         End Function
 
+        ''' <summary>The accounts' special products (service and message lines), which have no stock record.</summary>
+        Friend Shared Function getSpecialProductsListWithHash() As List(Of SageDataObjectWithHash)
+            Return {"S1", "S2", "S3", "M"}.Select(Function(code) New SageDataObjectWithHash(New ProductCode With {.STOCK_CODE = code}, 0UI)).ToList()
+        End Function
+
         ''' <summary>The ProductCode records from record number start on.</summary>
         Friend Shared Function loadBatchFromSageFile(ByVal start As Integer) As SageDataBatch
             Return ReadBatch(Of ProductCode)(StringTable.Lookup(-1251480705), start)

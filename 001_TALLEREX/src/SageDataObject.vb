@@ -65,13 +65,62 @@ Public Class SageDataObject
         Return list
     End Function
 
-    ''' <summary>The records of the named table from record number start on, as one batch.</summary>
-    Friend Shared Function ReadBatch(Of T As {SageDataObject, New})(ByVal tableName As String, ByVal start As Integer) As SageDataBatch
+    ''' <summary>
+    ''' Reads a table straight from the accounts' data files: each record of the index file gives a
+    ''' key and the number of a record in the data file, from which create builds the object.
+    ''' </summary>
+    Friend Shared Function getDirectFPBatchFromCache(Of T As SageDataObject)(ByVal version As Integer, ByVal indexFileName As String, ByVal indexFileType As Integer, ByVal dataFileName As String, ByVal dataFileType As Integer,
+                                                                          ByVal readKey As Func(Of Byte(), Integer), ByVal readNumber As Func(Of Byte(), Integer), ByVal accept As Func(Of Byte(), Boolean),
+                                                                          ByVal create As Func(Of Integer, Byte(), Object, Integer, Boolean, T)) As SageDataBatch
+        Return BatchFromFiles(version, DataFile.ReadRecords(indexFileName, CType(indexFileType, DtaFileHelper.Sage50AccountsDtaFile), -1, -1),
+                              DataFile.ReadRecords(dataFileName, CType(dataFileType, DtaFileHelper.Sage50AccountsDtaFile), -1, -1),
+                              readKey, readNumber, accept, Function(v, d, k, n, f) create(v, d, k, n, f))
+    End Function
+
+    ''' <summary>The same direct read, for a data file whose record length is given rather than its kind.</summary>
+    Friend Shared Function buildDataBatch(Of T As SageDataObject)(ByVal version As Integer, ByVal indexFileName As String, ByVal indexFileType As Integer, ByVal dataFileName As String, ByVal recordLength As Integer,
+                                                               ByVal readKey As Func(Of Byte(), Integer), ByVal readNumber As Func(Of Byte(), Integer), ByVal accept As Func(Of Byte(), Boolean),
+                                                               ByVal create As Func(Of Integer, Byte(), Integer, Integer, Boolean, T)) As SageDataBatch
+        Dim folder As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
+        Return BatchFromFiles(version, DataFile.ReadRecords(indexFileName, CType(indexFileType, DtaFileHelper.Sage50AccountsDtaFile), -1, -1),
+                              New DataFile(folder & dataFileName & StringTable.Lookup(-1251491432), recordLength).ReadRecords(-1, -1),
+                              readKey, readNumber, accept, Function(v, d, k, n, f) create(v, d, CInt(k), n, f))
+    End Function
+
+    ''' <summary>
+    ''' One batch of the objects the index records point at. Index records whose key cannot be read,
+    ''' or that point outside the data file or at a record accept refuses, are passed over.
+    ''' </summary>
+    Private Shared Function BatchFromFiles(ByVal version As Integer, ByVal index As List(Of Byte()), ByVal data As List(Of Byte()),
+                                           ByVal readKey As Func(Of Byte(), Integer), ByVal readNumber As Func(Of Byte(), Integer), ByVal accept As Func(Of Byte(), Boolean),
+                                           ByVal create As Func(Of Integer, Byte(), Object, Integer, Boolean, SageDataObject)) As SageDataBatch
+        Dim rows As New List(Of SageDataObjectWithHash)
+        For Each entry In index
+            Dim key As Integer
+            Try
+                key = readKey(entry)
+            Catch ex As Exception
+                Continue For
+            End Try
+            Dim number As Integer = readNumber(entry)
+            If number < 1 OrElse number > data.Count Then Continue For
+            If accept IsNot Nothing AndAlso Not accept(data(number - 1)) Then Continue For
+            rows.Add(New SageDataObjectWithHash(create(version, data(number - 1), key, number, False), 0UI))
+        Next
+        Return OneBatch(rows)
+    End Function
+
+    Private Shared Function OneBatch(ByVal rows As List(Of SageDataObjectWithHash)) As SageDataBatch
         Dim batch As New SageDataBatch()
-        batch.SetRows(ReadTable(Of T)(tableName).Where(Function(r) r.recordNumber >= start).Select(Function(r) New SageDataObjectWithHash(r, 0UI)).ToList())
+        batch.SetRows(rows)
         batch.SetHasMoreData(False)
         batch.SetNextBatchStartRecordNumber(0)
         Return batch
+    End Function
+
+    ''' <summary>The records of the named table from record number start on, as one batch.</summary>
+    Friend Shared Function ReadBatch(Of T As {SageDataObject, New})(ByVal tableName As String, ByVal start As Integer) As SageDataBatch
+        Return OneBatch(ReadTable(Of T)(tableName).Where(Function(r) r.recordNumber >= start).Select(Function(r) New SageDataObjectWithHash(r, 0UI)).ToList())
     End Function
 
 End Class

@@ -758,7 +758,7 @@ Friend Module SageDataSync
     Friend _context As String
     Friend _label As String
     Friend _entries As List(Of MappedField)
-    Private Shared _mappings As List(Of TableMapping)
+    Private Shared _mappings As New List(Of TableMapping)
 
     ''' <summary>
     ''' Every instance is added to the shared list when it is constructed.
@@ -770,6 +770,16 @@ Friend Module SageDataSync
       _entries = New List(Of MappedField)
       _mappings.Add(Me)
     End Sub
+
+    ''' <summary>
+    ''' The mapping built earlier for this table and field. With none, SyncAbortException asks the
+    ''' caller to build one by a full scan.
+    ''' </summary>
+    Friend Shared Function Find(ByVal tableName As String, ByVal context As String) As TableMapping
+      Dim found As TableMapping = _mappings.FirstOrDefault(Function(m) m._tableName = tableName AndAlso m._context = context)
+      If found Is Nothing Then Throw New SyncAbortException()
+      Return found
+    End Function
   End Class
 
   ''' <summary>

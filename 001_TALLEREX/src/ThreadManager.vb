@@ -84,14 +84,14 @@ Friend Module BackgroundFileImporter
 
             If (Not OperationMenu.ShowDemoWarning()) Then
 
-                Dim taskName As BackgroundTaskRegistry.BackgroundThreadTaskName = BackgroundTaskRegistry.BackgroundThreadTaskName.AutomatedCPOShipping
+                Dim taskName As BackgroundTaskRegistry.BackgroundThreadTaskName = BackgroundTaskRegistry.BackgroundThreadTaskName.ACT_NOTE_ADDITION
                 Dim workerThread As New Thread(AddressOf RunWorker)
 
                 ' The task is registered as primary before Start and added to ActiveTasks after
                 ' it.
                 BackgroundTaskRegistry.PrimaryTask = New BackgroundTaskRegistry.BackgroundTask(taskName, workerThread)
 
-                BackgroundTaskRegistry.PrimaryTask.WorkerThread().Start()
+                BackgroundTaskRegistry.PrimaryTask.BackgroundThread.Start()
 
                 BackgroundTaskRegistry.ActiveTasks.Add(BackgroundTaskRegistry.PrimaryTask)
 
@@ -116,10 +116,10 @@ Friend Module BackgroundFileImporter
                 ' The registration is cleared only when the thread is still alive. A worker that
                 ' has already ended stays registered, and StartBackgroundThread will not start
                 ' another.
-                If (BackgroundTaskRegistry.PrimaryTask.WorkerThread().IsAlive) Then
+                If (BackgroundTaskRegistry.PrimaryTask.BackgroundThread.IsAlive) Then
 
                     'Destroy worker thread
-                    BackgroundTaskRegistry.PrimaryTask.WorkerThread().Abort()
+                    BackgroundTaskRegistry.PrimaryTask.BackgroundThread.Abort()
 
                     'Remove background thread from the task list
                     BackgroundTaskRegistry.ActiveTasks.Remove(BackgroundTaskRegistry.PrimaryTask)
@@ -396,7 +396,7 @@ Friend Module BackgroundFileImporter
     Friend Sub ImportCompanyRecord(ByVal companySetting As String, ByVal companyFieldName As String, ByVal companyName As String, ByVal locationSetting As String, ByVal locationFieldName As String, ByVal location As String, ByVal reference As String)
 
 
-        Dim theCompany As Company = Nothing
+        Dim theCompany As Act.Framework.Companies.Company = Nothing
 
         'Get company pointed to by parameters
         Try
@@ -431,7 +431,7 @@ Friend Module BackgroundFileImporter
     ''' <param name="valueTwo">The value of the second field.</param>
     ''' <returns>The first company that matches both values.</returns>
     ''' <remarks></remarks>
-    Friend Function FindCompanyByFields(ByVal fieldNameOne As String, ByVal valueOne As String, ByVal fieldNameTwo As String, ByVal valueTwo As String) As Company
+    Friend Function FindCompanyByFields(ByVal fieldNameOne As String, ByVal valueOne As String, ByVal fieldNameTwo As String, ByVal valueTwo As String) As Act.Framework.Companies.Company
 
         'Get all companies
         Dim theCompanies As CompanyList = ActSessionManager.Session.Companies.GetCompanies(Nothing)
@@ -440,7 +440,7 @@ Friend Module BackgroundFileImporter
         ' Loads every company and compares the values in memory, using the field names as aliases.
         ' The first company in list order that matches wins. If none match, a RecoverableException
         ' is thrown.
-        For Each theCompany As Company In theCompanies
+        For Each theCompany As Act.Framework.Companies.Company In theCompanies
 
             If ((theCompany.Fields(fieldNameOne, FieldNameType.Alias) = valueOne) And (theCompany.Fields(fieldNameTwo, FieldNameType.Alias) = valueTwo)) Then
 
@@ -458,7 +458,7 @@ Friend Module BackgroundFileImporter
     ''' columns. Both values must be equal to their fields. When several companies match, the first
     ''' one returned is used.
     ''' </summary>
-    Private Function LookupCompany(ByVal fieldNameOne As String, ByVal valueOne As String, ByVal fieldNameTwo As String, ByVal valueTwo As String) As Company
+    Private Function LookupCompany(ByVal fieldNameOne As String, ByVal valueOne As String, ByVal fieldNameTwo As String, ByVal valueTwo As String) As Act.Framework.Companies.Company
 
         'First create critieria
         Dim columnOne As String = "Companies." & fieldNameOne

@@ -29,6 +29,15 @@ Public Module TransactionFunctions
         Public name As String
     End Structure
 
+    ''' <summary>The number an analysis code holds; one that holds none is refused.</summary>
+    Friend Function getAnalysisCodeValue(ByVal analysisCode As Object) As Decimal
+        Dim value As Decimal
+        If Not Decimal.TryParse(CStr(analysisCode), Globalization.NumberStyles.Number, Globalization.CultureInfo.InvariantCulture, value) Then
+            Throw New AdvantageCommonCode.FatalException("The analysis code " & CStr(analysisCode) & " holds no number.")
+        End If
+        Return value
+    End Function
+
     ''' <summary>
     ''' The open transactions of one type, outstanding amount not zero, grouped by customer. Headers
     ''' whose account is not a known customer are left out.

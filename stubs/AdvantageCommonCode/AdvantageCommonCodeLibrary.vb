@@ -4,6 +4,19 @@ Imports System.IO
 
 Namespace AdvantageCommonCode
 
+    ''' <summary>What a connection to the maker's server was made for.</summary>
+    Public NotInheritable Class ConnectionInformation
+        Private ReadOnly companyNumber As Integer
+
+        Public Sub New(companyNumber As Integer)
+            Me.companyNumber = companyNumber
+        End Sub
+
+        Public Function getServerCompanyNumber() As Integer
+            Return companyNumber
+        End Function
+    End Class
+
     Public NotInheritable Class AdvantageCommonCodeLibrary
 
         Public NotInheritable Class SettingsFormResult
@@ -64,6 +77,14 @@ Namespace AdvantageCommonCode
                 Return form.ShowDialog() = DialogResult.Yes
             End Using
         End Function
+
+        ''' <summary>Connects to the maker's server; the stand-in server runs in this process, so it is always there.</summary>
+        Public Function establishServerCommunication(silent As Boolean, caption As String, title As String, companyNumber As Integer, version As String, progress As Object, status As Object, owner As Object) As ConnectionInformation
+            Return New ConnectionInformation(companyNumber)
+        End Function
+
+        Public Sub closeServerCommunication()
+        End Sub
 
         ''' <summary>Lists the registered log files and shows the chosen one's text.</summary>
         Public Sub showLogsForm()

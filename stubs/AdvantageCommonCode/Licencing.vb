@@ -68,6 +68,9 @@ Namespace AdvantageCommonCode
             sales_assistant_midmarket
             sales_assistant_view_enquiries_only
             viewLog
+            MonitorOutstandingInvoices
+            CrmShippingNotes
+            FieldNameDump
         End Enum
 
         ''' <summary>Every operation with the product tab its button is shown on.</summary>
@@ -96,6 +99,7 @@ Namespace AdvantageCommonCode
         End Class
 
         Public NotInheritable Class User
+            Public Property id As Integer
             Public Property name As String = String.Empty
             Public Property emailAddress As String = String.Empty
             Public Property password As String = String.Empty

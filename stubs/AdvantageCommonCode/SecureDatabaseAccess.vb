@@ -1,15 +1,28 @@
-' Stand-in for the maker's database-access descriptor (not served): names a workbook, year,
-' sheet and cell that the database searches read.
+' Stand-in for the maker's database access (not served): a SQL Server database named by server,
+' database, user and password, read with queries. No such server exists on this machine, so a
+' query stops at the connection.
+Imports System.Data
+Imports System.Data.SqlClient
+
 Namespace AdvantageCommonCode
 
     Public NotInheritable Class SecureDatabaseAccess
-        Public Property Name As String
-        Public Property Year As String
-        Public Property Sheet As String
-        Public Property Cell As String
+        Private ReadOnly connectionString As String
 
-        Public Shared Function getConnection(name As String, year As String, sheet As String, cell As String) As SecureDatabaseAccess
-            Return New SecureDatabaseAccess With {.Name = name, .Year = year, .Sheet = sheet, .Cell = cell}
+        Private Sub New(connectionString As String)
+            Me.connectionString = connectionString
+        End Sub
+
+        Public Shared Function getConnection(server As String, database As String, user As String, password As String) As SecureDatabaseAccess
+            Return New SecureDatabaseAccess(New SqlConnectionStringBuilder With {.DataSource = server, .InitialCatalog = database, .UserID = user, .Password = password}.ConnectionString)
+        End Function
+
+        Public Function executeReadQuery(query As String) As DataTable
+            Dim table As New DataTable
+            Using connection As New SqlConnection(connectionString), adapter As New SqlDataAdapter(query, connection)
+                adapter.Fill(table)
+            End Using
+            Return table
         End Function
     End Class
 

@@ -21,6 +21,22 @@ Namespace AdvantageCommonCode.ServerCommunication
 
     End Class
 
+    ''' <summary>A request about the maker's background service and its tasks.</summary>
+    Public Class ServerRequestMessage
+        Public command As String
+        Public backgroundServiceName As String
+        Public userId As Integer
+        Public taskName As String
+        Public table As String
+    End Class
+
+    Public Class ResponseMessage
+        Public operationSucceeded As Boolean
+        Public errorMessage As String
+        Public isBackgroundServiceRunning As Boolean
+        Public isFollowOnTaskSetToRun As Boolean
+    End Class
+
     ''' <summary>
     ''' The server's data: one JSON document of saved objects and answers, keyed by object name or
     ''' command. A request that carries an objectValue saves it under its objectName; any other

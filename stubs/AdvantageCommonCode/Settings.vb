@@ -64,6 +64,12 @@ Namespace AdvantageCommonCode
             Public Const SAVE_IN_JOB_REFERENCE As String = "SAVE_IN_JOB_REFERENCE"
         End Class
 
+        Public NotInheritable Class ShowInvoicesFormat
+            Public Const NUMBERS As String = "NUMBERS"
+            Public Const REFS As String = "REFS"
+            Public Const BOTH As String = "BOTH"
+        End Class
+
         Public NotInheritable Class ConsolidatedBillingSortOptions
             Public Const NONE As String = "NONE"
             Public Const ASCENDING As String = "ASCENDING"
@@ -134,6 +140,16 @@ Namespace AdvantageCommonCode
                 Dim target = If(parts(0) = "G", globals, values)
                 target(Unescape(parts(1))) = Unescape(parts(2))
             Next
+        End Sub
+
+        ''' <summary>Reads the settings file again, so values saved since are seen.</summary>
+        Public Shared Sub updateSettings(logPath As Object)
+            loadSettings(CStr(logPath))
+        End Sub
+
+        ''' <summary>Reads the settings file again after a change was saved.</summary>
+        Public Shared Sub refreshRequired()
+            loadSettings(String.Empty)
         End Sub
 
         Public Shared Sub saveSettings()

@@ -1,4 +1,0 @@
-Module BackgroundFileImporter
-    Sub StartBackgroundThread()
-    End Sub
-End Module

@@ -1,0 +1,85 @@
+Imports System.Windows.Forms
+
+''' <summary>
+''' The main program's start and its main window, driven as a user drives them.
+''' </summary>
+Public Class StartTests
+    Implements IClassFixture(Of MainWindowFixture)
+
+    Private ReadOnly window As FrmMain = StartMainWindow()
+
+    Private Function OperationButton(ByVal panel As Panel, ByVal id As OperationId) As Button
+        Return CType(panel.Controls(StringTable.Lookup(-1251647004) & id.ToString()), Button)
+    End Function
+
+    <Fact>
+    Public Sub MainWindowShowsBothProductTabsWithTheirOperationButtons()
+        Assert.Same(window.ProductsTab, window.MainTabs.TabPages(0))
+        Assert.Same(window.ProductsLicenceTab, window.MainTabs.TabPages(1))
+        Assert.NotNull(OperationButton(window.DetailsPanel, OperationId.SageTransaction))
+        Assert.NotNull(OperationButton(window.ResultsPanel, OperationId.SVArtwork))
+        Assert.Null(OperationButton(window.DetailsPanel, OperationId.SVArtwork))
+        Assert.True(window.OpenButton.Visible)
+        Assert.True(OperationMenu.IsInDemoMode())
+    End Sub
+
+    <Fact>
+    Public Sub FirstClickSelectsAnOperationAndSecondClickRunsIt()
+        Dim dump = OperationButton(window.DetailsPanel, OperationId.SageTaxTableUpdate)
+        dump.PerformClick()
+        Assert.Equal(OperationId.SageTaxTableUpdate, window.OperationsByTab(ProgramTab.Accounting).id)
+        Assert.Equal("SageTaxTableUpdate", window.ProductHeadingLabel.Text)
+        Settings.setValue(Constants.settingInvoiceDayofMonth, "15")
+        Dim monitor = OperationButton(window.DetailsPanel, OperationId.MonitorOutstandingInvoices)
+        monitor.PerformClick()
+        Assert.Equal(OperationId.MonitorOutstandingInvoices, window.OperationsByTab(ProgramTab.Accounting).id)
+        Dim opened = DialogsOpenedBy(Sub() monitor.PerformClick())
+        Assert.Contains(opened, Function(d) d.StartsWith("FrmMonitorOutstandingInvoices:"))
+    End Sub
+
+    <Fact>
+    Public Sub CommandLineSwitchSelectsItsOperation()
+        window.ShowWithArguments(New ObjectModel.ReadOnlyCollection(Of String)({"unknown", StringTable.Lookup(-1251646705)}))
+        Assert.Equal(OperationId.SageTaxTableUpdate, window.OperationsByTab(ProgramTab.Accounting).id)
+    End Sub
+
+    <Fact>
+    Public Sub AccountsOptionsAndLogsTabsOpenTheirDialogsAndKeepTheProductTab()
+        window.MainTabs.SelectedTab = window.ProductsTab
+        Assert.Contains(DialogsOpenedBy(Sub() window.MainTabs.SelectedTab = window.AccountsTab), Function(d) d.StartsWith("SettingsForm:"))
+        Assert.Contains(DialogsOpenedBy(Sub() window.MainTabs.SelectedTab = window.OptionsTab), Function(d) d.StartsWith("AboutForm:"))
+        Assert.Contains(DialogsOpenedBy(Sub() window.MainTabs.SelectedTab = window.LogsTab), Function(d) d.StartsWith("LogsForm:"))
+        Assert.Same(window.ProductsTab, window.MainTabs.SelectedTab)
+    End Sub
+
+    <Fact>
+    Public Sub SavedMonitorTaskIsRestartedAndTheSavedListEmptied()
+        BackgroundTaskRegistry.RestoreTaskNames("[""4""]")
+        Dim opened = DialogsOpenedBy(Sub() BackgroundTaskRegistry.RunSavedTasks())
+        ' demo mode stops the monitor with its warning
+        Assert.Single(opened)
+        Assert.Equal("[]", Settings.getGlobalParameter(Settings.AdvantageParameterName.AutomationTasks))
+    End Sub
+
+    <Fact>
+    Public Sub UnlicensedModulesLoseTheirMenuIcons()
+        Dim program = StringTable.Lookup(-1251700873)
+        File.WriteAllLines(SageIconInstaller.InstallIcon.MenuFile, {program & "|menu|group|caption|x.exe /a", "Other|menu|group|caption|y.exe"})
+        LicenceIconUpdater.UpdateIconsForLicence(String.Empty)
+        Assert.Equal({"Other|menu|group|caption|y.exe"}, File.ReadAllLines(SageIconInstaller.InstallIcon.MenuFile))
+    End Sub
+
+    <Fact>
+    Public Sub LicenceKeyThatCannotBeVerifiedEndsTheStart()
+        Settings.setGlobalParameter(StringTable.Lookup(-1251646933), "KEY-1234")
+        Settings.saveSettings()
+        Try
+            Assert.Throws(Of FatalException)(Sub() AppInitializer.InitializeApplication())
+        Finally
+            Settings.setGlobalParameter(StringTable.Lookup(-1251646933), String.Empty)
+            Settings.saveSettings()
+            AppInitializer.InitializeApplication()
+        End Try
+    End Sub
+
+End Class
