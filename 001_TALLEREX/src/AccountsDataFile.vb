@@ -1,5 +1,5 @@
 Friend NotInheritable Class AccountsDataFile
-    Inherits DataFileBase
+    Inherits DataFile
 
 #Region "members"
 
@@ -24,32 +24,32 @@ Friend NotInheritable Class AccountsDataFile
 
         ensureInstanceExists()
 
-        _act.kux(-1, -1)
+        _act.ReadRecords(-1, -1)
 
         ' VB array bounds are upper indexes, so this gives 8 bytes: id at offset 0, decisionKey at
         ' offset 4.
         Dim rec = New Byte((_affectedRecSize - 1)) {}
 
-        DtaFileHelper.cwu(rec, id, 0)
-        DtaFileHelper.cwu(rec, decisionKey, 4)
+        DtaFileHelper.WriteInt32(rec, id, 0)
+        DtaFileHelper.WriteInt32(rec, decisionKey, 4)
 
-        _act.dlx.Add(rec)
+        _act.Records.Add(rec)
 
-        _act.dmd(0, 4)
+        _act.SortRecords(0, 4)
 
-        _act.dmc()
+        _act.Save()
 
     End Sub
 
     Friend Shared Sub Open()
         ensureInstanceExists()
-        _act.kux(-1, -1)
+        _act.ReadRecords(-1, -1)
 
         _initialized = True
     End Sub
 
     Private Shared Sub ensureInstanceExists()
-        _act = New AccountsDataFile(CStr(_dispText), DtaFileHelper.cwu(_dataFileType))
+        _act = New AccountsDataFile(CStr(_dispText), DtaFileHelper.GetRecordLength(_dataFileType))
     End Sub
 
     ''' <summary>
@@ -63,7 +63,7 @@ Friend NotInheritable Class AccountsDataFile
 
         Dim recordIndex As Integer = FindRecordIndex(id)
         If recordIndex > 0 Then
-            _act.kuw(recordIndex)
+            _act.DeleteRecord(recordIndex)
         End If
 
     End Sub
@@ -73,8 +73,8 @@ Friend NotInheritable Class AccountsDataFile
     ''' record.
     ''' </summary>
     Friend Shared Function FindRecordIndex(id As Integer) As Integer
-        For i As Integer = 1 To _act.dlx.Count
-            If DtaFileHelper.krh(_act.dlx(i - 1), 4) = id Then
+        For i As Integer = 1 To _act.Records.Count
+            If DtaFileHelper.ReadInt32(_act.Records(i - 1), 0) = id Then
                 Return i
             End If
         Next

@@ -170,7 +170,7 @@ Public NotInheritable Class BatchLoader
                 If loadAllRecords Then
                     records = SageRecord.GetCachedRecords()
                 Else
-                    batch = SageRecord.CreateDataBatch(startRecordNumber)
+                    batch = SageRecord.CreateDataBatch(SageAccountsSession.GetCompanyVersion())
                 End If
             Case StringTable.Lookup(-1251859602)
                 If loadAllRecords Then

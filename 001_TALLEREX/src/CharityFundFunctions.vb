@@ -9,6 +9,8 @@ Public Module CharityFundFunctions
     Public Class CharityFund
         Inherits SageDataObject
 
+        Public FUNDID As Integer
+
         Private Shared charityFundRecords As New List(Of CharityFund)
 
         ''' <summary>The funds, read from the accounts when none are held or a reload is asked for.</summary>
@@ -21,6 +23,17 @@ Public Module CharityFundFunctions
         Friend Shared Function loadBatchFromSageFile(ByVal start As Integer) As SageDataBatch
             Return ReadBatch(Of CharityFund)(StringTable.Lookup(-1251480688), start)
         End Function
+
+        ''' <summary>The funds the transactions' splits post to, by fund number.</summary>
+        Friend Shared Function getFundsAffectedByTransactions(ByVal transactions As List(Of HeaderData), ByVal isReversal As Boolean, ByVal transactionType As Short) As Dictionary(Of Integer, CharityFund)
+            Dim numbers = transactions.SelectMany(Function(t) t.splits).Select(Function(split) split.fundNumber).Where(Function(n) n <> 0).Distinct().ToList()
+            Return getCharityFunds(AccountFilter.None, False, False, False, Nothing).Where(Function(f) numbers.Contains(f.FUNDID)).ToDictionary(Function(f) f.FUNDID)
+        End Function
+
+        ''' <summary>The funds' totals are kept in the accounts' fund file, whose layout for this accounts version is not known here.</summary>
+        Friend Shared Sub saveAffectedFundsBackToFundDtaFile(ByVal funds As Dictionary(Of Integer, CharityFund))
+            Throw New VersionNotSupportedException("The fund file of accounts version " & SageAccountsSession.GetCompanyVersion() & " cannot be written.")
+        End Sub
 
         ''' <summary>Keeps the list the server handed over in place of the one held.</summary>
         Friend Shared Sub setCharityFunds(ByVal list As List(Of CharityFund))

@@ -135,6 +135,17 @@ Public NotInheritable Class Constants
         Shipping = BATCH_PROCESS
     End Enum
 
+    ''' <summary>How a data file of the accounts is opened.</summary>
+    Public Enum LockMode
+        None
+        EXCLUSIVE
+    End Enum
+
+    ''' <summary>The number sequences kept in the accounts' table metadata.</summary>
+    Public Enum SequenceType
+        None
+    End Enum
+
     ''' <summary>Whether matched records are searched again or only reported.</summary>
     Public Enum ResultKind
         Search

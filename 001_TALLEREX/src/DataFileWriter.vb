@@ -4,7 +4,7 @@
 ''' </summary>
 Friend NotInheritable Class DataFileWriter
 
-   Inherits DataFileBase
+   Inherits DataFile
 
    Private Shared _batchFileName As Object = ""
    Private Shared _fileForBatch As DtaFileHelper.Sage50AccountsDtaFile = DtaFileHelper.Sage50AccountsDtaFile.PCTRNPOX
@@ -25,31 +25,31 @@ Friend NotInheritable Class DataFileWriter
       ' instance and drops the previous one.
       doInitializeBeforeMakingUpdates()
 
-      _batch.pvt_lock(-1, -1)
+      _batch.ReadRecords(-1, -1)
 
       ' An 8-byte buffer holds exactly two integers, at offsets 0 and 4.
       Dim r(_fileRecordLength - 1) As Byte
 
-      DtaFileHelper.putIntegerInByteArray(r, AdvantageJobNumber, 0)
-      DtaFileHelper.putIntegerInByteArray(r, CustomerOrVendorID, 4)
+      DtaFileHelper.WriteInt32(r, AdvantageJobNumber, 0)
+      DtaFileHelper.WriteInt32(r, CustomerOrVendorID, 4)
 
-      _batch.Updates_DBLocal.Add(r)
+      _batch.Records.Add(r)
 
-      _batch.pvt_saveCount(0, 4)
+      _batch.SortRecords(0, 4)
 
-      _batch.WriteDone()
+      _batch.Save()
    End Sub
 
    Friend Shared Sub Start()
       doInitializeBeforeMakingUpdates()
 
-      _batch.pvt_lock(-1, -1)
+      _batch.ReadRecords(-1, -1)
 
       _lastBatchDBAccessedHasNoPendingChanges = True
    End Sub
 
    Private Shared Sub doInitializeBeforeMakingUpdates()
-      _batch = New DataFileWriter(CStr(_batchFileName), DtaFileHelper.getRecordLength(_fileForBatch))
+      _batch = New DataFileWriter(CStr(_batchFileName), DtaFileHelper.GetRecordLength(_fileForBatch))
    End Sub
 
    Friend Shared Sub FlagRecord(AdvantageJobNumber As Integer)
@@ -62,17 +62,17 @@ Friend NotInheritable Class DataFileWriter
       ' The index is 1-based, so 0 means "not found" and nothing is flagged.
       Dim r = FindRecordIndex(AdvantageJobNumber)
       If r > 0 Then
-         _batch.AddLastUpdate(r)
+         _batch.DeleteRecord(r)
       End If
    End Sub
 
    ''' <summary>
-   ''' Returns the 1-based position of the first record whose integer at offset 4 equals the
+   ''' Returns the 1-based position of the first record whose integer at offset 0 equals the
    ''' argument, or 0 if none does or the list is empty.
    ''' </summary>
    Friend Shared Function FindRecordIndex(AdvantageJobNumber As Integer) As Integer
-      For x = 1 To _batch.Updates_DBLocal.Count
-         If DtaFileHelper.secureToInteger(_batch.Updates_DBLocal(x - 1), 4) = AdvantageJobNumber Then
+      For x = 1 To _batch.Records.Count
+         If DtaFileHelper.ReadInt32(_batch.Records(x - 1), 0) = AdvantageJobNumber Then
             FindRecordIndex = x
             Exit Function
          End If

@@ -87,7 +87,12 @@ Friend Module DtaFileHelper
     ''' <summary>Record lengths stated by the program's own file classes.</summary>
     Private ReadOnly recordLengths As New Dictionary(Of Sage50AccountsDtaFile, Integer) From {
         {Sage50AccountsDtaFile.PCTRANS, 131},
-        {Sage50AccountsDtaFile.PCTRNPOX, 8}}
+        {Sage50AccountsDtaFile.PCTRNSIX, 8},
+        {Sage50AccountsDtaFile.PCTRNPOX, 8},
+        {Sage50AccountsDtaFile.PCTRNCIX, 8},
+        {Sage50AccountsDtaFile.PCTRNPIX, 8},
+        {Sage50AccountsDtaFile.PCTRNSAX, 8},
+        {Sage50AccountsDtaFile.PCTRNAIX, 8}}
 
     Friend Function GetRecordLength(ByVal file As Sage50AccountsDtaFile) As Integer
         If Not recordLengths.ContainsKey(file) Then
@@ -105,9 +110,9 @@ Friend Module DtaFileHelper
         Throw New RecoverableException("The position of " & fieldName & " in " & tableName & " is not known.")
     End Function
 
-    ''' <summary>The text held in length bytes from offset.</summary>
+    ''' <summary>The text held in length bytes from offset, one byte a character.</summary>
     Friend Function ReadField(ByVal record As Byte(), ByVal offset As Integer, ByVal length As Integer) As String
-        Return BytesToString(record, offset, length)
+        Return System.Text.Encoding.Default.GetString(record, offset, length)
     End Function
 
     ''' <summary>Puts text, cut or padded to length bytes, at offset.</summary>
@@ -117,24 +122,23 @@ Friend Module DtaFileHelper
     End Sub
 
     ''' <summary>The four-byte integer at offset, least significant byte first.</summary>
-    Friend Function ReadInteger(ByVal record As Byte(), ByVal offset As Integer) As Integer
+    Friend Function ReadInt32(ByVal record As Byte(), ByVal offset As Integer) As Integer
         Return BitConverter.ToInt32(record, offset)
     End Function
 
-    ''' <summary>The four-byte integer at offset; a record too short for it is refused.</summary>
-    Friend Function secureToInteger(ByVal record As Byte(), ByVal offset As Integer) As Integer
-        If record Is Nothing OrElse record.Length < offset + 4 Then Throw New RecoverableException("The record is too short for an integer at " & offset & ".")
-        Return BitConverter.ToInt32(record, offset)
-    End Function
+    ''' <summary>Puts a four-byte integer at offset, least significant byte first.</summary>
+    Friend Sub WriteInt32(ByVal record As Byte(), ByVal value As Integer, ByVal offset As Integer)
+        Array.Copy(BitConverter.GetBytes(value), 0, record, offset, 4)
+    End Sub
 
-    ''' <summary>The record number an index record points at, held at offset.</summary>
-    Friend Function ReadRecordIndex(ByVal record As Byte(), ByVal offset As Integer) As Integer
-        Return ReadInteger(record, offset)
-    End Function
+    ''' <summary>Puts a date at offset as two bytes: its day number counted from 1 January 1900.</summary>
+    Friend Sub WriteDate(ByVal record As Byte(), ByVal value As Date, ByVal offset As Integer)
+        Array.Copy(BitConverter.GetBytes(CUShort((value.Date - New Date(1900, 1, 1)).TotalDays)), 0, record, offset, 2)
+    End Sub
 
-    ''' <summary>The text held in length bytes from offset, one byte a character.</summary>
-    Friend Function BytesToString(ByVal bytes As Byte(), ByVal offset As Integer, ByVal length As Integer) As String
-        Return Text.Encoding.Default.GetString(bytes, offset, length)
-    End Function
+    ''' <summary>Puts a date and time at offset as eight bytes (an OLE automation date).</summary>
+    Friend Sub WriteDateTime(ByVal record As Byte(), ByVal value As DateTime, ByVal offset As Integer)
+        Array.Copy(BitConverter.GetBytes(value.ToOADate()), 0, record, offset, 8)
+    End Sub
 
 End Module

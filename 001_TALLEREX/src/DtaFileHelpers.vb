@@ -110,14 +110,14 @@ Partial Friend Module DtaFileHelpers
     ''' </summary>
     Friend Sub ReplaceCommunicationAddress(ByVal directory As String, ByVal mode As LockMode, ByVal oldCode As String, ByVal newCode As String)
         If communicationAddressFile Is Nothing Then
-            communicationAddressFile = New DataFile(directory & StringTable.Lookup(-1251485172), DtaFileHelper.getRecordSize(DtaFileHelper.Sage50AccountsDtaFile.COMMUNICATION_ADDRESS))
+            communicationAddressFile = New DataFile(directory & StringTable.Lookup(-1251485172), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.COMMUNICATION_ADDRESS))
         End If
-        Dim records As List(Of Byte()) = communicationAddressFile.read(-1, -1)
+        Dim records As List(Of Byte()) = communicationAddressFile.ReadRecords(-1, -1)
         ' writeRecord takes 1-based positions, so the list index is position - 1.
         For position As Integer = 1 To records.Count
             Dim record As Byte() = records(position - 1)
-            If record(0) = mode AndAlso DtaFileHelper.getStringFromBytes(record, 1, 8) = oldCode.PadRight(8) Then
-                DtaFileHelper.setStringInBytes(record, newCode.PadRight(8), 1, 8)
+            If record(0) = mode AndAlso DtaFileHelper.ReadField(record, 1, 8) = oldCode.PadRight(8) Then
+                DtaFileHelper.WriteField(record, newCode.PadRight(8), 1, 8)
                 records(position - 1) = record
                 communicationAddressFile.writeRecord(record, position, DataFile.WriteMode.Update)
             End If
@@ -130,13 +130,13 @@ Partial Friend Module DtaFileHelpers
     ''' </summary>
     Friend Sub ReplaceCommunicationIndexEntry(ByVal directory As String, ByVal mode As LockMode, ByVal oldCode As String, ByVal newCode As String)
         If communicationIndexFile Is Nothing Then
-            communicationIndexFile = New DataFile(directory & StringTable.Lookup(-1251973246), DtaFileHelper.getRecordSize(DtaFileHelper.Sage50AccountsDtaFile.COMMUNICATION_ADDRESS_INDEX))
+            communicationIndexFile = New DataFile(directory & StringTable.Lookup(-1251973246), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.COMMUNICATION_ADDRESS_INDEX))
         End If
-        Dim records As List(Of Byte()) = communicationIndexFile.read(-1, -1)
+        Dim records As List(Of Byte()) = communicationIndexFile.ReadRecords(-1, -1)
         For i As Integer = 0 To records.Count - 1
             Dim record As Byte() = records(i)
-            If record(0) = mode AndAlso DtaFileHelper.getStringFromBytes(record, 1, 8) = oldCode.PadRight(8) Then
-                DtaFileHelper.setStringInBytes(record, newCode.PadRight(8), 1, 8)
+            If record(0) = mode AndAlso DtaFileHelper.ReadField(record, 1, 8) = oldCode.PadRight(8) Then
+                DtaFileHelper.WriteField(record, newCode.PadRight(8), 1, 8)
                 records(i) = record
                 CommunicationIndexDirty = True
             End If
@@ -150,9 +150,9 @@ Partial Friend Module DtaFileHelpers
     Friend Sub FlushCommunicationIndex()
         Dim directory As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
         If communicationIndexFile Is Nothing Then
-            communicationIndexFile = New DataFile(directory & StringTable.Lookup(-1251973246), DtaFileHelper.getRecordSize(DtaFileHelper.Sage50AccountsDtaFile.COMMUNICATION_ADDRESS_INDEX))
+            communicationIndexFile = New DataFile(directory & StringTable.Lookup(-1251973246), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.COMMUNICATION_ADDRESS_INDEX))
         End If
-        communicationIndexFile.read(-1, -1)
+        communicationIndexFile.ReadRecords(-1, -1)
         communicationIndexFile.sortRecords(1, 8)
         communicationIndexFile.save()
     End Sub
@@ -163,13 +163,13 @@ Partial Friend Module DtaFileHelpers
     ''' </summary>
     Friend Sub ReplaceCnthisdaEntry(ByVal directory As String, ByVal recordType As String, ByVal oldCode As String, ByVal newCode As String)
         If cnthisdaFile Is Nothing Then
-            cnthisdaFile = New DataFile(directory & StringTable.Lookup(-1251925103), DtaFileHelper.getRecordSize(DtaFileHelper.Sage50AccountsDtaFile.CNTHISDA))
+            cnthisdaFile = New DataFile(directory & StringTable.Lookup(-1251925103), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.CNTHISDA))
         End If
-        Dim records As List(Of Byte()) = cnthisdaFile.read(-1, -1)
+        Dim records As List(Of Byte()) = cnthisdaFile.ReadRecords(-1, -1)
         For position As Integer = 1 To records.Count
             Dim record As Byte() = records(position - 1)
-            If DtaFileHelper.getStringFromBytes(record, 4, 1) = recordType AndAlso DtaFileHelper.getStringFromBytes(record, 5, 8) = oldCode.PadRight(8) Then
-                DtaFileHelper.setStringInBytes(record, newCode.PadRight(8), 5, 8)
+            If DtaFileHelper.ReadField(record, 4, 1) = recordType AndAlso DtaFileHelper.ReadField(record, 5, 8) = oldCode.PadRight(8) Then
+                DtaFileHelper.WriteField(record, newCode.PadRight(8), 5, 8)
                 records(position - 1) = record
                 cnthisdaFile.writeRecord(record, position, DataFile.WriteMode.Update)
             End If
@@ -182,13 +182,13 @@ Partial Friend Module DtaFileHelpers
     ''' </summary>
     Friend Sub ReplaceCnthisixEntry(ByVal directory As String, ByVal recordType As String, ByVal oldCode As String, ByVal newCode As String)
         If cnthisixFile Is Nothing Then
-            cnthisixFile = New DataFile(directory & StringTable.Lookup(-1251973272), DtaFileHelper.getRecordSize(DtaFileHelper.Sage50AccountsDtaFile.CNTHISIX))
+            cnthisixFile = New DataFile(directory & StringTable.Lookup(-1251973272), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.CNTHISIX))
         End If
-        Dim records As List(Of Byte()) = cnthisixFile.read(-1, -1)
+        Dim records As List(Of Byte()) = cnthisixFile.ReadRecords(-1, -1)
         For i As Integer = 0 To records.Count - 1
             Dim record As Byte() = records(i)
-            If DtaFileHelper.getStringFromBytes(record, 0, 1) = recordType AndAlso DtaFileHelper.getStringFromBytes(record, 1, 8) = oldCode.PadRight(8) Then
-                DtaFileHelper.setStringInBytes(record, newCode.PadRight(8), 1, 8)
+            If DtaFileHelper.ReadField(record, 0, 1) = recordType AndAlso DtaFileHelper.ReadField(record, 1, 8) = oldCode.PadRight(8) Then
+                DtaFileHelper.WriteField(record, newCode.PadRight(8), 1, 8)
                 records(i) = record
                 CnthisixDirty = True
             End If
@@ -198,9 +198,9 @@ Partial Friend Module DtaFileHelpers
     Friend Sub FlushCnthisix()
         Dim directory As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
         If cnthisixFile Is Nothing Then
-            cnthisixFile = New DataFile(directory & StringTable.Lookup(-1251973272), DtaFileHelper.getRecordSize(DtaFileHelper.Sage50AccountsDtaFile.CNTHISIX))
+            cnthisixFile = New DataFile(directory & StringTable.Lookup(-1251973272), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.CNTHISIX))
         End If
-        cnthisixFile.read(-1, -1)
+        cnthisixFile.ReadRecords(-1, -1)
         cnthisixFile.sortRecords(1, 8)
         cnthisixFile.save()
     End Sub
@@ -211,12 +211,12 @@ Partial Friend Module DtaFileHelpers
     ''' </summary>
     Friend Sub UpdatePriceIndex(ByVal directory As String, ByVal codeType As Integer, ByVal oldCode As String, ByVal newCode As String, ByVal prices As List(Of Byte()))
         If priceIndexFile Is Nothing Then
-            priceIndexFile = New DataFile(directory & StringTable.Lookup(-1251862074), DtaFileHelper.getRecordSize(DtaFileHelper.Sage50AccountsDtaFile.PRICEIDX))
+            priceIndexFile = New DataFile(directory & StringTable.Lookup(-1251862074), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.PRICEIDX))
         End If
-        Dim records As List(Of Byte()) = priceIndexFile.read(-1, -1)
+        Dim records As List(Of Byte()) = priceIndexFile.ReadRecords(-1, -1)
         For i As Integer = 0 To records.Count - 1
             Dim record As Byte() = records(i)
-            Dim recordKind As String = DtaFileHelper.getStringFromBytes(record, 0, 1)
+            Dim recordKind As String = DtaFileHelper.ReadField(record, 0, 1)
             ' Code types 0 and 1 only touch records of their own kind and match the 8-character
             ' code. Any other code type matches the 30-character name at bytes 9 to 38 in every
             ' record kind.
@@ -227,13 +227,13 @@ Partial Friend Module DtaFileHelpers
                     If recordKind <> StringTable.Lookup(-1251946090) Then Continue For
             End Select
             If codeType = 0 Or codeType = 1 Then
-                If DtaFileHelper.getStringFromBytes(record, 1, 8) = oldCode.PadRight(8) Then
-                    DtaFileHelper.setStringInBytes(record, newCode.PadRight(8), 1, 8)
+                If DtaFileHelper.ReadField(record, 1, 8) = oldCode.PadRight(8) Then
+                    DtaFileHelper.WriteField(record, newCode.PadRight(8), 1, 8)
                     Logger.WriteLog(Logger.LogLevel.TRACE, StringTable.Lookup(-1251973307) & oldCode & StringTable.Lookup(-1251973353) & newCode & StringTable.Lookup(-1251481103), 0, 0, 0)
                     records(i) = record
                 End If
-            ElseIf DtaFileHelper.getStringFromBytes(record, 9, 30) = oldCode.PadRight(30) Then
-                DtaFileHelper.setStringInBytes(record, newCode.PadRight(30), 9, 30)
+            ElseIf DtaFileHelper.ReadField(record, 9, 30) = oldCode.PadRight(30) Then
+                DtaFileHelper.WriteField(record, newCode.PadRight(30), 9, 30)
                 Logger.WriteLog(Logger.LogLevel.TRACE, StringTable.Lookup(-1251973390) & oldCode & StringTable.Lookup(-1251973436) & newCode & StringTable.Lookup(-1251481103), 0, 0, 0)
                 records(i) = record
             End If
@@ -255,11 +255,11 @@ Partial Friend Module DtaFileHelpers
     Private Sub UpdateAddressReferences(ByRef records As List(Of Byte()), ByVal addresses As List(Of Byte()))
         For i As Integer = 0 To records.Count - 1
             Dim record As Byte() = records(i)
-            Dim key As String = DtaFileHelper.getStringFromBytes(record, 0, 39)
+            Dim key As String = DtaFileHelper.ReadField(record, 0, 39)
             Dim result As DataFile.SearchResult = DataFile.sequentialSearch(addresses, key, 0, 39)
             If result.IsFound Then
                 Logger.WriteLog(Logger.LogLevel.TRACE, StringTable.Lookup(-1251973445) & (i + 1) & StringTable.Lookup(-1251973473) & result.foundValue, 0, 0, 0)
-                DtaFileHelper.setIntegerInBytes(record, result.foundValue, 40)
+                DtaFileHelper.WriteInt32(record, result.foundValue, 40)
                 records(i) = record
             Else
                 Logger.WriteLog(Logger.LogLevel.WARNING, StringTable.Lookup(-1251973529) & key & StringTable.Lookup(-1251973583), 0, 0, 0)
@@ -272,12 +272,12 @@ Partial Friend Module DtaFileHelpers
     ''' </summary>
     Friend Function ReplacePriceEntries(ByVal directory As String, ByVal codeType As Integer, ByVal oldCode As String, ByVal newCode As String) As List(Of Byte())
         If priceFile Is Nothing Then
-            priceFile = New DataFile(directory & StringTable.Lookup(-1251862361), DtaFileHelper.getRecordSize(DtaFileHelper.Sage50AccountsDtaFile.PRICE))
+            priceFile = New DataFile(directory & StringTable.Lookup(-1251862361), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.PRICE))
         End If
-        Dim records As List(Of Byte()) = priceFile.read(-1, -1)
+        Dim records As List(Of Byte()) = priceFile.ReadRecords(-1, -1)
         For i As Integer = 0 To records.Count - 1
             Dim record As Byte() = records(i)
-            Dim recordKind As String = DtaFileHelper.getStringFromBytes(record, 0, 1)
+            Dim recordKind As String = DtaFileHelper.ReadField(record, 0, 1)
             Select Case codeType
                 Case 0
                     If recordKind <> StringTable.Lookup(-1251698114) Then Continue For
@@ -285,20 +285,20 @@ Partial Friend Module DtaFileHelpers
                     If recordKind <> StringTable.Lookup(-1251946090) Then Continue For
             End Select
             If codeType = 0 Or codeType = 1 Then
-                If DtaFileHelper.getStringFromBytes(record, 1, 8) = oldCode.PadRight(8) Then
-                    DtaFileHelper.setStringInBytes(record, newCode.PadRight(8), 1, 8)
+                If DtaFileHelper.ReadField(record, 1, 8) = oldCode.PadRight(8) Then
+                    DtaFileHelper.WriteField(record, newCode.PadRight(8), 1, 8)
                     Logger.WriteLog(Logger.LogLevel.TRACE, StringTable.Lookup(-1251973307) & oldCode & StringTable.Lookup(-1251973353) & newCode & StringTable.Lookup(-1251481103), 0, 0, 0)
                     records(i) = record
                 End If
                 ' For code types 0 and 1, the code is also replaced in the CommAddress field of
                 ' the same record.
-                If DtaFileHelper.getStringFromBytes(record, DtaFileHelper.getFieldOffset(DtaFileHelper.RecordField.CommAddress), 8) = oldCode.PadRight(8) Then
-                    DtaFileHelper.setStringInBytes(record, newCode.PadRight(8), DtaFileHelper.getFieldOffset(DtaFileHelper.RecordField.CommAddress), 8)
+                If DtaFileHelper.ReadField(record, DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.CommAddress), 8) = oldCode.PadRight(8) Then
+                    DtaFileHelper.WriteField(record, newCode.PadRight(8), DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.CommAddress), 8)
                     Logger.WriteLog(Logger.LogLevel.TRACE, StringTable.Lookup(-1251973615) & oldCode & StringTable.Lookup(-1251973650) & newCode & StringTable.Lookup(-1251481103), 0, 0, 0)
                     records(i) = record
                 End If
-            ElseIf DtaFileHelper.getStringFromBytes(record, 9, 30) = oldCode.PadRight(30) Then
-                DtaFileHelper.setStringInBytes(record, newCode.PadRight(30), 9, 30)
+            ElseIf DtaFileHelper.ReadField(record, 9, 30) = oldCode.PadRight(30) Then
+                DtaFileHelper.WriteField(record, newCode.PadRight(30), 9, 30)
                 Logger.WriteLog(Logger.LogLevel.TRACE, StringTable.Lookup(-1251973390) & oldCode & StringTable.Lookup(-1251973436) & newCode & StringTable.Lookup(-1251481103), 0, 0, 0)
                 records(i) = record
             End If
@@ -314,37 +314,37 @@ Partial Friend Module DtaFileHelpers
     ''' </summary>
     Friend Sub ApplyPriceChanges(ByVal directory As String, ByVal changes As List(Of ParameterModels.ChangeLogEntry))
         If priceIndexFile Is Nothing Then
-            priceIndexFile = New DataFile(directory & StringTable.Lookup(-1251862074), DtaFileHelper.getRecordSize(DtaFileHelper.Sage50AccountsDtaFile.PRICEIDX))
+            priceIndexFile = New DataFile(directory & StringTable.Lookup(-1251862074), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.PRICEIDX))
         End If
         If priceFile Is Nothing Then
-            priceFile = New DataFile(directory & StringTable.Lookup(-1251862361), DtaFileHelper.getRecordSize(DtaFileHelper.Sage50AccountsDtaFile.PRICE))
+            priceFile = New DataFile(directory & StringTable.Lookup(-1251862361), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.PRICE))
         End If
-        Dim indexRecords As List(Of Byte()) = priceIndexFile.read(-1, -1)
+        Dim indexRecords As List(Of Byte()) = priceIndexFile.ReadRecords(-1, -1)
         For i As Integer = 0 To indexRecords.Count - 1
             Dim record As Byte() = indexRecords(i)
-            Dim oldName As String = DtaFileHelper.getStringFromBytes(record, 9, 30)
-            If DtaFileHelper.getStringFromBytes(record, 0, 1) = StringTable.Lookup(-1251875634) Then
+            Dim oldName As String = DtaFileHelper.ReadField(record, 9, 30)
+            If DtaFileHelper.ReadField(record, 0, 1) = StringTable.Lookup(-1251875634) Then
                 Dim found As Boolean = False
                 Dim j As Integer = 0
                 While Not found AndAlso j < changes.Count
                     Dim change As ParameterModels.ChangeLogEntry = changes(j)
-                    If oldName = change.getOldValue().PadRight(30) Then
+                    If oldName = change.OldValue.PadRight(30) Then
                         found = True
-                        DtaFileHelper.setStringInBytes(record, change.getNewValue().PadRight(30), 9, 30)
-                        Logger.WriteLog(Logger.LogLevel.TRACE, StringTable.Lookup(-1251973712) & change.getOldValue() & StringTable.Lookup(-1251483359) & change.getNewValue() & StringTable.Lookup(-1251481103), 0, 0, 0)
+                        DtaFileHelper.WriteField(record, change.NewValue.PadRight(30), 9, 30)
+                        Logger.WriteLog(Logger.LogLevel.TRACE, StringTable.Lookup(-1251973712) & change.OldValue & StringTable.Lookup(-1251483359) & change.NewValue & StringTable.Lookup(-1251481103), 0, 0, 0)
                         indexRecords(i) = record
                         ' The linked price record is renamed only if its trimmed name still equals
                         ' the old name. When renamed, the new name is written at both byte 9 and
                         ' byte 50.
-                        Dim pricePosition As Integer = DtaFileHelper.getIntegerFromBytes(record, 40)
-                        Dim priceRecords As List(Of Byte()) = priceFile.read(pricePosition, 1)
-                        Dim priceName As String = DtaFileHelper.getStringFromBytes(priceRecords(0), 9, 30)
+                        Dim pricePosition As Integer = DtaFileHelper.ReadInt32(record, 40)
+                        Dim priceRecords As List(Of Byte()) = priceFile.ReadRecords(pricePosition, 1)
+                        Dim priceName As String = DtaFileHelper.ReadField(priceRecords(0), 9, 30)
                         If priceName.Trim() = oldName.Trim() Then
-                            DtaFileHelper.setStringInBytes(priceRecords(0), change.getNewValue().PadRight(30), 9, 30)
-                            DtaFileHelper.setStringInBytes(priceRecords(0), change.getNewValue().PadRight(30), 50, 30)
-                            priceFile.update = False
+                            DtaFileHelper.WriteField(priceRecords(0), change.NewValue.PadRight(30), 9, 30)
+                            DtaFileHelper.WriteField(priceRecords(0), change.NewValue.PadRight(30), 50, 30)
+                            priceFile.IsReadOnly = False
                             priceFile.writeRecord(priceRecords(0), pricePosition, DataFile.WriteMode.Update)
-                            Logger.WriteLog(Logger.LogLevel.TRACE, StringTable.Lookup(-1251973741) & change.getOldValue() & StringTable.Lookup(-1251483359) & change.getNewValue() & StringTable.Lookup(-1251481103), 0, 0, 0)
+                            Logger.WriteLog(Logger.LogLevel.TRACE, StringTable.Lookup(-1251973741) & change.OldValue & StringTable.Lookup(-1251483359) & change.NewValue & StringTable.Lookup(-1251481103), 0, 0, 0)
                         Else
                             Logger.WriteLog(Logger.LogLevel.TRACE, StringTable.Lookup(-1251973773) & oldName.Trim() & StringTable.Lookup(-1251491518) & priceName.Trim() & StringTable.Lookup(-1251491522), 0, 0, 0)
                         End If
@@ -356,7 +356,7 @@ Partial Friend Module DtaFileHelpers
         ' The order matters here. The price file is sorted and saved first, and the index is then
         ' relinked to the new positions. The relinked list is put back before the index is sorted
         ' and saved.
-        priceFile.read(-1, -1)
+        priceFile.ReadRecords(-1, -1)
         priceFile.sortRecords(0, 39)
         priceFile.save()
         UpdateAddressReferences(indexRecords, priceFile.Records)
@@ -371,13 +371,13 @@ Partial Friend Module DtaFileHelpers
     ''' </summary>
     Friend Sub ReplaceTableEntry(ByVal fileType As DtaFileHelper.Sage50AccountsDtaFile, ByVal directory As String, ByVal oldCode As String, ByVal newCode As String)
         If tableFile Is Nothing Then
-            tableFile = New DataFile(directory & fileType.ToString() & StringTable.Lookup(-1251491432), DtaFileHelper.getRecordSize(fileType))
+            tableFile = New DataFile(directory & fileType.ToString() & StringTable.Lookup(-1251491432), DtaFileHelper.GetRecordLength(fileType))
         End If
-        Dim records As List(Of Byte()) = tableFile.read(-1, -1)
+        Dim records As List(Of Byte()) = tableFile.ReadRecords(-1, -1)
         For i As Integer = 0 To records.Count - 1
             Dim record As Byte() = records(i)
-            If DtaFileHelper.getStringFromBytes(record, DtaFileHelper.getFieldOffset(DtaFileHelper.RecordField.AccountReference), 8) = oldCode.PadRight(8) Then
-                DtaFileHelper.setStringInBytes(record, newCode.PadRight(8), DtaFileHelper.getFieldOffset(DtaFileHelper.RecordField.AccountReference), 8)
+            If DtaFileHelper.ReadField(record, DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.AccountReference), 8) = oldCode.PadRight(8) Then
+                DtaFileHelper.WriteField(record, newCode.PadRight(8), DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.AccountReference), 8)
                 records(i) = record
             End If
         Next

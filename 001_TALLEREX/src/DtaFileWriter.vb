@@ -6,7 +6,7 @@
 ''' Writes fixed-length records to a single shared ledger file instance held in shared fields.
 ''' </summary>
 Friend Class DtaFileWriter
-    Inherits DataFileBase
+    Inherits DataFile
 
     Private Shared sage50SystemDataFilePassword As Object = "<DATA_FILE_PASSWORD>"
     Private Shared datafile As DtaFileHelper.Sage50AccountsDtaFile = DtaFileHelper.Sage50AccountsDtaFile.PCTRNPIX
@@ -42,7 +42,7 @@ Friend Class DtaFileWriter
         createAndOpenLedgerFile()
 
         'Before adding new records, clear any old ones out
-        ledgerFile.clearInMemoryData(-1, -1)
+        ledgerFile.ReadRecords(-1, -1)
 
         'Now set up a new byte array for holding the literal data bytes before adding to the dictionary file
         Dim valueByteArray() As Byte
@@ -55,10 +55,10 @@ Friend Class DtaFileWriter
         DtaFileHelper.WriteInt32(valueByteArray, leadOnRef1ID, tsLopRef1Offset)
 
         'Finally add the newly populated record to the dictionary file
-        ledgerFile.dictionaryData.Add(valueByteArray)
+        ledgerFile.Records.Add(valueByteArray)
 
-        ledgerFile.modifyHeaderBytes_bytes92_95(0, 4)
-        ledgerFile.saveHeaderAndDictionarydata()
+        ledgerFile.SortRecords(0, 4)
+        ledgerFile.Save()
 
     End Sub
 
@@ -68,7 +68,7 @@ Friend Class DtaFileWriter
         createAndOpenLedgerFile()
 
         'Clear any old records out
-        ledgerFile.clearInMemoryData(-1, -1)
+        ledgerFile.ReadRecords(-1, -1)
 
         updateInProgres = True
 
@@ -94,7 +94,7 @@ Friend Class DtaFileWriter
 
         ' Not-found returns 0, so that case is skipped. The index passed on is 1-based.
         If index > 0 Then
-            ledgerFile.modifyDataBytes(index)
+            ledgerFile.DeleteRecord(index)
         End If
 
     End Sub
@@ -106,13 +106,13 @@ Friend Class DtaFileWriter
     Friend Shared Function FindRecordIndex(timesheetID As Integer) As Integer
         Dim valueInt32 As Integer = 0
 
-        Dim numberOfDataItemsInDictionary As Integer = ledgerFile.dictionaryData.Count
+        Dim numberOfDataItemsInDictionary As Integer = ledgerFile.Records.Count
 
         'Loop through the records in the dictionary
         For cont = 1 To numberOfDataItemsInDictionary
 
             'Read the Int32 stored at the lookup offset
-            valueInt32 = DtaFileHelper.ReadInt32(ledgerFile.dictionaryData.Item(cont - 1), tsLopRef1Offset)
+            valueInt32 = DtaFileHelper.ReadInt32(ledgerFile.Records.Item(cont - 1), tsTimesheetIDOffset)
 
             'Compare the int32 value with the key passed in
             If valueInt32 = timesheetID Then

@@ -3,7 +3,7 @@
 ''' OpenFile; FindRecordIndex expects it open already.
 ''' </summary>
 Friend NotInheritable Class EventJournal
-	Inherits DataFileBase
+	Inherits DataFile
 
 #Region "Fields"
 
@@ -30,24 +30,24 @@ Friend NotInheritable Class EventJournal
 
 	Friend Shared Sub AddRecord(ByVal transactionNumber As Integer, ByVal eventNumber As Integer)
 		OpenFile()
-		journal.kux(-1, -1)
+		journal.ReadRecords(-1, -1)
 		' Each record is 8 bytes: transaction number at offset 0, event number at offset 4.
 		Dim record(recordLength - 1) As Byte
-		DtaFileHelper.cwu(record, transactionNumber, 0)
-		DtaFileHelper.cwu(record, eventNumber, 4)
-		journal.dlx.Add(record)
-		journal.dmd(0, 4)
-		journal.dmc()
+		DtaFileHelper.WriteInt32(record, transactionNumber, 0)
+		DtaFileHelper.WriteInt32(record, eventNumber, 4)
+		journal.Records.Add(record)
+		journal.SortRecords(0, 4)
+		journal.Save()
 	End Sub
 
 	Friend Shared Sub BeginSession()
 		OpenFile()
-		journal.kux(-1, -1)
+		journal.ReadRecords(-1, -1)
 		sessionStarted = True
 	End Sub
 
 	Private Shared Sub OpenFile()
-		journal = New EventJournal(CStr(fileName), DtaFileHelper.cwu(fileType))
+		journal = New EventJournal(CStr(fileName), DtaFileHelper.GetRecordLength(fileType))
 	End Sub
 
 	Friend Shared Sub SeekRecord(ByVal eventNumber As Integer)
@@ -57,7 +57,7 @@ Friend NotInheritable Class EventJournal
 		Dim index As Integer = FindRecordIndex(eventNumber)
 		' A result of 0 means no match, so the position is left as it was.
 		If index > 0 Then
-			journal.kuw(CLng(index))
+			journal.DeleteRecord(CLng(index))
 		End If
 	End Sub
 
@@ -65,8 +65,8 @@ Friend NotInheritable Class EventJournal
 	''' Returns a 1-based position, or 0 when no record holds the event number.
 	''' </summary>
 	Friend Shared Function FindRecordIndex(ByVal eventNumber As Integer) As Integer
-		For i As Integer = 1 To journal.dlx.Count
-			If DtaFileHelper.krh(journal.dlx(i - 1), 4) = eventNumber Then
+		For i As Integer = 1 To journal.Records.Count
+			If DtaFileHelper.ReadInt32(journal.Records(i - 1), 4) = eventNumber Then
 				Return i
 			End If
 		Next

@@ -33,6 +33,7 @@ Public Class HeaderData
     Public typeAsSdoInteger As Integer
     Public typeName As String = String.Empty
     Public username As String = String.Empty
+    Public splits As New List(Of SplitData)
 
     Private Shared headers As New List(Of HeaderData)
 

@@ -174,25 +174,25 @@ Module LedgerMaintenance
 
         updateTableRecordByDeletedHeader(StringTable.Lookup(-1251476771),
                                     StringTable.Lookup(-1251476640),
-                                    DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.BANK),
+                                    DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.BANK),
                                     transactionNumber,
                                     New List(Of String)({StringTable.Lookup(-1251476798), StringTable.Lookup(-1251476804)}))
 
         updateTableRecordByDeletedHeader(StringTable.Lookup(-1251513098),
                        StringTable.Lookup(-1251476909),
-                       DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.BNKREMDA),
+                       DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.BNKREMDA),
                        transactionNumber,
                        New List(Of String)({StringTable.Lookup(-1251477362)}))
 
         updateTableRecordByDeletedHeader(StringTable.Lookup(-1251491153),
                                StringTable.Lookup(-1251513111),
-                               DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.HEADER),
+                               DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.HEADER),
                                transactionNumber,
                                New List(Of String)({StringTable.Lookup(-1251491218), StringTable.Lookup(-1251491237), StringTable.Lookup(-1251491186), StringTable.Lookup(-1251491202)}))
 
         updateTableRecordByDeletedHeader(StringTable.Lookup(-1251490839),
                                       StringTable.Lookup(-1251513128),
-                                      DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.PURCHASE),
+                                      DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.PURCHASE),
                                       transactionNumber,
                                       New List(Of String)({StringTable.Lookup(-1251500127), StringTable.Lookup(-1251500146)}))
 
@@ -204,13 +204,13 @@ Module LedgerMaintenance
 
         updateTableRecordByDeletedHeader(StringTable.Lookup(-1251490854),
                                     StringTable.Lookup(-1251501307),
-                                    DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.SALES),
+                                    DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SALES),
                                     transactionNumber,
                                     New List(Of String)({StringTable.Lookup(-1251500127), StringTable.Lookup(-1251500146)}))
 
         updateTableRecordByDeletedHeader(StringTable.Lookup(-1251491097),
                                     StringTable.Lookup(-1251513184),
-                                    DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.SPLIT),
+                                    DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SPLIT),
                                     transactionNumber,
                                     New List(Of String)({StringTable.Lookup(-1251513197)}))
 
@@ -224,7 +224,7 @@ Module LedgerMaintenance
     Friend Sub UpdateHeaderRecord(ByVal thisTransactionNumber As Integer)
 
         Dim basePath As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
-        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251513111), DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.HEADER))
+        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251513111), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.HEADER))
         Try
             recordFile.deleteSingleRecordBySettingDeletedFlag(thisTransactionNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
@@ -260,25 +260,25 @@ Module LedgerMaintenance
 
         updateTableRecordByDeletedHeader(StringTable.Lookup(-1251491097),
                                     StringTable.Lookup(-1251513184),
-                                    DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.SPLIT),
+                                    DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SPLIT),
                                     recordNumber,
                                     New List(Of String)({StringTable.Lookup(-1251513263), StringTable.Lookup(-1251513280), StringTable.Lookup(-1251491136), StringTable.Lookup(-1251491113)}))
 
         updateTableRecordByDeletedHeader(StringTable.Lookup(-1251491153),
                                     StringTable.Lookup(-1251513111),
-                                    DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.HEADER),
+                                    DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.HEADER),
                                     recordNumber,
                                     New List(Of String)({StringTable.Lookup(-1251476798), StringTable.Lookup(-1251476804)}))
 
         updateTableRecordByDeletedHeader(StringTable.Lookup(-1251513293),
                                     StringTable.Lookup(-1251513309),
-                                    DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.USAGE),
+                                    DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.USAGE),
                                     recordNumber,
                                     New List(Of String)({StringTable.Lookup(-1251513325), StringTable.Lookup(-1251513332)}))
 
         updateTableRecordByDeletedHeader(StringTable.Lookup(-1251488705),
                                     StringTable.Lookup(-1251515397),
-                                    DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.NOMINAL),
+                                    DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.NOMINAL),
                                     recordNumber,
                                     New List(Of String)({StringTable.Lookup(-1251476798), StringTable.Lookup(-1251476804)}))
 
@@ -294,7 +294,7 @@ Module LedgerMaintenance
     ''' <remarks></remarks>
     Friend Sub UpdateSplitRecord(ByVal recNo As Integer)
         Dim basePath As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
-        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251513184), DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.SPLIT))
+        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251513184), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SPLIT))
         Try
             recordFile.deleteSingleRecordBySettingDeletedFlag(recNo)
         Catch ex As AdvantageCommonCode.RecoverableException
@@ -309,7 +309,7 @@ Module LedgerMaintenance
     ''' <remarks></remarks>
     Friend Sub UpdateSplitIndex(ByVal recNo As Integer)
         Dim basePath As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
-        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251515479), DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.SPLITIDX))
+        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251515479), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SPLITIDX))
         Try
             recordFile.setDeletedFlag(recNo, 4)
         Catch ex As AdvantageCommonCode.RecoverableException
@@ -364,13 +364,13 @@ Module LedgerMaintenance
 
         updateTableRecordByDeletedHeader(StringTable.Lookup(-1251513293),
                                     StringTable.Lookup(-1251513309),
-                                    DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.USAGE),
+                                    DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.USAGE),
                                     usage.getUsageNumber(),
                                     New List(Of String)({StringTable.Lookup(-1251515540), StringTable.Lookup(-1251515553), StringTable.Lookup(-1251515570)}))
 
         updateTableRecordByDeletedHeader(StringTable.Lookup(-1251491097),
                                     StringTable.Lookup(-1251513184),
-                                    DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.SPLIT),
+                                    DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SPLIT),
                                     usage.getUsageNumber(),
                                     New List(Of String)({StringTable.Lookup(-1251515591), StringTable.Lookup(-1251515605)}))
 
@@ -379,7 +379,7 @@ Module LedgerMaintenance
 
     Friend Sub UpdateUsageRecord(ByVal recNo As Integer)
         Dim basePath As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
-        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251513309), DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.USAGE))
+        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251513309), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.USAGE))
         Try
             recordFile.deleteSingleRecordBySettingDeletedFlag(recNo)
         Catch ex As AdvantageCommonCode.RecoverableException
@@ -472,7 +472,7 @@ Module LedgerMaintenance
 
     Private Sub DeleteSalesRecord(ByVal recordNumber As Integer)
         Dim basePath As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
-        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251501307), DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.SALES))
+        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251501307), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SALES))
         Try
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
@@ -498,7 +498,7 @@ Module LedgerMaintenance
 
     Private Function MarkAccessDataDeleted(ByVal recordNumber As Integer) As Boolean
         Dim basePath As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
-        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251515745), DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.ACCESSDATA))
+        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251515745), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.ACCESSDATA))
         ' The flag is the first byte of the looked-up text in ASCII; a non-ASCII character there
         ' becomes 63.
         Dim deletedFlag As Byte = System.Text.Encoding.ASCII.GetBytes(StringTable.Lookup(-1251479249))(0)
@@ -520,7 +520,7 @@ Module LedgerMaintenance
 
     Private Sub DeleteSaleOrderRecord(ByVal recordNumber As Integer)
         Dim basePath As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
-        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251515793), DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.SAORDER))
+        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251515793), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SAORDER))
         Try
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
@@ -544,7 +544,7 @@ Module LedgerMaintenance
 
     Private Sub DeleteSaleOrderItemRecord(ByVal recordNumber As Integer)
         Dim basePath As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
-        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251515921), DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.SAOITEM))
+        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251515921), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SAOITEM))
         Try
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
@@ -567,7 +567,7 @@ Module LedgerMaintenance
 
     Private Sub DeletePurchaseOrderRecord(ByVal recordNumber As Integer)
         Dim basePath As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
-        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251516047), DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.PUORDER))
+        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251516047), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.PUORDER))
         Try
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
@@ -590,7 +590,7 @@ Module LedgerMaintenance
 
     Private Sub DeletePurchaseOrderItemRecord(ByVal recordNumber As Integer)
         Dim basePath As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
-        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251516125), DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.PUOITEM))
+        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251516125), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.PUOITEM))
         Try
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
@@ -613,7 +613,7 @@ Module LedgerMaintenance
 
     Private Sub DeleteInvoiceRecord(ByVal recordNumber As Integer)
         Dim basePath As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
-        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251516226), DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.INVOICE))
+        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251516226), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.INVOICE))
         Try
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
@@ -636,7 +636,7 @@ Module LedgerMaintenance
 
     Private Sub DeleteInventoryItemRecord(ByVal recordNumber As Integer)
         Dim basePath As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
-        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251516305), DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.INVITEM))
+        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251516305), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.INVITEM))
         Try
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
@@ -662,7 +662,7 @@ Module LedgerMaintenance
 
     Private Sub DeleteStockRecord(ByVal recordNumber As Integer)
         Dim basePath As String = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
-        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251514386), DtaFileHelper.GetRecordSize(DtaFileHelper.Sage50AccountsDtaFile.STOCK))
+        Dim recordFile As New DataFile(basePath & StringTable.Lookup(-1251514386), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.STOCK))
         Try
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException

@@ -1,5 +1,5 @@
 Friend NotInheritable Class NumberSequenceFile
-    Inherits DataFileBase
+    Inherits DataFile
 
     Private Shared fileName As Object = StringTable.Lookup(-1251980992)
     Private Shared fileType As DtaFileHelper.Sage50AccountsDtaFile = DtaFileHelper.Sage50AccountsDtaFile.TABLEMETADATA
@@ -22,20 +22,20 @@ Friend NotInheritable Class NumberSequenceFile
         Dim nextValue As Integer = 0
         ' A new instance is opened on every call, so the counter is read fresh from the file.
         OpenFile()
-        instance.readRecords(-1, -1)
+        instance.ReadRecords(-1, -1)
         For i = 0 To instance.Records.Count - 1
-            If DtaFileHelper.getIntegerFromBytes(instance.Records(i), 0) = sequence Then
-                nextValue = DtaFileHelper.getIntegerFromBytes(instance.Records(i), 4) + 1
-                DtaFileHelper.setIntegerInBytes(instance.Records(i), nextValue, 4)
-                DtaFileHelper.setDateInBytes(instance.Records(i), DateTime.Now, 84)
-                instance.writeRecord(instance.Records(i), i + 1, DataFile.WriteMode.Update)
+            If DtaFileHelper.ReadInt32(instance.Records(i), 0) = sequence Then
+                nextValue = DtaFileHelper.ReadInt32(instance.Records(i), 4) + 1
+                DtaFileHelper.WriteInt32(instance.Records(i), nextValue, 4)
+                DtaFileHelper.WriteDate(instance.Records(i), DateTime.Now, 84)
+                instance.WriteRecord(instance.Records(i), i + 1, DataFile.WriteMode.Update)
             End If
         Next
         Return nextValue
     End Function
 
     Private Shared Sub OpenFile()
-        instance = New NumberSequenceFile(CStr(fileName), DtaFileHelper.getRecordSize(fileType))
+        instance = New NumberSequenceFile(CStr(fileName), DtaFileHelper.GetRecordLength(fileType))
     End Sub
 
 End Class

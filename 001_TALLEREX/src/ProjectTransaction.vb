@@ -331,13 +331,13 @@ Friend NotInheritable Class ProjectTransaction
     ''' The entry id is the integer at offset 0 of an index record.
     ''' </summary>
     Friend Shared Function ReadRecordKey(data As Byte()) As Integer
-        Return DtaFileHelper.ReadInteger(data, 0)
+        Return DtaFileHelper.ReadInt32(data, 0)
     End Function
     ''' <summary>
     ''' The record number is the integer at offset 4 of an index record.
     ''' </summary>
     Friend Shared Function ReadRecordLineKey(data As Byte()) As Integer
-        Return DtaFileHelper.ReadInteger(data, 4)
+        Return DtaFileHelper.ReadInt32(data, 4)
     End Function
 
     ''' <summary>

@@ -48,14 +48,14 @@ Partial Friend NotInheritable Class RecordGroupSet
             path &= ""
             ' The format label is appended to the folder path to form the file name, so each
             ' format reads its own file with the CHECK_DATA layout.
-            Dim dataFile As New DataFile(path & GetFormatLabel(format), DtaFileHelper.GetFileSpec(DtaFileHelper.Sage50AccountsDtaFile.CHECK_DATA))
+            Dim dataFile As New DataFile(path & GetFormatLabel(format), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.CHECK_DATA))
             records = dataFile.ReadRecords(-1, -1)
             For Each record As Byte() In records
                 ' The group code is read at byte offset 260 and the text field starts at offset 0.
                 ' Both offsets must match the CHECK_DATA record layout or every record is
                 ' misgrouped.
-                groupId = DtaFileHelper.ReadInteger(record, 260)
-                text = DtaFileHelper.ReadString(record, 0, 259)
+                groupId = DtaFileHelper.ReadInt32(record, 260)
+                text = DtaFileHelper.ReadField(record, 0, 259)
                 ' The first record seen with a code creates that group's list. Repeated texts
                 ' under one code are all kept.
                 If Not result.groups.ContainsKey(groupId) Then

@@ -1,7 +1,7 @@
 Imports DtaFileHelper
 
 Friend NotInheritable Class RecordJournal
-    Inherits DataFileBase
+    Inherits DataFile
 
 	Private Sub New()
 	End Sub
@@ -12,25 +12,25 @@ Friend NotInheritable Class RecordJournal
 
 	Friend Shared Sub AppendRecord(rtype As Integer, ext As Integer)
 		PrepareFile()
-		dtafile.kux(-1, -1)
+		dtafile.ReadRecords(-1, -1)
 		Dim d() As Byte
 		' Each record holds rtype at byte 0 and ext at byte 4.
 		ReDim d(count_rec_size - 1)
-		cwu(d, rtype, 0)
-		cwu(d, ext, 4)
-		dtafile.dlx.Add(d)
-		dtafile.dmd(0, 4)
-		dtafile.dmc()
+		WriteInt32(d, rtype, 0)
+		WriteInt32(d, ext, 4)
+		dtafile.Records.Add(d)
+		dtafile.SortRecords(0, 4)
+		dtafile.Save()
 	End Sub
 
 	Friend Shared Sub Open()
 		PrepareFile()
-		dtafile.kux(-1, -1)
+		dtafile.ReadRecords(-1, -1)
 		icount_delete = True
 	End Sub
 
 	Private Shared Sub PrepareFile()
-		dtafile = New RecordJournal(CStr(dtaname), cwu(dtatype))
+		dtafile = New RecordJournal(CStr(dtaname), GetRecordLength(dtatype))
 	End Sub
 
 	Friend Shared Sub DeleteRecord(ext As Integer)
@@ -38,7 +38,7 @@ Friend NotInheritable Class RecordJournal
 		If Not icount_delete Then Open()
 		Dim i As Integer = FindRecordIndex(ext)
 		' Zero means no match, so kuw is skipped.
-		If i > 0 Then dtafile.kuw(i)
+		If i > 0 Then CType(dtafile, DataFile).DeleteRecord(i)
 	End Sub
 
 	''' <summary>
@@ -47,9 +47,9 @@ Friend NotInheritable Class RecordJournal
 	''' </summary>
 	Friend Shared Function FindRecordIndex(ext As Integer) As Integer
 		'   Find position of first use of this Ext
-		Dim ab As Integer = dtafile.dlx.Count
+		Dim ab As Integer = dtafile.Records.Count
 		For x As Integer = 1 To ab
-			If krh(dtafile.dlx(x - 1), 4) = ext Then
+			If ReadInt32(dtafile.Records(x - 1), 4) = ext Then
 				FindRecordIndex = x
 				Exit Function
 			End If

@@ -46,13 +46,13 @@ Public Module RecordModels
 
 
         Public Overrides Function toCode() As String
-            Return Me.CodeValue
+            Return Me.Code
         End Function
         ''' <summary>
         ''' CInt throws OverflowException when RecordNumberValue is outside the Int32 range.
         ''' </summary>
         Friend Overrides Function getRecordNumber() As Integer
-            Return CInt(Me.RecordNumberValue)
+            Return CInt(Me.recordNumber)
         End Function
     End Class
 

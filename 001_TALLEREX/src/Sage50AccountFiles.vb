@@ -59,7 +59,7 @@ Module Sage50AccountFiles
         Dim bytes As Byte() = sales.readRow(line)
         DtaFileHelper.cwv(bytes, DtaFileHelper.cwu(DtaFileHelper.RecordField.POSTED), 2) 'posted
         DtaFileHelper.cwv(bytes, DtaFileHelper.cwu(DtaFileHelper.RecordField.STATUS), 1)
-        sales.writeRow(bytes, line, DataFile.WriteMode.UNLOCKED)
+        sales.WriteRecord(bytes, line, DataFile.WriteMode.UNLOCKED)
     End Sub
 
     ''' <summary>
@@ -115,12 +115,12 @@ Module Sage50AccountFiles
         If salindex Is Nothing Then
             salindex = New DataFile(directory & "SALINDEX.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALINDEX))
         End If
-        Dim bytes As List(Of Byte()) = salindex.readRows(-1, -1)
+        Dim bytes As List(Of Byte()) = salindex.ReadRecords(-1, -1)
         Dim line As Integer = lineNumberSearchCustomerIndex(bytes, customer)
-        Dim anumber1 As Integer = DtaFileHelper.krh(bytes(line), 9)
+        Dim anumber1 As Integer = DtaFileHelper.ReadInt32(bytes(line), 9)
         DtaFileHelper.cwu(bytes(line), customer.new_ACCOUNT_REF.PadRight(8), 0, 8)
         ' This is the only rename in this module written with WriteMode.LOCKED.
-        salindex.writeRow(bytes(line), line + 1, DataFile.WriteMode.LOCKED)
+        salindex.WriteRecord(bytes(line), line + 1, DataFile.WriteMode.LOCKED)
         Return anumber1
     End Function
 
@@ -132,7 +132,7 @@ Module Sage50AccountFiles
         If salindex Is Nothing Then
             salindex = New DataFile(directory & "SALINDEX.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALINDEX))
         End If
-        salindex.readRows(-1, -1)
+        salindex.ReadRecords(-1, -1)
         salindex.flushMatchInfo(0, 8)
         salindex.flushHeader()
     End Sub
@@ -177,7 +177,7 @@ Module Sage50AccountFiles
         End If
         Dim bytes As Byte() = sales.readRow(line)
         DtaFileHelper.cwu(bytes, customer.new_ACCOUNT_REF, 0, 8)
-        sales.writeRow(bytes, line, DataFile.WriteMode.UNLOCKED)
+        sales.WriteRecord(bytes, line, DataFile.WriteMode.UNLOCKED)
     End Sub
 
 #Region " Methods to update SALDAIDX.DTA "
@@ -193,7 +193,7 @@ Module Sage50AccountFiles
         If saldaidx Is Nothing Then
             saldaidx = New DataFile(directory & "SALDAIDX.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALDAIDX))
         End If
-        Dim rows As List(Of Byte()) = saldaidx.readRows(-1, -1)
+        Dim rows As List(Of Byte()) = saldaidx.ReadRecords(-1, -1)
         Dim line As Integer
 
         For line = 0 To rows.Count - 1
@@ -220,7 +220,7 @@ Module Sage50AccountFiles
                     ' under the new reference. That keeps two moved rows from taking the same free
                     ' number.
                     rows(line) = bytes
-                    saldaidx.writeRow(bytes, line + 1, DataFile.WriteMode.UNLOCKED)
+                    saldaidx.WriteRecord(bytes, line + 1, DataFile.WriteMode.UNLOCKED)
                 Catch ex As InvalidCastException
 
                 End Try
@@ -238,7 +238,7 @@ Module Sage50AccountFiles
         If saldaidx Is Nothing Then
             saldaidx = New DataFile(directory & "SALDAIDX.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALDAIDX))
         End If
-        saldaidx.readRows(-1, -1)
+        saldaidx.ReadRecords(-1, -1)
         saldaidx.flushMatchInfo(0, 12)
         saldaidx.flushHeader()
     End Sub
@@ -271,7 +271,7 @@ Module Sage50AccountFiles
     Private Sub writeSalDa(directory As String, customer As Customer, saldaIdxDict As Dictionary(Of Integer, Integer), behaviour As DtaFileHelper.AccountStage)
         Dim saldacc As New DataFile(directory & "SALDA.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALDA))
 
-        Dim saldaBytesList As List(Of Byte()) = saldacc.readRows(-1, -1)
+        Dim saldaBytesList As List(Of Byte()) = saldacc.ReadRecords(-1, -1)
         Dim glCodes As New List(Of String)
         Dim lineNumber As Integer
 
@@ -305,7 +305,7 @@ Module Sage50AccountFiles
                     DtaFileHelper.cwu(bytes, glCode.PadRight(60, Chr(0)), DtaFileHelper.cwu(DtaFileHelper.RecordField.G_NL), 60)
                     glCodes.Add(glCode)
                 End If
-                saldacc.writeRow(bytes, lineNumber + 1, DataFile.WriteMode.UNLOCKED)
+                saldacc.WriteRecord(bytes, lineNumber + 1, DataFile.WriteMode.UNLOCKED)
                 saldaBytesList(lineNumber) = bytes
             End If
         Next
@@ -323,14 +323,14 @@ Module Sage50AccountFiles
             saldaccountidx = New DataFile(directory & "SALESDA.ACCOUNT.INDEX.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALESDA_ACCOUNT_INDEX))
         End If
 
-        Dim bytes As List(Of Byte()) = saldaccountidx.readRows(-1, -1)
+        Dim bytes As List(Of Byte()) = saldaccountidx.ReadRecords(-1, -1)
 
         For line As Integer = 0 To bytes.Count - 1
             If DtaFileHelper.cwu(bytes(line), 0, 8) = customer.ACCOUNT_REF.PadRight(8) Then
                 Dim row As Byte() = bytes(line)
                 DtaFileHelper.cwu(row, customer.new_ACCOUNT_REF.PadRight(8), 0, 8)
                 bytes(line) = row
-                saldaccountidx.writeRow(row, line + 1, DataFile.WriteMode.UNLOCKED)
+                saldaccountidx.WriteRecord(row, line + 1, DataFile.WriteMode.UNLOCKED)
                 'Indicate that Customer has been updated
                 updateCustomerAccountIndex = True
             End If
@@ -345,7 +345,7 @@ Module Sage50AccountFiles
         If saldaccountidx Is Nothing Then
             saldaccountidx = New DataFile(directory & "SALESDA.ACCOUNT.INDEX.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALESDA_ACCOUNT_INDEX))
         End If
-        saldaccountidx.readRows(-1, -1)
+        saldaccountidx.ReadRecords(-1, -1)
         saldaccountidx.flushMatchInfo(0, 8) 'resets the number of tidy lines to 0
         saldaccountidx.flushHeader()
     End Sub

@@ -16,7 +16,7 @@ Friend Module ServiceStatusDialog
         Dim queueOperationLicensed As Boolean = Licence.getLicence().isOperationLicensed(Operation.getOperationById(OperationId.QUEUE_OFFLINE_DATA))
 
         Try
-            statusForm.init(serviceName, serviceDescription, soundFile, executableName, Nothing, False, Nothing, TALLEREX.FrmServiceStatus.ServiceStatusMode.Accounts, False, queueOperationLicensed)
+            statusForm.initialise(serviceName, serviceDescription, soundFile, executableName, Nothing, False, Nothing, TALLEREX.FrmServiceStatus.ServiceStatusMode.Accounts, False, queueOperationLicensed)
             ' MainForm points at the dialog only while it is shown modally.
             AppEnvironment.MainForm = statusForm
             statusForm.ShowDialog()
@@ -51,7 +51,7 @@ Friend Module AlternateStatusDialog
         Dim queueOperationLicensed As Boolean = Licence.getLicence().isOperationLicensed(Operation.getOperationById(OperationId.QUEUE_OFFLINE_ADDRESS))
 
         Try
-            statusForm.init(serviceName, serviceDescription, soundFile, executableName, configName, False, Nothing, TALLEREX.FrmServiceStatus.ServiceStatusMode.Address, False, queueOperationLicensed)
+            statusForm.initialise(serviceName, serviceDescription, soundFile, executableName, configName, False, Nothing, TALLEREX.FrmServiceStatus.ServiceStatusMode.Address, False, queueOperationLicensed)
             AppEnvironment.MainForm = statusForm
             statusForm.ShowDialog()
             AppEnvironment.MainForm = Nothing

@@ -45,10 +45,10 @@ Module SageAccountFiles
         Dim position As Integer = FindBankIndex(records, code)
         ' The record number is read from offset 9 before the code is changed. The caller uses it
         ' to find the matching bank record.
-        Dim recordNumber As Integer = DtaFileHelper.GetInteger(records(position), 9)
+        Dim recordNumber As Integer = DtaFileHelper.ReadInt32(records(position), 9)
         ' Codes are padded or cut to exactly 8 characters. "AB" becomes "AB" followed by six
         ' spaces, and a 10-character code keeps its first 8.
-        DtaFileHelper.SetString(records(position), (code.new_ACCOUNT_REF + Space(8)).Substring(0, 8), 0, 8)
+        DtaFileHelper.WriteField(records(position), (code.new_ACCOUNT_REF + Space(8)).Substring(0, 8), 0, 8)
         ' Record numbers in DataFile are one-based, hence position + 1.
         indexFile.WriteRecord(records(position), position + 1, DataFile.WriteMode.Overwrite)
         ' The index is kept ordered by its 8-character code, so the renamed entry is re-sorted and
@@ -62,7 +62,7 @@ Module SageAccountFiles
     Private Sub UpdateBankRecord(ByVal folder As String, ByVal code As NominalFunctions.NominalCode, ByVal recordNumber As Integer)
         Dim bankFile As New DataFile(folder + StringTable.Lookup(-1251476640), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.BANK))
         Dim record As Byte() = bankFile.ReadRecord(recordNumber)
-        DtaFileHelper.SetString(record, (code.new_ACCOUNT_REF + Space(8)).Substring(0, 8), 0, 8)
+        DtaFileHelper.WriteField(record, (code.new_ACCOUNT_REF + Space(8)).Substring(0, 8), 0, 8)
         bankFile.WriteRecord(record, recordNumber, DataFile.WriteMode.Overwrite)
     End Sub
 
@@ -71,8 +71,8 @@ Module SageAccountFiles
         Dim indexFile As New DataFile(folder + StringTable.Lookup(-1251699957), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.NOMINDEX))
         Dim records As List(Of Byte()) = indexFile.ReadRecords(-1, -1)
         Dim position As Integer = FindNominalIndex(records, code)
-        Dim recordNumber As Integer = DtaFileHelper.GetInteger(records(position), 9)
-        DtaFileHelper.SetString(records(position), (code.new_ACCOUNT_REF + Space(8)).Substring(0, 8), 0, 8)
+        Dim recordNumber As Integer = DtaFileHelper.ReadInt32(records(position), 9)
+        DtaFileHelper.WriteField(records(position), (code.new_ACCOUNT_REF + Space(8)).Substring(0, 8), 0, 8)
         indexFile.WriteRecord(records(position), position + 1, DataFile.WriteMode.Overwrite)
         SortNominalIndex(records)
         WriteNominalIndex(folder, records)
@@ -90,7 +90,7 @@ Module SageAccountFiles
             ' project's Option Compare setting.
             For i = 0 To records.Count - 2
                 For j = i + 1 To records.Count - 1
-                    If DtaFileHelper.GetString(records(i), 0, 8) > DtaFileHelper.GetString(records(j), 0, 8) Then
+                    If DtaFileHelper.ReadField(records(i), 0, 8) > DtaFileHelper.ReadField(records(j), 0, 8) Then
                         Dim temp As Byte() = records(i)
                         records(i) = records(j)
                         records(j) = temp
@@ -112,7 +112,7 @@ Module SageAccountFiles
             ' project's Option Compare setting.
             For i = 0 To records.Count - 2
                 For j = i + 1 To records.Count - 1
-                    If DtaFileHelper.GetString(records(i), 0, 8) > DtaFileHelper.GetString(records(j), 0, 8) Then
+                    If DtaFileHelper.ReadField(records(i), 0, 8) > DtaFileHelper.ReadField(records(j), 0, 8) Then
                         Dim temp As Byte() = records(i)
                         records(i) = records(j)
                         records(j) = temp
@@ -127,7 +127,7 @@ Module SageAccountFiles
     Private Sub UpdateNominalRecord(ByVal folder As String, ByVal code As NominalFunctions.NominalCode, ByVal recordNumber As Integer)
         Dim nominalFile As New DataFile(folder + StringTable.Lookup(-1251515397), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.NOMINAL))
         Dim record As Byte() = nominalFile.ReadRecord(recordNumber)
-        DtaFileHelper.SetString(record, code.new_ACCOUNT_REF, 0, 8)
+        DtaFileHelper.WriteField(record, code.new_ACCOUNT_REF, 0, 8)
         nominalFile.WriteRecord(record, recordNumber, DataFile.WriteMode.Overwrite)
     End Sub
 
@@ -171,7 +171,7 @@ Module SageAccountFiles
         For i = 0 To records.Count - 1
             ' Only the first match is returned. If none matches, the exception stops the caller
             ' before any file is changed.
-            If DtaFileHelper.GetString(records(i), 0, 8) = paddedCode Then
+            If DtaFileHelper.ReadField(records(i), 0, 8) = paddedCode Then
                 Return i
             End If
         Next
@@ -185,7 +185,7 @@ Module SageAccountFiles
         For i = 0 To records.Count - 1
             ' Only the first match is returned. If none matches, the exception stops the caller
             ' before any file is changed.
-            If DtaFileHelper.GetString(records(i), 0, 8) = paddedCode Then
+            If DtaFileHelper.ReadField(records(i), 0, 8) = paddedCode Then
                 Return i
             End If
         Next
@@ -200,8 +200,8 @@ Module SageAccountFiles
             Dim record As Byte() = records(i)
             ' Every matching budget record is renamed, not just the first. The code sits at offset
             ' 0 here.
-            If DtaFileHelper.GetString(record, 0, 8) = (code.ACCOUNT_REF + Space(8)).Substring(0, 8) Then
-                DtaFileHelper.SetString(record, (code.new_ACCOUNT_REF + Space(8)).Substring(0, 8), 0, 8)
+            If DtaFileHelper.ReadField(record, 0, 8) = (code.ACCOUNT_REF + Space(8)).Substring(0, 8) Then
+                DtaFileHelper.WriteField(record, (code.new_ACCOUNT_REF + Space(8)).Substring(0, 8), 0, 8)
                 budgetFile.WriteRecord(record, i + 1, DataFile.WriteMode.Overwrite)
             End If
         Next
@@ -214,8 +214,8 @@ Module SageAccountFiles
         For i = 0 To records.Count - 1
             Dim record As Byte() = records(i)
             ' The code field of this index sits at offset 8.
-            If DtaFileHelper.GetString(record, 8, 8) = (code.ACCOUNT_REF + Space(8)).Substring(0, 8) Then
-                DtaFileHelper.SetString(record, (code.new_ACCOUNT_REF + Space(8)).Substring(0, 8), 8, 8)
+            If DtaFileHelper.ReadField(record, 8, 8) = (code.ACCOUNT_REF + Space(8)).Substring(0, 8) Then
+                DtaFileHelper.WriteField(record, (code.new_ACCOUNT_REF + Space(8)).Substring(0, 8), 8, 8)
                 budgetFile.WriteRecord(record, i + 1, DataFile.WriteMode.Overwrite)
             End If
         Next
@@ -242,7 +242,7 @@ Module SageAccountFiles
                 j = j + 1
             Loop While j <= 7
             If DtaFileHelper.BytesEqual(codeBytes, oldCode) Then
-                DtaFileHelper.SetString(record, (code.new_ACCOUNT_REF + Space(8)).Substring(0, 8), 2, 8)
+                DtaFileHelper.WriteField(record, (code.new_ACCOUNT_REF + Space(8)).Substring(0, 8), 2, 8)
                 budgetFile.WriteRecord(record, i + 1, DataFile.WriteMode.Overwrite)
             End If
         Next
@@ -295,7 +295,7 @@ Module SageAccountFiles
         Do While indexRecords.Count > i
             ' Index entries whose code field equals this lookup value are dropped without
             ' renumbering. Later entries then shift up one position.
-            If DtaFileHelper.GetString(indexRecords(i), 0, 8) = StringTable.Lookup(-1251480440) Then
+            If DtaFileHelper.ReadField(indexRecords(i), 0, 8) = StringTable.Lookup(-1251480440) Then
                 indexRecords.RemoveAt(i)
             Else
                 For Each removedNumber As Integer In removed
@@ -303,10 +303,10 @@ Module SageAccountFiles
                     ' With removed = [2, 2], original record 4 goes to 3 and then to 2. This only
                     ' works if the list is in the non-decreasing order that RemoveDeletedNominals
                     ' produces.
-                    recordNumber = DtaFileHelper.GetInteger(indexRecords(i), 9)
+                    recordNumber = DtaFileHelper.ReadInt32(indexRecords(i), 9)
                     If recordNumber > removedNumber Then
                         record = indexRecords(i)
-                        DtaFileHelper.SetInteger(record, recordNumber - 1, 9)
+                        DtaFileHelper.WriteInt32(record, recordNumber - 1, 9)
                         indexRecords(i) = record
                     End If
                 Next
@@ -326,8 +326,8 @@ Module SageAccountFiles
             record = data(i)
             ' PadRight never shortens, so an old code longer than 8 characters cannot equal the
             ' 8-character field and is never matched.
-            If DtaFileHelper.GetString(record, DtaFileHelper.FieldOffset(DtaFileHelper.RecordField.NominalCode), 8) = oldCode.PadRight(8) Then
-                DtaFileHelper.SetString(record, newCode.PadRight(8), DtaFileHelper.FieldOffset(DtaFileHelper.RecordField.NominalCode), 8)
+            If DtaFileHelper.ReadField(record, DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.NominalCode), 8) = oldCode.PadRight(8) Then
+                DtaFileHelper.WriteField(record, newCode.PadRight(8), DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.NominalCode), 8)
                 data(i) = record
             End If
         Next
@@ -346,12 +346,12 @@ Module SageAccountFiles
             node = data(di)
             ' The nominal and bank code fields are checked separately, so one recurring entry can
             ' have both fields renamed.
-            If DtaFileHelper.GetString(node, DtaFileHelper.FieldOffset(DtaFileHelper.RecordField.RecurNominalCode), 8) = code.ACCOUNT_REF.PadRight(8) Then
-                DtaFileHelper.SetString(node, code.new_ACCOUNT_REF.PadRight(8), DtaFileHelper.FieldOffset(DtaFileHelper.RecordField.RecurNominalCode), 8)
+            If DtaFileHelper.ReadField(node, DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.RecurNominalCode), 8) = code.ACCOUNT_REF.PadRight(8) Then
+                DtaFileHelper.WriteField(node, code.new_ACCOUNT_REF.PadRight(8), DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.RecurNominalCode), 8)
                 data(di) = node
             End If
-            If DtaFileHelper.GetString(node, DtaFileHelper.FieldOffset(DtaFileHelper.RecordField.RecurBankCode), 8) = code.ACCOUNT_REF.PadRight(8) Then
-                DtaFileHelper.SetString(node, code.new_ACCOUNT_REF.PadRight(8), DtaFileHelper.FieldOffset(DtaFileHelper.RecordField.RecurBankCode), 8)
+            If DtaFileHelper.ReadField(node, DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.RecurBankCode), 8) = code.ACCOUNT_REF.PadRight(8) Then
+                DtaFileHelper.WriteField(node, code.new_ACCOUNT_REF.PadRight(8), DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.RecurBankCode), 8)
                 data(di) = node
             End If
         Next

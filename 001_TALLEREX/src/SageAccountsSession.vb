@@ -591,7 +591,7 @@ Public NotInheritable Class SageAccountsSession
                 End If
             End Try
         Loop
-        Return DtaFileHelper.BytesToString(buffer, 0, 60).Trim()
+        Return DtaFileHelper.ReadField(buffer, 0, 60).Trim()
     End Function
 
     Private Shared Sub RemoveUserLogin(ByVal dataPath As String, ByVal userName As String, ByVal taskId As Short)
@@ -613,7 +613,7 @@ Public NotInheritable Class SageAccountsSession
         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251878889), 17016, taskId, 0)
         For index = 0 To records.Count - 1
             Try
-                If DtaFileHelper.BytesToString(records(index), 2, 32).Trim().Replace(StringTable.Lookup(-1251533177), String.Empty) = userName Then
+                If DtaFileHelper.ReadField(records(index), 2, 32).Trim().Replace(StringTable.Lookup(-1251533177), String.Empty) = userName Then
                     ' A lone matching record is overwritten with 0xFF bytes instead of being
                     ' deleted, so the file keeps at least one record.
                     If records.Count = 1 Then

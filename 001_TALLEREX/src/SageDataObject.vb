@@ -11,7 +11,14 @@ Public Class SageDataObject
     Friend Property Description As String = String.Empty
     Friend Property Selected As Boolean
 
-    Protected recordNumber As Integer
+    Protected Friend recordNumber As Integer
+
+    Public Sub New()
+    End Sub
+
+    Protected Sub New(ByVal recordNumber As Integer)
+        Me.recordNumber = recordNumber
+    End Sub
 
     ''' <summary>The record's number in its accounts file.</summary>
     Friend Overridable Function getRecordNumber() As Integer

@@ -345,7 +345,7 @@ Friend Module SageDataSync
           additionalItems.Item(parentAddresses) = parentObjectData
           ' The data record number is read from just after the key in the index record, at
           ' position keyLength + 1.
-          Dim usedIndex As Integer = DtaFileHelper.ReadRecordIndex(parentObjectData, keyLength + 1)
+          Dim usedIndex As Integer = DtaFileHelper.ReadInt32(parentObjectData, keyLength + 1)
           Dim dataCheck As List(Of Byte()) = parentObject.ReadRecords(usedIndex, 1)
 
           Dim keyCheck As String = DtaFileHelper.ReadField(dataCheck(0), codeOffset, 30)

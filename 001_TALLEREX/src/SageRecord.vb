@@ -361,11 +361,11 @@ Friend NotInheritable Class SageRecord
    ''' Header layout: the record code is at offset 0 and the record number at offset 4.
    ''' </summary>
    Friend Shared Function ReadRecordCode(data As Byte()) As Integer
-      Return DtaFileHelper.secureToInteger(data, 0)
+      Return DtaFileHelper.ReadInt32(data, 0)
    End Function
 
    Friend Shared Function ReadRecordNumber(data As Byte()) As Integer
-      Return DtaFileHelper.secureToInteger(data, 4)
+      Return DtaFileHelper.ReadInt32(data, 4)
    End Function
 
    ''' <summary>

@@ -18,7 +18,7 @@ Module ServiceStatusLauncher
                                                         Licence.getLicence().isOperationLicensed(Operation.getOperationById(CType(51, OperationId)))
 
         Try
-            form.InitialiseServiceStatusWithExceptionRecording(processName, processDescription, initialStatus, productVersion, Nothing, False, Nothing, TALLEREX.FrmServiceStatus.ServiceStatusMode.MailMerge, allowClosing, may_apply_internet_time_limit)
+            form.initialise(processName, processDescription, initialStatus, productVersion, Nothing, False, Nothing, TALLEREX.FrmServiceStatus.ServiceStatusMode.MailMerge, allowClosing, may_apply_internet_time_limit)
             ' MainForm points at this form only while the modal dialog is open.
             AppEnvironment.MainForm = form
             CType(form, Form).ShowDialog()

@@ -11,7 +11,7 @@ Module ServiceStatusLauncher2
         Dim furtherDetails As String = StringTable.Lookup(-1251789786)
         Dim isStartCrmOperationLicensed As Boolean = AdvantageCommonCode.Licencing.Licence.getLicence().isOperationLicensed(AdvantageCommonCode.Licencing.Operation.getOperationById(AdvantageCommonCode.Licencing.OperationId.CRMSTARTUP))
         Try
-            serviceForm.displayStandardRecoverableException(
+            serviceForm.initialise(
                 message,
                 informativeMessage,
                 caption,

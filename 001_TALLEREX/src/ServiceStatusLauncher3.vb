@@ -12,7 +12,7 @@ Friend Module ServiceStatusLauncher3
         Dim testingLicence = AdvantageCommonCode.Licencing.Licence.getLicence.isOperationLicensed(AdvantageCommonCode.Licencing.Operation.getOperationById(AdvantageCommonCode.Licencing.OperationId.PrestaShopAPI))
 
         Try
-            Call ss.initialiseForm(functionalityText, packageWords, developerText, supportText, Nothing, False, Nothing, TALLEREX.FrmServiceStatus.ServiceStatusMode.Normal, False, testingLicence)
+            Call ss.initialise(functionalityText, packageWords, developerText, supportText, Nothing, False, Nothing, TALLEREX.FrmServiceStatus.ServiceStatusMode.Normal, False, testingLicence)
             ss.Width = 850
             AppEnvironment.MainForm = ss
             ss.ShowDialog()

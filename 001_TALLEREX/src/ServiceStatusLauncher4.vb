@@ -14,7 +14,7 @@ Friend Module ServiceStatusLauncher4
         Dim licensedForStop As Boolean = AdvantageCommonCode.Licencing.Licence.getLicence().isOperationLicensed(AdvantageCommonCode.Licencing.Operation.getOperationById(AdvantageCommonCode.Licencing.OperationId.map_cancel_service))
 
         Try
-            serviceStatus.statusLoop(workflowName, logFileNameRoot, statusMessage, logFileExtension, Nothing, False, Nothing, FrmServiceStatus.ServiceStatusMode.Normal, False, licensedForStop)
+            serviceStatus.initialise(workflowName, logFileNameRoot, statusMessage, logFileExtension, Nothing, False, Nothing, FrmServiceStatus.ServiceStatusMode.Normal, False, licensedForStop)
 
             ' MainForm points at the dialog only while it is open.
             AppEnvironment.MainForm = serviceStatus

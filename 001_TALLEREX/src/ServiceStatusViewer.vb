@@ -16,7 +16,7 @@ Module ServiceStatusViewer
         ' A RecoverableException is swallowed, and the progress reset and server disconnect still
         ' run. Any other exception skips both.
         Try
-            frm.setupService(service_name, _
+            frm.initialise(service_name, _
                              service_file_path, _
                              registry_log_path, _
                              config_path, _

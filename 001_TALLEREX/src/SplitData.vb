@@ -4,6 +4,8 @@ Imports TALLEREX.Constants
 Public Class SplitData
     Inherits SageDataObject
 
+    Public fundNumber As Integer
+
     Private Shared splitDataRecords As New List(Of SplitData)
 
     ''' <summary>The transaction splits, read from the accounts when none are held or a reload is asked for.</summary>

@@ -2,7 +2,7 @@
 ''' Reads and writes fixed-size records of _FileSize bytes through a shared instance.
 ''' </summary>
 Friend NotInheritable Class TransactionFile
-    Inherits DataFileBase
+    Inherits DataFile
 
 #Region " Entry Values "
 
@@ -117,29 +117,29 @@ Friend NotInheritable Class TransactionFile
 
         ' Each call builds a new instance and replaces _Instance.
         GetPCTransFile()
-        _Instance.kux(-1, -1)
+        _Instance.ReadRecords(-1, -1)
 
         ' The entry count is the file's record count plus one.
-        t.SetEntryCount(_Instance.dlx.Count + 1)
+        t.SetEntryCount(_Instance.Records.Count + 1)
 
         ' Upper bound _FileSize - 1 gives 131 bytes, indexes 0 to 130.
         Dim RecordData(_FileSize - 1) As Byte
 
         ' The entry count goes at offset 0 and the entry type at 26; FindRecordNumber reads those
         ' same offsets.
-        DtaFileHelper.cwu(RecordData, t.GetEntryCount(), 0)
-        DtaFileHelper.cwu(RecordData, t.GetPeriodNumber(), 12)
-        DtaFileHelper.cwu(RecordData, t.GetSequenceNumber(), 16)
-        DtaFileHelper.cwu(RecordData, t.GetEntryDate(), 24)
-        DtaFileHelper.cwu(RecordData, t.GetEntryType(), 26)
+        DtaFileHelper.WriteInt32(RecordData, t.GetEntryCount(), 0)
+        DtaFileHelper.WriteInt32(RecordData, t.GetPeriodNumber(), 12)
+        DtaFileHelper.WriteInt32(RecordData, t.GetSequenceNumber(), 16)
+        DtaFileHelper.WriteDate(RecordData, t.GetEntryDate(), 24)
+        DtaFileHelper.WriteInt32(RecordData, t.GetEntryType(), 26)
 
         Dim currenttime As DateTime = System.DateTime.Now
 
         ' The same timestamp is written at offsets 98 and 106.
-        DtaFileHelper.cwv(RecordData, currenttime, 98)
-        DtaFileHelper.cwv(RecordData, currenttime, 106)
+        DtaFileHelper.WriteDateTime(RecordData, currenttime, 98)
+        DtaFileHelper.WriteDateTime(RecordData, currenttime, 106)
 
-        _Instance.dmb(RecordData, DataFile.WriteMode.Save)
+        _Instance.WriteRecord(RecordData, DataFile.WriteMode.Save)
 
         Return t
 
@@ -149,7 +149,7 @@ Friend NotInheritable Class TransactionFile
 
         GetPCTransFile()
 
-        _Instance.kux(-1, -1)
+        _Instance.ReadRecords(-1, -1)
 
         ' _Backup is set only here.
         _Backup = True
@@ -160,7 +160,7 @@ Friend NotInheritable Class TransactionFile
 #Region " Private Shared Instance "
 
     Private Shared Sub GetPCTransFile()
-        _Instance = New TransactionFile(ms_FileName, DtaFileHelper.cwu(_InputFile))
+        _Instance = New TransactionFile(ms_FileName, DtaFileHelper.GetRecordLength(_InputFile))
     End Sub
 
 #End Region
@@ -171,9 +171,9 @@ Friend NotInheritable Class TransactionFile
 
         ' Needs _Instance from CreateEntry or EnsureOpen first. Line numbers are 1-based over a
         ' 0-based list.
-        For LineNumber As Integer = 1 To _Instance.dlx.Count
-            If DtaFileHelper.krh(_Instance.dlx(LineNumber - 1), 26) = EntryType Then
-                Return DtaFileHelper.krh(_Instance.dlx(LineNumber - 1), 0)
+        For LineNumber As Integer = 1 To _Instance.Records.Count
+            If DtaFileHelper.ReadInt32(_Instance.Records(LineNumber - 1), 26) = EntryType Then
+                Return DtaFileHelper.ReadInt32(_Instance.Records(LineNumber - 1), 0)
             End If
         Next
 
@@ -187,9 +187,9 @@ Friend NotInheritable Class TransactionFile
         ' 130 characters of Chr(255), that is _FileSize - 1, written from offset 0.
         Dim RecordData As String = New String(Chr(255), _FileSize - 1)
 
-        DtaFileHelper.cwu(_Instance.dlx(LineNumber - 1), RecordData, 0, _FileSize - 1)
+        DtaFileHelper.WriteField(_Instance.Records(LineNumber - 1), RecordData, 0, _FileSize - 1)
 
-        _Instance.dmb(_Instance.dlx(LineNumber - 1), LineNumber, DataFile.WriteMode.Save)
+        _Instance.WriteRecord(_Instance.Records(LineNumber - 1), LineNumber, DataFile.WriteMode.Save)
 
     End Sub
 

@@ -102,6 +102,7 @@ Module TransactionLoader
         Dim header As New LegacyDbReader("PROJECT_TRAN")
         Dim sh As ProjectTransaction = Nothing
         header.AddFilter("DELETED_FLAG", "0")
+        header.AddColumn(ProjectTransaction.Fields.RECORD_NO)
         header.AddColumn(ProjectTransaction.Fields.JOB_CODE)
         header.AddColumn("TRANSACTION_REF")
         header.AddColumn(ProjectTransaction.Fields.LINE_NO)
@@ -138,11 +139,12 @@ Module TransactionLoader
             sh.SetAccountCode(header.GetFieldValue(ProjectTransaction.Fields.EMPLOYEE_CODE))
             ' Debit is always non-negative, whatever the sign of the stored amount.
             sh.SetDebit(Math.Abs(header.GetFieldValue(ProjectTransaction.Fields.NET_AMOUNT)))
-            sh.SetCredit(header.GetFieldValue(ProjectTransaction.Fields.TAX_CODE))
+            sh.SetCredit(header.GetFieldValue("TAX_AMOUNT"))
             sh.SetLineNumber(header.GetFieldValue("LINE_NUMBER"))
 
-            ' A stored amount of -12.5 and a credit of 2 give a debit of 12.5 and an amount of 25.
-            sh.SetAmount(sh.GetDebit() * sh.GetCredit())
+            ' The amount is the net (debit) plus the tax (credit): a stored net of -12.5 and a tax of 2.5
+            ' give a debit of 12.5 and an amount of 15.
+            sh.SetAmount(sh.GetDebit() + sh.GetCredit())
             sh.SetDescription(header.GetFieldValue("ACCOUNT_REF"))
             ' A FatalException here is logged and the row is kept with its quantity unset. Any
             ' other exception ends the load.
@@ -151,7 +153,7 @@ Module TransactionLoader
             Catch ex As AdvantageCommonCode.FatalException
                 Logger.WriteLog(Logger.LogLevel.ERROR, ex.Message, 0, 0, 0)
             End Try
-            sh.SetTaxCode(header.GetFieldValue("TAX_AMOUNT"))
+            sh.SetTaxCode(header.GetFieldValue(ProjectTransaction.Fields.TAX_CODE))
             jobCode = header.GetFieldValue(ProjectTransaction.Fields.JOB_CODE)
 
             ' The list for a job is created on that job's first row.

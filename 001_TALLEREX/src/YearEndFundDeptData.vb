@@ -48,7 +48,7 @@ Module YearEndFundDeptData
 
         Dim company As Int32 = SageAccountsSession.GetCompanyVersion
         Dim Directory As String = DataFile.GetSageAccountsDirectoryPath
-        Dim headerRecordLength As Integer = DtaFileHelper.GetRecordLengthForThisFile(DtaFileHelper.Sage50AccountsDtaFile.HEADER)
+        Dim headerRecordLength As Integer = DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.HEADER)
         Dim headerArray(headerRecordLength - 1) As Byte
         Dim headerRecord As HeaderData
         Dim trans_ref As String
@@ -72,7 +72,7 @@ Module YearEndFundDeptData
                     ' The record is copied into headerArray, which is reused for every record.
                     ' Decoding only ever sees one record's bytes.
                     Array.Copy(buffer, offset, headerArray, 0, headerArray.Length)
-                    trans_ref = DtaFileHelper.GetStringFromByteArray(headerArray, 1, 7 + 1).Trim
+                    trans_ref = DtaFileHelper.ReadField(headerArray, 1, 7 + 1).Trim
                     headerRecord = HeaderData.getHeaderDataFromDtaRecord(company, headerArray, trans_ref, 1, False)
 
                     ' Records that fail to decode (Nothing) and deleted records are skipped.

@@ -86,6 +86,14 @@ Namespace AdvantageCommonCode
         Public Sub closeServerCommunication()
         End Sub
 
+        Public Function getExcelFileContents(Optional filePath As String = Nothing) As ExcelDocument
+            Return New ExcelService().getExcelFileContents(filePath)
+        End Function
+
+        Public Function createExcelDocument(fileType As ExcelDocumentFileType) As ExcelDocument
+            Return New ExcelService().createExcelDocument(fileType)
+        End Function
+
         ''' <summary>Lists the registered log files and shows the chosen one's text.</summary>
         Public Sub showLogsForm()
             Using form As New Form With {.Text = programName, .Width = 800, .Height = 500, .Name = "LogsForm"}

@@ -1,5 +1,8 @@
 Partial Module AppEnvironment
 
+    ''' <summary>Opens and creates the spreadsheets the program imports and exports.</summary>
+    Friend ExcelService As New AdvantageCommonCode.ExcelService()
+
     ''' <summary>
     ''' The steps and button results of the wizard-style workflows (code merges, code lists,
     ''' customer and supplier tools) that run through AppEnvironment.ModuleState.
