@@ -46,9 +46,9 @@ Public Class StartTests
     <Fact>
     Public Sub AccountsOptionsAndLogsTabsOpenTheirDialogsAndKeepTheProductTab()
         window.MainTabs.SelectedTab = window.ProductsTab
-        Assert.Contains(DialogsOpenedBy(Sub() window.MainTabs.SelectedTab = window.AccountsTab), Function(d) d.StartsWith("SettingsForm:"))
-        Assert.Contains(DialogsOpenedBy(Sub() window.MainTabs.SelectedTab = window.OptionsTab), Function(d) d.StartsWith("AboutForm:"))
-        Assert.Contains(DialogsOpenedBy(Sub() window.MainTabs.SelectedTab = window.LogsTab), Function(d) d.StartsWith("LogsForm:"))
+        Assert.Contains(DialogsOpenedBy(Sub() window.MainTabs.SelectedTab = window.AccountsTab), Function(d) d.Contains(":SettingsForm:"))
+        Assert.Contains(DialogsOpenedBy(Sub() window.MainTabs.SelectedTab = window.OptionsTab), Function(d) d.Contains(":AboutForm:"))
+        Assert.Contains(DialogsOpenedBy(Sub() window.MainTabs.SelectedTab = window.LogsTab), Function(d) d.Contains(":LogsForm:"))
         Assert.Same(window.ProductsTab, window.MainTabs.SelectedTab)
     End Sub
 

@@ -49,7 +49,7 @@ Public Module TestSupport
             AddHandler closer.Tick, Sub()
                                         For Each window In Application.OpenForms.Cast(Of Form)().Where(Function(f) Not known.Contains(f)).ToList()
                                             known.Add(window)
-                                            opened.Add(window.Name & ":" & window.Text)
+                                            opened.Add(window.GetType().Name & ":" & window.Name & ":" & window.Text)
                                             window.Close()
                                         Next
                                     End Sub

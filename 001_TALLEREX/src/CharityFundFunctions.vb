@@ -9,6 +9,8 @@ Public Module CharityFundFunctions
     Public Class CharityFund
         Inherits SageDataObject
 
+        Public NAME As String = String.Empty
+
         Public FUNDID As Integer
 
         Private Shared charityFundRecords As New List(Of CharityFund)
@@ -39,6 +41,28 @@ Public Module CharityFundFunctions
         Friend Shared Sub setCharityFunds(ByVal list As List(Of CharityFund))
             charityFundRecords = If(list, New List(Of CharityFund))
         End Sub
+
+
+        ''' <summary>Fills a grid column's choices with the records as they are shown.</summary>
+        Friend Shared Sub populateColumnList(ByVal column As DataGridViewComboBoxColumn)
+            column.Items.Clear()
+            column.Items.AddRange(charityFundRecords.Select(Function(r) r.ToString()).ToArray())
+        End Sub
+
+        ''' <summary>The record shown as text, as a choice of a grid column.</summary>
+        Friend Shared Function getCharityFundStringFromList(ByVal text As Object) As CharityFund
+            Return charityFundRecords.FirstOrDefault(Function(r) r.ToString() = CStr(text))
+        End Function
+
+        ''' <summary>The fund of that number; with none, an empty fund when asked for one.</summary>
+        Friend Shared Function getCharityFundFromList(ByVal fundNumber As Integer, ByVal emptyWhenMissing As Boolean) As CharityFund
+            Dim found = charityFundRecords.FirstOrDefault(Function(r) r.FUNDID = fundNumber)
+            Return If(found Is Nothing AndAlso emptyWhenMissing, New CharityFund(), found)
+        End Function
+
+        Public Overrides Function ToString() As String
+            Return If(FUNDID = 0, String.Empty, FUNDID & " - " & NAME)
+        End Function
 
     End Class
 

@@ -9,6 +9,9 @@ Public Module CostCodeFunctions
     Public Class CostCode
         Inherits SageDataObject
 
+        Public Reference As String = String.Empty
+        Public NAME As String = String.Empty
+
         Private Shared costCodeRecords As New List(Of CostCode)
 
         ''' <summary>The cost codes, read from the accounts when none are held or a reload is asked for.</summary>
@@ -21,6 +24,26 @@ Public Module CostCodeFunctions
         Friend Shared Sub setCostCodes(ByVal list As List(Of CostCode))
             costCodeRecords = If(list, New List(Of CostCode))
         End Sub
+
+
+        ''' <summary>Fills a grid column's choices with the records as they are shown.</summary>
+        Friend Shared Sub populateColumnList(ByVal column As DataGridViewComboBoxColumn)
+            column.Items.Clear()
+            column.Items.AddRange(costCodeRecords.Select(Function(r) r.ToString()).ToArray())
+        End Sub
+
+        ''' <summary>The record shown as text, as a choice of a grid column.</summary>
+        Friend Shared Function getCostCodeStringFromList(ByVal text As Object) As CostCode
+            Return costCodeRecords.FirstOrDefault(Function(r) r.ToString() = CStr(text))
+        End Function
+
+        Friend Shared Function getCostCodeFromListByReference(ByVal reference As String) As CostCode
+            Return If(costCodeRecords.FirstOrDefault(Function(r) r.Reference = reference), New CostCode())
+        End Function
+
+        Public Overrides Function ToString() As String
+            Return If(Reference = String.Empty, String.Empty, Reference & " - " & NAME)
+        End Function
 
     End Class
 

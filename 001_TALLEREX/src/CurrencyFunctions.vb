@@ -9,6 +9,9 @@ Public Module CurrencyFunctions
     Public Class Currency
         Inherits SageDataObject
 
+        Public NUMBER As Integer
+        Public CODE As String = String.Empty
+
         Private Shared currencyRecords As New List(Of Currency)
 
         ''' <summary>The currencies, read from the accounts when none are held or a reload is asked for.</summary>
@@ -21,6 +24,12 @@ Public Module CurrencyFunctions
         Friend Shared Sub setCurrencies(ByVal list As List(Of Currency))
             currencyRecords = If(list, New List(Of Currency))
         End Sub
+
+
+        ''' <summary>The company's own currency, number 1 in the accounts.</summary>
+        Friend Shared Function getBaseCurrency() As Currency
+            Return currencyRecords.FirstOrDefault(Function(r) r.NUMBER = 1)
+        End Function
 
     End Class
 

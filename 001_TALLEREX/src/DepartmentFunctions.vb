@@ -9,6 +9,9 @@ Public Module DepartmentFunctions
     Public Class DepartmentCode
         Inherits SageDataObject
 
+        Public DEPT_REF As Integer
+        Public NAME As String = String.Empty
+
         Public DEPT_REF_AS_INTEGER As Integer
 
         Private Shared departmentCodeRecords As New List(Of DepartmentCode)
@@ -23,6 +26,26 @@ Public Module DepartmentFunctions
         Friend Shared Sub setDepartmentCodes(ByVal list As List(Of DepartmentCode))
             departmentCodeRecords = If(list, New List(Of DepartmentCode))
         End Sub
+
+
+        ''' <summary>Fills a grid column's choices with the records as they are shown.</summary>
+        Friend Shared Sub populateColumnList(ByVal column As DataGridViewComboBoxColumn)
+            column.Items.Clear()
+            column.Items.AddRange(departmentCodeRecords.Select(Function(r) r.ToString()).ToArray())
+        End Sub
+
+        ''' <summary>The record shown as text, as a choice of a grid column.</summary>
+        Friend Shared Function getDepartmentStringFromList(ByVal text As Object) As DepartmentCode
+            Return departmentCodeRecords.FirstOrDefault(Function(r) r.ToString() = CStr(text))
+        End Function
+
+        Friend Shared Function getDepartmentFromList(ByVal reference As String) As DepartmentCode
+            Return departmentCodeRecords.FirstOrDefault(Function(r) CStr(r.DEPT_REF) = reference)
+        End Function
+
+        Public Overrides Function ToString() As String
+            Return DEPT_REF & " - " & NAME
+        End Function
 
     End Class
 

@@ -75,10 +75,10 @@ Partial Friend Module DtaFileHelpers
         Dim range As TALLEREX.NominalFunctions.AccountRange
         Dim searchObject As Object
         Dim ranges As New List(Of TALLEREX.NominalFunctions.AccountRange)
-        searchObject = CallByName(SageAccountsSession.GetAccountsObject(CBool(filter), False), StringTable.Lookup(-1251973148), CallType.Get, objectName)
+        searchObject = CallByName(SageAccountsSession.GetAccountsObject(False, False), StringTable.Lookup(-1251973148), CallType.Get, objectName)
         CallByName(CallByName(CallByName(searchObject, StringTable.Lookup(-1251482656), CallType.Get), StringTable.Lookup(-1251482665), CallType.Get, StringTable.Lookup(-1251482664)), StringTable.Lookup(-1251482678), CallType.Let, fieldValue)
         If CBool(CallByName(searchObject, StringTable.Lookup(-1251482690), CallType.Get, False)) Then
-            recordObject = CallByName(SageAccountsSession.GetAccountsObject(CBool(filter), False), StringTable.Lookup(-1251973143), CallType.Get, StringTable.Lookup(-1251491153))
+            recordObject = CallByName(SageAccountsSession.GetAccountsObject(False, False), StringTable.Lookup(-1251973143), CallType.Get, StringTable.Lookup(-1251491153))
             recordNumber = CInt(CallByName(CallByName(CallByName(searchObject, StringTable.Lookup(-1251482656), CallType.Get), StringTable.Lookup(-1251482665), CallType.Get, StringTable.Lookup(-1251500127)), StringTable.Lookup(-1251482678), CallType.Get))
             If recordNumber <> 0 Then
                 ' The walk continues from the value of the same field that supplied ToValue. It
@@ -370,9 +370,7 @@ Partial Friend Module DtaFileHelpers
     ''' that file until ReleaseFiles runs.
     ''' </summary>
     Friend Sub ReplaceTableEntry(ByVal fileType As DtaFileHelper.Sage50AccountsDtaFile, ByVal directory As String, ByVal oldCode As String, ByVal newCode As String)
-        If tableFile Is Nothing Then
-            tableFile = New DataFile(directory & fileType.ToString() & StringTable.Lookup(-1251491432), DtaFileHelper.GetRecordLength(fileType))
-        End If
+        tableFile = New DataFile(directory & fileType.ToString() & StringTable.Lookup(-1251491432), DtaFileHelper.GetRecordLength(fileType))
         Dim records As List(Of Byte()) = tableFile.ReadRecords(-1, -1)
         For i As Integer = 0 To records.Count - 1
             Dim record As Byte() = records(i)

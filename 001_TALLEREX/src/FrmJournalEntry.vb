@@ -333,7 +333,7 @@ Public Class FrmJournalEntry
             End If
 
             header.splits(0).details = objRow.Cells(6).Value
-            header.splits(0).taxCode = TransactionFunctions.getTaxCodeFromDesc(CallByName(objRow.Cells(7).Value, StringTable.Lookup(-1251586267), CallType.Method, StringTable.Lookup(-1251479249))(0))
+            header.splits(0).taxCode = TransactionFunctions.getTaxCodeNumber(CallByName(objRow.Cells(7).Value, StringTable.Lookup(-1251586267), CallType.Method, StringTable.Lookup(-1251479249))(0))
 
             Dim taxFixedElsewhere As Boolean = False
             Try

@@ -2,7 +2,7 @@
 ''' One transaction header of the accounts (an invoice, credit, receipt or payment) with its
 ''' amounts, and the outstanding amount and age the program works out from them.
 ''' </summary>
-Public Class HeaderData
+Partial Public Class HeaderData
     Inherits SageDataObject
 
     Public ACCOUNT_REF As String = String.Empty
@@ -29,7 +29,7 @@ Public Class HeaderData
     Public numberOfDaysOutstanding As Double
     Public outstandingAmount As Decimal
     Public outstandingAmountForeign As Decimal
-    Public type As TransactionFunctions.TransactionTypes
+    Public type As String = String.Empty
     Public typeAsSdoInteger As Integer
     Public typeName As String = String.Empty
     Public username As String = String.Empty

@@ -742,7 +742,7 @@ Module JournalEntryImport
             Dim transactions As List(Of HeaderData) = JournalEntryForm.BuildHeaderData()
             Dim outputSheet As CsvInterface
             outputSheet = AppEnvironment.CommonLibrary.createExcelDocument(ExcelDocumentFileType.CSV)
-            Dim outputSpreadsheet As ExcelWorksheet = CType(outputSheet, ExcelDocument).addWorksheet("Journal Entries", transactions.Count + 1, 12)
+            Dim outputSpreadsheet As ExcelWorksheet = CType(outputSheet, ExcelDocument).addWorksheet("Journal Entries", transactions.Count + 1, 14)
             outputSpreadsheet.spreadsheetRows.Add(CreateExportHeaderRow())
             For Each currentTransaction As HeaderData In transactions
                 outputSpreadsheet.spreadsheetRows.Add(getHeaderInImportFileFormat(currentTransaction))
@@ -801,19 +801,20 @@ Module JournalEntryImport
             projectOnlyTransaction = "Target"
         Else : projectOnlyTransaction = "Actual"
         End If
-        spread.cells.Add(New SpreadsheetCell(header.ref, 0))
+        ' The cells follow CreateExportHeaderRow's columns, which are the columns the import reads.
+        spread.cells.Add(New SpreadsheetCell(header.splits(0).extraRef, 0))
+        spread.cells.Add(New SpreadsheetCell(CStr(header.splits(0).departmentCode), 0))
+        spread.cells.Add(New SpreadsheetCell(CStr(header.doReversal), 0))
         ' CStr formats the date with the current culture, the same culture IsDate uses when the
         ' file is read back.
-        spread.cells.Add(New SpreadsheetCell(CStr(header.DATE), 0))
-        spread.cells.Add(New SpreadsheetCell(CStr(header.doReversal), 0))
         spread.cells.Add(New SpreadsheetCell(CStr(header.reversalDate), 0))
+        spread.cells.Add(New SpreadsheetCell(header.ref, 0))
         spread.cells.Add(New SpreadsheetCell(header.splits(0).nominalCode, 0))
-        spread.cells.Add(New SpreadsheetCell(CStr(header.splits(0).departmentCode), 0))
         spread.cells.Add(New SpreadsheetCell(header.splits(0).details, 0))
         spread.cells.Add(New SpreadsheetCell(CStr(header.splits(0).netAmountDebit), 0))
         spread.cells.Add(New SpreadsheetCell(CStr(header.splits(0).netAmountCredit), 0))
         spread.cells.Add(New SpreadsheetCell(CStr(header.splits(0).taxCode), 0))
-        spread.cells.Add(New SpreadsheetCell(header.splits(0).extraRef, 0))
+        spread.cells.Add(New SpreadsheetCell(header.splits(0).projectRef, 0))
         spread.cells.Add(New SpreadsheetCell(header.splits(0).costCodeRef, 0))
         spread.cells.Add(New SpreadsheetCell(projectOnlyTransaction, 0))
         spread.cells.Add(New SpreadsheetCell(CStr(header.splits(0).fundNumber), 0))

@@ -9,6 +9,9 @@ Public Module NominalFunctions
     Public Class NominalCode
         Inherits SageDataObject
 
+        Public ACCOUNT_REF As String = String.Empty
+        Public NAME As String = String.Empty
+
         Private Shared nominalCodeRecords As New List(Of NominalCode)
 
         ''' <summary>The nominal accounts, read from the accounts when none are held or a reload is asked for.</summary>
@@ -21,6 +24,28 @@ Public Module NominalFunctions
         Friend Shared Sub setNominalCodes(ByVal list As List(Of NominalCode))
             nominalCodeRecords = If(list, New List(Of NominalCode))
         End Sub
+
+
+        ''' <summary>Fills a grid column's choices with the records as they are shown.</summary>
+        Friend Shared Sub populateColumnList(ByVal column As DataGridViewComboBoxColumn)
+            column.Items.Clear()
+            column.Items.AddRange(nominalCodeRecords.Select(Function(r) r.ToString()).ToArray())
+        End Sub
+
+        ''' <summary>The record shown as text, as a choice of a grid column.</summary>
+        Friend Shared Function getNominalAccountInfoFromListByAccountRefAndName(ByVal text As Object) As NominalCode
+            Dim found = nominalCodeRecords.FirstOrDefault(Function(r) r.ToString() = CStr(text))
+            If found Is Nothing Then Throw New BillingFailureException("No nominal account is shown as " & CStr(text))
+            Return found
+        End Function
+
+        Friend Shared Function getNominalAccountInfoFromList(ByVal accountRef As String) As NominalCode
+            Return nominalCodeRecords.FirstOrDefault(Function(r) r.ACCOUNT_REF = accountRef)
+        End Function
+
+        Public Overrides Function ToString() As String
+            Return ACCOUNT_REF & " - " & NAME
+        End Function
 
     End Class
 

@@ -84,16 +84,33 @@ Friend Module OperationMenu
         Return False
     End Function
 
-    ''' <summary>Starts the operation's job. An operation with no job here does nothing.</summary>
+    ''' <summary>
+    ''' Starts the operation's job. An operation with no job here does nothing. A job stopped with
+    ''' a RecoverableException shows its message, if it has one.
+    ''' </summary>
     Friend Sub ShowOperation(ByVal op As Operation, ByVal form As FrmMain)
-        Select Case op.id
-            Case OperationId.MonitorOutstandingInvoices
-                OutstandingInvoiceJob.ShowMonitorFormSafely()
-            Case OperationId.CrmShippingNotes
-                BackgroundFileImporter.ShowThreadStatus()
-            Case OperationId.FieldNameDump
-                DataExporter.ExportAll()
-        End Select
+        Try
+            Select Case op.id
+                Case OperationId.MonitorOutstandingInvoices
+                    OutstandingInvoiceJob.ShowMonitorFormSafely()
+                Case OperationId.CrmShippingNotes
+                    BackgroundFileImporter.ShowThreadStatus()
+                Case OperationId.FieldNameDump
+                    DataExporter.ExportAll()
+                Case OperationId.JOURNAL_ENTRY
+                    JournalEntryImport.ShowJournalEntryForm()
+                Case OperationId.TransactionMatching
+                    TransactionMatchingFlow.RunMatchingFromMenu()
+                Case OperationId.TransactionImport
+                    TransactionImporter.ImportTransactions()
+                Case OperationId.AccountsServiceStatus
+                    ServiceStatusDialog.ShowStatusDialog()
+                Case OperationId.AddressServiceStatus
+                    AlternateStatusDialog.ShowAlternateStatusDialog()
+            End Select
+        Catch ex As RecoverableException
+            If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        End Try
     End Sub
 
 End Module

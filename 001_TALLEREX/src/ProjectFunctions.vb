@@ -9,6 +9,10 @@ Public Module ProjectFunctions
     Public Class Project
         Inherits SageDataObject
 
+        Public Reference As String = String.Empty
+        Public NAME As String = String.Empty
+        Public StatusPostings As Boolean
+
         Private Shared projectRecords As New List(Of Project)
 
         ''' <summary>The projects, read from the accounts when none are held or a reload is asked for.</summary>
@@ -26,6 +30,27 @@ Public Module ProjectFunctions
         Friend Shared Sub setProjects(ByVal list As List(Of Project))
             projectRecords = If(list, New List(Of Project))
         End Sub
+
+
+        ''' <summary>Fills a grid column's choices with the records as they are shown.</summary>
+        Friend Shared Sub populateColumnList(ByVal column As DataGridViewComboBoxColumn)
+            column.Items.Clear()
+            column.Items.AddRange(projectRecords.Select(Function(r) r.ToString()).ToArray())
+        End Sub
+
+        ''' <summary>The record shown as text, as a choice of a grid column.</summary>
+        Friend Shared Function getProjectStringFromList(ByVal text As Object) As Project
+            Return projectRecords.FirstOrDefault(Function(r) r.ToString() = CStr(text))
+        End Function
+
+        ''' <summary>The project of that reference; with none (no project), an empty project that takes postings.</summary>
+        Friend Shared Function getProjectFromListByReference(ByVal reference As String) As Project
+            Return If(projectRecords.FirstOrDefault(Function(r) r.Reference = reference), New Project With {.StatusPostings = True})
+        End Function
+
+        Public Overrides Function ToString() As String
+            Return If(Reference = String.Empty, String.Empty, Reference & " - " & NAME)
+        End Function
 
     End Class
 

@@ -125,6 +125,34 @@ Public Class SageDataObject
         Return batch
     End Function
 
+    ''' <summary>Adds the record to the named table through the open session's data object.</summary>
+    Friend Sub AddRecord(ByVal tableName As String)
+        Dim records As Object = SageAccountsSession.GetAccountsObject(False, False).CreateObject(tableName)
+        records.AddNew()
+        WriteFields(records)
+        records.Update()
+    End Sub
+
+    ''' <summary>Writes the record back to its place in the named table through the open session's data object.</summary>
+    Friend Sub UpdateRecord(ByVal tableName As String)
+        Dim records As Object = SageAccountsSession.GetAccountsObject(False, False).CreateObject(tableName)
+        If records.Edit(recordNumber) Then
+            WriteFields(records)
+            records.Update(recordNumber)
+        End If
+    End Sub
+
+    ''' <summary>Each public field goes into the table field of the same name; fields the table lacks are passed over.</summary>
+    Private Sub WriteFields(ByVal records As Object)
+        For Each field In Me.GetType().GetFields(BindingFlags.Public Or BindingFlags.Instance)
+            Try
+                records.Fields(field.Name).Value = field.GetValue(Me)
+            Catch ex As Exception
+                ' the table has no such field
+            End Try
+        Next
+    End Sub
+
     ''' <summary>The records of the named table from record number start on, as one batch.</summary>
     Friend Shared Function ReadBatch(Of T As {SageDataObject, New})(ByVal tableName As String, ByVal start As Integer) As SageDataBatch
         Return OneBatch(ReadTable(Of T)(tableName).Where(Function(r) r.recordNumber >= start).Select(Function(r) New SageDataObjectWithHash(r, 0UI)).ToList())

@@ -9,6 +9,8 @@ Public Module SetupDataFunctions
     Public Class SetupData
         Inherits SageDataObject
 
+        Public CHARITY_ENABLED As Integer
+
         Private Shared setupDataRecords As SetupData
 
         ''' <summary>The setup record, read from the accounts when none is held or a reload is asked for.</summary>

@@ -5,6 +5,23 @@ Public Class SplitData
     Inherits SageDataObject
 
     Public fundNumber As Integer
+    Public HEADER_NUMBER As Integer
+    Public splitId As Integer
+    Public nominalCode As String = String.Empty
+    Public departmentCode As Integer
+    Public projectRef As String = String.Empty
+    Public costCodeRef As String = String.Empty
+    Public extraRef As String = String.Empty
+    Public details As String = String.Empty
+    Public netAmount As Decimal
+    Public netAmountDebit As Decimal
+    Public netAmountCredit As Decimal
+    Public taxAmount As Decimal
+    Public taxCode As Integer
+    Public amountPaid As Decimal
+    Public projectOnlyTransactionType As String = String.Empty
+    Public type As String = String.Empty
+    Public typeAsSdoInteger As Integer
 
     Private Shared splitDataRecords As New List(Of SplitData)
 
@@ -12,6 +29,25 @@ Public Class SplitData
     Friend Shared Function getSplits(ByVal filter As AccountFilter, ByVal reload As Boolean) As List(Of SplitData)
         If reload OrElse splitDataRecords.Count = 0 Then splitDataRecords = ReadTable(Of SplitData)(StringTable.Lookup(-1251491097))
         Return splitDataRecords
+    End Function
+
+    ''' <summary>The split of that transaction number, read from the accounts.</summary>
+    Friend Shared Function getSplitDataByTransactionNumber(ByVal transactionNumber As Integer) As SplitData
+        Return getSplits(AccountFilter.None, False).FirstOrDefault(Function(s) s.recordNumber = transactionNumber)
+    End Function
+
+    ''' <summary>Writes the split's fields back to its accounts record.</summary>
+    Friend Sub update()
+        UpdateRecord(StringTable.Lookup(-1251491097))
+    End Sub
+
+    ''' <summary>The same line the other way round: debit and credit swapped, its details marked.</summary>
+    Friend Function reversed(ByVal detailsMark As String) As SplitData
+        Dim line As SplitData = CType(MemberwiseClone(), SplitData)
+        line.netAmountDebit = netAmountCredit
+        line.netAmountCredit = netAmountDebit
+        line.details = detailsMark & " " & details
+        Return line
     End Function
 
     ''' <summary>The SplitData records from record number start on.</summary>

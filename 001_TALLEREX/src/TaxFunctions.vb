@@ -9,6 +9,9 @@ Public Module TaxFunctions
     Public Class TaxCode
         Inherits SageDataObject
 
+        Public CODE As Integer
+        Public RATE As Decimal
+
         Private Shared taxCodeRecords As New List(Of TaxCode)
 
         ''' <summary>The tax codes, read from the accounts when none are held or a reload is asked for.</summary>
@@ -21,6 +24,23 @@ Public Module TaxFunctions
         Friend Shared Sub setTaxCodes(ByVal list As List(Of TaxCode))
             taxCodeRecords = If(list, New List(Of TaxCode))
         End Sub
+
+
+        ''' <summary>Fills a grid column's choices with the records as they are shown.</summary>
+        Friend Shared Sub populateColumnList(ByVal column As DataGridViewComboBoxColumn)
+            column.Items.Clear()
+            column.Items.AddRange(taxCodeRecords.Select(Function(r) r.ToString()).ToArray())
+        End Sub
+
+
+        ''' <summary>The tax code of that number, e.g. "1" for T1.</summary>
+        Friend Shared Function getTaxCodeFromList(ByVal code As String) As TaxCode
+            Return taxCodeRecords.FirstOrDefault(Function(r) CStr(r.CODE) = code)
+        End Function
+
+        Public Overrides Function ToString() As String
+            Return "T" & CODE & " " & RATE & "%"
+        End Function
 
     End Class
 

@@ -17,10 +17,12 @@ Public Module TransactionFunctions
         sdoPP = 8
         sdoPA = 9
         sdoPD = 10
-        sdoBR = 11
-        sdoBP = 12
-        sdoJD = 13
-        sdoJC = 14
+        sdoBP = 11
+        sdoBR = 12
+        sdoCP = 13
+        sdoCR = 14
+        sdoJD = 15
+        sdoJC = 16
     End Enum
 
     ''' <summary>A transaction type with its two-letter name, e.g. sdoSI and "SI".</summary>
@@ -28,6 +30,13 @@ Public Module TransactionFunctions
         Public type As TransactionTypes
         Public name As String
     End Structure
+
+    ''' <summary>The number of a tax code written as "T1", "T1 20%" or "1"; text that names none is refused.</summary>
+    Friend Function getTaxCodeNumber(ByVal text As String) As Integer
+        Dim digits = System.Text.RegularExpressions.Regex.Match(If(text, String.Empty).Trim(), "^[Tt]?(\d+)")
+        If Not digits.Success Then Throw New ArgumentException("No tax code in " & text)
+        Return CInt(digits.Groups(1).Value)
+    End Function
 
     ''' <summary>The number an analysis code holds; one that holds none is refused.</summary>
     Friend Function getAnalysisCodeValue(ByVal analysisCode As Object) As Decimal

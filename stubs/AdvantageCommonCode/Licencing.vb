@@ -71,6 +71,10 @@ Namespace AdvantageCommonCode
             MonitorOutstandingInvoices
             CrmShippingNotes
             FieldNameDump
+            TransactionMatching
+            TransactionImport
+            AccountsServiceStatus
+            AddressServiceStatus
         End Enum
 
         ''' <summary>Every operation with the product tab its button is shown on.</summary>

@@ -23,6 +23,205 @@ Namespace My.Resources
             End Get
         End Property
 
+
+        Friend ReadOnly Property AP_INVOICE() As String
+            Get
+                Return ResourceManager.GetString("AP_INVOICE")
+            End Get
+        End Property
+
+        Friend ReadOnly Property BACS_PAYMENT() As String
+            Get
+                Return ResourceManager.GetString("BACS_PAYMENT")
+            End Get
+        End Property
+
+        Friend ReadOnly Property CAPTION_RECOVERABLEERROR() As String
+            Get
+                Return ResourceManager.GetString("CAPTION_RECOVERABLEERROR")
+            End Get
+        End Property
+
+        Friend ReadOnly Property CAPTION_SAGEASLOCKED() As String
+            Get
+                Return ResourceManager.GetString("CAPTION_SAGEASLOCKED")
+            End Get
+        End Property
+
+        Friend ReadOnly Property COPY_AND_PASTE_FOR_MORE_READABLE_FORMAT() As String
+            Get
+                Return ResourceManager.GetString("COPY_AND_PASTE_FOR_MORE_READABLE_FORMAT")
+            End Get
+        End Property
+
+        Friend ReadOnly Property DOES_NOT_EXIST_IN() As String
+            Get
+                Return ResourceManager.GetString("DOES_NOT_EXIST_IN")
+            End Get
+        End Property
+
+        Friend ReadOnly Property EXTRAREF_ON_() As String
+            Get
+                Return ResourceManager.GetString("EXTRAREF_ON_")
+            End Get
+        End Property
+
+        Friend ReadOnly Property FAILED_TO_LINK_SHEET() As String
+            Get
+                Return ResourceManager.GetString("FAILED_TO_LINK_SHEET")
+            End Get
+        End Property
+
+        Friend ReadOnly Property HAS_ALREADY_BEEN_PAID() As String
+            Get
+                Return ResourceManager.GetString("HAS_ALREADY_BEEN_PAID")
+            End Get
+        End Property
+
+        Friend ReadOnly Property LINKING_SHEET_NUMBER() As String
+            Get
+                Return ResourceManager.GetString("LINKING_SHEET_NUMBER")
+            End Get
+        End Property
+
+        Friend ReadOnly Property LOADING_HEADER() As String
+            Get
+                Return ResourceManager.GetString("LOADING_HEADER")
+            End Get
+        End Property
+
+        Friend ReadOnly Property MATCHSHEETEMPTY() As String
+            Get
+                Return ResourceManager.GetString("MATCHSHEETEMPTY")
+            End Get
+        End Property
+
+        Friend ReadOnly Property MSG_SAGEASLOCKED() As String
+            Get
+                Return ResourceManager.GetString("MSG_SAGEASLOCKED")
+            End Get
+        End Property
+
+        Friend ReadOnly Property NET_AMOUNT_DOES_NOT_SUM_() As String
+            Get
+                Return ResourceManager.GetString("NET_AMOUNT_DOES_NOT_SUM_")
+            End Get
+        End Property
+
+        Friend ReadOnly Property OPENING_MATCH_FILE() As String
+            Get
+                Return ResourceManager.GetString("OPENING_MATCH_FILE")
+            End Get
+        End Property
+
+        Friend ReadOnly Property PERIOD() As String
+            Get
+                Return ResourceManager.GetString("PERIOD")
+            End Get
+        End Property
+
+        Friend ReadOnly Property PRIMARY_TRANSACTION_NUMBER() As String
+            Get
+                Return ResourceManager.GetString("PRIMARY_TRANSACTION_NUMBER")
+            End Get
+        End Property
+
+        Friend ReadOnly Property RECOVERABLE_ERROR_CAPTION() As String
+            Get
+                Return ResourceManager.GetString("RECOVERABLE_ERROR_CAPTION")
+            End Get
+        End Property
+
+        Friend ReadOnly Property SELECT_IMPORT_FILE() As String
+            Get
+                Return ResourceManager.GetString("SELECT_IMPORT_FILE")
+            End Get
+        End Property
+
+        Friend ReadOnly Property SPACE() As String
+            Get
+                Return ResourceManager.GetString("SPACE")
+            End Get
+        End Property
+
+        Friend ReadOnly Property SUCCESS_IMPORT_MATCHES() As String
+            Get
+                Return ResourceManager.GetString("SUCCESS_IMPORT_MATCHES")
+            End Get
+        End Property
+
+        Friend ReadOnly Property SUCCESS_VERIFIED_MATCH_FILE() As String
+            Get
+                Return ResourceManager.GetString("SUCCESS_VERIFIED_MATCH_FILE")
+            End Get
+        End Property
+
+        Friend ReadOnly Property TAX_AMOUNT_DOES_NOT_SUM() As String
+            Get
+                Return ResourceManager.GetString("TAX_AMOUNT_DOES_NOT_SUM")
+            End Get
+        End Property
+
+        Friend ReadOnly Property TAX_CODE_ON_() As String
+            Get
+                Return ResourceManager.GetString("TAX_CODE_ON_")
+            End Get
+        End Property
+
+        Friend ReadOnly Property [TO]() As String
+            Get
+                Return ResourceManager.GetString("TO")
+            End Get
+        End Property
+
+        Friend ReadOnly Property VERIFICATION_COMPLETE() As String
+            Get
+                Return ResourceManager.GetString("VERIFICATION_COMPLETE")
+            End Get
+        End Property
+
+        Friend ReadOnly Property VERIFICATION_ERRORS_OPEN_MATCH_FILE() As String
+            Get
+                Return ResourceManager.GetString("VERIFICATION_ERRORS_OPEN_MATCH_FILE")
+            End Get
+        End Property
+
+        Friend ReadOnly Property VERIFICATION_OF_ROWS_COMPLETE() As String
+            Get
+                Return ResourceManager.GetString("VERIFICATION_OF_ROWS_COMPLETE")
+            End Get
+        End Property
+
+        Friend ReadOnly Property VERIFICATION_SUCCEEDED_IMPORT_FILE() As String
+            Get
+                Return ResourceManager.GetString("VERIFICATION_SUCCEEDED_IMPORT_FILE")
+            End Get
+        End Property
+
+        Friend ReadOnly Property VERIFYING_MATCH_FILE() As String
+            Get
+                Return ResourceManager.GetString("VERIFYING_MATCH_FILE")
+            End Get
+        End Property
+
+        Friend ReadOnly Property VERIFYING_ROW_() As String
+            Get
+                Return ResourceManager.GetString("VERIFYING_ROW_")
+            End Get
+        End Property
+
+        Friend ReadOnly Property YOU_HAVE_FORGOTTEN_TO_SELECT_AND_SAVE_THE_WORKBOOK_BEFORE_CLICKING_YES_CAPTION() As String
+            Get
+                Return ResourceManager.GetString("YOU_HAVE_FORGOTTEN_TO_SELECT_AND_SAVE_THE_WORKBOOK_BEFORE_CLICKING_YES_CAPTION")
+            End Get
+        End Property
+
+        Friend ReadOnly Property _AND() As String
+            Get
+                Return ResourceManager.GetString("_AND")
+            End Get
+        End Property
+
     End Module
 
 End Namespace
