@@ -28,7 +28,7 @@ Friend Module AppEnvironment
    Friend CommonLibrary As AdvantageCommonCodeLibrary
    Friend DefaultMessage As String = "AP"
    Friend Company As TALLEREX.Company
-   Friend MainController As LoggingStub = Nothing
+   Friend MainController As New LoggingStub
    Friend ActiveView As QueryHelpers = Nothing
    Friend MainForm As Form = Nothing
    Friend DefaultStatus As String = "PO"

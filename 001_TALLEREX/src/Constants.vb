@@ -152,6 +152,9 @@ Public NotInheritable Class Constants
         Print
     End Enum
 
+    ''' <summary>The separator of an item number's parts.</summary>
+    Public Const FullStop As String = "."
+
     ''' <summary>The outstanding-invoice monitor's settings: the invoice day of the month, and the dates the last invoice and statement runs are counted from.</summary>
     Friend Shared ReadOnly settingInvoiceDayofMonth As String = StringTable.GetString(-1251642061)
     Friend Shared ReadOnly cJobAttn As String = StringTable.GetString(-1251642218)

@@ -5,7 +5,21 @@ Imports System.Data.SqlClient
 ''' </summary>
 Friend Module DatabaseConnector
 
+    ''' <summary>How often a connection is tried, and how long to wait between tries.</summary>
+    Friend Const MaxAttempts As Integer = 3
+    Friend Const RetryDelaySeconds As Integer = 5
+
     Private connection As SqlConnection
+
+    ''' <summary>Connects to the database named by dataPath (server\database) as the user.</summary>
+    Friend Sub Connect(ByVal dataPath As String, ByVal userName As String, ByVal password As String)
+        Disconnect()
+        Dim parts As String() = dataPath.Split("\"c)
+        Dim builder As New SqlConnectionStringBuilder With {.DataSource = parts(0), .UserID = userName, .Password = password}
+        If parts.Length > 1 Then builder.InitialCatalog = parts(parts.Length - 1)
+        connection = New SqlConnection(builder.ConnectionString)
+        connection.Open()
+    End Sub
 
     ''' <summary>Connects again to the database on the server, as the user, or with Windows sign-in when no user is set.</summary>
     Friend Sub Restore(ByVal serverName As String, ByVal databaseName As String, ByVal userName As String)

@@ -178,7 +178,7 @@ Friend NotInheritable Class ExclusiveRunner
                         ' Set before the session close. A failed close is only logged, and the run
                         ' still counts as succeeded.
                         succeeded = True
-                        AppEnvironment.MainController.LogProcessResult(Logger.LogLevel.INFO, mProcess, mSageCompanyId, mThreadID)
+                        AppEnvironment.MainController.LogEvent(Logger.LogLevel.INFO, mProcess, mSageCompanyId, mThreadID)
                         Try
                             SageAccountsSession.CloseSession(False, True, False)
                             Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251540315), 30008, 30, mThreadID)
@@ -214,7 +214,7 @@ Friend NotInheritable Class ExclusiveRunner
         If attempts = SageAccountsSession.PollIntervalMs Then
             succeeded = False
             Logger.WriteLog(Logger.LogLevel.ERROR, StringTable.Lookup(-1251539284) & mTimeoutError, 30010, 30, mThreadID)
-            AppEnvironment.MainController.LogProcessResult(Logger.LogLevel.ERROR, mProcess, mTimeoutError & StringTable.Lookup(-1251539320), mThreadID)
+            AppEnvironment.MainController.LogEvent(Logger.LogLevel.ERROR, mProcess, mTimeoutError & StringTable.Lookup(-1251539320), mThreadID)
             TALLEREX.Notifications.LogNotification(StringTable.Lookup(-1251539396), mThreadID, 0, StringTable.Lookup(-1251539428))
         End If
         Return succeeded
@@ -332,7 +332,7 @@ Friend NotInheritable Class ExclusiveRunner
                         mCallback.Invoke()
                         Logger.WriteLog(Logger.LogLevel.TRACE, StringTable.Lookup(-1251539604), 30039, 30, mThreadID)
                         succeeded = True
-                        AppEnvironment.MainController.LogProcessResult(Logger.LogLevel.INFO, mProcess, mSageCompanyId, mThreadID)
+                        AppEnvironment.MainController.LogEvent(Logger.LogLevel.INFO, mProcess, mSageCompanyId, mThreadID)
                         Exit While
                     Catch ex As RecoverableException
                         waitSeconds = DatabaseConnector.RetryDelaySeconds
@@ -365,7 +365,7 @@ Friend NotInheritable Class ExclusiveRunner
         If attempts = DatabaseConnector.MaxAttempts Then
             succeeded = False
             Logger.WriteLog(Logger.LogLevel.ERROR, StringTable.Lookup(-1251539284) & mTimeoutError, 30033, 30, mThreadID)
-            AppEnvironment.MainController.LogProcessResult(Logger.LogLevel.ERROR, mProcess, mTimeoutError & StringTable.Lookup(-1251539320), mThreadID)
+            AppEnvironment.MainController.LogEvent(Logger.LogLevel.ERROR, mProcess, mTimeoutError & StringTable.Lookup(-1251539320), mThreadID)
             TALLEREX.Notifications.LogNotification(StringTable.Lookup(-1251534040), mThreadID, 0, StringTable.Lookup(-1251534071))
         End If
         Return succeeded

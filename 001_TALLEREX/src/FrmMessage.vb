@@ -20,8 +20,8 @@ Public Class FrmMessage
 
         ' Manual, so CenterParent does not replace the location set below.
         Me.StartPosition = FormStartPosition.Manual
-        Me.Location = New Point(CInt(Form1.Location.X + ((Form1.Width - Me.Width) / 2)), _
-           CInt(Form1.Location.Y + ((Form1.Height - Me.Height) / 2)))
+        Me.Location = New Point(CInt(FrmMain.Location.X + ((FrmMain.Width - Me.Width) / 2)), _
+           CInt(FrmMain.Location.Y + ((FrmMain.Height - Me.Height) / 2)))
 
         pTh = New Thread(AddressOf RunDialogThread)
         pTh.Name = "SM Invoice"

@@ -42,7 +42,7 @@ Partial Class FrmProcessing
         Me.btnHourglass.BackColor = System.Drawing.Color.Black
         Me.btnHourglass.Enabled = False
         Me.btnHourglass.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.btnHourglass.Image = Global.Resources2.GetImage24()
+        Me.btnHourglass.Image = Global.TALLEREX.Resources2.GetImage24()
         Me.btnHourglass.Location = New System.Drawing.Point(176, 74)
         Me.btnHourglass.Name = "btnHourglass"
         Me.btnHourglass.Size = New System.Drawing.Size(102, 70)

@@ -212,7 +212,7 @@ Module HttpFetcher
                 responseStream.BeginRead(rs.Buffer, 0, 1024, New AsyncCallback(AddressOf ReadCallBack), rs)
             Else
                 ' not getting any more response data, make sure that it isn't empty
-                If rs.ResponseText.Length > 1 Then
+                If rs.ResponseText.Length > 0 Then
                     Dim stringContent As String = rs.ResponseText.ToString
                     rs.Result = stringContent
                 End If

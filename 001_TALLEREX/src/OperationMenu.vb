@@ -107,6 +107,20 @@ Friend Module OperationMenu
                     ServiceStatusDialog.ShowStatusDialog()
                 Case OperationId.AddressServiceStatus
                     AlternateStatusDialog.ShowAlternateStatusDialog()
+                Case OperationId.BackupService
+                    AutoBackupMonitor.ShowMonitor()
+                Case OperationId.BackupServiceStatus
+                    AutoBackupMonitor.ShowServiceStatus()
+                Case OperationId.CrmServiceStatus
+                    ServiceStatusLauncher2.ShowServiceStatus()
+                Case OperationId.PackageServiceStatus
+                    ServiceStatusLauncher3.ShowServiceStatus()
+                Case OperationId.WorkflowServiceStatus
+                    ServiceStatusLauncher4.ShowServiceStatus()
+                Case OperationId.ServiceStatusViewer
+                    ServiceStatusViewer.ShowServiceStatus()
+                Case OperationId.AccountsUpdate
+                    UpdateRunner.RunUpdateWithConfirmation()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -157,6 +157,9 @@ Public Module OutstandingInvoiceJob
                     SageAccountsSession.CloseSession(False, True, False)
 
                 End If
+                ' A run that could not open the accounts, or failed, is still due: wait a minute
+                ' before the next try.
+                Threading.Thread.Sleep(60000)
             Else
 
                 ' Both runs are in the future here, so both waits are positive.
@@ -266,7 +269,7 @@ Public Module OutstandingInvoiceJob
                 Dim invoiceTable As String
                 invoiceTable = BuildInvoiceTable(invoices, True)
 
-                customerBody.Replace(StringTable.GetString(-1251754286), invoiceTable).Replace(StringTable.GetString(-1251754423), runDate).Replace(StringTable.GetString(-1251754459), customer.ACCOUNT_REF).Replace(StringTable.GetString(-1251754474), customer.CONTACT_NAME)
+                customerBody = customerBody.Replace(StringTable.GetString(-1251754286), invoiceTable).Replace(StringTable.GetString(-1251754423), runDate).Replace(StringTable.GetString(-1251754459), customer.ACCOUNT_REF).Replace(StringTable.GetString(-1251754474), customer.CONTACT_NAME)
 
                 ' A customer with a blank address is still listed in the summary with a note, but
                 ' is not counted as sent.
@@ -411,17 +414,17 @@ Public Module OutstandingInvoiceJob
             context.SetRunDate(runDate)
 
             Dim firstSection As InvoiceSection = BuildOverdueSection(context, StringTable.GetString(-1251512496))
-            firstFound = firstSection.GetHasOverdues()
+            firstFound = firstFound Or firstSection.GetHasOverdues()
             firstSectionText += firstSection.GetBody()
             sentCount += firstSection.GetSentCount()
 
             Dim secondSection As InvoiceSection = BuildOverdueSection(context, StringTable.GetString(-1251481611))
-            secondFound = secondSection.GetHasOverdues()
+            secondFound = secondFound Or secondSection.GetHasOverdues()
             secondSectionText += secondSection.GetBody()
             sentCount += secondSection.GetSentCount()
 
             Dim thirdSection As InvoiceSection = BuildOverdueSection(context, StringTable.GetString(-1251757270))
-            thirdFound = thirdSection.GetHasOverdues()
+            thirdFound = thirdFound Or thirdSection.GetHasOverdues()
             thirdSectionText += thirdSection.GetBody()
             sentCount += thirdSection.GetSentCount()
 
@@ -505,7 +508,7 @@ Public Module OutstandingInvoiceJob
         If overdue.Count > 0 Then
             Dim template = AppSettings.Settings.getValue(StringTable.GetString(-1251757823) + sectionKey)
             invoiceTable = BuildInvoiceTable(overdue, False)
-            template.Replace(StringTable.GetString(-1251757857), invoiceTable).Replace(StringTable.GetString(-1251754423), context.GetRunDate()).Replace(StringTable.GetString(-1251754459), context.GetCustomer().ACCOUNT_REF).Replace(StringTable.GetString(-1251757900), AppSettings.Settings.getNumericValue(StringTable.GetString(-1251757783) + sectionKey)).Replace(StringTable.GetString(-1251754474), context.GetCustomer().CONTACT_NAME)
+            template = template.Replace(StringTable.GetString(-1251757857), invoiceTable).Replace(StringTable.GetString(-1251754423), context.GetRunDate()).Replace(StringTable.GetString(-1251754459), context.GetCustomer().ACCOUNT_REF).Replace(StringTable.GetString(-1251757900), AppSettings.Settings.getNumericValue(StringTable.GetString(-1251757783) + sectionKey)).Replace(StringTable.GetString(-1251754474), context.GetCustomer().CONTACT_NAME)
             ' In test mode a send is counted even when the customer has no address. In live mode
             ' it is counted only when an address is set.
             If context.GetTestMode() Then

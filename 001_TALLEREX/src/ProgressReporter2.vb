@@ -8,7 +8,7 @@ Friend Module ProgressReporter2
     ''' Explicit controls are used only when all three are given. Otherwise the module-level form is
     ''' used, and if it is not set nothing is shown.
     ''' </summary>
-    Friend Sub ReportProgress(ByVal c As Integer, ByVal d As String, ByRef e As ProgressBar, ByRef m As Label, ByVal n As Form)
+    Friend Sub ReportProgress(ByVal c As Integer, ByVal d As String, Optional ByRef e As ProgressBar = Nothing, Optional ByRef m As Label = Nothing, Optional ByVal n As Form = Nothing)
         If Not (e Is Nothing Or m Is Nothing Or n Is Nothing) Then
             e.Value = c
             m.Text = d

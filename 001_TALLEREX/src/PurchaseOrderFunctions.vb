@@ -5,6 +5,13 @@ Imports TALLEREX.Constants
 ''' </summary>
 Public Module PurchaseOrderFunctions
 
+    ''' <summary>What happened to a purchase order document.</summary>
+    Public Enum PurchaseOrderDocumentType
+        NEW_PO
+        UPDATED
+        CANCELLED
+    End Enum
+
     ''' <summary>A purchase order.</summary>
     Public Class PurchaseOrder
         Inherits SageDataObject

@@ -10,6 +10,27 @@ Public Module SetupDataFunctions
         Inherits SageDataObject
 
         Public CHARITY_ENABLED As Integer
+        Public QTY_DP As Integer = 2
+        Public UNIT_DP As Integer = 2
+
+        ''' <summary>The decimal places of quantities; the accounts' 2 until the setup record is read.</summary>
+        Friend Shared Function getQuantityDecimalPlaces() As Integer
+            Return If(setupDataRecords Is Nothing, 2, setupDataRecords.QTY_DP)
+        End Function
+
+        ''' <summary>The decimal places of unit prices; the accounts' 2 until the setup record is read.</summary>
+        Friend Shared Function getUnitPriceDecimalPlaces() As Integer
+            Return If(setupDataRecords Is Nothing, 2, setupDataRecords.UNIT_DP)
+        End Function
+
+        ''' <summary>The number format of quantities, e.g. "0.00" for two places.</summary>
+        Friend Shared Function getQuantityFormat() As String
+            Return "0." & New String("0"c, getQuantityDecimalPlaces())
+        End Function
+
+        Friend Shared Function getUnitPriceFormat() As String
+            Return "0." & New String("0"c, getUnitPriceDecimalPlaces())
+        End Function
 
         Private Shared setupDataRecords As SetupData
 

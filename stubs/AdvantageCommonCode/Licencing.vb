@@ -75,7 +75,16 @@ Namespace AdvantageCommonCode
             TransactionImport
             AccountsServiceStatus
             AddressServiceStatus
+            BackupServiceStatus
+            CrmServiceStatus
+            PackageServiceStatus
+            WorkflowServiceStatus
+            ServiceStatusViewer
+            AccountsUpdate
         End Enum
+
+        ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
+        Public ReadOnly productList As New List(Of Integer)
 
         ''' <summary>Every operation with the product tab its button is shown on.</summary>
         Public ReadOnly operationList As List(Of Operation) = BuildOperationList()

@@ -39,8 +39,9 @@ Namespace AdvantageCommonCode.ServerCommunication
 
     ''' <summary>
     ''' The server's data: one JSON document of saved objects and answers, keyed by object name or
-    ''' command. A request that carries an objectValue saves it under its objectName; any other
-    ''' request is answered from what is kept under its objectName, or else its command.
+    ''' command. A request that carries an objectValue saves it under its objectName; a "*set_X*"
+    ''' command saves its other fields as X, which "*retrieve_X*" and "*get_X*" answer with; any
+    ''' other request is answered from what is kept under its objectName, or else its command.
     ''' </summary>
     Public NotInheritable Class MakerServer
 
@@ -56,15 +57,27 @@ Namespace AdvantageCommonCode.ServerCommunication
             Return If(File.Exists(DataFile), JObject.Parse(File.ReadAllText(DataFile)), New JObject())
         End Function
 
+        Private Shared Sub Save(data As JObject)
+            Directory.CreateDirectory(Settings.DataFolder)
+            File.WriteAllText(DataFile, data.ToString())
+        End Sub
+
         Public Shared Function Answer(request As JObject) As JObject
             SyncLock gate
                 Dim data = Load()
                 Dim objectName = CStr(request("objectName"))
-                Dim key = If(String.IsNullOrEmpty(objectName), CStr(request("command")), objectName)
+                Dim command = If(CStr(request("command")), String.Empty)
+                Dim named = System.Text.RegularExpressions.Regex.Match(command, "^\*(set|retrieve|get)_(.+)\*$")
+                If named.Success AndAlso named.Groups(1).Value = "set" Then
+                    request.Remove("command")
+                    data(named.Groups(2).Value) = request.ToString(Newtonsoft.Json.Formatting.None)
+                    Save(data)
+                    Return New JObject From {{"operationSucceeded", True}}
+                End If
+                Dim key = If(named.Success, named.Groups(2).Value, If(String.IsNullOrEmpty(objectName), command, objectName))
                 If request("objectValue") IsNot Nothing AndAlso request("objectValue").Type <> JTokenType.Null Then
                     data(key) = request("objectValue").ToString(Newtonsoft.Json.Formatting.None)
-                    Directory.CreateDirectory(Settings.DataFolder)
-                    File.WriteAllText(DataFile, data.ToString())
+                    Save(data)
                     Return New JObject From {{"operationSucceeded", True}}
                 End If
                 Dim stored = data(key)
