@@ -65,7 +65,7 @@ Public NotInheritable Class ActSessionManager
     ''' </summary>
     Friend Shared Function FindFieldReference(ByVal recordKind As RecordType, ByVal fieldName As String) As String
         Dim reference As String = String.Empty
-        Dim fields As FieldDescriptorCollection = Session.Fields.GetFields(RecordType.Contact)
+        Dim fields As FieldDescriptorCollection = Session.Fields.GetFields(recordKind)
         For Each field As FieldDescriptor In fields
             If field.Name = fieldName Then
                 reference = field.TableName + StringTable.Lookup(-1251481268) + field.ColumnName
@@ -80,7 +80,7 @@ Public NotInheritable Class ActSessionManager
     End Function
 
     Friend Shared Function FindCompaniesByValue(ByVal value As String, ByVal fieldName As String) As CompanyList
-        Dim descriptor As CompanyFieldDescriptor = Session.Companies.GetCompanyFieldDescriptor(StringTable.Lookup(-1251481292), FieldNameType.Database)
+        Dim descriptor As CompanyFieldDescriptor = Session.Companies.GetCompanyFieldDescriptor(fieldName, FieldNameType.Database)
         Return Session.Companies.GetCompanies(Nothing, New IFilterCriteria() {New ComparisonFilterCriteria(descriptor, ComparisonFilterCriteria.Operation.Equals, value)})
     End Function
 

@@ -14,6 +14,13 @@ Partial Module CellClassifier
         'Some fields do not have a time component so that needs to be accounted for
         'Also balances on customer can go up, but the the newest record is the truth
         Public Values As New Dictionary(Of String, Object)
+
+        ''' <summary>Takes the source's value of every field in fieldTypes that the source holds.</summary>
+        Public Sub MergeFrom(ByVal source As CellDescriptor, ByVal fieldTypes As Dictionary(Of String, Type))
+            For Each fieldName As String In fieldTypes.Keys
+                If source.Values.ContainsKey(fieldName) Then Values(fieldName) = source.Values(fieldName)
+            Next
+        End Sub
     End Class
 
 
@@ -151,7 +158,7 @@ Partial Module CellClassifier
         ' AppendAllLines creates the file when absent and opens and closes it on every call.
         IO.File.AppendAllLines(LogFilePath, New String() {InsertLine})
 
-        Dim stb As TextBox = ImportForm.txtProgress
+        Dim stb As TextBox = ImportForm.logTextBox
         stb.Text = stb.Text & message & vbNewLine
     End Sub
     ''' <summary>
@@ -176,8 +183,8 @@ Partial Module CellClassifier
                 Try
                     Try
                         Logger.WriteLog(Logger.LogLevel.INFO, "Getting lead a lead with this name: " & lead, 0, 0, 0)
-                        ' Each company name is used as the LeadID value to search on.
-                        ContactList = FindContacts("LeadID", lead)
+                        ' Each company name is used as the Account_SK value to search on, the key the workbook rows use.
+                        ContactList = FindContacts("Account_SK", lead)
                     Catch rex As RecoverableException
                         Logger.WriteLog(Logger.LogLevel.INFO, "Could not get lead : " & lead & " reason: " & rex.Message, 0, 0, 0)
                         AppendLog("Could not get lead", "Could not get lead : " & lead & " reason: " & rex.Message)
@@ -193,9 +200,9 @@ Partial Module CellClassifier
                         Dim Contact = ContactList(iLcv)
 
                         Dim LeadLookup As New CellDescriptor
-                        ' LeadID is added first, so no field map may contain a "LeadID" key or Add
+                        ' Account_SK is added first, so no field map may contain an "Account_SK" key or Add
                         ' throws.
-                        LeadLookup.Values.Add("LeadID", (lead))
+                        LeadLookup.Values.Add("Account_SK", (lead))
                         Logger.WriteLog(Logger.LogLevel.INFO, "Contact found, setting contact info in dictionary", 0, 0, 0)
 
                         CopyFieldValues(Contact, LeadLookup, ContactFieldMap02)

@@ -249,7 +249,7 @@ Partial Module CellClassifier
     Call Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251712346), 0, 0, 0)
     ImportForm = New FrmImportSageSpreadsheets
     AddHandler AppEnvironment.CommonLibrary.ProgressChanged, AddressOf OnProgressChanged
-    ImportForm.txtProgress.Text = String.Empty
+    ImportForm.logTextBox.Text = String.Empty
     ImportForm.ShowDialog()
   End Sub
 
@@ -304,7 +304,7 @@ Partial Module CellClassifier
         ' must be set before each call. The same value tags that file's error entries.
         LogPrefix = lstFiles(mintIndex).FullName
         Call Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251726105) & mintIndex + 1 & StringTable.Lookup(-1251507221) & lstFiles.Count, 0, 0, 0)
-        ImportForm.txtProgress.Text += StringTable.Lookup(-1251726115) & mintIndex + 1 & StringTable.Lookup(-1251507221) & lstFiles.Count & StringTable.Lookup(-1251726145) & LogPrefix & StringTable.Lookup(-1251505488)
+        ImportForm.logTextBox.Text += StringTable.Lookup(-1251726115) & mintIndex + 1 & StringTable.Lookup(-1251507221) & lstFiles.Count & StringTable.Lookup(-1251726145) & LogPrefix & StringTable.Lookup(-1251505488)
         ' ImportFile catches and logs its own exceptions, so a failing workbook is recorded and
         ' the loop moves on to the next file.
         Call ImportFile()

@@ -133,6 +133,7 @@ Public NotInheritable Class Constants
         INTERACTIVE
         BATCH_PROCESS
         Shipping = BATCH_PROCESS
+        Standard = INTERACTIVE
     End Enum
 
     ''' <summary>How a data file of the accounts is opened.</summary>

@@ -148,6 +148,97 @@ Module DatabaseConfig
 
 #End Region
 
+#Region " Other names the callers use "
+  ' The CRM database's connection under the names the CRM link and customer jobs use.
+  Friend Sub cqu()
+    openDBConnection()
+  End Sub
+  Friend Sub GetLocalDBConnection()
+    openDBConnection()
+  End Sub
+  Friend Sub OpenConnection()
+    openDBConnection()
+  End Sub
+  Friend Sub cqv()
+    closeDBConnection()
+  End Sub
+  Friend Sub CloseLocalDBConnection()
+    closeDBConnection()
+  End Sub
+  Friend Sub CloseConnection()
+    closeDBConnection()
+  End Sub
+  Friend ReadOnly Property cql As SqlConnection
+    Get
+      Return sqlConn
+    End Get
+  End Property
+  Friend ReadOnly Property LocalDBConnection As SqlConnection
+    Get
+      Return sqlConn
+    End Get
+  End Property
+  Friend ReadOnly Property Connection As SqlConnection
+    Get
+      Return sqlConn
+    End Get
+  End Property
+  Friend ReadOnly Property crmConnection As SqlConnection
+    Get
+      Return sqlConn
+    End Get
+  End Property
+
+  Private crmUserId As Integer = -1
+
+  ''' <summary>
+  ''' The CRM user the program signs in as (the dbUser setting), looked up once per connection in
+  ''' the CRM's users table; 0 when there is no such user.
+  ''' </summary>
+  Friend Function GetCrmUserId() As Integer
+    If crmUserId < 0 OrElse sqlConn Is Nothing OrElse sqlConn.State <> ConnectionState.Open Then
+      If sqlConn Is Nothing OrElse sqlConn.State <> ConnectionState.Open Then openDBConnection()
+      Dim command As New SqlCommand("select User_UserId from Users where User_Logon = @logon", sqlConn)
+      command.Parameters.AddWithValue("@logon", Settings.getValue("dbUser"))
+      crmUserId = CType(command.ExecuteScalar(), Integer)
+    End If
+    Return crmUserId
+  End Function
+
+  Friend Function CurrentUserId() As Integer
+    Return GetCrmUserId()
+  End Function
+
+  ''' <summary>The priority new CRM contacts get: the CRM's lowest (none set).</summary>
+  Friend Function DefaultPriority() As Integer
+    Return 0
+  End Function
+
+  Private backupFolder As String
+
+  ''' <summary>
+  ''' Copies the accounts data folder's sales ledger tables (SALES.*) to a dated folder in the
+  ''' program's data folder before a customer sync changes them. No data folder or no tables
+  ''' throws, so the sync stops.
+  ''' </summary>
+  Friend Sub CreateBackup()
+    Dim dataFolder As String = Settings.getValue("SAGEACCOUNTSDIRECTORY")
+    Dim tables = IO.Directory.GetFiles(dataFolder, "SALES*.*")
+    If tables.Length = 0 Then Throw New IO.FileNotFoundException("SALES", dataFolder)
+    backupFolder = IO.Path.Combine(Settings.DataFolder, "SalesBackup_" & Now.ToString("yyyyMMddHHmmss"))
+    IO.Directory.CreateDirectory(backupFolder)
+    For Each table In tables
+      IO.File.Copy(table, IO.Path.Combine(backupFolder, IO.Path.GetFileName(table)), True)
+    Next
+  End Sub
+
+  ''' <summary>Ends the sync's hold on its backup; the copy stays on disk for a manual restore.</summary>
+  Friend Sub ReleaseBackup()
+    If backupFolder IsNot Nothing Then Logger.WriteLog(Logger.LogLevel.INFO, "Sales ledger backup kept in " & backupFolder, 0, 0, 0)
+    backupFolder = Nothing
+  End Sub
+#End Region
+
   ''' <summary>
   ''' Only a derived class can create this, because the constructor is protected.
   ''' </summary>
@@ -158,6 +249,31 @@ Module DatabaseConfig
 
     Protected Sub New()
     End Sub
+
+    ' The record's CRM id, its column values by name and whether it was read from the database.
+    Friend ReadOnly Property RecordId As Integer
+      Get
+        Return contactID
+      End Get
+    End Property
+    Friend Sub SetRecordId(ByVal id As Integer)
+      contactID = id
+    End Sub
+    Friend Function Fields() As Dictionary(Of String, Object)
+      If fieldValues Is Nothing Then fieldValues = New Dictionary(Of String, Object)
+      Return fieldValues
+    End Function
+    Friend Sub SetFields(ByVal values As Dictionary(Of String, Object))
+      fieldValues = New Dictionary(Of String, Object)(values)
+    End Sub
+    Friend Sub SetLoaded(ByVal loaded As Boolean)
+      isLoaded = loaded
+    End Sub
+    Friend ReadOnly Property Loaded As Boolean
+      Get
+        Return isLoaded
+      End Get
+    End Property
   End Class
 
 End Module

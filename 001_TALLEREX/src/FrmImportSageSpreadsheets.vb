@@ -26,7 +26,7 @@ Partial Public Class FrmImportSageSpreadsheets
         Dim dirText As String = Me.pathTextBox.Text
         ' Only an existing, non-empty path reaches OpenDatabase.
         If Not dirText Is Nothing AndAlso Not dirText.Equals(String.Empty) AndAlso IO.Directory.Exists(dirText) Then
-            CellClassifier.OpenDatabase(Me.pathTextBox.Text)
+            CellClassifier.ImportFolder(Me.pathTextBox.Text)
         Else
             MessageBox.Show("Please select a valid directory.")
         End If

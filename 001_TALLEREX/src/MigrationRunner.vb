@@ -220,7 +220,7 @@ Module MigrationRunner
                         ElseIf sFirstName = "" Then
                             oContact.FullName = sLastName
                         ElseIf sLastName = "" Then
-                            oContact.FullName = sOrganization & StringTable.Lookup(-1251479249) & sFirstName
+                            oContact.FullName = sFirstName
                         Else
                             oContact.FullName = sFirstName & StringTable.Lookup(-1251479249) & sLastName
                         End If
@@ -490,7 +490,7 @@ Module MigrationRunner
                 Return
             End If
 
-            Select Case CType(ActSessionManager.Session.Contacts.GetFieldDescriptor(sFieldName, True), Act.Framework.Contacts.ContactFieldDescriptor).ACTFieldType
+            Select Case ActSessionManager.Session.Opportunities.GetFieldDescriptor(sFieldName, True).ACTFieldType
 
                 Case Act.Framework.Database.FieldDataType.Character
 

@@ -958,7 +958,7 @@ Friend Module OpActToCRM
 			For Each cpi_pers_ In d.linkedPersons
 				' Contains also goes through Entity.Equals, so the match is by content.
 				If cpi_pers_.linkedAddresses.Contains(cpi_pajoin) Then Q.Contacts.Add(cpi_pers_.GetCrmPerson())
-				If cpi_pajoin.Equals(cpi_pers_.primaryAddress) Then cpi_pers_.GetCrmPerson().Company(Q)
+				If cpi_pajoin.Equals(cpi_pers_.primaryAddress) Then cpi_pers_.GetCrmPerson().Company = Q
 			Next
 
 			If cpi_pajoin.Equals(d.primaryAddress) Then crmCompany.jkc(Q)

@@ -94,7 +94,7 @@ Friend Module OperationMenu
                 Case OperationId.MonitorOutstandingInvoices
                     OutstandingInvoiceJob.ShowMonitorFormSafely()
                 Case OperationId.CrmShippingNotes
-                    BackgroundFileImporter.ShowThreadStatus()
+                    ImportRunner.RunImport("BACKGROUND")
                 Case OperationId.FieldNameDump
                     DataExporter.ExportAll()
                 Case OperationId.JOURNAL_ENTRY
@@ -121,6 +121,16 @@ Friend Module OperationMenu
                     ServiceStatusViewer.ShowServiceStatus()
                 Case OperationId.AccountsUpdate
                     UpdateRunner.RunUpdateWithConfirmation()
+                Case OperationId.CrmDataMigration
+                    MigrationRunner.RunMigrationWizard()
+                Case OperationId.CrmSpreadsheetImport
+                    CellClassifier.ShowImportDialog()
+                Case OperationId.CRMSTARTUP
+                    SageCrm.ConfirmAndSync()
+                Case OperationId.CrmTestSetup
+                    SageCrm.RunSyncWithMessage()
+                Case OperationId.COMPANY_MAILING_LABELS
+                    LabelSheetExporter.ExportLabelSheet()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

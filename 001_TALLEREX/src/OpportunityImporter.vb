@@ -79,7 +79,7 @@ Module OpportunityImporter
 
         Try
 
-            Dim newOpportunity As Opportunity
+            Dim newOpportunity As Act.Framework.Opportunities.Opportunity
             Dim sql As String
             Dim fieldName As String
             Dim FldValue As Object
@@ -91,7 +91,7 @@ Module OpportunityImporter
             Dim opportunuityid As Integer
             Dim opportunityname As String
             Dim statusValue As Object
-            Dim zl_opps As List(Of Opportunity)
+            Dim zl_opps As List(Of Act.Framework.Opportunities.Opportunity)
             Dim connectionString As String
 
             Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251712706), 0, 0, 0)
@@ -196,7 +196,7 @@ Module OpportunityImporter
 
                     Logger.WriteLog(Logger.LogLevel.TRACE, StringTable.Lookup(-1251718353), 0, 0, 0)
                     ' ImportOpportunityContacts appends its clones to this list.
-                    zl_opps = New List(Of Opportunity) From {newOpportunity}
+                    zl_opps = New List(Of Act.Framework.Opportunities.Opportunity) From {newOpportunity}
                     ImportOpportunityContacts(zl_opps, opportunuityid, dbConn)
 
                     Logger.WriteLog(Logger.LogLevel.TRACE, StringTable.Lookup(-1251718392), 0, 0, 0)
@@ -230,7 +230,7 @@ Module OpportunityImporter
 
     End Sub
 
-    Private Sub ImportOpportunityContacts(ByRef opportunities As List(Of Opportunity), opportunityId As Integer, connection As OleDbConnection)
+    Private Sub ImportOpportunityContacts(ByRef opportunities As List(Of Act.Framework.Opportunities.Opportunity), opportunityId As Integer, connection As OleDbConnection)
 
         Dim sql As String
         Dim fieldName As String
@@ -391,7 +391,7 @@ Module OpportunityImporter
                 Dim zlOpportunities As OpportunityList = targetContact.GetOpportunities(Nothing, Nothing)
                 Dim opportunityIds As New List(Of Guid)
 
-                For Each zlOpportunity As Opportunity In zlOpportunities
+                For Each zlOpportunity As Act.Framework.Opportunities.Opportunity In zlOpportunities
                     opportunityIds.Add(zlOpportunity.ID)
                 Next
 
@@ -418,7 +418,7 @@ Module OpportunityImporter
 
     End Sub
 
-    Private Sub ImportHistories(targetOpportunity As Opportunity, opportunityId As Integer, connection As OleDbConnection)
+    Private Sub ImportHistories(targetOpportunity As Act.Framework.Opportunities.Opportunity, opportunityId As Integer, connection As OleDbConnection)
 
         Try
 
@@ -549,14 +549,14 @@ Module OpportunityImporter
 
     End Sub
 
-    Private Sub SetOpportunityField(ByRef targetOpportunity As Opportunity, fieldName As String, value As Object)
+    Private Sub SetOpportunityField(ByRef targetOpportunity As Act.Framework.Opportunities.Opportunity, fieldName As String, value As Object)
 
         Try
 
             ' A null value leaves the field unchanged.
             If value.GetType Is GetType(DBNull) Then Exit Sub
 
-            Select Case ActSessionManager.Session.Contacts.GetFieldDescriptor(fieldName, True).ACTFieldType
+            Select Case ActSessionManager.Session.Opportunities.GetFieldDescriptor(fieldName, True).ACTFieldType
 
                 Case Act.Framework.Database.FieldDataType.Text
                     targetOpportunity.Fields(fieldName, True) = CStr(value)
@@ -603,11 +603,11 @@ Module OpportunityImporter
     ''' Builds a new opportunity from the source's core values, its primary fields and two named
     ''' fields. Contacts and histories are not copied; the callers add them.
     ''' </summary>
-    Private Function CloneOpportunity(source As Opportunity) As Opportunity
+    Private Function CloneOpportunity(source As Act.Framework.Opportunities.Opportunity) As Act.Framework.Opportunities.Opportunity
 
         Try
 
-            Dim copy As Opportunity = ActSessionManager.Session.Opportunities.CreateOpportunity(source.Name, source.Status, source.Stage, source.EstimatedCloseDate, source.IsPrivate)
+            Dim copy As Act.Framework.Opportunities.Opportunity = ActSessionManager.Session.Opportunities.CreateOpportunity(source.Name, source.Status, source.Stage, source.EstimatedCloseDate, source.IsPrivate)
 
             For Each fld In ActSessionManager.Session.Opportunities.GetPrimaryFieldDescriptors
 

@@ -41,6 +41,49 @@ Module SageCrm
     End If
   End Sub
 
+  ''' <summary>
+  ''' Inserts one row of column values into a CRM table and returns its new id (0 when none).
+  ''' </summary>
+  Private Function InsertRow(ByVal table As String, ByVal values As Dictionary(Of String, Object)) As Integer
+    Dim names As New List(Of String)(values.Keys)
+    Dim sql As String = "insert into " & table & " (" & String.Join(", ", names) & ") values (" &
+      String.Join(", ", Enumerable.Range(0, names.Count).Select(Function(i) "@p" & i)) & "); select cast(scope_identity() as int)"
+    Dim command As New SqlCommand(sql, DatabaseConfig.LocalDBConnection)
+    For i As Integer = 0 To names.Count - 1
+      command.Parameters.AddWithValue("@p" & i, values(names(i)))
+    Next
+    DataAccessHelper.ReplaceNullParameters(command)
+    Return CInt(command.ExecuteScalar())
+  End Function
+
+  ''' <summary>Sets column values on the row of a CRM table whose id column holds id.</summary>
+  Private Sub UpdateRow(ByVal table As String, ByVal idColumn As String, ByVal id As Integer, ByVal values As Dictionary(Of String, Object))
+    Dim names As New List(Of String)(values.Keys)
+    Dim sql As String = "update " & table & " set " & String.Join(", ", Enumerable.Range(0, names.Count).Select(Function(i) names(i) & " = @p" & i)) & " where " & idColumn & " = @id"
+    Dim command As New SqlCommand(sql, DatabaseConfig.LocalDBConnection)
+    For i As Integer = 0 To names.Count - 1
+      command.Parameters.AddWithValue("@p" & i, values(names(i)))
+    Next
+    command.Parameters.AddWithValue("@id", id)
+    DataAccessHelper.ReplaceNullParameters(command)
+    command.ExecuteNonQuery()
+  End Sub
+
+  ''' <summary>Reads every row of a query into column dictionaries.</summary>
+  Private Function ReadRows(ByVal command As SqlCommand) As List(Of Dictionary(Of String, Object))
+    Dim rows As New List(Of Dictionary(Of String, Object))
+    Using reader As SqlDataReader = command.ExecuteReader()
+      While reader.Read()
+        Dim row As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
+        For i As Integer = 0 To reader.FieldCount - 1
+          row(reader.GetName(i)) = If(reader.IsDBNull(i), Nothing, reader.GetValue(i))
+        Next
+        rows.Add(row)
+      End While
+    End Using
+    Return rows
+  End Function
+
   Friend NotInheritable Class CompanyRecord
     Inherits DatabaseConfig.CrmContactRef
 
@@ -61,6 +104,58 @@ Module SageCrm
     Private mModifiedDate As Date
     Private mLastContactDate As Date
     Private mSource As String
+
+    ''' <summary>An unsaved address of the account, its columns from the exported address.</summary>
+    Friend Shared Function jgb(ByVal accountRec As AccountRecord, ByVal source As OpActToCRM.Address) As CompanyRecord
+      Dim record As New CompanyRecord()
+      record.Account = accountRec
+      record.Contacts = New List(Of Contact2)()
+      record.SetFields(source.entityProperties)
+      Return record
+    End Function
+
+    ''' <summary>Saves the address and links it to its account and to each of its contacts.</summary>
+    Friend Sub lev()
+      Dim newId As Integer = InsertRow("Address", Fields())
+      If newId = 0 Then Throw New FatalException("The address was not saved.")
+      SetRecordId(newId)
+      For Each contact As Contact2 In If(Contacts, New List(Of Contact2))
+        InsertRow("Address_Link", New Dictionary(Of String, Object) From {{"AdLi_AddressId", newId}, {"AdLi_CompanyID", Account.RecordId}, {"AdLi_PersonID", contact.RecordId}})
+      Next
+      If Contacts Is Nothing OrElse Contacts.Count = 0 Then
+        InsertRow("Address_Link", New Dictionary(Of String, Object) From {{"AdLi_AddressId", newId}, {"AdLi_CompanyID", Account.RecordId}})
+      End If
+    End Sub
+
+    Private Function Part(ByVal column As String) As String
+      Dim value As Object = Nothing
+      If Fields().TryGetValue(column, value) AndAlso value IsNot Nothing Then Return CStr(value)
+      Return String.Empty
+    End Function
+    Friend Function address1() As String
+      Return Part("Addr_Address1")
+    End Function
+    Friend Function address2() As String
+      Return Part("Addr_Address2")
+    End Function
+    Friend Function address3() As String
+      Return Part("Addr_Address3")
+    End Function
+    Friend Function address4() As String
+      Return Part("Addr_Address4")
+    End Function
+    Friend Function address5() As String
+      Return Part("Addr_Address5")
+    End Function
+    Friend Function city() As String
+      Return Part("Addr_City")
+    End Function
+    Friend Function county() As String
+      Return Part("Addr_State")
+    End Function
+    Friend Function postCode() As String
+      Return Part("Addr_PostCode")
+    End Function
   End Class
 
   Friend NotInheritable Class OpportunityRecord
@@ -218,6 +313,26 @@ Module SageCrm
     Private mNotes As List(Of ContactNote)
     Private mDetails As List(Of ContactDetail)
     Private mAssignments As List(Of ContactAssignment)
+
+    ' The contact's names and details under the names the customer builder uses.
+    Friend Function first_Name() As String
+      Return FirstName
+    End Function
+    Friend Function middle_Name() As String
+      If Fields().ContainsKey("Pers_MiddleName") Then Return CStr(Fields()("Pers_MiddleName"))
+      Return Nothing
+    End Function
+    Friend Function last_Name() As String
+      Return LastName
+    End Function
+    Friend Function getEmailAddressViaLabel(ByVal label As String) As String
+      If Details Is Nothing Then Return If(Email, String.Empty)
+      Return FindDetailValue(label)
+    End Function
+    Friend Function getTelephoneNumberViaLabel(ByVal label As String) As String
+      If Details Is Nothing Then Return String.Empty
+      Return FindDetailValue(label)
+    End Function
 
     Private Shared s_contactsLoaded As Boolean = False
     Private Shared s_contacts As List(Of Contact2) = Nothing
@@ -760,6 +875,48 @@ Module SageCrm
     Friend Contact As Contact2
     Private mRole As String
 
+    Friend Property Role As String
+      Get
+        Return mRole
+      End Get
+      Set(ByVal value As String)
+        mRole = value
+      End Set
+    End Property
+
+    ''' <summary>An unsaved history of the contact, its columns from the exported communication.</summary>
+    Friend Shared Function jht(ByVal accountRec As AccountRecord, ByVal contactRec As Contact2, ByVal source As OpActToCRM.Communication, ByVal idMap As Dictionary(Of String, Integer)) As ContactAssignment
+      Dim record As New ContactAssignment()
+      record.Account = accountRec
+      record.Contact = contactRec
+      record.SetFields(source.entityProperties)
+      record.Fields()("Comm_CreatedBy") = OpActToCRM.LookupId(idMap, source.recordManager)
+      Return record
+    End Function
+
+    ''' <summary>Saves the history and links it to its contact and account.</summary>
+    Friend Sub jhu()
+      Dim newId As Integer = InsertRow("Communication", Fields())
+      If newId = 0 Then Throw New FatalException("The history was not saved.")
+      SetRecordId(newId)
+      InsertRow("Comm_Link", New Dictionary(Of String, Object) From {{"CmLi_Comm_CommunicationId", newId}, {"CmLi_Comm_PersonId", Contact.RecordId}, {"CmLi_Comm_CompanyId", Account.RecordId}})
+    End Sub
+
+    ''' <summary>The contact's histories, with every column read into Fields.</summary>
+    Friend Shared Function LoadForContact(ByVal contactId As Integer) As List(Of ContactAssignment)
+      Dim command As New SqlCommand("select c.* from Communication c join Comm_Link l on l.CmLi_Comm_CommunicationId = c.Comm_CommunicationId where l.CmLi_Comm_PersonId = @person", DatabaseConfig.LocalDBConnection)
+      command.Parameters.AddWithValue("@person", contactId)
+      Dim result As New List(Of ContactAssignment)
+      For Each row In ReadRows(command)
+        Dim record As New ContactAssignment()
+        record.SetFields(row)
+        record.SetRecordId(CInt(row("Comm_CommunicationId")))
+        record.SetLoaded(True)
+        result.Add(record)
+      Next
+      Return result
+    End Function
+
     Public Sub New()
       Me.Role = Nothing
     End Sub
@@ -1030,6 +1187,111 @@ Module SageCrm
     Private mModifiedDate As Date
     Private mExpiryDate As Date
 
+    Friend Property Account As AccountRecord
+      Get
+        Return mAccount
+      End Get
+      Set(ByVal value As AccountRecord)
+        mAccount = value
+      End Set
+    End Property
+    Friend Property Contact As Contact2
+      Get
+        Return mContact
+      End Get
+      Set(ByVal value As Contact2)
+        mContact = value
+      End Set
+    End Property
+    Friend Property Kind As String
+      Get
+        Return mKind
+      End Get
+      Set(ByVal value As String)
+        mKind = value
+      End Set
+    End Property
+    Friend Property Text As String
+      Get
+        Return mText
+      End Get
+      Set(ByVal value As String)
+        mText = value
+      End Set
+    End Property
+    Friend Property Sequence As Integer
+      Get
+        Return mSequence
+      End Get
+      Set(ByVal value As Integer)
+        mSequence = value
+      End Set
+    End Property
+    Friend Property CreatedDate As Date
+      Get
+        Return mCreatedDate
+      End Get
+      Set(ByVal value As Date)
+        mCreatedDate = value
+      End Set
+    End Property
+    Friend Property Flags As Integer
+      Get
+        Return mFlags
+      End Get
+      Set(ByVal value As Integer)
+        mFlags = value
+      End Set
+    End Property
+    Friend Property ModifiedDate As Date
+      Get
+        Return mModifiedDate
+      End Get
+      Set(ByVal value As Date)
+        mModifiedDate = value
+      End Set
+    End Property
+    Friend Property ExpiryDate As Date
+      Get
+        Return mExpiryDate
+      End Get
+      Set(ByVal value As Date)
+        mExpiryDate = value
+      End Set
+    End Property
+
+    ''' <summary>Puts the note on the account as well (the account's primary contact's note).</summary>
+    Friend Sub jiv(ByVal accountRec As AccountRecord)
+      Account = accountRec
+    End Sub
+
+    ''' <summary>Saves the note on its contact (and its account when set).</summary>
+    Friend Sub lgf()
+      Dim values As New Dictionary(Of String, Object) From {{"Note_ForeignTableId", CInt(EntityDescriptor.EntityKind.PERSON)}, {"Note_ForeignId", Contact.RecordId},
+        {"Note_Note", Text}, {"Note_CreatedBy", Sequence}, {"Note_CreatedDate", CreatedDate}, {"Note_UpdatedBy", Flags}, {"Note_UpdatedDate", ModifiedDate}}
+      Dim newId As Integer = InsertRow("Notes", values)
+      If newId = 0 Then Throw New FatalException("The note was not saved.")
+      SetRecordId(newId)
+      If Account IsNot Nothing Then
+        values("Note_ForeignTableId") = CInt(EntityDescriptor.EntityKind.COMPANY)
+        values("Note_ForeignId") = Account.RecordId
+        InsertRow("Notes", values)
+      End If
+    End Sub
+
+    ''' <summary>The notes of one contact; none raises FatalException, as for the details.</summary>
+    Friend Shared Function LoadByContactType(ByVal contactType As String, ByVal contactId As Integer) As List(Of ContactNote)
+      Dim command As New SqlCommand("select * from Notes where Note_ForeignTableId = @kind and Note_ForeignId = @id and Note_Deleted is null", DatabaseConfig.LocalDBConnection)
+      command.Parameters.AddWithValue("@kind", CInt(EntityDescriptor.EntityKind.PERSON))
+      command.Parameters.AddWithValue("@id", contactId)
+      Dim notes As New List(Of ContactNote)
+      For Each row In ReadRows(command)
+        notes.Add(New ContactNote With {.Kind = contactType, .Text = CStr(row("Note_Note")), .CreatedDate = CDate(If(row("Note_CreatedDate"), Date.MinValue))})
+      Next
+      If notes.Count = 0 Then Throw New FatalException("No notes for " & contactType & " " & CStr(contactId))
+      Return notes
+    End Function
+
     Friend NotInheritable Class SpareNoteMarker
     End Class
   End Class
@@ -1150,6 +1412,330 @@ Module SageCrm
     Private Shared s_accounts As List(Of AccountRecord) = Nothing
     Private Shared s_accountsByCode As Dictionary(Of String, AccountRecord) = Nothing
 
+    Private mSelected As Boolean
+    Private mLinked As Boolean
+    Private mTimestamp As Date
+    Private mSecurityTerritory As Integer
+    Private Shared s_referenceColumn As String = "Comp_Reference"
+
+    ''' <summary>Which accounts GetRecords returns: all, those linked to a sales customer, or the rest.</summary>
+    Friend Enum CrmRecordFilter
+      All
+      Linked
+      Unlinked
+    End Enum
+
+    ''' <summary>Forgets the accounts read so far, so the next look-up reads them again.</summary>
+    Friend Shared Sub lgw()
+      s_accountsLoaded = False
+      s_accounts = Nothing
+      s_accountsByCode = Nothing
+    End Sub
+
+    ''' <summary>Reads every CRM account (company) with its primary address, keyed by name.</summary>
+    Friend Shared Sub LoadAll()
+      s_accounts = New List(Of AccountRecord)
+      s_accountsByCode = New Dictionary(Of String, AccountRecord)(StringComparer.OrdinalIgnoreCase)
+      Dim command As New SqlCommand("select c.*, a.* from Company c left join Address a on a.Addr_AddressId = c.Comp_PrimaryAddressId where c.Comp_Deleted is null", DatabaseConfig.LocalDBConnection)
+      For Each row In ReadRows(command)
+        Dim account As New AccountRecord()
+        account.SetFields(row)
+        account.SetRecordId(CInt(row("Comp_CompanyId")))
+        account.mName = CStr(row("Comp_Name"))
+        account.mWebsite = CStr(If(row("Comp_WebSite"), String.Empty))
+        account.mCreatedDate = CDate(If(row("Comp_CreatedDate"), Date.MinValue))
+        account.mCompany = New CompanyRecord With {.Account = account}
+        account.mCompany.SetFields(row)
+        account.mLoaded = True
+        s_accounts.Add(account)
+        If account.mName IsNot Nothing AndAlso Not s_accountsByCode.ContainsKey(account.mName) Then s_accountsByCode.Add(account.mName, account)
+      Next
+      s_accountsLoaded = True
+    End Sub
+
+    ''' <summary>True when the CRM has an account of this name.</summary>
+    Friend Shared Function lgy(ByVal name As String) As Boolean
+      If Not s_accountsLoaded Then LoadAll()
+      Return s_accountsByCode.ContainsKey(name)
+    End Function
+
+    ''' <summary>The CRM's account of this name.</summary>
+    Friend Shared Function lgz(ByVal name As String) As AccountRecord
+      If Not s_accountsLoaded Then LoadAll()
+      Return s_accountsByCode(name)
+    End Function
+
+    ''' <summary>An unsaved account of this name, its columns from the exported company.</summary>
+    Friend Shared Function jkc(ByVal name As String, ByVal source As OpActToCRM.Company, ByVal idMap As Dictionary(Of String, Integer)) As AccountRecord
+      Dim account As New AccountRecord()
+      account.SetFields(source.entityProperties)
+      account.mName = name
+      account.mCreatedBy = OpActToCRM.LookupId(idMap, source.recordManager)
+      account.mCreatedDate = Now
+      account.mModifiedBy = account.mCreatedBy
+      account.mModifiedDate = Now
+      Return account
+    End Function
+
+    ' The account's collections and primary contact and address, set while the export builds it.
+    Friend Sub jkc(ByVal assignments As List(Of ContactAssignment))
+      mAssignments = assignments
+    End Sub
+    Friend Sub jkc(ByVal contacts As List(Of Contact2))
+      mContacts = contacts
+    End Sub
+    Friend Sub jkc(ByVal entities As List(Of EntityDescriptor))
+      mEntities = entities
+    End Sub
+    Friend Sub jkc(ByVal opportunities As List(Of OpportunityRecord))
+      mOpportunities = opportunities
+    End Sub
+    Friend Sub jkc(ByVal companies As List(Of CompanyRecord))
+      mCompanies = companies
+    End Sub
+    Friend Sub jkc(ByVal primaryContact As Contact2)
+      mPrimaryContact = primaryContact
+    End Sub
+    Friend Sub jkc(ByVal primaryAddress As CompanyRecord)
+      mCompany = primaryAddress
+    End Sub
+    Friend Function lgp() As List(Of Contact2)
+      Return mContacts
+    End Function
+    Friend Function lgs() As List(Of OpportunityRecord)
+      Return mOpportunities
+    End Function
+    Friend Function lgt() As List(Of ContactAssignment)
+      Return mAssignments
+    End Function
+    Friend Function lgu() As List(Of EntityDescriptor)
+      Return mEntities
+    End Function
+    Friend Function lgo() As List(Of CompanyRecord)
+      Return mCompanies
+    End Function
+    Friend Function lgl() As String
+      Return mName
+    End Function
+
+    ''' <summary>Saves a new account; one the CRM does not take raises RecoverableException.</summary>
+    Friend Sub lhe()
+      Fields()("Comp_Name") = mName
+      Fields()("Comp_CreatedBy") = mCreatedBy
+      Fields()("Comp_CreatedDate") = mCreatedDate
+      Fields()("Comp_UpdatedBy") = mModifiedBy
+      Fields()("Comp_UpdatedDate") = mModifiedDate
+      Dim newId As Integer = InsertRow("Company", Fields())
+      If newId = 0 Then Throw New RecoverableException("The account " & mName & " was not saved.")
+      SetRecordId(newId)
+      If s_accountsLoaded AndAlso Not s_accountsByCode.ContainsKey(mName) Then
+        s_accounts.Add(Me)
+        s_accountsByCode.Add(mName, Me)
+      End If
+    End Sub
+
+    ''' <summary>Points the saved account at its primary contact and primary address.</summary>
+    Friend Sub lhk()
+      Dim values As New Dictionary(Of String, Object)
+      If mPrimaryContact IsNot Nothing Then values("Comp_PrimaryPersonId") = mPrimaryContact.RecordId
+      If mCompany IsNot Nothing Then values("Comp_PrimaryAddressId") = mCompany.RecordId
+      If values.Count > 0 Then UpdateRow("Company", "Comp_CompanyId", RecordId, values)
+    End Sub
+
+    ''' <summary>Joins an existing account to the export: marks it updated now.</summary>
+    Friend Sub lgx()
+      UpdateRow("Company", "Comp_CompanyId", RecordId, New Dictionary(Of String, Object) From {{"Comp_UpdatedDate", Now}})
+    End Sub
+
+    ' The account as the customer sync and customer builder see it.
+    Friend Property Name As String
+      Get
+        Return mName
+      End Get
+      Set(ByVal value As String)
+        mName = value
+      End Set
+    End Property
+    Friend Function getName() As String
+      Return If(mName, String.Empty)
+    End Function
+    Friend Sub setName(ByVal value As String)
+      mName = value
+    End Sub
+    Friend Property Company As CompanyRecord
+      Get
+        Return mCompany
+      End Get
+      Set(ByVal value As CompanyRecord)
+        mCompany = value
+      End Set
+    End Property
+    Friend Property Address As CompanyRecord
+      Get
+        Return mCompany
+      End Get
+      Set(ByVal value As CompanyRecord)
+        mCompany = value
+      End Set
+    End Property
+    Friend Property Website As String
+      Get
+        Return mWebsite
+      End Get
+      Set(ByVal value As String)
+        mWebsite = value
+      End Set
+    End Property
+    Friend Function retrieveWebAddress() As String
+      Return If(mWebsite, String.Empty)
+    End Function
+    Friend Property AccountCode As String
+      Get
+        Return mReference
+      End Get
+      Set(ByVal value As String)
+        mReference = value
+      End Set
+    End Property
+    Friend ReadOnly Property AccountRef As String
+      Get
+        Return If(mReference, String.Empty)
+      End Get
+    End Property
+    Friend Sub SetAccountRef(ByVal value As String)
+      mReference = value
+    End Sub
+    Friend Property AccountType As String
+      Get
+        Return mType
+      End Get
+      Set(ByVal value As String)
+        mType = value
+      End Set
+    End Property
+    Friend Property CreatedBy As Integer
+      Get
+        Return mCreatedBy
+      End Get
+      Set(ByVal value As Integer)
+        mCreatedBy = value
+      End Set
+    End Property
+    Friend Property CreatedDate As Date
+      Get
+        Return mCreatedDate
+      End Get
+      Set(ByVal value As Date)
+        mCreatedDate = value
+      End Set
+    End Property
+    Friend Property UpdatedBy As Integer
+      Get
+        Return mModifiedBy
+      End Get
+      Set(ByVal value As Integer)
+        mModifiedBy = value
+      End Set
+    End Property
+    Friend Property UpdatedDate As Date
+      Get
+        Return mModifiedDate
+      End Get
+      Set(ByVal value As Date)
+        mModifiedDate = value
+      End Set
+    End Property
+    Friend Property Timestamp As Date
+      Get
+        Return mTimestamp
+      End Get
+      Set(ByVal value As Date)
+        mTimestamp = value
+      End Set
+    End Property
+    Friend Property SecurityTerritory As Integer
+      Get
+        Return mSecurityTerritory
+      End Get
+      Set(ByVal value As Integer)
+        mSecurityTerritory = value
+      End Set
+    End Property
+    Friend ReadOnly Property Selected As Boolean
+      Get
+        Return mSelected
+      End Get
+    End Property
+    Friend Sub SetSelected(ByVal value As Boolean)
+      mSelected = value
+    End Sub
+    Friend Sub SetLinked(ByVal value As Boolean)
+      mLinked = value
+    End Sub
+
+    ''' <summary>
+    ''' The accounts read by LoadAll, by name; referenceColumn is the column holding the sales
+    ''' customer's account reference (an account is linked when it has one).
+    ''' </summary>
+    Friend Shared Function GetRecords(ByVal referenceColumn As String, ByVal selected As Boolean, ByVal filter As CrmRecordFilter) As List(Of AccountRecord)
+      If Not s_accountsLoaded Then LoadAll()
+      s_referenceColumn = referenceColumn
+      Dim result As New List(Of AccountRecord)
+      For Each account In s_accounts.OrderBy(Function(a) a.mName)
+        Dim reference As Object = Nothing
+        account.Fields().TryGetValue(referenceColumn, reference)
+        account.mReference = If(reference Is Nothing, String.Empty, CStr(reference).Trim())
+        account.mLinked = account.mReference <> String.Empty
+        account.mSelected = selected
+        If filter = CrmRecordFilter.All OrElse (filter = CrmRecordFilter.Linked) = account.mLinked Then result.Add(account)
+      Next
+      Return result
+    End Function
+
+    ''' <summary>Writes the account's sales reference back to the CRM.</summary>
+    Friend Sub Save()
+      UpdateRow("Company", "Comp_CompanyId", RecordId, New Dictionary(Of String, Object) From {{s_referenceColumn, mReference}, {"Comp_UpdatedDate", Now}})
+    End Sub
+
+    ''' <summary>Creates the account (from a sales customer) in the CRM.</summary>
+    Friend Sub CreateInCrm()
+      Dim values As New Dictionary(Of String, Object) From {{"Comp_Name", mName}, {"Comp_Type", mType}, {"Comp_WebSite", mWebsite}, {s_referenceColumn, mReference},
+        {"Comp_CreatedBy", mCreatedBy}, {"Comp_CreatedDate", mCreatedDate}, {"Comp_UpdatedBy", mModifiedBy}, {"Comp_UpdatedDate", mModifiedDate},
+        {"Comp_TimeStamp", mTimestamp}, {"Comp_SecTerr", mSecurityTerritory}}
+      Dim newId As Integer = InsertRow("Company", values)
+      If newId = 0 Then Throw New FatalException("The account " & mName & " was not created.")
+      SetRecordId(newId)
+    End Sub
+
+    ''' <summary>The account's primary contact (read from the CRM when not set; blank when it has none).</summary>
+    Friend Function customerDetails() As Contact2
+      If mPrimaryContact Is Nothing Then
+        Try
+          mPrimaryContact = Contact2.LoadAllForAccount(Me)(0)
+        Catch ex As FatalException
+          mPrimaryContact = New Contact2 With {.Account = Me}
+        End Try
+      End If
+      Return mPrimaryContact
+    End Function
+
+    ''' <summary>The account's primary address (blank when it has none).</summary>
+    Friend Function getAddress() As CompanyRecord
+      If mCompany Is Nothing Then mCompany = New CompanyRecord With {.Account = Me}
+      Return mCompany
+    End Function
+
+    ''' <summary>The account's address of the given type (blank when it has none).</summary>
+    Friend Function getAlternativeAddress(ByVal addressType As String) As CompanyRecord
+      Dim command As New SqlCommand("select a.* from Address a join Address_Link l on l.AdLi_AddressId = a.Addr_AddressId where l.AdLi_CompanyID = @company and l.AdLi_Type = @type", DatabaseConfig.LocalDBConnection)
+      command.Parameters.AddWithValue("@company", RecordId)
+      command.Parameters.AddWithValue("@type", addressType)
+      Dim address As New CompanyRecord With {.Account = Me}
+      Dim rows = ReadRows(command)
+      If rows.Count > 0 Then address.SetFields(rows(0))
+      Return address
+    End Function
+
     Friend NotInheritable Class SpareAccountMarker
     End Class
   End Class
@@ -1264,6 +1850,25 @@ Module SageCrm
     ''' InsertDetailLink writes 5 and 13 as literals matching COMPANY and PERSON, so those values
     ''' must not change.
     ''' </summary>
+    ''' <summary>An unsaved note on the record of the given kind, its columns from the exported note.</summary>
+    Friend Shared Function jkp(ByVal record As DatabaseConfig.CrmContactRef, ByVal kind As EntityKind, ByVal source As OpActToCRM.Note, ByVal idMap As Dictionary(Of String, Integer)) As EntityDescriptor
+      Dim descriptor As New EntityDescriptor()
+      descriptor.mRecord = record
+      descriptor.mKind = kind
+      descriptor.SetFields(source.entityProperties)
+      descriptor.Fields()("Note_CreatedBy") = OpActToCRM.LookupId(idMap, source.recordManager)
+      Return descriptor
+    End Function
+
+    ''' <summary>Saves the note against its record, which must already be saved.</summary>
+    Friend Sub jkq()
+      Fields()("Note_ForeignTableId") = CInt(mKind)
+      Fields()("Note_ForeignId") = mRecord.RecordId
+      Dim newId As Integer = InsertRow("Notes", Fields())
+      If newId = 0 Then Throw New FatalException("The note was not saved.")
+      SetRecordId(newId)
+    End Sub
+
     Friend Enum EntityKind As Integer
       ADDRESS = 1
       COMMUNICATION = 4

@@ -318,6 +318,11 @@ Namespace Act.Framework.Opportunities
             Return session.Live().FieldsOf(RecordType.Opportunity).Where(Function(d) Not d.IsReadOnly).ToArray()
         End Function
 
+        ''' <summary>True names the field by its database name, False by its alias.</summary>
+        Public Function GetFieldDescriptor(ByVal name As String, ByVal isDatabaseName As Boolean) As Database.FieldDescriptor
+            Return session.Live().RequireField(RecordType.Opportunity, name, If(isDatabaseName, FieldMatch.Database, FieldMatch.Alias))
+        End Function
+
         Public Function GetOpportunityAsOpportunityList(ByVal opportunity As Opportunity) As OpportunityList
             Return New OpportunityList({opportunity})
         End Function

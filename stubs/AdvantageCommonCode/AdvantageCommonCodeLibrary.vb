@@ -86,8 +86,14 @@ Namespace AdvantageCommonCode
         Public Sub closeServerCommunication()
         End Sub
 
+        ''' <summary>Reports how far a long read has gone (percent, what is being read).</summary>
+        Public Event ProgressChanged(progress As Integer, text As String)
+
         Public Function getExcelFileContents(Optional filePath As String = Nothing) As ExcelDocument
-            Return New ExcelService().getExcelFileContents(filePath)
+            RaiseEvent ProgressChanged(0, filePath)
+            Dim document = New ExcelService().getExcelFileContents(filePath)
+            RaiseEvent ProgressChanged(100, filePath)
+            Return document
         End Function
 
         Public Function createExcelDocument(fileType As ExcelDocumentFileType) As ExcelDocument

@@ -81,6 +81,8 @@ Namespace AdvantageCommonCode
             WorkflowServiceStatus
             ServiceStatusViewer
             AccountsUpdate
+            CrmDataMigration
+            CrmSpreadsheetImport
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
