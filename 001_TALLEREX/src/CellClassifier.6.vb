@@ -162,7 +162,7 @@ Partial Module CellClassifier
         stb.Text = stb.Text & message & vbNewLine
     End Sub
     ''' <summary>
-    ''' Returns one record per contact whose LeadID matches a name. A lead that fails lookup is
+    ''' Returns one record per contact whose Account_SK matches a name. A lead that fails lookup is
     ''' logged and skipped. If RunWithLogging returns False, the list is empty.
     ''' </summary>
     Private Function BuildContactRecords(leadNames As List(Of String)) As List(Of CellDescriptor)
