@@ -4,27 +4,27 @@ Partial Friend NotInheritable Class BomExplorerForm
     Inherits AdvantageControls.FrmAdvantageBaseForm
 
 #Region "controls"
-    Friend WithEvents bottomPanel As Panel
-    Friend WithEvents printButton As Button
-    Friend WithEvents cancelButton2 As Button
-    Friend WithEvents priceLabel As Label
-    Friend WithEvents moveUpButton As Button
-    Friend WithEvents moveDownButton As Button
-    Friend WithEvents amountNumericTextBox As AdvantageControls.NumericTextbox
-    Friend WithEvents productCodeColumn As DataGridViewTextBoxColumn
-    Friend WithEvents quantityColumn As DataGridViewTextBoxColumn
-    Friend WithEvents unitPriceColumn As DataGridViewTextBoxColumn
-    Friend WithEvents discountColumn As DataGridViewTextBoxColumn
-    Friend WithEvents extendedPriceColumn As DataGridViewTextBoxColumn
-    Friend WithEvents taxColumn As DataGridViewTextBoxColumn
-    Friend WithEvents weightColumn As DataGridViewTextBoxColumn
-    Friend WithEvents shipDateColumn As DataGridViewTextBoxColumn
-    Friend WithEvents removeButton As Button
-    Friend WithEvents orderIdColumn As DataGridViewTextBoxColumn
-    Friend WithEvents customerColumn As DataGridViewTextBoxColumn
-    Friend WithEvents orderDateColumn As DataGridViewTextBoxColumn
-    Friend WithEvents orderTotalColumn As DataGridViewTextBoxColumn
-    Friend WithEvents orderStatusColumn As DataGridViewTextBoxColumn
+    Friend WithEvents ActionPanel As Panel
+    Friend WithEvents PrintButton As Button
+    Friend WithEvents CancelButton2 As Button
+    Friend WithEvents RowsCaption As Label
+    Friend WithEvents EditButton As Button
+    Friend WithEvents BrowseFolderButton As Button
+    Friend WithEvents QuantityBox As AdvantageControls.NumericTextbox
+    Friend WithEvents CodeColumn As DataGridViewTextBoxColumn
+    Friend WithEvents DescriptionColumn As DataGridViewTextBoxColumn
+    Friend WithEvents PriceColumn As DataGridViewTextBoxColumn
+    Friend WithEvents SalesColumn As DataGridViewTextBoxColumn
+    Friend WithEvents StockColumn As DataGridViewTextBoxColumn
+    Friend WithEvents AllocatedColumn As DataGridViewTextBoxColumn
+    Friend WithEvents OnOrderColumn As DataGridViewTextBoxColumn
+    Friend WithEvents LevelColumn As DataGridViewTextBoxColumn
+    Friend WithEvents DeleteButton2 As Button
+    Friend WithEvents BomQtyColumn As DataGridViewTextBoxColumn
+    Friend WithEvents BomCodeColumn As DataGridViewTextBoxColumn
+    Friend WithEvents BomDescriptionColumn As DataGridViewTextBoxColumn
+    Friend WithEvents BomStockColumn As DataGridViewTextBoxColumn
+    Friend WithEvents BomAllocColumn As DataGridViewTextBoxColumn
 #End Region
 
 #Region "--Private Routines--"
@@ -52,7 +52,7 @@ Partial Friend NotInheritable Class BomExplorerForm
         Logger.WriteLog(Logger.LogLevel.TRACE, StringTable.Lookup(-1251583359), 0, 0, 0)
         'reset stock code dialogue
         filterBox.Text = String.Empty
-        txtAlternateStockCode.Text = String.Empty
+        SearchBox.Text = String.Empty
         Logger.WriteLog(Logger.LogLevel.TRACE, "make edit button invisible", 0, 0, 0)
         ' The footer panel shows only while no product is shown. ShowProduct hides it.
         footerPanel.Visible = True
@@ -250,7 +250,7 @@ Partial Friend NotInheritable Class BomExplorerForm
             _productIdLookup.Add(ProductCode, rowIndex)
 
             'now add all the boms that this particular product was located on originally.
-            For Each parent In ProductCode.bomsBelongingTo
+            For Each parent As ProductCode In ProductCode.bomsBelongingTo
                 Dim r_ As DataGridViewRow = New DataGridViewRow
                 r_.Cells.Add(GridHelper.CreateTextCell(parent.STOCK_CODE))
                 r_.Cells.Add(GridHelper.CreateTextCell(parent.DESCRIPTION))
@@ -294,15 +294,15 @@ Partial Friend NotInheritable Class BomExplorerForm
         titleLabel.Text = String.Empty
         subtitleLabel.Text = String.Empty
         createdLabel.Text = String.Empty
-        txtQtyOnOrder.Text = String.Empty
+        TypeValueLabel.Text = String.Empty
         locationLabel.Text = String.Empty
         versionLabel.Text = String.Empty
 
         nameLabel.Visible = False
         dateLabel.Visible = False
-        btnBOMReview.Visible = False
+        SaveButton.Visible = False
         cancelButton.Visible = False
-        amountNumericTextBox.Visible = False
+        QuantityBox.Visible = False
         browseButton.Visible = False
 
         commentLabel.ForeColor = System.Drawing.Color.Black
@@ -324,16 +324,16 @@ Partial Friend NotInheritable Class BomExplorerForm
 
         versionLabel.Text = Code.QTY_IN_STOCK
         emptyLabel.Text = Code.QTY_ALLOCATED
-        txtQtyOnOrder.Text = Code.QTY_ON_ORDER
+        TypeValueLabel.Text = Code.QTY_ON_ORDER
 
         ' Only rows recorded as BOM master rows show the assembly controls. The same product
         ' clicked as a component row shows only prices and stock.
         If (Code.isBom) AndAlso (_bomRowMap.ContainsValue(rowIndex)) Then
             nameLabel.Visible = True
             dateLabel.Visible = True
-            btnBOMReview.Visible = True
+            SaveButton.Visible = True
             cancelButton.Visible = True
-            amountNumericTextBox.Visible = True
+            QuantityBox.Visible = True
             createdLabel.Text = Code.calculateMaxAssemble()
             'If the code in question is a BOM, check weather the cost price calculated by one level up sub-assemble price equals the cost price that we already have listed.
             If Code.calculatedCostPrice <> Code.LAST_PURCHASE_PRICE Then
@@ -349,9 +349,9 @@ Partial Friend NotInheritable Class BomExplorerForm
         Else
             nameLabel.Visible = False
             dateLabel.Visible = False
-            btnBOMReview.Visible = False
+            SaveButton.Visible = False
             cancelButton.Visible = False
-            amountNumericTextBox.Visible = False
+            QuantityBox.Visible = False
             browseButton.Visible = False
             createdLabel.Text = String.Empty
             commentLabel.Text = String.Empty
@@ -365,7 +365,7 @@ Partial Friend NotInheritable Class BomExplorerForm
 #End Region
 
 
-    Private Sub OnGridCellClick(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub OnGridCellClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles ItemsGrid.CellMouseClick
         Dim grid As DataGridView = CType(sender, DataGridView)
         Dim rowIndex = e.RowIndex
         Dim value As Object = grid.Rows(rowIndex).Tag

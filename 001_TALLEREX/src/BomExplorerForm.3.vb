@@ -18,7 +18,7 @@ Partial Friend NotInheritable Class BomExplorerForm
         ShowProduct(product, rowIndex)
     End Sub
 
-    Private Sub SelectProductRow(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub SelectProductRow(sender As Object, e As DataGridViewCellMouseEventArgs) Handles ItemsGrid.CellMouseDoubleClick
         Dim selectedItem As Object
         selectedItem = CType(sender, DataGridView).Rows(e.RowIndex).Tag
 
@@ -212,12 +212,12 @@ Partial Friend NotInheritable Class BomExplorerForm
     End Sub
 
     Private Sub SetRowColors(ByRef grid As DataGridView, rowIndex As Integer, backColor As Color, foreColor As Color)
-        grid.Rows(rowIndex).DefaultCellStyle.ForeColor = backColor
+        grid.Rows(rowIndex).DefaultCellStyle.BackColor = backColor
         grid.Rows(rowIndex).DefaultCellStyle.ForeColor = foreColor
     End Sub
 
     Private Sub OnQuantityKeyPress(sender As Object, _
-                                   e As KeyPressEventArgs)
+                                   e As KeyPressEventArgs) Handles QuantityBox.KeyPress
         'If we pressed enter key, then run stock check again
         If e.KeyChar = ChrW(Keys.Enter) Then
             Me.CheckBomStock()
@@ -225,7 +225,7 @@ Partial Friend NotInheritable Class BomExplorerForm
     End Sub
 
     Private Sub OnQuantityChanged(sender As Object, _
-                                  e As EventArgs)
+                                  e As EventArgs) Handles CancelButton.Click
         Me.CheckBomStock()
     End Sub
 
@@ -308,7 +308,7 @@ Partial Friend NotInheritable Class BomExplorerForm
     End Sub
 
     Private Sub OnEditBomClick(sender As Object, _
-                               e As EventArgs)
+                               e As EventArgs) Handles SaveButton.Click
         If Me._selectedProduct.isBom Then
             ' PathLabel.Tag must hold a boxed Integer; DirectCast does no conversion and throws on
             ' anything else.
@@ -327,7 +327,7 @@ Partial Friend NotInheritable Class BomExplorerForm
     End Sub
 
     Private Sub OnUpdateCostClick(sender As Object, _
-                                  e As EventArgs)
+                                  e As EventArgs) Handles BrowseButton.Click
 
         Dim minCodePrice As String = Me.PathLabel.Text
         Dim maxCodePrice As String = Me.SubtitleLabel.Text
@@ -358,7 +358,7 @@ Partial Friend NotInheritable Class BomExplorerForm
     End Sub
 
     Private Sub OnRecalculateClick(sender As Object, _
-                                   e As EventArgs)
+                                   e As EventArgs) Handles CancelButton2.Click
         ' Without a selected product there is nothing to recalculate.
         If Me._selectedProduct Is Nothing Then
             MessageBox.Show(StringTable.Lookup(-1251582477), StringTable.Lookup(-1251582520), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -374,17 +374,17 @@ Partial Friend NotInheritable Class BomExplorerForm
         ShowProduct(Me._selectedProduct, bomId)
     End Sub
 
-    Private Sub OnIgnoredClick(sender As Object, e As EventArgs)
+    Private Sub OnIgnoredClick(sender As Object, e As EventArgs) Handles ApplyButton.Click
 
     End Sub
 
-    Private Sub OnFilterKeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub OnFilterKeyPress(sender As Object, e As KeyPressEventArgs) Handles FilterBox.KeyPress
         If e.KeyChar = ChrW(Keys.Enter) Then
             ApplyBomFilter()
         End If
     End Sub
 
-    Private Sub OnFilterTextChanged(sender As Object, e As EventArgs)
+    Private Sub OnFilterTextChanged(sender As Object, e As EventArgs) Handles FilterBox.TextChanged
         ApplyBomFilter()
     End Sub
 
@@ -434,16 +434,16 @@ Partial Friend NotInheritable Class BomExplorerForm
 
     End Sub
 
-    Private Sub OnRefreshFormClick(sender As Object, e As EventArgs)
+    Private Sub OnRefreshFormClick(sender As Object, e As EventArgs) Handles RefreshButton.Click
         Dim panel As BomExplorerForm = Me
         ProductStockService.RefreshForm(panel)
     End Sub
 
-    Private Sub OnExportClick(sender As Object, e As EventArgs)
+    Private Sub OnExportClick(sender As Object, e As EventArgs) Handles PrintButton.Click, DeleteButton.Click
         ProductStockService.ExportData()
     End Sub
 
-    Private Sub OnStockRowClick(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub OnStockRowClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DetailsGrid.CellMouseClick
         Dim grid As DataGridView = CType(sender, DataGridView)
         Dim rowIndex As Integer = e.RowIndex
         Dim rowObject As Object = grid.Rows(rowIndex).Tag
@@ -467,10 +467,10 @@ Partial Friend NotInheritable Class BomExplorerForm
         _activeProduct = clickedProduct
         _activeProductId = e.RowIndex
         ' The stock options panel is only shown while a product header row is active.
-        StockOptionsPanel.Visible = _productIdLookup.ContainsValue(_activeProductId)
+        EditButton.Visible = _productIdLookup.ContainsValue(_activeProductId)
     End Sub
 
-    Private Sub OnBomRowDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub OnBomRowDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DetailsGrid.CellMouseDoubleClick
         Dim grid As DataGridView = CType(sender, DataGridView)
         Dim rowIndex As Integer = e.RowIndex
         ' Rows here are tagged with ProductCode; the lookup below decides whether that product is
@@ -501,17 +501,17 @@ Partial Friend NotInheritable Class BomExplorerForm
 
     End Sub
 
-    Private Sub OnIgnoredChange(sender As Object, e As EventArgs)
+    Private Sub OnIgnoredChange(sender As Object, e As EventArgs) Handles SortCombo.SelectedIndexChanged
 
     End Sub
 
-    Private Sub OnStockFilterKeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub OnStockFilterKeyPress(sender As Object, e As KeyPressEventArgs) Handles SearchBox.KeyPress
         If e.KeyChar = ChrW(Keys.Enter) Then
             ApplyStockFilter()
         End If
     End Sub
 
-    Private Sub OnStockFilterTextChanged(sender As Object, e As EventArgs)
+    Private Sub OnStockFilterTextChanged(sender As Object, e As EventArgs) Handles SearchBox.TextChanged
         ApplyStockFilter()
     End Sub
 
@@ -519,7 +519,7 @@ Partial Friend NotInheritable Class BomExplorerForm
 
         Dim rowIndex As Integer
         Dim visibleIndex As Integer
-        Dim filterString As String = CType(StockFilterBox, TextBox).Text.ToLower
+        Dim filterString As String = CType(SearchBox, TextBox).Text.ToLower
         Dim componentToCheck As ProductCode
 
         If Trim(filterString) = String.Empty Then
@@ -549,7 +549,7 @@ Partial Friend NotInheritable Class BomExplorerForm
 
     End Sub
 
-    Private Sub OnTabIndexChanged(sender As Object, e As EventArgs)
+    Private Sub OnTabIndexChanged(sender As Object, e As EventArgs) Handles MainTabControl.SelectedIndexChanged
         Dim selectionMade As Integer = MainTabControl.SelectedIndex
     End Sub
 
@@ -564,7 +564,7 @@ Partial Friend NotInheritable Class BomExplorerForm
         End If
     End Sub
 
-    Private Sub OnModeCheckedChanged(sender As Object, e As EventArgs)
+    Private Sub OnModeCheckedChanged(sender As Object, e As EventArgs) Handles SortDescRadio.CheckedChanged
         If SortDescRadio.Checked Then
             CountCaption.Visible = False
             NameCaption.Visible = True
@@ -582,7 +582,7 @@ Partial Friend NotInheritable Class BomExplorerForm
         End If
     End Sub
 
-    Private Sub OnSaveClick(sender As Object, e As EventArgs)
+    Private Sub OnSaveClick(sender As Object, e As EventArgs) Handles CloseButton.Click
         Dim pathText As String = PathBox.Text
         Dim nameText As String = NameBox.Text
         Dim useDescending As Boolean = SortDescRadio.Checked
@@ -600,11 +600,11 @@ Partial Friend NotInheritable Class BomExplorerForm
         End Try
     End Sub
 
-    Private Sub OnSettingsClick(sender As Object, e As EventArgs)
+    Private Sub OnSettingsClick(sender As Object, e As EventArgs) Handles LogoPicture.Click
         AppEnvironment.CommonLibrary.showSettingsForm(Settings.SettingsSection.Products, ProgramTab.Main, Operation.getOperationById(OperationId.bomExplorer))
     End Sub
 
-    Private Sub OnTabSelecting(tabs As TabControl, e As CancelEventArgs)
+    Private Sub OnTabSelecting(tabs As TabControl, e As CancelEventArgs) Handles MainTabControl.Selecting
         ' Each tab needs its own licensed operation. Without it the tab change is cancelled after
         ' the message.
         If tabs.SelectedTab.Name = LogTab.Name AndAlso Not Licence.getLicence().isOperationLicensed(Operation.getOperationById(OperationId.viewLog)) Then
@@ -617,13 +617,13 @@ Partial Friend NotInheritable Class BomExplorerForm
         End If
     End Sub
 
-    Private Sub OnFirstShown(sender As Object, e As EventArgs)
+    Private Sub OnFirstShown(sender As Object, e As EventArgs) Handles MyBase.Shown
         ' _isLoaded makes the first load run only once.
         If Not _isLoaded Then
             BeginLoad()
 
             ' The selector is set only after the data has loaded.
-            Me.SelectorCombo.SelectedIndex = 0
+            Me.SortCombo.SelectedIndex = 0
 
             _isLoaded = True
         End If
@@ -650,11 +650,11 @@ Partial Friend NotInheritable Class BomExplorerForm
         _salesOrders = SalesOrder.findSalesOrders(enabledYears, showBackOrdersOnly, Nothing)
     End Sub
 
-    Private Sub OnSearchClick(sender As Object, e As EventArgs)
+    Private Sub OnSearchClick(sender As Object, e As EventArgs) Handles DeleteButton2.Click
         ShowSearchBar()
     End Sub
 
-    Private Sub OnSearchKeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub OnSearchKeyDown(sender As Object, e As KeyEventArgs) Handles SearchInput.KeyDown
         If e.KeyCode = Keys.Enter Then
             ShowSearchBar()
         End If
@@ -673,7 +673,7 @@ Partial Friend NotInheritable Class BomExplorerForm
         End If
     End Sub
 
-    Private Sub OnSearchCancelClick(sender As Object, e As EventArgs)
+    Private Sub OnSearchCancelClick(sender As Object, e As EventArgs) Handles BrowseFolderButton.Click
         HideSearchBar()
     End Sub
 
@@ -697,7 +697,7 @@ Partial Friend NotInheritable Class BomExplorerForm
         Cursor.Current = Cursors.Arrow
     End Sub
 
-    Private Sub OnReloadClick(sender As Object, e As EventArgs)
+    Private Sub OnReloadClick(sender As Object, e As EventArgs) Handles ResetButton.Click
         BeginLoad()
     End Sub
 

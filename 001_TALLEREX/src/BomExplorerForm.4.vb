@@ -107,13 +107,13 @@ Partial Friend Class BomExplorerForm
                 Case "ACCOUNT_REF"
                     localColumnIndex = 2
                 Case "ORDER_DATE"
-                    localColumnIndex = 3
+                    localColumnIndex = 2
                 Case "LEDGER_CODE"
-                    localColumnIndex = 4
+                    localColumnIndex = 3
                 Case "ITEMS_NET"
-                    localColumnIndex = 5
+                    localColumnIndex = 4
                 Case "ITEMS_TAX"
-                    localColumnIndex = 6
+                    localColumnIndex = 5
             End Select
 
             Dim localColumnHeaderString As String = AdvantageCommonCode.Settings.getValue("LastTimesheetSortDirection")
@@ -134,19 +134,19 @@ Partial Friend Class BomExplorerForm
     ''' Runs once for each Rows.Add, so loading n rows re-measures every row n times. A max height
     ''' of 0 lets the grid grow to fit all rows.
     ''' </summary>
-    Private Sub GridRowsAdded(sender As Object, e As DataGridViewRowsAddedEventArgs)
+    Private Sub GridRowsAdded(sender As Object, e As DataGridViewRowsAddedEventArgs) Handles RowsGrid.RowsAdded
         Dim dgv As DataGridView = CType(sender, DataGridView)
         GridHelper.FitGridHeight(dgv, 0)
         sender = dgv
     End Sub
 
-    Private Sub GridRowsRemoved(sender As Object, e As DataGridViewRowsRemovedEventArgs)
+    Private Sub GridRowsRemoved(sender As Object, e As DataGridViewRowsRemovedEventArgs) Handles RowsGrid.RowsRemoved
         Dim dgv As DataGridView = CType(sender, DataGridView)
         GridHelper.FitGridHeight(dgv, 0)
         sender = dgv
     End Sub
 
-    Private Sub OnCellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub OnCellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles RowsGrid.CellMouseClick
         ' Header clicks give a row index of -1 and row-header clicks a column index of -1; both
         ' are ignored.
         If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
@@ -198,9 +198,9 @@ Partial Friend Class BomExplorerForm
 
         'Get the index of the product code in the datagridview
         Dim index As Integer = _bomRowMap(pc)
-        ProductsGrid.Rows(index).Selected = True
+        ItemsGrid.Rows(index).Selected = True
         ' Scrolls the grid so the selected row is the first one shown.
-        ProductsGrid.FirstDisplayedScrollingRowIndex = ProductsGrid.SelectedRows(0).Index
+        ItemsGrid.FirstDisplayedScrollingRowIndex = ItemsGrid.SelectedRows(0).Index
 
         'refresh the control information and the lower datagridview
         UpdateSelection(pc, index)
@@ -216,7 +216,7 @@ Partial Friend Class BomExplorerForm
 
 #Region "Event Handlers - Common Controls"
 
-    Private Sub OnExportClick2(sender As Object, e As EventArgs)
+    Private Sub OnExportClick2(sender As Object, e As EventArgs) Handles EditButton.Click
 
         ' Builds a dated name from the year, then the month and day each padded to two digits
         ' (March gives "03"). Every export on the same day uses the same file name.
@@ -253,7 +253,7 @@ Partial Friend Class BomExplorerForm
 
     End Sub
 
-    Private Sub OnUpdateStockClick(sender As Object, e As EventArgs)
+    Private Sub OnUpdateStockClick(sender As Object, e As EventArgs) Handles CheckButton.Click
         Dim localSearch1 As String = PathLabel.Text
         Dim localSearch2 As String = SubtitleLabel.Text
         Dim localSearch4 As String = TitleLabel.Text

@@ -92,6 +92,9 @@ Public NotInheritable Class Constants
         Essentials
         Accountant
         Plus
+        ' the user roles the BOM explorer tests
+        FULL_ACCESS
+        ADMINISTRATOR
     End Enum
 
     ''' <summary>How records are looked up and what a change message does.</summary>

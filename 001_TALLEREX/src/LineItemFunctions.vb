@@ -17,6 +17,12 @@ Public Module LineItemFunctions
     Public Class LineItem
         Inherits SageDataObject
 
+        ' ---- Sales order lines read by the BOM explorer ----
+        Public ORDER_NUMBER As Integer
+        Public STOCK_CODE As String = String.Empty
+        Public QTY_ORDER As Double
+        Public QTY_DESPATCH As Double
+        ' ---- end ----
 
         Private Shared ReadOnly itemTables As New Dictionary(Of LedgerDocumentFunctions.SageDocumentType, Integer) From {
             {LedgerDocumentFunctions.SageDocumentType.INVOICE, -1251516291},

@@ -34,6 +34,121 @@ Public Module ProductFunctions
             productCodeRecords = If(list, New List(Of ProductCode))
         End Sub
 
+        ' ---- Bills of materials: stock figures, components, assembly ----
+        Public QTY_IN_STOCK As Double
+        Public QTY_ALLOCATED As Double
+        Public QTY_ON_ORDER As Double
+        Public LAST_PURCHASE_PRICE As Double
+        Public SALES_PRICE As Double
+        Public ITEM_TYPE As Integer
+
+        ''' <summary>The components of this product's bill of materials, by line number.</summary>
+        Friend components As New Dictionary(Of Integer, BomComponent)
+
+        ''' <summary>The bills of materials this product is a component of; Nothing until linkBoms has run.</summary>
+        Friend bomsBelongingTo As List(Of ProductCode)
+
+        ''' <summary>A product with components is a bill of materials.</summary>
+        Friend ReadOnly Property isBom As Boolean
+            Get
+                Return components.Count > 0
+            End Get
+        End Property
+
+        ''' <summary>A service item holds no stock.</summary>
+        Friend ReadOnly Property isServiceProduct As Boolean
+            Get
+                Return ITEM_TYPE = ProductItemType.Service
+            End Get
+        End Property
+
+        ''' <summary>The product held with this stock code, or Nothing.</summary>
+        Friend Shared Function getProductInfoFromList(ByVal stockCode As String) As ProductCode
+            Return productCodeRecords.FirstOrDefault(Function(p) String.Equals(p.STOCK_CODE, stockCode, StringComparison.OrdinalIgnoreCase))
+        End Function
+
+        ''' <summary>Fills bomsBelongingTo of every product from the components of the bills of materials in the list.</summary>
+        Friend Shared Sub linkBoms(ByVal products As List(Of ProductCode))
+            For Each p In products
+                p.bomsBelongingTo = Nothing
+            Next
+            For Each bom In products.Where(Function(p) p.isBom)
+                For Each component In bom.components.Values
+                    Dim part = getProductInfoFromList(component.componentCode)
+                    If part Is Nothing Then Continue For
+                    If part.bomsBelongingTo Is Nothing Then part.bomsBelongingTo = New List(Of ProductCode)
+                    If Not part.bomsBelongingTo.Contains(bom) Then part.bomsBelongingTo.Add(bom)
+                Next
+            Next
+        End Sub
+
+        ''' <summary>How many of this bill of materials the free stock of its components builds (sub-assemblies add what they build).</summary>
+        Friend Function calculateMaxAssemble() As Integer
+            Dim most As Integer = Integer.MaxValue
+            For Each component In components.Values
+                Dim part = getProductInfoFromList(component.componentCode)
+                If part Is Nothing OrElse component.quantity <= 0 Then Return 0
+                If part.isServiceProduct Then Continue For
+                Dim free As Double = part.QTY_IN_STOCK - part.QTY_ALLOCATED
+                If part.isBom Then free += part.calculateMaxAssemble()
+                most = Math.Min(most, CInt(Math.Floor(free / component.quantity)))
+            Next
+            If most = Integer.MaxValue OrElse most < 0 Then Return 0
+            Return most
+        End Function
+
+        Friend ReadOnly Property maxAssemble As Integer
+            Get
+                Return calculateMaxAssemble()
+            End Get
+        End Property
+
+        ''' <summary>The cost of one build: each component's quantity at its last purchase price.</summary>
+        Friend ReadOnly Property calculatedCostPrice As Double
+            Get
+                Dim total As Double = 0
+                For Each component In components.Values
+                    Dim part = getProductInfoFromList(component.componentCode)
+                    If part IsNot Nothing Then total += component.quantity * part.LAST_PURCHASE_PRICE
+                Next
+                Return Math.Round(total, 4)
+            End Get
+        End Property
+
+        Friend Function calculateBomCostPrice() As String
+            Return calculatedCostPrice.ToString("0.0000")
+        End Function
+
+        ''' <summary>Builds qty of this product: each component goes out of stock and the product comes in, each with its stock transaction.</summary>
+        Friend Function assemble(ByVal qty As Integer, ByVal reference As String, ByVal transactionDate As Date) As String
+            Dim details As String = STOCK_CODE & " " & Description
+            If details.Length > 60 Then details = details.Substring(0, 60)
+            For Each component In components.Values
+                Dim part = getProductInfoFromList(component.componentCode)
+                If part Is Nothing OrElse part.isServiceProduct Then Continue For
+                Dim used As Decimal = CDec(component.quantity) * qty
+                StockUpdateFunctions.jnu(part, used, reference, details, transactionDate, StockUpdateFunctions.StockTransactionKind.STOCK_CONVERSION, part.LAST_PURCHASE_PRICE, 0, 0)
+                part.QTY_IN_STOCK -= used
+            Next
+            StockUpdateFunctions.jnu(Me, qty, reference, details, transactionDate, StockUpdateFunctions.StockTransactionKind.BUILDING_CONVERSION, calculatedCostPrice, 0, 0)
+            QTY_IN_STOCK += qty
+            Return qty & " x " & STOCK_CODE & " (" & QTY_IN_STOCK & ")"
+        End Function
+        ' ---- end bills of materials ----
+
+    End Class
+
+    ''' <summary>The item types of a product.</summary>
+    Friend Enum ProductItemType
+        Stock = 0
+        NonStock = 1
+        Service = 2
+    End Enum
+
+    ''' <summary>One line of a bill of materials: a component and how many of it one build uses.</summary>
+    Public Class BomComponent
+        Friend componentCode As String = String.Empty
+        Friend quantity As Double
     End Class
 
     ''' <summary>A stock category.</summary>

@@ -27,7 +27,58 @@ Public Module SalesOrderFunctions
             salesOrderRecords = If(list, New List(Of SalesOrder))
         End Sub
 
+        ' ---- Sales order list of the BOM explorer ----
+        Public ORDER_NUMBER As Integer
+        Public ACCOUNT_REF As String = String.Empty
+        Public NAME As String = String.Empty
+        Public ORDER_TYPE As Integer
+        Public ITEMS_NET As Double
+        Public ITEMS_TAX As Double
+
+        Friend ReadOnly Property grossTotal As Double
+            Get
+                Return ITEMS_NET + ITEMS_TAX
+            End Get
+        End Property
+
+        ''' <summary>The order's own lines among the sales order lines.</summary>
+        Private Function orderLines() As IEnumerable(Of LineItemFunctions.LineItem)
+            Return LineItemFunctions.LineItem.getLineItems(LedgerDocumentFunctions.SageDocumentType.SALES_ORDER, AccountFilter.none, False).Where(Function(l) l.ORDER_NUMBER = ORDER_NUMBER)
+        End Function
+
+        ''' <summary>Whether a line of the order is a bill of materials, which has to be built before it ships.</summary>
+        Friend ReadOnly Property hasAnyFlaggedLineItems As Boolean
+            Get
+                Return orderLines().Any(Function(l)
+                                            Dim p = ProductFunctions.ProductCode.getProductInfoFromList(l.STOCK_CODE)
+                                            Return p IsNot Nothing AndAlso p.isBom
+                                        End Function)
+            End Get
+        End Property
+
+        ''' <summary>The customer's name on the order, or the account when there is none.</summary>
+        Friend Function getLedgerDocumentDescription(ByVal withAccount As Boolean) As String
+            If withAccount OrElse String.IsNullOrEmpty(NAME) Then Return ACCOUNT_REF & If(String.IsNullOrEmpty(NAME), String.Empty, " - " & NAME)
+            Return NAME
+        End Function
+
+        ''' <summary>The sales orders (only those with a line still to despatch when backOrdersOnly), of one account when given.</summary>
+        Friend Shared Function findSalesOrders(ByVal enabledYears As Boolean, ByVal backOrdersOnly As Boolean, ByVal accountRef As String) As List(Of SalesOrder)
+            Dim orders = getSalesOrders(AccountFilter.none, True, OpenStatus.All)
+            Return orders.Where(Function(o) (accountRef Is Nothing OrElse o.ACCOUNT_REF = accountRef) AndAlso
+                                    (Not backOrdersOnly OrElse o.orderLines().Any(Function(l) l.QTY_DESPATCH < l.QTY_ORDER))).ToList()
+        End Function
+        ' ---- end sales order list ----
+
     End Class
+
+    ''' <summary>The kinds of ledger document an order can be.</summary>
+    Public Enum LEDGER_TYPE
+        SALESORDER
+        PURCHASEORDER
+        TIMESHEET
+        WORKORDER
+    End Enum
 
     ''' <summary>A page of sales orders, and whether more follow.</summary>
     Public Class SalesOrderList
