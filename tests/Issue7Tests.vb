@@ -93,4 +93,88 @@ Public Class Issue7Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AssemblyOpensFromTheExplorerAndDemoModeQueuesNoStockChange()
+        Dim products = MakeProducts()
+        Using explorer As New BomExplorerForm
+            explorer.PopulateGrids(products)
+            Invoke(explorer, "OnGridCellClick", explorer.ItemsGrid, New DataGridViewCellMouseEventArgs(0, 0, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+            Dim opened = DialogsOpenedBy(Sub() Invoke(explorer, "OnEditBomClick", explorer.SaveButton, EventArgs.Empty))
+            Assert.Contains(opened, Function(d) d.StartsWith("AssembleProductForm:"))
+        End Using
+        Using assembly As New AssembleProductForm(products(0))
+            assembly.QuantityUpDown.Value = 0
+            Assert.Equal({"MessageBoxForm::CONVERT_TO_STOCK"}, DialogsOpenedBy(Sub() Invoke(assembly, "AssembleButton_Click", assembly, EventArgs.Empty)))
+            assembly.QuantityUpDown.Value = 2
+            Assert.Equal({"MessageBoxForm::ACCESS_DENIED"}, DialogsOpenedBy(Sub() Invoke(assembly, "ComponentsButton_Click", assembly, EventArgs.Empty)))
+        End Using
+        Assert.Equal(10.0, products(1).QTY_IN_STOCK)
+    End Sub
+
+    Private Shared Function AddressRow(ParamArray values As String()) As SpreadsheetRow
+        Dim row As New SpreadsheetRow
+        For column = 0 To 14
+            row.cells.Add(New SpreadsheetCell(If(column < values.Length, values(column), Nothing)))
+        Next
+        Return row
+    End Function
+
+    <Fact>
+    Public Sub AddressImportOpensAndReadsOneAddressPerRow()
+        OperationMenu.ShowOperation(Operation.getOperationById(OperationId.ImportDeliveryAddresses), window)
+        Application.OpenForms.OfType(Of FrmImportAddresses)().Single().Close()
+        CustomerFunctions.Customer.setCustomers(New List(Of CustomerFunctions.Customer) From {
+            New CustomerFunctions.Customer With {.ACCOUNT_REF = "C1", .NAME = "Acme", .COUNTRY_CODE = "GB"},
+            New CustomerFunctions.Customer With {.ACCOUNT_REF = "C2", .NAME = "Brill", .COUNTRY_CODE = "IE"}}, True, False)
+        Dim sheet As New ExcelWorksheet("Addresses")
+        sheet.spreadsheetRows.Add(AddressRow("c1", "Depot", "Gate 2", "0101", "1 Road"))
+        sheet.spreadsheetRows.Add(AddressRow("C2", "Yard"))
+        sheet.spreadsheetRows.Add(AddressRow())
+        Dim read = GetType(TALLEREX.AddressImportModule).GetMethod("ReadAddresses", BindingFlags.NonPublic Or BindingFlags.Static)
+        Dim addresses = CType(read.Invoke(Nothing, {AddressFunctions.SageAddressTypes.CUSTOMER, sheet}), List(Of AddressFunctions.SageAddress))
+        Assert.Equal({"C1", "C2"}, addresses.Select(Function(a) a.customer))
+        Assert.Equal({"GB", "Acme", "Depot", "Gate 2", "1 Road"}, {addresses(0).country, addresses(0).name, addresses(0).description, addresses(0).notes, addresses(0).addressLine1})
+        ' an account the accounts do not hold stops the read
+        sheet.spreadsheetRows.Insert(0, AddressRow("C9", "Nowhere"))
+        Dim failure = Assert.Throws(Of TargetInvocationException)(Sub() read.Invoke(Nothing, {AddressFunctions.SageAddressTypes.CUSTOMER, sheet}))
+        Assert.IsType(Of RecoverableException)(failure.InnerException)
+    End Sub
+
+    <Fact>
+    Public Sub ProductRestrictionsLoadFromTheServerAndSaveKeepsOtherCustomers()
+        MakeProducts()
+        CustomerFunctions.Customer.setCustomers(New List(Of CustomerFunctions.Customer) From {
+            New CustomerFunctions.Customer With {.ACCOUNT_REF = "C1"}, New CustomerFunctions.Customer With {.ACCOUNT_REF = "C2"}}, True, False)
+        DataLoader.SaveProductRestrictions(New TransportClasses.TransportProductRestrictions With {.restrictions = New Dictionary(Of String, List(Of String)) From {
+            {"C1", New List(Of String) From {"PART-B"}}, {"C2", New List(Of String) From {"KIT2"}}}})
+        Dim restrictions As New FrmRestrictProduct
+        restrictions.Show()
+        Dim grid = CType(restrictions.Controls.Find("dgvObjectsToRestrict", True).FirstOrDefault(), DataGridView)
+        grid = If(grid, CType(GetType(FrmAccountRestriction).GetField("_dgvObjectsToRestrict", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(restrictions), DataGridView))
+        Dim ticks = grid.Rows.Cast(Of DataGridViewRow).ToDictionary(Function(r) CStr(r.Cells(1).Value), Function(r) CBool(r.Cells(0).Value))
+        Assert.False(ticks("PART-B"))
+        Assert.True(ticks("PART-A"))
+        grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = "KIT1").Cells(0).Value = False
+        Invoke(restrictions, "btnSave_Click", restrictions, EventArgs.Empty)
+        Dim saved = DataLoader.LoadProductRestrictions().restrictions
+        Assert.Equal({"KIT1", "PART-B"}, saved("C1").OrderBy(Function(c) c))
+        Assert.Equal({"KIT2"}, saved("C2"))
+        restrictions.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ReplacementPickerHandsBackTheChosenCode()
+        Dim products = MakeProducts().ToDictionary(Function(p) p.STOCK_CODE)
+        Using picker As New FrmReplaceProductCode
+            picker.ShowProductsFor("PART", New List(Of String) From {"PART-A", "PART-B"}, products)
+            Assert.Equal(2, picker.ProductGrid.Rows.Count)
+            Assert.Equal({"MessageBoxForm::No Product Code selected"}, DialogsOpenedBy(Sub()
+                                                                                         picker.ProductGrid.ClearSelection()
+                                                                                         Invoke(picker, "BtnOk_Click", picker, EventArgs.Empty)
+                                                                                     End Sub))
+            Invoke(picker, "DGProducts_CellMouseDoubleClick", picker.ProductGrid, New DataGridViewCellMouseEventArgs(0, 1, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
+            Assert.Equal("PART-B", picker.GetSelectedProductCode())
+        End Using
+    End Sub
+
 End Class

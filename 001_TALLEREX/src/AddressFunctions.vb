@@ -23,6 +23,33 @@ Public Module AddressFunctions
             {SageAddressTypes.SUPPLIER, -1251857402}}
         Private Shared ReadOnly addresses As New Dictionary(Of SageAddressTypes, List(Of SageAddress))
 
+        ' ---- Delivery-address import: the fields of an address and adding one ----
+        Friend sageAddressType As SageAddressTypes
+        Public addressType As Integer
+        Public customer As String = String.Empty
+        Public supplier As String = String.Empty
+        Public Shadows description As String = String.Empty
+        Public name As String = String.Empty
+        Public addressLine1 As String = String.Empty
+        Public addressLine2 As String = String.Empty
+        Public addressLine3 As String = String.Empty
+        Public addressLine4 As String = String.Empty
+        Public addressLine5 As String = String.Empty
+        Public country As String = String.Empty
+        Public telephone As String = String.Empty
+        Public telephone2 As String = String.Empty
+        Public email As String = String.Empty
+        Public contact As String = String.Empty
+        Public notes As String = String.Empty
+
+        ''' <summary>Adds the address to the accounts' addresses of its kind, and to those held.</summary>
+        Friend Sub create()
+            AddRecord(StringTable.Lookup(addressTables(sageAddressType)))
+            addAddressesForAccount(sageAddressType, If(sageAddressType = SageAddressTypes.SUPPLIER, supplier, customer), New List(Of SageAddress) From {Me})
+        End Sub
+        ' ---- end ----
+
+
         ''' <summary>The addresses of one kind, read from the accounts when none are held or a reload is asked for.</summary>
         Friend Shared Function getAddresses(ByVal filter As AccountFilter, ByVal addressType As SageAddressTypes, ByVal reload As Boolean, ByVal excluded As List(Of String)) As List(Of SageAddress)
             If reload OrElse Not addresses.ContainsKey(addressType) Then addresses(addressType) = ReadTable(Of SageAddress)(StringTable.Lookup(addressTables(addressType)))

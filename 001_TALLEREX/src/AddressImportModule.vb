@@ -2,7 +2,7 @@ Imports AdvantageCommonCode
 
 Module AddressImportModule
 
-    Private accountsLoaded As Boolean = False
+    Private accountsLoaded As New List(Of AddressFunctions.SageAddressTypes)
 
     ''' <summary>
     ''' Show the Import Delivery Addresses screen
@@ -62,7 +62,7 @@ Module AddressImportModule
     End Sub
 
     Private Sub LoadAccounts(addressType As AddressFunctions.SageAddressTypes)
-        If Not accountsLoaded Then
+        If Not accountsLoaded.Contains(addressType) Then
             Select Case addressType
                 Case AddressFunctions.SageAddressTypes.CUSTOMER
                     Call CustomerFunctions.Customer.getCustomers(Constants.AccountFilter.none, True, True, Constants.OpenStatus.all, Nothing)
@@ -70,7 +70,7 @@ Module AddressImportModule
                     Call SupplierFunctions.SupplierCode.getSupplierCodes(Constants.AccountFilter.none, True, True, True, False, Nothing, Nothing)
             End Select
 
-            accountsLoaded = True
+            accountsLoaded.Add(addressType)
         End If
     End Sub
 

@@ -14,6 +14,16 @@ Public Module CustomerFunctions
         Public NAME As String = String.Empty
         Public CONTACT_NAME As String = String.Empty
         Public E_MAIL As String = String.Empty
+        ' ---- delivery-address import ----
+        Public COUNTRY_CODE As String = String.Empty
+
+        ''' <summary>The customer held with this account reference; an unknown one is an error.</summary>
+        Friend Shared Function findByAccountRef(ByVal accountRef As String) As Customer
+            Dim found = customers.FirstOrDefault(Function(c) String.Equals(c.ACCOUNT_REF, accountRef, StringComparison.OrdinalIgnoreCase))
+            If found Is Nothing Then Throw New KeyNotFoundException(accountRef)
+            Return found
+        End Function
+        ' ---- end ----
 
         Private Shared customers As New List(Of Customer)
 

@@ -63,6 +63,15 @@ Public Class FrmAccountRestriction
         Return records.Where(Function(r) r.Selected).ToList()
     End Function
 
+    ''' <summary>The names the system settings use for loadForm and getAllowedAccounts.</summary>
+    Friend Sub Initialise(ByVal offered As List(Of SageDataObject))
+        loadForm(offered)
+    End Sub
+
+    Friend Function GetValue() As List(Of SageDataObject)
+        Return getAllowedAccounts()
+    End Function
+
     Protected Overridable Sub FrmStockCategoryDiscountScheduling_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
     End Sub
 

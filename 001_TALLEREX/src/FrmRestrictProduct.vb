@@ -48,6 +48,9 @@ Public Class FrmRestrictProduct
         btnCancel.Location = New Point(450, 17)
         btnSave.Location = New Point(586, 17)
 
+        ' The restrictions the server keeps are loaded first, so Save does not overwrite them with everything allowed.
+        Dim saved As AdvantageCommonCode.TransportClasses.TransportProductRestrictions = DataLoader.LoadProductRestrictions()
+        If saved IsNot Nothing AndAlso saved.restrictions IsNot Nothing Then ProductRestrictions.SetRestrictionMap(saved)
         cbCustomer.populate(CustomerFunctions.Customer.getCustomers(Constants.AccountFilter.All, False, True, Constants.OpenStatus.All, Nothing), True, Nothing)
         ' Needs at least one customer, or Items(0) throws.
         selectedCustomer = cbCustomer.Items(0)

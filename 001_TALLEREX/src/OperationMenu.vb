@@ -123,6 +123,12 @@ Friend Module OperationMenu
                     UpdateRunner.RunUpdateWithConfirmation()
                 Case OperationId.bomExplorer
                     ProductStockService.ShowBomExplorer()
+                Case OperationId.ImportDeliveryAddresses
+                    AddressImportModule.ShowAddressImportForm()
+                Case OperationId.RestrictProducts
+                    ProductRestrictions.ShowRestrictionsForm()
+                Case OperationId.ReplaceProductCode
+                    FrmReplaceProductCode.ShowReplacementPicker()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -22,6 +22,19 @@ Public NotInheritable Class ProductRestrictions
 
 #Region "Get Product Codes of All Customers"
 
+    ''' <summary>Reads the customers and products from the accounts, then opens the restrictions form on them.</summary>
+    Friend Shared Sub ShowRestrictionsForm()
+        SageAccountsSession.OpenSession(AccountFilter.None, False, 0, 0, False, False)
+        Try
+            Customer.getCustomers(AccountFilter.__MainProducts, True, False, OpenStatus.All, Nothing)
+            ProductCode.getProductCodes(AccountFilter.__MainProducts, True, True, OpenStatus.All, False, False, Nothing)
+        Finally
+            SageAccountsSession.CloseSession(False, True, False)
+        End Try
+        Dim restrictionsForm As New FrmRestrictProduct
+        restrictionsForm.Show()
+    End Sub
+
     ''' <returns>All available product codes.</returns>
     Private Shared Function allProductCodes() As List(Of ProductCode)
         Return ProductCode.getProductCodes(AccountFilter.__MainProducts, False, True, OpenStatus.All, False, False, Nothing)

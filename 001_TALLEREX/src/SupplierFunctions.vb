@@ -11,6 +11,19 @@ Public Module SupplierFunctions
 
         Private Shared supplierCodeRecords As New List(Of SupplierCode)
 
+        ' ---- delivery-address import ----
+        Public ACCOUNT_REF As String = String.Empty
+        Public NAME As String = String.Empty
+        Public COUNTRY_CODE As String = String.Empty
+
+        ''' <summary>The supplier held with this account reference; an unknown one is an error.</summary>
+        Friend Shared Function findByAccountRef(ByVal accountRef As String) As SupplierCode
+            Dim found = supplierCodeRecords.FirstOrDefault(Function(s) String.Equals(s.ACCOUNT_REF, accountRef, StringComparison.OrdinalIgnoreCase))
+            If found Is Nothing Then Throw New KeyNotFoundException(accountRef)
+            Return found
+        End Function
+        ' ---- end ----
+
         ''' <summary>The supplier accounts, read from the accounts when none are held or a reload is asked for.</summary>
         Friend Shared Function getSupplierCodes(ByVal filter As AccountFilter, ByVal reload As Boolean, ByVal includeInactive As Boolean, ByVal includeOnHold As Boolean, ByVal includeRestricted As Boolean, ByVal restrictions As Object, ByVal excluded As List(Of String)) As List(Of SupplierCode)
             If reload OrElse supplierCodeRecords.Count = 0 Then supplierCodeRecords = ReadTable(Of SupplierCode)(StringTable.Lookup(-1251480605))

@@ -25,6 +25,33 @@ Public Class FrmReplaceProductCode
 
 #Region " Event Handlers "
 
+    ''' <summary>Reads the products from the accounts, asks for a code and lets the user pick its replacement.</summary>
+    Friend Shared Function ShowReplacementPicker() As String
+        SageAccountsSession.OpenSession(Constants.AccountFilter.None, False, 0, 0, False, False)
+        Try
+            ProductFunctions.ProductCode.getProductCodes(Constants.AccountFilter.__MainProducts, True, True, Constants.OpenStatus.All, False, False, Nothing)
+        Finally
+            SageAccountsSession.CloseSession(False, True, False)
+        End Try
+        Return PickReplacementFor(InputBox(AdvantageCommonCode.Licencing.Operation.getOperationById(AdvantageCommonCode.Licencing.OperationId.ReplaceProductCode).name))
+    End Function
+
+    ''' <summary>Lists the held products whose code or description holds the text (all of them when none does); the pick, or Nothing.</summary>
+    Friend Shared Function PickReplacementFor(ByVal productCodeName As String) As String
+        Dim products As New Dictionary(Of String, ProductFunctions.ProductCode)
+        For Each product In ProductFunctions.ProductCode.getProductCodes(Constants.AccountFilter.__MainProducts, False, True, Constants.OpenStatus.All, False, False, Nothing)
+            products(product.STOCK_CODE) = product
+        Next
+        Dim text As String = If(productCodeName, String.Empty)
+        Dim codes = products.Keys.Where(Function(c) c.IndexOf(text, StringComparison.OrdinalIgnoreCase) >= 0 OrElse products(c).Description.IndexOf(text, StringComparison.OrdinalIgnoreCase) >= 0).ToList()
+        If codes.Count = 0 Then codes = products.Keys.ToList()
+        Using picker As New FrmReplaceProductCode
+            picker.ShowProductsFor(text, codes, products)
+            If picker.ShowDialog() = DialogResult.OK Then Return picker.GetSelectedProductCode()
+        End Using
+        Return Nothing
+    End Function
+
     Friend Sub ShowProductsFor(ProductCodeName As String, _
                                ByRef ProductCodeList As List(Of String), _
                                ByRef ProductCodeDictionary As Dictionary(Of String, ProductFunctions.ProductCode))

@@ -81,6 +81,9 @@ Namespace AdvantageCommonCode
             WorkflowServiceStatus
             ServiceStatusViewer
             AccountsUpdate
+            ImportDeliveryAddresses
+            RestrictProducts
+            ReplaceProductCode
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
