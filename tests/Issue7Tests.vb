@@ -30,6 +30,14 @@ Public Class Issue7Tests
         target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
     End Sub
 
+    ''' <summary>An explorer listing the products, with the first BOM clicked.</summary>
+    Private Shared Function ExplorerOnFirstBom(products As List(Of ProductCode)) As BomExplorerForm
+        Dim explorer As New BomExplorerForm
+        explorer.PopulateGrids(products)
+        Invoke(explorer, "OnGridCellClick", explorer.ItemsGrid, New DataGridViewCellMouseEventArgs(0, 0, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+        Return explorer
+    End Function
+
     <Fact>
     Public Sub BomExplorerStopsAtTheAccountsSession()
         Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.bomExplorer), window))
@@ -65,9 +73,7 @@ Public Class Issue7Tests
     <Fact>
     Public Sub StockCheckMarksShortComponentsAndDemoBlocksThePriceWrite()
         Dim products = MakeProducts()
-        Using explorer As New BomExplorerForm
-            explorer.PopulateGrids(products)
-            Invoke(explorer, "OnGridCellClick", explorer.ItemsGrid, New DataGridViewCellMouseEventArgs(0, 0, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+        Using explorer As BomExplorerForm = ExplorerOnFirstBom(products)
             Assert.Equal("7.0000", explorer.CommentLabel.Text)
             explorer.QuantityBox.Text = "4"
             ' 4 builds need 8 of PART-A (8 free) and 4 of PART-B (3 free)
@@ -96,9 +102,7 @@ Public Class Issue7Tests
     <Fact>
     Public Sub AssemblyOpensFromTheExplorerAndDemoModeQueuesNoStockChange()
         Dim products = MakeProducts()
-        Using explorer As New BomExplorerForm
-            explorer.PopulateGrids(products)
-            Invoke(explorer, "OnGridCellClick", explorer.ItemsGrid, New DataGridViewCellMouseEventArgs(0, 0, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+        Using explorer As BomExplorerForm = ExplorerOnFirstBom(products)
             Dim opened = DialogsOpenedBy(Sub() Invoke(explorer, "OnEditBomClick", explorer.SaveButton, EventArgs.Empty))
             Assert.Contains(opened, Function(d) d.StartsWith("AssembleProductForm:"))
         End Using

@@ -12,6 +12,14 @@ Public Module AddressFunctions
         SUPPLIER
     End Enum
 
+    ''' <summary>The account with this reference (any case) among those held; an unknown one is an error.</summary>
+    Friend Function findAccount(Of T)(ByVal accounts As IEnumerable(Of T), ByVal accountRef As String, ByVal referenceOf As Func(Of T, String)) As T
+        For Each account In accounts
+            If String.Equals(referenceOf(account), accountRef, StringComparison.OrdinalIgnoreCase) Then Return account
+        Next
+        Throw New KeyNotFoundException(accountRef)
+    End Function
+
     ''' <summary>An address.</summary>
     Public Class SageAddress
         Inherits SageDataObject

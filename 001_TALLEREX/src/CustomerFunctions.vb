@@ -19,9 +19,7 @@ Public Module CustomerFunctions
 
         ''' <summary>The customer held with this account reference; an unknown one is an error.</summary>
         Friend Shared Function findByAccountRef(ByVal accountRef As String) As Customer
-            Dim found = customers.FirstOrDefault(Function(c) String.Equals(c.ACCOUNT_REF, accountRef, StringComparison.OrdinalIgnoreCase))
-            If found Is Nothing Then Throw New KeyNotFoundException(accountRef)
-            Return found
+            Return AddressFunctions.findAccount(customers, accountRef, Function(c) c.ACCOUNT_REF)
         End Function
         ' ---- end ----
 

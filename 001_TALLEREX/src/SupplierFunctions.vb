@@ -18,9 +18,7 @@ Public Module SupplierFunctions
 
         ''' <summary>The supplier held with this account reference; an unknown one is an error.</summary>
         Friend Shared Function findByAccountRef(ByVal accountRef As String) As SupplierCode
-            Dim found = supplierCodeRecords.FirstOrDefault(Function(s) String.Equals(s.ACCOUNT_REF, accountRef, StringComparison.OrdinalIgnoreCase))
-            If found Is Nothing Then Throw New KeyNotFoundException(accountRef)
-            Return found
+            Return AddressFunctions.findAccount(supplierCodeRecords, accountRef, Function(s) s.ACCOUNT_REF)
         End Function
         ' ---- end ----
 
