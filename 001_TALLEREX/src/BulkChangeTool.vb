@@ -22,7 +22,7 @@ Module BulkChangeTool
                 ' Opens the report in whatever program the shell has set for .txt files.
                 Process.Start(findings_path)
                 ReportProgress(0, String.Empty)
-                WriteLog(LogLevel.INFO, "Operation completed")
+                Logger.WriteLog(LogLevel.INFO, "Operation completed", 0, 0, 0)
             End If
         Catch
             Throw
@@ -33,11 +33,11 @@ Module BulkChangeTool
     Private Function parse_input_file(ByVal in_file_path As String) As List(Of String)
         parse_input_file = New List(Of String)
 
-        WriteLog(LogLevel.INFO, "Reading input file...")
+        Logger.WriteLog(LogLevel.INFO, "Reading input file...", 0, 0, 0)
         report_lines.Add("Reading input file...")
 
         Dim file_contents As ExcelDocument = AppEnvironment.CommonLibrary.getExcelFileContents(in_file_path)
-        WriteLog(LogLevel.INFO, "Read file contents")
+        Logger.WriteLog(LogLevel.INFO, "Read file contents", 0, 0, 0)
         Dim excel_file As ExcelWorksheet = file_contents.getSelectedWorksheet()
         Dim i_row As Integer
         Dim crm_code As String
@@ -70,7 +70,7 @@ Module BulkChangeTool
         Try
             Dim i_current_account As Integer = 0
             report_lines.Add("Processing items")
-            WriteLog(LogLevel.INFO, "Processing items")
+            Logger.WriteLog(LogLevel.INFO, "Processing items", 0, 0, 0)
             Try
                 ' Any failure to reach Sage CRM aborts the run before any record is read or
                 ' changed.
@@ -87,7 +87,7 @@ Module BulkChangeTool
                 ' CInt(37.5) = 38. The loop peaks at (n-1)*100/n, and the caller then reports 100.
                 ReportProgress(CInt((i_current_account * 100) / list_to_process.Count),
                                "Processing records " & i_current_account + 1 & " of " & list_to_process.Count)
-                WriteLog(LogLevel.TRACE, "Finding details for " & crm_code)
+                Logger.WriteLog(LogLevel.TRACE, "Finding details for " & crm_code, 0, 0, 0)
                 report_lines.Add("Finding details for " & crm_code)
 
                 ' Only the column name is built from the code type. The code itself always goes in
@@ -115,7 +115,8 @@ Module BulkChangeTool
                 While myReader.Read()
                     Dim rec As IDataRecord = myReader
                     val_crm_field = DataAccessHelper.ReadFieldValue(myReader, rec, "val", GetType(String))
-                    num_rows += 1
+                    ' count(*) answers one row: the number of matching records is its value.
+                    num_rows = CInt(myReader("count"))
                 End While
                 myReader.Close()
 
