@@ -145,6 +145,17 @@ Public Class Issue7Tests
     End Sub
 
     <Fact>
+    Public Sub SuppliersAreLoadedForTheirImportAfterACustomerImport()
+        Dim load = GetType(TALLEREX.AddressImportModule).GetMethod("LoadAccounts", BindingFlags.NonPublic Or BindingFlags.Static)
+        Dim loaded = CType(GetType(TALLEREX.AddressImportModule).GetField("accountsLoaded", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), List(Of AddressFunctions.SageAddressTypes))
+        loaded.Add(AddressFunctions.SageAddressTypes.CUSTOMER)
+        load.Invoke(Nothing, {AddressFunctions.SageAddressTypes.CUSTOMER})
+        ' the suppliers are still read from the accounts, which stops at the missing session
+        Assert.Throws(Of TargetInvocationException)(Sub() load.Invoke(Nothing, {AddressFunctions.SageAddressTypes.SUPPLIER}))
+        loaded.Clear()
+    End Sub
+
+    <Fact>
     Public Sub ProductRestrictionsLoadFromTheServerAndSaveKeepsOtherCustomers()
         MakeProducts()
         CustomerFunctions.Customer.setCustomers(New List(Of CustomerFunctions.Customer) From {
