@@ -39,10 +39,12 @@ Public Class Issue7Tests
     End Function
 
     <Fact>
-    Public Sub BomExplorerStopsAtTheAccountsSession()
-        Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.bomExplorer), window))
-        Assert.DoesNotContain(opened, Function(d) d.StartsWith("BomExplorerForm:"))
-        Assert.Single(opened)
+    Public Sub ProductJobsStopAtTheAccountsSession()
+        For Each id In {OperationId.bomExplorer, OperationId.RestrictProducts, OperationId.ReplaceProductCode}
+            Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(id), window))
+            ' only the session's message, shown under the operation's name
+            Assert.Equal({"MessageBoxForm::" & id.ToString()}, opened)
+        Next
     End Sub
 
     <Fact>
