@@ -12,6 +12,14 @@ Public Module AddressFunctions
         SUPPLIER
     End Enum
 
+    ''' <summary>The account with this reference (any case) among those held; an unknown one is an error.</summary>
+    Friend Function findAccount(Of T)(ByVal accounts As IEnumerable(Of T), ByVal accountRef As String, ByVal referenceOf As Func(Of T, String)) As T
+        For Each account In accounts
+            If String.Equals(referenceOf(account), accountRef, StringComparison.OrdinalIgnoreCase) Then Return account
+        Next
+        Throw New KeyNotFoundException(accountRef)
+    End Function
+
     ''' <summary>An address.</summary>
     Public Class SageAddress
         Inherits SageDataObject
@@ -22,6 +30,33 @@ Public Module AddressFunctions
             {SageAddressTypes.CUSTOMER, -1251859498},
             {SageAddressTypes.SUPPLIER, -1251857402}}
         Private Shared ReadOnly addresses As New Dictionary(Of SageAddressTypes, List(Of SageAddress))
+
+        ' ---- Delivery-address import: the fields of an address and adding one ----
+        Friend sageAddressType As SageAddressTypes
+        Public addressType As Integer
+        Public customer As String = String.Empty
+        Public supplier As String = String.Empty
+        Public Shadows description As String = String.Empty
+        Public name As String = String.Empty
+        Public addressLine1 As String = String.Empty
+        Public addressLine2 As String = String.Empty
+        Public addressLine3 As String = String.Empty
+        Public addressLine4 As String = String.Empty
+        Public addressLine5 As String = String.Empty
+        Public country As String = String.Empty
+        Public telephone As String = String.Empty
+        Public telephone2 As String = String.Empty
+        Public email As String = String.Empty
+        Public contact As String = String.Empty
+        Public notes As String = String.Empty
+
+        ''' <summary>Adds the address to the accounts' addresses of its kind, and to those held.</summary>
+        Friend Sub create()
+            AddRecord(StringTable.Lookup(addressTables(sageAddressType)))
+            addAddressesForAccount(sageAddressType, If(sageAddressType = SageAddressTypes.SUPPLIER, supplier, customer), New List(Of SageAddress) From {Me})
+        End Sub
+        ' ---- end ----
+
 
         ''' <summary>The addresses of one kind, read from the accounts when none are held or a reload is asked for.</summary>
         Friend Shared Function getAddresses(ByVal filter As AccountFilter, ByVal addressType As SageAddressTypes, ByVal reload As Boolean, ByVal excluded As List(Of String)) As List(Of SageAddress)

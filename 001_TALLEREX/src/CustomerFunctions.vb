@@ -14,6 +14,14 @@ Public Module CustomerFunctions
         Public NAME As String = String.Empty
         Public CONTACT_NAME As String = String.Empty
         Public E_MAIL As String = String.Empty
+        ' ---- delivery-address import ----
+        Public COUNTRY_CODE As String = String.Empty
+
+        ''' <summary>The customer held with this account reference; an unknown one is an error.</summary>
+        Friend Shared Function findByAccountRef(ByVal accountRef As String) As Customer
+            Return AddressFunctions.findAccount(customers, accountRef, Function(c) c.ACCOUNT_REF)
+        End Function
+        ' ---- end ----
 
         Private Shared customers As New List(Of Customer)
 

@@ -11,6 +11,17 @@ Public Module SupplierFunctions
 
         Private Shared supplierCodeRecords As New List(Of SupplierCode)
 
+        ' ---- delivery-address import ----
+        Public ACCOUNT_REF As String = String.Empty
+        Public NAME As String = String.Empty
+        Public COUNTRY_CODE As String = String.Empty
+
+        ''' <summary>The supplier held with this account reference; an unknown one is an error.</summary>
+        Friend Shared Function findByAccountRef(ByVal accountRef As String) As SupplierCode
+            Return AddressFunctions.findAccount(supplierCodeRecords, accountRef, Function(s) s.ACCOUNT_REF)
+        End Function
+        ' ---- end ----
+
         ''' <summary>The supplier accounts, read from the accounts when none are held or a reload is asked for.</summary>
         Friend Shared Function getSupplierCodes(ByVal filter As AccountFilter, ByVal reload As Boolean, ByVal includeInactive As Boolean, ByVal includeOnHold As Boolean, ByVal includeRestricted As Boolean, ByVal restrictions As Object, ByVal excluded As List(Of String)) As List(Of SupplierCode)
             If reload OrElse supplierCodeRecords.Count = 0 Then supplierCodeRecords = ReadTable(Of SupplierCode)(StringTable.Lookup(-1251480605))

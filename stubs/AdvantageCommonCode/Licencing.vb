@@ -83,6 +83,9 @@ Namespace AdvantageCommonCode
             AccountsUpdate
             CrmDataMigration
             CrmSpreadsheetImport
+            ImportDeliveryAddresses
+            RestrictProducts
+            ReplaceProductCode
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
