@@ -194,4 +194,10 @@ Public Class Issue7Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CrmBulkChangeAsksForItsFileAndCodeType()
+        Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.CrmBulkCodeChange), window))
+        Assert.Contains(opened, Function(d) d.StartsWith("FrmBulkChangeCRM:"))
+    End Sub
+
 End Class

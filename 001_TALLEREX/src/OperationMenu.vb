@@ -139,6 +139,8 @@ Friend Module OperationMenu
                     ProductRestrictions.ShowRestrictionsForm()
                 Case OperationId.ReplaceProductCode
                     FrmReplaceProductCode.ShowReplacementPicker()
+                Case OperationId.CrmBulkCodeChange
+                    BulkChangeTool.RunBulkChange()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -86,6 +86,7 @@ Namespace AdvantageCommonCode
             ImportDeliveryAddresses
             RestrictProducts
             ReplaceProductCode
+            CrmBulkCodeChange
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
