@@ -17,6 +17,23 @@ Public Module BankFunctions
             Return bankCodeRecords
         End Function
 
+
+        Public FIRST_SPLIT As Integer
+        Public LAST_SPLIT As Integer
+        Public NO_OF_SPLIT As Integer
+        Public NO_OF_TRAN As Integer
+        Public FOREIGN_BALANCE As Decimal
+
+        Friend Shared Function loadBankRecordByAccountRefDirect(ByVal accountRef As String) As BankCode
+            Return getBankCodes(AccountFilter.None, True).FirstOrDefault(Function(b) b.ACCOUNT_REF = accountRef)
+        End Function
+
+        Friend Shared Sub updateRecordByDirectFileAccess(ByVal bank As BankCode)
+            bank.UpdateRecord(StringTable.Lookup(-1251476771))
+        End Sub
+
+        Public ACCOUNT_REF As String = String.Empty
+
     End Class
 
 End Module

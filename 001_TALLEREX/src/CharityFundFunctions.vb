@@ -64,6 +64,9 @@ Public Module CharityFundFunctions
             Return If(FUNDID = 0, String.Empty, FUNDID & " - " & NAME)
         End Function
 
+
+        Public NOMINAL As String = String.Empty
+
     End Class
 
 End Module

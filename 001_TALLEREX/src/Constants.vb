@@ -170,4 +170,10 @@ Public NotInheritable Class Constants
         Public Const LOG_LEVEL As String = "LOG_LEVEL"
     End Class
 
+
+    ''' <summary>How a late-bound data object is opened.</summary>
+    Public Enum LookupMode
+        Standard
+    End Enum
+
 End Class

@@ -38,6 +38,48 @@ Public Module CustomerFunctions
             Return ACCOUNT_REF & " - " & NAME
         End Function
 
+
+        Public BALANCE As Decimal
+        Public TRADER_FOREIGN_BALANCE As Decimal
+        Public FIRST_HEADER As Integer
+        Public LAST_HEADER As Integer
+        Public NO_OF_HEADER As Integer
+        Public LAST_INV_DATE As Date
+        Public LAST_PAY_DATE As Date
+
+        ''' <summary>The record number of the customer account, 0 when there is none.</summary>
+        Friend Shared Function getRecordNumberFromIndexByDirectFileAccess(ByVal accountRef As String) As Integer
+            Dim found = getCustomers(AccountFilter.None, True, True, OpenStatus.All, Nothing).FirstOrDefault(Function(c) c.ACCOUNT_REF = accountRef)
+            Return If(found Is Nothing, 0, found.recordNumber)
+        End Function
+
+        Friend Shared Function loadRecordByDirectFileAccess(ByVal recordNumber As Integer) As Customer
+            Return ReadRecord(Of Customer)(StringTable.Lookup(-1251480591), recordNumber)
+        End Function
+
+        Friend Shared Sub updateRecordByDirectFileAccess(ByVal customer As Customer)
+            customer.UpdateRecord(StringTable.Lookup(-1251480591))
+        End Sub
+
+        ''' <summary>Writes the customer's fields back to its accounts record.</summary>
+        Friend Sub updateSalesRecord(ByVal full As Boolean)
+            UpdateRecord(StringTable.Lookup(-1251480591))
+        End Sub
+
+
+        ''' <summary>The account's code and name under the names the account lists look for.</summary>
+        Public ReadOnly Property Account_Number As String
+            Get
+                Return ACCOUNT_REF
+            End Get
+        End Property
+
+        Public ReadOnly Property Account_Name As String
+            Get
+                Return NAME
+            End Get
+        End Property
+
     End Class
 
 End Module

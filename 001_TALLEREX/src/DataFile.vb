@@ -109,4 +109,27 @@ Friend Class DataFile
         If IsReadOnly Then Throw New IO.IOException(path & " is open read-only.")
     End Sub
 
+
+    ''' <summary>The company's accounts data folder, as the data files' paths begin.</summary>
+    Friend Shared Function GetSageAccountsDirectoryPath() As String
+        Return AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251483457)) & StringTable.Lookup(-1251483547)
+    End Function
+
+    ''' <summary>Marks record number deleted: its deleted flag set to 1.</summary>
+    Friend Sub deleteSingleRecordBySettingDeletedFlag(ByVal number As Integer)
+        setDeletedFlag(number, 1)
+    End Sub
+
+    ''' <summary>
+    ''' Puts flag in record number's deleted-flag field and writes the record in place. A record the
+    ''' file does not hold, or a file whose flag position is not known, is refused (RecoverableException).
+    ''' </summary>
+    Friend Function setDeletedFlag(ByVal number As Integer, ByVal flag As Byte) As Boolean
+        Dim found As List(Of Byte()) = ReadRecords(number, 1)
+        If number < 1 OrElse found.Count = 0 Then Throw New AdvantageCommonCode.RecoverableException("Record " & number & " is not in " & path & ".")
+        found(0)(DtaFileHelper.GetFieldOffset(IO.Path.GetFileNameWithoutExtension(path), "DELETED_FLAG")) = flag
+        WriteRecord(found(0), number, WriteMode.Update)
+        Return True
+    End Function
+
 End Class

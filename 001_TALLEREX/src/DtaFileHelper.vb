@@ -87,6 +87,7 @@ Friend Module DtaFileHelper
     ''' <summary>Record lengths stated by the program's own file classes.</summary>
     Private ReadOnly recordLengths As New Dictionary(Of Sage50AccountsDtaFile, Integer) From {
         {Sage50AccountsDtaFile.PCTRANS, 131},
+        {Sage50AccountsDtaFile.CHECK_DATA, 264},
         {Sage50AccountsDtaFile.PCTRNSIX, 8},
         {Sage50AccountsDtaFile.PCTRNPOX, 8},
         {Sage50AccountsDtaFile.PCTRNCIX, 8},
@@ -140,5 +141,21 @@ Friend Module DtaFileHelper
     Friend Sub WriteDateTime(ByVal record As Byte(), ByVal value As DateTime, ByVal offset As Integer)
         Array.Copy(BitConverter.GetBytes(value.ToOADate()), 0, record, offset, 8)
     End Sub
+
+
+    ''' <summary>The four-byte number at a position of a block of records (ReadInt32).</summary>
+    Friend Function GetValueFromFilePosition(ByVal data As Byte(), ByVal position As Integer) As Integer
+        Return ReadInt32(data, position)
+    End Function
+
+    ''' <summary>Puts a four-byte number at a position of a block of records (WriteInt32).</summary>
+    Friend Sub SetValueInFilePosition(ByVal data As Byte(), ByVal value As Integer, ByVal position As Integer)
+        WriteInt32(data, value, position)
+    End Sub
+
+    ''' <summary>The file name of a data file of the accounts folder.</summary>
+    Friend Function SageDtaFilesNamesList(ByVal file As Sage50AccountsDtaFile) As String
+        Return file.ToString() & StringTable.Lookup(-1251491432)
+    End Function
 
 End Module

@@ -59,4 +59,67 @@ Partial Public Class HeaderData
         Return New TransactionFunctions.TransactionTypeLabel With {.type = type, .name = type.ToString().Substring(3)}
     End Function
 
+
+    Public LAST_SPLIT As Integer
+    Public NO_OF_SPLIT As Integer
+    Public NEXT_BANK As Integer
+    Public PREV_BANK As Integer
+    Public PAID_FLAG As Integer
+    Public RECON_DATE As Date
+    Public FOREIGN_GROSS As Decimal
+    Public EURO_GROSS As Decimal
+    Public postedDateSet As Boolean
+    Public bankReconDateSet As Boolean
+
+    ''' <summary>A copy of the header with its own list of splits.</summary>
+    Friend Function clone() As HeaderData
+        Dim copy As HeaderData = CType(MemberwiseClone(), HeaderData)
+        copy.splits = New List(Of SplitData)(splits)
+        Return copy
+    End Function
+
+    Friend Shared Function loadSingleRecordByDirectFileAccess(ByVal recordNumber As Integer) As HeaderData
+        Dim header As HeaderData = ReadRecord(Of HeaderData)(StringTable.Lookup(-1251491153), recordNumber)
+        If header IsNot Nothing Then header.headerRecordNumber = recordNumber
+        Return header
+    End Function
+
+    Friend Shared Function getHeaderForTransactionNumberDirect(ByVal transactionNumber As Integer) As HeaderData
+        Return loadSingleRecordByDirectFileAccess(transactionNumber)
+    End Function
+
+    Friend Shared Sub updateRecordByDirectFileAccess(ByVal header As HeaderData)
+        header.update()
+    End Sub
+
+    ''' <summary>
+    ''' The headers of an account (every account when accountRef is empty) whose reference is the one
+    ''' given, or contains it when containing is set; an empty reference matches all.
+    ''' </summary>
+    Friend Shared Function loadHeaderDataListByDirectFileAccess(ByVal version As Integer, ByVal accountRef As String, ByVal reference As String, ByVal containing As Boolean) As List(Of HeaderData)
+        Return getHeaders(TALLEREX.Constants.AccountFilter.None, True).Where(Function(h) (String.IsNullOrEmpty(accountRef) OrElse h.ACCOUNT_REF = accountRef) AndAlso
+            (String.IsNullOrEmpty(reference) OrElse If(containing, h.INV_REF.Contains(reference), h.INV_REF = reference))).ToList()
+    End Function
+
+    ''' <summary>
+    ''' A header decoded from a record of the header data file: each field at its position in the
+    ''' record. Positions the program does not state stop the read (RecoverableException).
+    ''' </summary>
+    Friend Shared Function getHeaderDataFromDtaRecord(ByVal version As Integer, ByVal record As Byte(), ByVal reference As String, ByVal recordNumber As Integer, ByVal withSplits As Boolean) As HeaderData
+        Dim header As New HeaderData(recordNumber) With {.INV_REF = reference, .headerRecordNumber = recordNumber}
+        Dim table As String = StringTable.Lookup(-1251491153)
+        header.DELETED_FLAG = record(DtaFileHelper.GetFieldOffset(table, "DELETED_FLAG"))
+        header.typeAsSdoInteger = record(DtaFileHelper.GetFieldOffset(table, "TYPE"))
+        header.FIRST_SPLIT = DtaFileHelper.ReadInt32(record, DtaFileHelper.GetFieldOffset(table, "FIRST_SPLIT"))
+        header.[DATE] = New Date(1900, 1, 1).AddDays(BitConverter.ToUInt16(record, DtaFileHelper.GetFieldOffset(table, "DATE")))
+        Return header
+    End Function
+
+    Private Sub New(ByVal recordNumber As Integer)
+        MyBase.New(recordNumber)
+    End Sub
+
+    Public Sub New()
+    End Sub
+
 End Class

@@ -15,4 +15,31 @@ Friend Module LateBindingHelper
         Return New FieldDescriptor2(FieldKind.Record)
     End Function
 
+
+    ''' <summary>A data object of the accounts reached late-bound.</summary>
+    Friend NotInheritable Class LateBoundObject
+        Private instance As Object
+
+        Friend Sub New(ByVal instance As Object)
+            Me.instance = instance
+        End Sub
+
+        Friend Function GetInstance() As Object
+            Return instance
+        End Function
+
+        Friend Sub Release()
+            instance = Nothing
+        End Sub
+    End Class
+
+    ''' <summary>The named data object of the open session (the keys select no record here).</summary>
+    Friend Function CreateObject(ByVal objectName As String, ByVal keys As Dictionary(Of String, String), ByVal mode As TALLEREX.Constants.LookupMode) As LateBoundObject
+        Return New LateBoundObject(SageAccountsSession.GetAccountsObject(False, False).CreateObject(objectName))
+    End Function
+
+    Friend Sub ReleaseObject(ByVal dataObject As LateBoundObject)
+        dataObject.Release()
+    End Sub
+
 End Module

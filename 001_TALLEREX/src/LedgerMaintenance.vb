@@ -228,8 +228,9 @@ Module LedgerMaintenance
         Try
             recordFile.deleteSingleRecordBySettingDeletedFlag(thisTransactionNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
-            ' The error is shown and not rethrown, so the caller goes on to renumber the files.
+            ' The error is shown and rethrown, so the caller takes its failure path and renumbers nothing.
             MessageBox.Show(StringTable.Lookup(-1251513201))
+            Throw
         End Try
 
     End Sub
@@ -299,6 +300,7 @@ Module LedgerMaintenance
             recordFile.deleteSingleRecordBySettingDeletedFlag(recNo)
         Catch ex As AdvantageCommonCode.RecoverableException
             MessageBox.Show(StringTable.Lookup(-1251515450))
+            Throw
         End Try
     End Sub
 
@@ -314,6 +316,7 @@ Module LedgerMaintenance
             recordFile.setDeletedFlag(recNo, 4)
         Catch ex As AdvantageCommonCode.RecoverableException
             MessageBox.Show(StringTable.Lookup(-1251515494))
+            Throw
         End Try
     End Sub
 
@@ -384,6 +387,7 @@ Module LedgerMaintenance
             recordFile.deleteSingleRecordBySettingDeletedFlag(recNo)
         Catch ex As AdvantageCommonCode.RecoverableException
             MessageBox.Show(StringTable.Lookup(-1251515622))
+            Throw
         End Try
     End Sub
 
@@ -477,6 +481,7 @@ Module LedgerMaintenance
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
             MessageBox.Show(StringTable.Lookup(-1251515724))
+            Throw
         End Try
     End Sub
 
@@ -525,6 +530,7 @@ Module LedgerMaintenance
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
             MessageBox.Show(StringTable.Lookup(-1251515815))
+            Throw
         End Try
     End Sub
 
@@ -549,6 +555,7 @@ Module LedgerMaintenance
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
             MessageBox.Show(StringTable.Lookup(-1251515943))
+            Throw
         End Try
     End Sub
 
@@ -572,6 +579,7 @@ Module LedgerMaintenance
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
             MessageBox.Show(StringTable.Lookup(-1251516061))
+            Throw
         End Try
     End Sub
 
@@ -595,6 +603,7 @@ Module LedgerMaintenance
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
             MessageBox.Show(StringTable.Lookup(-1251516131))
+            Throw
         End Try
     End Sub
 
@@ -618,6 +627,7 @@ Module LedgerMaintenance
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
             MessageBox.Show(StringTable.Lookup(-1251516248))
+            Throw
         End Try
     End Sub
 
@@ -641,6 +651,7 @@ Module LedgerMaintenance
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
             MessageBox.Show(StringTable.Lookup(-1251516327))
+            Throw
         End Try
     End Sub
 
@@ -667,6 +678,7 @@ Module LedgerMaintenance
             recordFile.deleteSingleRecordBySettingDeletedFlag(recordNumber)
         Catch ex As AdvantageCommonCode.RecoverableException
             MessageBox.Show(StringTable.Lookup(-1251515724))
+            Throw
         End Try
     End Sub
 
@@ -1627,7 +1639,7 @@ Module LedgerMaintenance
         Dim foreignTaxTotal As Decimal = 0D
         Dim paidAmountTotal As Decimal = 0D
         Dim foreignAmountPaid As Decimal = 0D
-        For Each split In splits
+        For Each split As SplitData In splits
             ' Once one split fails, ValidateSplitAmounts is not called for the rest, so in update
             ' mode only splits up to and including the first incorrect one are corrected. The
             ' totals still add every split, using the split values as they stand after that call.

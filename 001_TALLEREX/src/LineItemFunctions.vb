@@ -33,6 +33,41 @@ Public Module LineItemFunctions
             Return ReadBatch(Of LineItem)(StringTable.Lookup(itemTables(documentType)), start)
         End Function
 
+
+        Public ORDER_NUMBER As Integer
+        Public ITEM_NUMBER As Integer
+        Public INVOICE_NUMBER As Integer
+        Public STOCK_CODE As String = String.Empty
+        Public NOMINAL_CODE As String = String.Empty
+        Public DEPT_NUMBER As Integer
+        Public NET_AMOUNT As Decimal
+        Public FULL_NET_AMOUNT As Decimal
+        Public TAX_AMOUNT As Decimal
+        Public BASE_NET As Decimal
+        Public BASE_FULL_NET As Decimal
+        Public BASE_TAX As Decimal
+        Public DELIVERY_DATE As Date
+        Public DUE_DATE As Date
+
+        ''' <summary>Writes the line back to the item table of its kind of document.</summary>
+        Friend Sub updateLineItem(ByVal documentType As LedgerDocumentFunctions.SageDocumentType)
+            UpdateRecord(StringTable.Lookup(itemTables(documentType)))
+        End Sub
+
+        ''' <summary>The line's full and base amounts are set again from its net and tax amounts.</summary>
+        Friend Sub updateNetAmount()
+            FULL_NET_AMOUNT = NET_AMOUNT
+            BASE_NET = NET_AMOUNT
+            BASE_FULL_NET = NET_AMOUNT
+            BASE_TAX = TAX_AMOUNT
+        End Sub
+
+        ''' <summary>The line takes its product's default purchase nominal code, when the product has one.</summary>
+        Friend Sub setNominalToDefaultPurchaseNominalForProduct()
+            Dim product = ProductFunctions.ProductCode.getProductCodes(AccountFilter.None, False, True, OpenStatus.All, True, True, Nothing).FirstOrDefault(Function(p) p.STOCK_CODE = STOCK_CODE)
+            If product IsNot Nothing AndAlso product.PURCHASE_NOMINAL_CODE <> String.Empty Then NOMINAL_CODE = product.PURCHASE_NOMINAL_CODE
+        End Sub
+
     End Class
 
 End Module

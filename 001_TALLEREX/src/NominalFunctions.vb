@@ -47,6 +47,55 @@ Public Module NominalFunctions
             Return ACCOUNT_REF & " - " & NAME
         End Function
 
+
+        Public ACCOUNT_TYPE As Integer
+        Public BALANCE As Decimal
+        Public FIRST_SPLIT As Integer
+        Public LAST_SPLIT As Integer
+        Public NO_OF_SPLIT As Integer
+        Public BALANCE_MTH1, BALANCE_MTH2, BALANCE_MTH3, BALANCE_MTH4, BALANCE_MTH5, BALANCE_MTH6, BALANCE_MTH7, BALANCE_MTH8, BALANCE_MTH9, BALANCE_MTH10, BALANCE_MTH11, BALANCE_MTH12 As Decimal
+        Public DEBIT_MTH1, DEBIT_MTH2, DEBIT_MTH3, DEBIT_MTH4, DEBIT_MTH5, DEBIT_MTH6, DEBIT_MTH7, DEBIT_MTH8, DEBIT_MTH9, DEBIT_MTH10, DEBIT_MTH11, DEBIT_MTH12 As Decimal
+        Public CREDIT_MTH1, CREDIT_MTH2, CREDIT_MTH3, CREDIT_MTH4, CREDIT_MTH5, CREDIT_MTH6, CREDIT_MTH7, CREDIT_MTH8, CREDIT_MTH9, CREDIT_MTH10, CREDIT_MTH11, CREDIT_MTH12 As Decimal
+        Public PRIOR_YR_MTH1, PRIOR_YR_MTH2, PRIOR_YR_MTH3, PRIOR_YR_MTH4, PRIOR_YR_MTH5, PRIOR_YR_MTH6, PRIOR_YR_MTH7, PRIOR_YR_MTH8, PRIOR_YR_MTH9, PRIOR_YR_MTH10, PRIOR_YR_MTH11, PRIOR_YR_MTH12 As Decimal
+
+        ''' <summary>Writes the account's fields back to its accounts record.</summary>
+        Friend Sub update()
+            UpdateRecord(StringTable.Lookup(-1251480610))
+        End Sub
+
+        Friend Shared Function loadNominalCodesDirect(ByVal filter As AccountFilter, ByVal version As Integer) As List(Of NominalCode)
+            Return getNominalCodes(filter, True, True, Nothing)
+        End Function
+
+        Friend Shared Function loadRecordByDirectFileAccess(ByVal accountRef As String) As NominalCode
+            Return getNominalCodes(AccountFilter.None, True, True, Nothing).FirstOrDefault(Function(n) n.ACCOUNT_REF = accountRef)
+        End Function
+
+        Friend Shared Function loadRecordByRecNumDirectFileAccess(ByVal recordNumber As Integer) As NominalCode
+            Return ReadRecord(Of NominalCode)(StringTable.Lookup(-1251480610), recordNumber)
+        End Function
+
+        ''' <summary>The account the control record names for profit and loss.</summary>
+        Friend Shared Function getprofitAndLossAccountRef() As String
+            Dim account = loadRecordByRecNumDirectFileAccess(TaxFunctions.ControlData.getControlData(AccountFilter.All, False).PROFIT_LOSS_NO)
+            Return If(account Is Nothing, String.Empty, account.ACCOUNT_REF)
+        End Function
+
+        ''' <summary>Profit and loss accounts are the codes from 4000 up (the standard charts' sales, purchases and overheads).</summary>
+        Friend Shared Function isNominalAProfitAndLossAccount(ByVal accountRef As String, ByVal chartOfAccounts As Short) As Boolean
+            Dim code As Integer
+            Return Integer.TryParse(accountRef, code) AndAlso code >= 4000
+        End Function
+
+        ''' <summary>The prior year's month totals (financial-year slot 1) of this account go into its prior-year fields, which are then written back.</summary>
+        Friend Sub updatePriorYearValues(ByVal projection As Dictionary(Of String, Decimal())())
+            If projection(1) Is Nothing OrElse Not projection(1).ContainsKey(ACCOUNT_REF) Then Return
+            For month As Integer = 1 To 12
+                GetType(NominalCode).GetField("PRIOR_YR_MTH" & month).SetValue(Me, projection(1)(ACCOUNT_REF)(month))
+            Next
+            update()
+        End Sub
+
     End Class
 
     ''' <summary>A range of nominal accounts as a record of the accounts holds it.</summary>
@@ -76,5 +125,13 @@ Public Module NominalFunctions
             KeyValue = value
         End Sub
     End Class
+
+
+    ''' <summary>The kinds of nominal account.</summary>
+    Public Enum NominalAccountType
+        sdoTypeNormal = 0
+        sdoTypeBank = 1
+        sdoTypeControl = 2
+    End Enum
 
 End Module

@@ -40,7 +40,7 @@ Module NominalUpdateRunner
         Dim count As Integer = 0
         ' With no splits the loop body never runs, so the division below never sees a zero total.
         Dim totalCount As Integer = splitsList.Count
-        For Each split In splitsList
+        For Each split As SplitData In splitsList
             ' Spreads the splits over 20 to 100 after the initial 20. With 3 splits the second
             ' gives 20 + 1 * 80 / 3 = 46.67, stored as 47.
             Dim progressPercentage As Integer = 20 + ((count * 80) / totalCount)

@@ -121,6 +121,26 @@ Friend Module OperationMenu
                     ServiceStatusViewer.ShowServiceStatus()
                 Case OperationId.AccountsUpdate
                     UpdateRunner.RunUpdateWithConfirmation()
+                Case OperationId.DataEditor
+                    LedgerMaintenance.OpenEditorWithProgress()
+                Case OperationId.TransactionEditor
+                    LedgerMaintenance.OpenTransactionEditorWithProgress()
+                Case OperationId.TransactionDeleter
+                    LedgerMaintenance.OpenTransactionDeleterWithProgress()
+                Case OperationId.CustomerInvoiceList
+                    ShowHelpers.ShowAccounts(TALLEREX.Constants.AuditAction.INVOICE_CUSTOMER)
+                Case OperationId.SupplierInvoiceList
+                    ShowHelpers.ShowAccounts(TALLEREX.Constants.AuditAction.INVOICE_SUPPLIER)
+                Case OperationId.DataSearcher
+                    SearchWorkflow.RunSearchWorkflow()
+                Case OperationId.CheckDataReport
+                    RecordGroupSet.ShowReport()
+                Case OperationId.FinancialYearMigration
+                    FinancialYearMigration.RunYearConversion()
+                Case OperationId.PriorYearForecast
+                    PriorYearCalculator.Run()
+                Case OperationId.LedgerTools
+                    ToolsLauncher.ShowToolsDialog()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -45,7 +45,7 @@ Partial Module PriorYearCalculator
         Dim myNominalCodes As List(Of NominalCode) = NominalCode.getNominalCodes(TALLEREX.Constants.AccountFilter.None, False, False, Nothing)
         Dim allMySplits As List(Of SplitData) = SplitData.getSplits(TALLEREX.Constants.AccountFilter.None, False)
         Dim myCodes As TALLEREX.SetupDataFunctions.SetupData = TALLEREX.SetupDataFunctions.SetupData.getSetupData(TALLEREX.Constants.AccountFilter.None, True)
-        Dim allTaxCodes As Generic.Dictionary(Of String, TALLEREX.TaxFunctions.TaxCode) = TALLEREX.TaxFunctions.TaxCode.getTaxCodes(TALLEREX.Constants.AccountFilter.None, False)
+        Dim allTaxCodes As Generic.Dictionary(Of String, TALLEREX.TaxFunctions.TaxCode) = TALLEREX.TaxFunctions.TaxCode.getTaxCodes(TALLEREX.Constants.AccountFilter.None, False).ToDictionary(Function(t) CStr(t.CODE))
 
         ' Must be set before the loop, because getYearMonth is called there for each line.
         PeriodPosition.FinYearStart = myCodes.FINYEAR_YEAR

@@ -34,6 +34,9 @@ Public Module ProductFunctions
             productCodeRecords = If(list, New List(Of ProductCode))
         End Sub
 
+
+        Public PURCHASE_NOMINAL_CODE As String = String.Empty
+
     End Class
 
     ''' <summary>A stock category.</summary>

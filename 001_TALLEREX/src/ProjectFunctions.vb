@@ -52,6 +52,19 @@ Public Module ProjectFunctions
             Return If(Reference = String.Empty, String.Empty, Reference & " - " & NAME)
         End Function
 
+
+        Public ActualCost As Decimal
+        Public BilledNet As Decimal
+        Public BilledVAT As Decimal
+
+        Friend Shared Function loadProjectByDirectFileAccess(ByVal recordNumber As Integer) As Project
+            Return ReadRecord(Of Project)(StringTable.Lookup(-1251480727), recordNumber)
+        End Function
+
+        Friend Shared Sub updateProjectByDirectFileAccess(ByVal project As Project)
+            project.UpdateRecord(StringTable.Lookup(-1251480727))
+        End Sub
+
     End Class
 
     ''' <summary>A project status.</summary>

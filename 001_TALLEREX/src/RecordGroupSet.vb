@@ -20,11 +20,11 @@ Partial Friend NotInheritable Class RecordGroupSet
         Dim label As String
         Select Case format
             Case ExportFormat.Errors
-                label = ""
+                label = "Errors"
             Case ExportFormat.Warnings
-                label = ""
+                label = "Warnings"
             Case ExportFormat.Comments
-                label = ""
+                label = "Comments"
             Case Else
                 label = ""
         End Select
@@ -42,8 +42,8 @@ Partial Friend NotInheritable Class RecordGroupSet
         Dim records As List(Of Byte())
         Dim text As String
         Try
-            If Right(path, 1) <> "" Then
-                path &= ""
+            If Right(path, 1) <> "\" Then
+                path &= "\"
             End If
             path &= ""
             ' The format label is appended to the folder path to form the file name, so each

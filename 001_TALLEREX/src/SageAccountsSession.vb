@@ -521,7 +521,7 @@ Public NotInheritable Class SageAccountsSession
             ' under the base name followed by 26.
             progId &= version
             Try
-                m_Application = CreateObject(progId, String.Empty)
+                m_Application = Interaction.CreateObject(progId, String.Empty)
             Catch ex As Exception
                 m_Application = Nothing
                 Throw New BillingException(StringTable.Lookup(-1251878134) & progId & StringTable.Lookup(-1251878179) & version & StringTable.Lookup(-1251878430) & ex.ToString(), version)

@@ -158,4 +158,15 @@ Public Class SageDataObject
         Return OneBatch(ReadTable(Of T)(tableName).Where(Function(r) r.recordNumber >= start).Select(Function(r) New SageDataObjectWithHash(r, 0UI)).ToList())
     End Function
 
+
+    ''' <summary>Record number of the named table, read through the open session; Nothing when there is none.</summary>
+    Friend Shared Function ReadRecord(Of T As {SageDataObject, New})(ByVal tableName As String, ByVal number As Integer) As T
+        Return ReadTable(Of T)(tableName).FirstOrDefault(Function(r) r.recordNumber = number)
+    End Function
+
+    ''' <summary>Whether the named data set is read as binary file records (the direct reads) rather than through the session.</summary>
+    Friend Shared Function getBinaryValueForDataSet(ByVal version As Integer, ByVal dataSetName As String) As Boolean
+        Return False
+    End Function
+
 End Class

@@ -16,4 +16,9 @@ Public Class SageDataObjectWithHash
         Return dataObject
     End Function
 
+
+    Friend Function getSageDataObject() As SageDataObject
+        Return GetDataObject()
+    End Function
+
 End Class

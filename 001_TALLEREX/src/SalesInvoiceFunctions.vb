@@ -27,12 +27,37 @@ Public Module SalesInvoiceFunctions
             invoiceRecords = If(list, New List(Of Invoice))
         End Sub
 
+
+        Public INVOICE_NUMBER As Integer
+        Public INVOICE_DATE As Date
+
+        ''' <summary>The invoice of that number; none gives InvoiceLookupException.</summary>
+        Friend Shared Function getInvoiceByInvRef(ByVal invoiceNumber As Integer) As Invoice
+            Dim found = getInvoices(AccountFilter.None, False, 0).FirstOrDefault(Function(i) i.INVOICE_NUMBER = invoiceNumber)
+            If found Is Nothing Then Throw New InvoiceLookupException("No invoice " & invoiceNumber & ".")
+            Return found
+        End Function
+
+        ''' <summary>Writes the invoice back to the accounts.</summary>
+        Friend Sub update(ByVal withItems As Boolean)
+            UpdateRecord(StringTable.Lookup(-1251488687))
+        End Sub
+
     End Class
 
     ''' <summary>A page of invoices, and whether more follow.</summary>
     Public Class InvoiceList
         Public invoiceList As List(Of Invoice)
         Public moreDataAvailable As Boolean
+    End Class
+
+
+    ''' <summary>No invoice has the number looked up.</summary>
+    Public Class InvoiceLookupException
+        Inherits Exception
+        Public Sub New(ByVal message As String)
+            MyBase.New(message)
+        End Sub
     End Class
 
 End Module

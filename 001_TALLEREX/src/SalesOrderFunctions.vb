@@ -27,6 +27,22 @@ Public Module SalesOrderFunctions
             salesOrderRecords = If(list, New List(Of SalesOrder))
         End Sub
 
+
+        Public ORDER_NUMBER As Integer
+        Public ORDER_DATE As Date
+        Public DESPATCH_DATE As Date
+        Public DELIVERY_DATE As Date
+        Public DUE_DATE As Date
+
+        Friend Shared Function getSalesOrderByOrderNumber(ByVal orderNumber As Integer) As SalesOrder
+            Return getSalesOrders(AccountFilter.None, False, OpenStatus.All).FirstOrDefault(Function(o) o.ORDER_NUMBER = orderNumber)
+        End Function
+
+        ''' <summary>Writes the order back to the accounts.</summary>
+        Friend Sub update()
+            UpdateRecord(StringTable.Lookup(-1251490870))
+        End Sub
+
     End Class
 
     ''' <summary>A page of sales orders, and whether more follow.</summary>

@@ -45,6 +45,22 @@ Public Module SetupDataFunctions
             setupDataRecords = record
         End Sub
 
+
+        Public FINYEAR_YEAR As Integer
+        Public FINYEAR_MONTH As Integer
+        Public STOCK_PURCHASE_NOMINAL As String = String.Empty
+        Public DEFAULT_COA As Short
+
+        ''' <summary>Writes the setup record held back to the accounts.</summary>
+        Friend Shared Sub saveSetupData(ByVal filter As AccountFilter)
+            setupDataRecords.UpdateRecord(StringTable.Lookup(-1251509732))
+        End Sub
+
+        ''' <summary>The number of the company's default chart of accounts.</summary>
+        Friend Shared Function getDefaultChartOfAccounts() As Short
+            Return getSetupData(AccountFilter.None, False).DEFAULT_COA
+        End Function
+
     End Class
 
 End Module

@@ -55,4 +55,79 @@ Public Class SplitData
         Return ReadBatch(Of SplitData)(StringTable.Lookup(-1251491097), start)
     End Function
 
+
+    Public DELETED_FLAG As Integer
+    Public POSTED_DATE As Date
+    Public DEPOSIT_DATE As Date
+    Public transactionDate As Date
+    Public FIRST_USAGE As Integer
+    Public LAST_USAGE As Integer
+    Public NO_OF_USAGE As Integer
+    Public NEXT_NOMINAL As Integer
+    Public PREV_NOMINAL As Integer
+    Public NEXT_SPLIT As Integer
+    Public PREV_SPLIT As Integer
+    Public PAID_FLAG As Integer
+    Public PROJECT_ID As Integer
+    Public USER_NAME As String = String.Empty
+    Public VAT_FLAG As Integer
+    Public VAT_RECONCILED_DATE As Integer
+    Public VAT_RETURN_ID As Integer
+    Public vatDetailsSet As Boolean
+    Public foreignNetAmount As Decimal
+    Public foreignTaxAmount As Decimal
+    Public foreignAmountPaid As Decimal
+    Public foreignGrossAmt As Decimal
+
+    Friend Shared ReadOnly customerTransactionTypes As New List(Of Integer) From {1, 2, 3, 4, 5}
+    Friend Shared ReadOnly supplierTransactionTypes As New List(Of Integer) From {6, 7, 8, 9, 10}
+    Friend Shared ReadOnly bankTransactionTypes As New List(Of Integer) From {11, 12, 13, 14}
+
+    ''' <summary>The split's nominal account code (the accounts' name for nominalCode).</summary>
+    Friend Property NOMINAL_CODE As String
+        Get
+            Return nominalCode
+        End Get
+        Set(value As String)
+            nominalCode = value
+        End Set
+    End Property
+
+    ''' <summary>The split's transaction number is its record number.</summary>
+    Friend ReadOnly Property TRAN_NUMBER As Integer
+        Get
+            Return recordNumber
+        End Get
+    End Property
+
+    ''' <summary>Split record number of the accounts.</summary>
+    Friend Shared Function getSplitDataByRecordNumber(ByVal recordNumber As Integer, ByVal reload As Boolean) As SplitData
+        Return getSplits(AccountFilter.None, reload).FirstOrDefault(Function(s) s.recordNumber = recordNumber)
+    End Function
+
+    Friend Shared Function loadSingleRecordByDirectFileAccess(ByVal recordNumber As Integer) As SplitData
+        Return ReadRecord(Of SplitData)(StringTable.Lookup(-1251491097), recordNumber)
+    End Function
+
+    Friend Shared Function getSplitDataByTransactionNumberDirect(ByVal transactionNumber As Integer) As SplitData
+        Return loadSingleRecordByDirectFileAccess(transactionNumber)
+    End Function
+
+    ''' <summary>The splits of a header: from its first split along the NEXT_SPLIT chain (0 ends it).</summary>
+    Friend Shared Function getSplitsForHeaderDirect(ByVal firstSplit As Integer, ByVal reload As Boolean) As List(Of SplitData)
+        Dim chain As New List(Of SplitData)
+        If firstSplit <= 0 Then Return chain
+        Dim byNumber = getSplits(AccountFilter.None, reload).ToDictionary(Function(s) s.recordNumber)
+        Dim number As Integer = firstSplit
+        While number > 0 AndAlso byNumber.ContainsKey(number) AndAlso chain.Count < byNumber.Count
+            chain.Add(byNumber(number))
+            number = byNumber(number).NEXT_SPLIT
+        End While
+        Return chain
+    End Function
+
+    Friend Shared Sub updateRecordByDirectFileAccess(ByVal split As SplitData)
+        split.update()
+    End Sub
+
 End Class

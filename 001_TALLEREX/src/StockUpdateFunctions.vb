@@ -22,6 +22,14 @@ Public Module StockUpdateFunctions
             Return ReadBatch(Of StockTransaction)(StringTable.Lookup(-1251509748), start)
         End Function
 
+
+        Public [DATE] As Date
+
+        ''' <summary>Writes the stock transaction back to the accounts.</summary>
+        Friend Sub update()
+            UpdateRecord(StringTable.Lookup(-1251509748))
+        End Sub
+
     End Class
 
 End Module

@@ -27,6 +27,58 @@ Public Module SupplierFunctions
             supplierCodeRecords = If(list, New List(Of SupplierCode))
         End Sub
 
+
+        Public BALANCE As Decimal
+        Public DEPT_NUMBER As Integer
+        Public FIRST_HEADER As Integer
+        Public LAST_HEADER As Integer
+        Public NO_OF_HEADER As Integer
+        Public LAST_INV_DATE As Date
+        Public LAST_PAY_DATE As Date
+
+        ''' <summary>The record number of the supplier account, 0 when there is none.</summary>
+        Friend Shared Function getRecordNumberFromIndexByDirectFileAccess(ByVal accountRef As String) As Integer
+            Dim found = getSupplierByAccountRef(accountRef)
+            Return If(found Is Nothing, 0, found.recordNumber)
+        End Function
+
+        Friend Shared Function getSupplierByAccountRef(ByVal accountRef As String) As SupplierCode
+            Return getSupplierCodes(AccountFilter.None, False, True, True, True, Nothing, Nothing).FirstOrDefault(Function(s) s.ACCOUNT_REF = accountRef)
+        End Function
+
+        Friend Shared Function loadSupplierCodesDirect(ByVal filter As AccountFilter, ByVal version As Integer) As List(Of SupplierCode)
+            Return getSupplierCodes(filter, True, True, True, True, Nothing, Nothing)
+        End Function
+
+        Friend Shared Function loadRecordByDirectFileAccess(ByVal recordNumber As Integer) As SupplierCode
+            Return ReadRecord(Of SupplierCode)(StringTable.Lookup(-1251480605), recordNumber)
+        End Function
+
+        Friend Shared Sub updateRecordByDirectFileAccess(ByVal supplier As SupplierCode)
+            supplier.UpdateRecord(StringTable.Lookup(-1251480605))
+        End Sub
+
+        ''' <summary>Writes the supplier's fields back to its accounts record.</summary>
+        Friend Sub updatePurchaseRecord(ByVal full As Boolean)
+            UpdateRecord(StringTable.Lookup(-1251480605))
+        End Sub
+
+        Public ACCOUNT_REF As String = String.Empty
+        Public NAME As String = String.Empty
+
+        ''' <summary>The account's code and name under the names the account lists look for.</summary>
+        Public ReadOnly Property Account_Number As String
+            Get
+                Return ACCOUNT_REF
+            End Get
+        End Property
+
+        Public ReadOnly Property Account_Name As String
+            Get
+                Return NAME
+            End Get
+        End Property
+
     End Class
 
 End Module

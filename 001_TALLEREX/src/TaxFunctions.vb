@@ -42,6 +42,13 @@ Public Module TaxFunctions
             Return "T" & CODE & " " & RATE & "%"
         End Function
 
+
+        ''' <summary>The rate of tax code number code, 0 when the code is not held.</summary>
+        Friend Shared Function getTaxRate(ByVal code As Integer) As Decimal
+            Dim found = taxCodeRecords.FirstOrDefault(Function(t) t.CODE = code)
+            Return If(found Is Nothing, 0D, found.RATE)
+        End Function
+
     End Class
 
     ''' <summary>The accounts' control record.</summary>
@@ -55,6 +62,13 @@ Public Module TaxFunctions
             If reload OrElse controlDataRecords Is Nothing Then controlDataRecords = ReadTable(Of ControlData)(StringTable.Lookup(-1251913185)).FirstOrDefault()
             Return controlDataRecords
         End Function
+
+
+        Public DEBTORS_NO As Integer
+        Public CREDITORS_NO As Integer
+        Public STAX_NO As Integer
+        Public PTAX_NO As Integer
+        Public PROFIT_LOSS_NO As Integer
 
     End Class
 

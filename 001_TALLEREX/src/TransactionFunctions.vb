@@ -64,4 +64,39 @@ Public Module TransactionFunctions
         Return outstanding
     End Function
 
+
+    ''' <summary>Which transaction types go which way: bank, credit, outward and cash-book-linked types.</summary>
+    Friend NotInheritable Class TransactionTypeRules
+
+        Private Shared ReadOnly bankTypes As TransactionTypes() = {TransactionTypes.sdoSR, TransactionTypes.sdoSA, TransactionTypes.sdoPP, TransactionTypes.sdoPA, TransactionTypes.sdoBP, TransactionTypes.sdoBR, TransactionTypes.sdoCP, TransactionTypes.sdoCR}
+        Private Shared ReadOnly creditTypes As TransactionTypes() = {TransactionTypes.sdoSI, TransactionTypes.sdoSD, TransactionTypes.sdoPC, TransactionTypes.sdoBR, TransactionTypes.sdoCR, TransactionTypes.sdoJC}
+        Private Shared ReadOnly outwardTypes As TransactionTypes() = {TransactionTypes.sdoSC, TransactionTypes.sdoPI, TransactionTypes.sdoPP, TransactionTypes.sdoPA, TransactionTypes.sdoBP, TransactionTypes.sdoCP, TransactionTypes.sdoJD}
+
+        ''' <summary>Receipts and payments of both ledgers and the bank's own: the types that move a bank account.</summary>
+        Friend Shared Function IsBankTransaction(ByVal type As TransactionTypes) As Boolean
+            Return bankTypes.Contains(type)
+        End Function
+
+        ''' <summary>The types whose split nominal is credited.</summary>
+        Friend Shared Function IsCredit(ByVal type As TransactionTypes) As Boolean
+            Return creditTypes.Contains(type)
+        End Function
+
+        ''' <summary>Whether the split is a debit on its nominal account.</summary>
+        Friend Shared Function isDebit(ByVal split As SplitData, ByVal nominal As NominalFunctions.NominalCode) As Boolean
+            Return Not IsCredit(CType(split.typeAsSdoInteger, TransactionTypes))
+        End Function
+
+        ''' <summary>Money going out: costs, credits given, payments and debit journals.</summary>
+        Friend Shared Function isTransactionTypeDirectionOut(ByVal type As TransactionTypes) As Boolean
+            Return outwardTypes.Contains(type)
+        End Function
+
+        ''' <summary>Bank entries and the bank adjustments posted as journals (15, 16).</summary>
+        Friend Shared Function isTransactionTypeWhereCashBookIsLinked(ByVal type As TransactionTypes) As Boolean
+            Return (type >= TransactionTypes.sdoBP AndAlso type <= TransactionTypes.sdoCR) OrElse type = TransactionTypes.sdoJD OrElse type = TransactionTypes.sdoJC
+        End Function
+
+    End Class
+
 End Module

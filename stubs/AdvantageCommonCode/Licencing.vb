@@ -81,6 +81,18 @@ Namespace AdvantageCommonCode
             WorkflowServiceStatus
             ServiceStatusViewer
             AccountsUpdate
+            DataEditor
+            TransactionEditor
+            TransactionDeleter
+            FixedAssetRegister
+            CustomerInvoiceList
+            SupplierInvoiceList
+            DataSearcher
+            CheckDataReport
+            FinancialYearMigration
+            PriorYearForecast
+            YearEndFundDeptFix
+            LedgerTools
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
@@ -192,6 +204,10 @@ Namespace AdvantageCommonCode
                 Return True
             End Function
         End Class
+
+
+        ''' <summary>The caption of the common message boxes.</summary>
+        Public Const DISPLAY_ERROR As String = "Message"
 
     End Module
 
