@@ -60,14 +60,16 @@ Friend Module FixedAssetsLoader
 
         For Each dataItem As CodeData.CodeItem In dataItems
 
+            ' One value per grid column, in the designer's column order, the asset id last in the
+            ' hidden IdColumn that the form reads back.
             newForm.AssetsGrid.Rows.Add(New Object() {
                                    dataItem.getDdInvoiceNumber(),
-                                   dataItem.getSupplierCode(),
                                    dataItem.getDescription(),
+                                   dataItem.getPostDate(),
                                    dataItem.getDeTotalAmount().ToString(StringTable.Lookup(-1251574804)),
-                                   dataItem.getDeUndepreciatedAmount().ToString(StringTable.Lookup(-1251574804)),
                                    dataItem.getDeCumulativeDepreciation().ToString(StringTable.Lookup(-1251574804)),
-                                   dataItem.getPostDate()
+                                   dataItem.getDeUndepreciatedAmount().ToString(StringTable.Lookup(-1251574804)),
+                                   dataItem.getId()
                                    })
 
         Next

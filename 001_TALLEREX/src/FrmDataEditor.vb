@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The data editor: choose a table of the accounts and a record (by its number, or by the table's
-''' key field), see its fields and change them. Changes are not written in demo mode.
+''' key field), see its fields and change them.
 ''' </summary>
 Public Class FrmDataEditor
     Inherits Form
@@ -85,7 +85,6 @@ Public Class FrmDataEditor
 
     ''' <summary>Writes the values in the grid to the record found.</summary>
     Private Sub SaveButton_Click(sender As Object, e As EventArgs) Handles SaveButton.Click
-        If OperationMenu.ShowDemoWarning() Then Return
         Try
             If records.Edit(recordNumber) Then
                 For Each row As DataGridViewRow In FieldsGrid.Rows

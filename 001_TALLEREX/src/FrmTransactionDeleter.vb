@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The transaction deleter: removes one record of the chosen kind by its number and renumbers
-''' what points past it. Nothing is removed in demo mode.
+''' what points past it.
 ''' </summary>
 Public Class FrmTransactionDeleter
     Inherits Form
@@ -41,7 +41,6 @@ Public Class FrmTransactionDeleter
             MessageBox.Show("Enter the number of the record to delete.", Me.Text)
             Return
         End If
-        If OperationMenu.ShowDemoWarning() Then Return
         Try
             ResultLabel.Text = If(Deletes(CStr(KindCombo.SelectedItem))(number), "Deleted.", "Not deleted.")
         Catch ex As Exception

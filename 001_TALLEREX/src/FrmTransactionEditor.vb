@@ -69,7 +69,6 @@ Public Class FrmTransactionEditor
 
     ''' <summary>Checks (or, with repair, corrects) the totals of the chosen headers, or of all when none is chosen.</summary>
     Private Sub CheckTotals(ByVal repair As Boolean)
-        If repair AndAlso OperationMenu.ShowDemoWarning() Then Return
         For Each row As DataGridViewRow In HeadersGrid.Rows
             If HeadersGrid.SelectedRows.Count = 0 OrElse row.Selected Then
                 Try

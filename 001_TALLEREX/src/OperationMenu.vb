@@ -139,6 +139,14 @@ Friend Module OperationMenu
                     FinancialYearMigration.RunYearConversion()
                 Case OperationId.PriorYearForecast
                     PriorYearCalculator.Run()
+                Case OperationId.FixedAssetRegister, OperationId.YearEndFundDeptFix
+                    ' these jobs read the accounts without opening a session themselves
+                    SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.YearEnd, False, 0, 0, False, False)
+                    Try
+                        If op.id = OperationId.FixedAssetRegister Then FixedAssetsLoader.ShowFixedAssets() Else YearEndFundDeptData.RunYearEndFix()
+                    Finally
+                        SageAccountsSession.CloseSession(False, True, False)
+                    End Try
                 Case OperationId.LedgerTools
                     ToolsLauncher.ShowToolsDialog()
             End Select

@@ -46,8 +46,8 @@ Public Module SupplierFunctions
             Return getSupplierCodes(AccountFilter.None, False, True, True, True, Nothing, Nothing).FirstOrDefault(Function(s) s.ACCOUNT_REF = accountRef)
         End Function
 
-        Friend Shared Function loadSupplierCodesDirect(ByVal filter As AccountFilter, ByVal version As Integer) As List(Of SupplierCode)
-            Return getSupplierCodes(filter, True, True, True, True, Nothing, Nothing)
+        Friend Shared Function loadSupplierCodesDirect(ByVal version As Integer) As List(Of SupplierCode)
+            Return getSupplierCodes(AccountFilter.None, True, True, True, True, Nothing, Nothing)
         End Function
 
         Friend Shared Function loadRecordByDirectFileAccess(ByVal recordNumber As Integer) As SupplierCode

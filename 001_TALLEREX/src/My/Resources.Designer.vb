@@ -222,6 +222,12 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property YearEnd_SageAccounts_Adjust_Comment() As String
+            Get
+                Return ResourceManager.GetString("YearEnd_SageAccounts_Adjust_Comment")
+            End Get
+        End Property
+
     End Module
 
 End Namespace
