@@ -128,9 +128,9 @@ Friend Module OperationMenu
                 Case OperationId.TransactionDeleter
                     LedgerMaintenance.OpenTransactionDeleterWithProgress()
                 Case OperationId.CustomerInvoiceList
-                    ShowHelpers.ShowAccounts(TALLEREX.Constants.AuditAction.INVOICE_CUSTOMER)
+                    RunInSession(Sub() ShowHelpers.ShowAccounts(TALLEREX.Constants.AuditAction.INVOICE_CUSTOMER))
                 Case OperationId.SupplierInvoiceList
-                    ShowHelpers.ShowAccounts(TALLEREX.Constants.AuditAction.INVOICE_SUPPLIER)
+                    RunInSession(Sub() ShowHelpers.ShowAccounts(TALLEREX.Constants.AuditAction.INVOICE_SUPPLIER))
                 Case OperationId.DataSearcher
                     SearchWorkflow.RunSearchWorkflow()
                 Case OperationId.CheckDataReport
@@ -139,19 +139,25 @@ Friend Module OperationMenu
                     FinancialYearMigration.RunYearConversion()
                 Case OperationId.PriorYearForecast
                     PriorYearCalculator.Run()
-                Case OperationId.FixedAssetRegister, OperationId.YearEndFundDeptFix
-                    ' these jobs read the accounts without opening a session themselves
-                    SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.YearEnd, False, 0, 0, False, False)
-                    Try
-                        If op.id = OperationId.FixedAssetRegister Then FixedAssetsLoader.ShowFixedAssets() Else YearEndFundDeptData.RunYearEndFix()
-                    Finally
-                        SageAccountsSession.CloseSession(False, True, False)
-                    End Try
+                Case OperationId.FixedAssetRegister
+                    RunInSession(AddressOf FixedAssetsLoader.ShowFixedAssets)
+                Case OperationId.YearEndFundDeptFix
+                    RunInSession(AddressOf YearEndFundDeptData.RunYearEndFix)
                 Case OperationId.LedgerTools
                     ToolsLauncher.ShowToolsDialog()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        End Try
+    End Sub
+
+    ''' <summary>Runs a job that reads the accounts but opens no session itself inside one.</summary>
+    Private Sub RunInSession(ByVal job As Action)
+        SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.ALL, False, 0, 0, False, False)
+        Try
+            job()
+        Finally
+            SageAccountsSession.CloseSession(False, True, False)
         End Try
     End Sub
 
