@@ -46,7 +46,8 @@ Public Class Issue4Tests
 
     <Fact>
     Public Sub CheckDataReportGroupsEachFormatsOwnFile()
-        Dim folder = Path.Combine(DataFolder, "checkdata")
+        Settings.setValue(StringTable.Lookup(-1251483457), Path.Combine(DataFolder, "accounts") & Path.DirectorySeparatorChar)
+        Dim folder = DataFile.GetSageAccountsDirectoryPath()
         Directory.CreateDirectory(folder)
         Dim records As New List(Of Byte)
         For Each entry In {("Bad split", 2), ("Bad header", 2)}
@@ -61,6 +62,12 @@ Public Class Issue4Tests
         Assert.Contains("2Bad split", errors)
         Assert.Contains("Bad header", errors)
         Assert.DoesNotContain("Bad split", RecordGroupSet.Load(folder, RecordGroupSet.ExportFormat.Warnings).BuildReport())
+        Assert.Equal({"MessageBoxForm::Check data"}, DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.CheckDataReport), window)))
+    End Sub
+
+    <Fact>
+    Public Sub FieldNameDumpEndsQuietlyWithoutASession()
+        Assert.Empty(DialogsOpenedBy(AddressOf DataExporter.ExportAll))
     End Sub
 
     <Fact>
