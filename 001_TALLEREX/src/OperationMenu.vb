@@ -141,9 +141,43 @@ Friend Module OperationMenu
                     FrmReplaceProductCode.ShowReplacementPicker()
                 Case OperationId.CrmBulkCodeChange
                     BulkChangeTool.RunBulkChange()
+                Case OperationId.DataEditor
+                    LedgerMaintenance.OpenEditorWithProgress()
+                Case OperationId.TransactionEditor
+                    LedgerMaintenance.OpenTransactionEditorWithProgress()
+                Case OperationId.TransactionDeleter
+                    LedgerMaintenance.OpenTransactionDeleterWithProgress()
+                Case OperationId.CustomerInvoiceList
+                    RunInSession(Sub() ShowHelpers.ShowAccounts(TALLEREX.Constants.AuditAction.INVOICE_CUSTOMER))
+                Case OperationId.SupplierInvoiceList
+                    RunInSession(Sub() ShowHelpers.ShowAccounts(TALLEREX.Constants.AuditAction.INVOICE_SUPPLIER))
+                Case OperationId.DataSearcher
+                    SearchWorkflow.RunSearchWorkflow()
+                Case OperationId.CheckDataReport
+                    RecordGroupSet.ShowReport()
+                Case OperationId.FinancialYearMigration
+                    FinancialYearMigration.RunYearConversion()
+                Case OperationId.PriorYearForecast
+                    PriorYearCalculator.Run()
+                Case OperationId.FixedAssetRegister
+                    RunInSession(AddressOf FixedAssetsLoader.ShowFixedAssets)
+                Case OperationId.YearEndFundDeptFix
+                    RunInSession(AddressOf YearEndFundDeptData.RunYearEndFix)
+                Case OperationId.LedgerTools
+                    ToolsLauncher.ShowToolsDialog()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        End Try
+    End Sub
+
+    ''' <summary>Runs a job that reads the accounts but opens no session itself inside one.</summary>
+    Private Sub RunInSession(ByVal job As Action)
+        SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.ALL, False, 0, 0, False, False)
+        Try
+            job()
+        Finally
+            SageAccountsSession.CloseSession(False, True, False)
         End Try
     End Sub
 

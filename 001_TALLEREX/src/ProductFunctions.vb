@@ -41,6 +41,7 @@ Public Module ProductFunctions
         Public LAST_PURCHASE_PRICE As Double
         Public SALES_PRICE As Double
         Public ITEM_TYPE As Integer
+        Public PURCHASE_NOMINAL_CODE As String = String.Empty
 
         ''' <summary>The components of this product's bill of materials, by line number.</summary>
         Friend components As New Dictionary(Of Integer, BomComponent)

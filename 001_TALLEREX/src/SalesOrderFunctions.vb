@@ -70,6 +70,20 @@ Public Module SalesOrderFunctions
         End Function
         ' ---- end sales order list ----
 
+        Public ORDER_DATE As Date
+        Public DESPATCH_DATE As Date
+        Public DELIVERY_DATE As Date
+        Public DUE_DATE As Date
+
+        Friend Shared Function getSalesOrderByOrderNumber(ByVal orderNumber As Integer) As SalesOrder
+            Return getSalesOrders(AccountFilter.None, False, OpenStatus.All).FirstOrDefault(Function(o) o.ORDER_NUMBER = orderNumber)
+        End Function
+
+        ''' <summary>Writes the order back to the accounts.</summary>
+        Friend Sub update()
+            UpdateRecord(StringTable.Lookup(-1251490870))
+        End Sub
+
     End Class
 
     ''' <summary>The kinds of ledger document an order can be.</summary>

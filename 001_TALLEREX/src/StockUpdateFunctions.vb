@@ -33,6 +33,13 @@ Public Module StockUpdateFunctions
             Return ReadBatch(Of StockTransaction)(StringTable.Lookup(-1251509748), start)
         End Function
 
+
+
+        ''' <summary>Writes the stock transaction back to the accounts.</summary>
+        Friend Sub update()
+            UpdateRecord(StringTable.Lookup(-1251509748))
+        End Sub
+
     End Class
 
     ''' <summary>The kinds of stock movement that building and breaking down a bill of materials record.</summary>

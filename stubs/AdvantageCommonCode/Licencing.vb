@@ -87,6 +87,18 @@ Namespace AdvantageCommonCode
             RestrictProducts
             ReplaceProductCode
             CrmBulkCodeChange
+            DataEditor
+            TransactionEditor
+            TransactionDeleter
+            FixedAssetRegister
+            CustomerInvoiceList
+            SupplierInvoiceList
+            DataSearcher
+            CheckDataReport
+            FinancialYearMigration
+            PriorYearForecast
+            YearEndFundDeptFix
+            LedgerTools
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
@@ -198,6 +210,10 @@ Namespace AdvantageCommonCode
                 Return True
             End Function
         End Class
+
+
+        ''' <summary>The caption of the common message boxes.</summary>
+        Public Const DISPLAY_ERROR As String = "Message"
 
     End Module
 
