@@ -201,4 +201,10 @@ Public Module CommonHelpers
 
     End Function
 
+    ''' <summary>Whether the text is Nothing, empty or only white space.</summary>
+    <System.Runtime.CompilerServices.Extension>
+    Friend Function isNullEmptyOrWhiteSpace(value As String) As Boolean
+        Return String.IsNullOrWhiteSpace(value)
+    End Function
+
 End Module

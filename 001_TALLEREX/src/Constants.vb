@@ -170,4 +170,54 @@ Public NotInheritable Class Constants
         Public Const LOG_LEVEL As String = "LOG_LEVEL"
     End Class
 
+    ' ---- The purchase-order control's names ----
+
+    Public Const commaSeperator As String = ","
+    ''' <summary>The order browser's choice that lists every user's orders.</summary>
+    Public Const pleaseSelectString As String = "I am the PO Approver for all Teams"
+
+    Public NotInheritable Class POStatus
+        Public Const open As String = PurchaseOrderFunctions.PurchaseOrderConstants._ORDER_STATUS_AUTHORISED
+        Public Const cancelled As String = PurchaseOrderFunctions.PurchaseOrderConstants._ORDER_STATUS_CANCELLED
+        Public Const partDelivered As String = " (part delivered)"
+    End Class
+
+    ''' <summary>The order browser's user choices.</summary>
+    Public NotInheritable Class AllowedUsers
+        Public Const everyUser As String = "all"
+        Public Const AuthorisationGroup As String = "Any expenses created by my team"
+        Public Const Team As String = "Only those expenses needing my approval"
+    End Class
+
+    ''' <summary>The actions an order's right-click menu may offer.</summary>
+    Public NotInheritable Class PermittedActions
+        Public Const createNewQuoteCopy As String = "openOrExportPdf"
+        Public Const createNewQuote As String = "emailToMe"
+        Public Const emailExternal As String = "emailToSupplier"
+        Public Const cancelPurchaseOrder As String = "cancel"
+        Public Const uncancelQuote As String = "uncancel"
+        Public Const createDeliveryRecord As String = "delivery"
+        Public Const editOrder As String = "edit"
+    End Class
+
+    Public NotInheritable Class AuthStatus
+        Public Const Updated As String = "Updated"
+    End Class
+
+    Public NotInheritable Class PurchaseOrder
+        Public Const abbrev As String = "PO"
+    End Class
+
+    Public NotInheritable Class NumericFormatting
+        Public Const currency As String = "#,##0.00"
+    End Class
+
+    Public NotInheritable Class Currency
+        Public Const codeDivider As String = " "
+    End Class
+
+    Public NotInheritable Class DateFormat
+        Public Const ShortDate As String = "dd/MM/yyyy"
+    End Class
+
 End Class

@@ -9,6 +9,15 @@ Public Module CostCodeFunctions
     Public Class CostCode
         Inherits SageDataObject
 
+        Public COST_CODE_ID As Integer
+
+        ''' <summary>The held cost code of that id; an unknown id throws RecoverableException.</summary>
+        Friend Shared Function getCostCodeFromList(ByVal id As Integer, ByVal includeInactive As Boolean) As CostCode
+            Dim costCode = costCodeRecords.FirstOrDefault(Function(r) r.COST_CODE_ID = id)
+            If costCode Is Nothing Then Throw New AdvantageCommonCode.RecoverableException("There is no cost code " & id & ".")
+            Return costCode
+        End Function
+
         Public Reference As String = String.Empty
         Public NAME As String = String.Empty
 

@@ -15,4 +15,25 @@ Public Module CreditControllerFunctions
 
     End Class
 
+    ''' <summary>Whom a document is e-mailed to.</summary>
+    Public Enum EmailTarget
+        CUSTOMER
+        INTERNAL
+        SUPPLIER
+    End Enum
+
+    ''' <summary>A debt-chaser e-mail template.</summary>
+    Public Class DcEmailTemplate
+        Public id As Integer
+        Public name As String = String.Empty
+        Public html As String = String.Empty
+
+        ''' <summary>The templates the server handed over.</summary>
+        Friend Shared emailTemplateList As New List(Of DcEmailTemplate)
+
+        ''' <summary>The template of that name (not case-sensitive), or Nothing.</summary>
+        Friend Shared Function getCustomerReminderEmailTemplateByName(templateName As String) As DcEmailTemplate
+            Return If(emailTemplateList, New List(Of DcEmailTemplate)).FirstOrDefault(Function(t) String.Equals(t.name, templateName, StringComparison.OrdinalIgnoreCase))
+        End Function
+    End Class
 End Module

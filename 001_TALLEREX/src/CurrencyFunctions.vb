@@ -9,6 +9,14 @@ Public Module CurrencyFunctions
     Public Class Currency
         Inherits SageDataObject
 
+        Public SYMBOL As String = String.Empty
+        Public EXCHANGE_RATE As Decimal
+
+        ''' <summary>The held currency of that number; with none held, the base currency with no code or symbol.</summary>
+        Friend Shared Function getCurrencyById(ByVal id As Integer) As Currency
+            Return If(currencyRecords.FirstOrDefault(Function(r) r.NUMBER = id), New Currency With {.NUMBER = id, .EXCHANGE_RATE = 1D})
+        End Function
+
         Public NUMBER As Integer
         Public CODE As String = String.Empty
 

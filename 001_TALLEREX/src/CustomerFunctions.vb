@@ -10,6 +10,14 @@ Public Module CustomerFunctions
     Public Class Customer
         Inherits SageDataObject
 
+        ' Whether reading a customer leaves out its full data (while a document is open in the editor).
+        Private Shared suppressLoadFullData As Boolean
+
+        Friend Shared Sub setSuppressLoadFullData(suppress As Boolean)
+            suppressLoadFullData = suppress
+        End Sub
+
+
         Public ACCOUNT_REF As String = String.Empty
         Public NAME As String = String.Empty
         Public CONTACT_NAME As String = String.Empty

@@ -73,4 +73,13 @@ Public Class FrmAccountRestriction
         Me.DialogResult = DialogResult.OK
     End Sub
 
+    ''' <summary>The settings screens' names for loadForm and getAllowedAccounts.</summary>
+    Friend Sub Initialise(ByVal offered As List(Of SageDataObject))
+        loadForm(offered)
+    End Sub
+
+    Friend Function GetValue() As List(Of SageDataObject)
+        Return getAllowedAccounts()
+    End Function
+
 End Class

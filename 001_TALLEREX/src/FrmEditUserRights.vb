@@ -1,6 +1,6 @@
 Imports AdvantageCommonCode
 Imports PurchaseOrderFunctions
-Imports PurchaseOrderFunctions.PurchaseOrderUserRights
+Imports TALLEREX.PurchaseOrderFunctions.PurchaseOrderUserRights
 ''' <summary>
 ''' Dialog that edits the rights held in currentRights, for either a user or a group policy. Call
 ''' LoadUserRights before showing it and read GetUserRights after it returns OK.

@@ -28,9 +28,9 @@ Public Class FrmMemorisePO
                 ' Answering No keeps the dialog open for another name.
                 Exit Sub
             End If
-            PurchaseOrderModule.SaveMemorisedPurchaseOrder(NameTextBox.Text, PurchaseOrderModule._currentEditor.aPO, True)
-        Else
             PurchaseOrderModule.SaveMemorisedPurchaseOrder(NameTextBox.Text, PurchaseOrderModule._currentEditor.aPO, False)
+        Else
+            PurchaseOrderModule.SaveMemorisedPurchaseOrder(NameTextBox.Text, PurchaseOrderModule._currentEditor.aPO, True)
         End If
 
 

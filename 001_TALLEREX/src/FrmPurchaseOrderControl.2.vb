@@ -232,7 +232,7 @@ Partial Public Class FrmPurchaseOrderControl
                 Dim awaitingAuthInGroup As String = String.Empty
                 ' The group name is filled only for statuses awaiting authorisation and is blank
                 ' otherwise. A failed group lookup shows "n/a" rather than stopping the grid fill.
-                If PurchaseOrderStatusRules.AwaitingAuthorisationStatuses.Contains(po.poStatus) Then
+                If PurchaseOrderStatusRules.awaitingAuthosation.Contains(po.poStatus) Then
                     Try
                         awaitingAuthInGroup = PurchaseOrderAuthorisationGroup.getGroupById(PurchaseOrderModule._authorisationGroups, po.awaitingAuthorisationInGroup).name
                     Catch ex As Exception
@@ -391,7 +391,7 @@ Partial Public Class FrmPurchaseOrderControl
                 lineInfoToAdd.Cells.Add(GridHelper.CreateTextCell(po.id))
                 lineInfoToAdd.Cells.Add(GridHelper.CreateImageCell(hasDocument))
                 lineInfoToAdd.Cells.Add(GridHelper.CreateTextCell(po.raisedByName))
-                lineInfoToAdd.Cells.Add(GridHelper.CreateTextCell(po.getApproverList(PurchaseOrderAuthorisation.AuthorisationType.PURCHASE_ORDER_ROW, PurchaseOrderAuthorisation.AuthorisationLevel.PURCHASE_ORDER_LEVEL)))
+                lineInfoToAdd.Cells.Add(GridHelper.CreateTextCell(po.getApproverList(PurchaseOrderAuthorisation.ApproverScope.allApprovers, PurchaseOrderAuthorisation.ApproverNameFormat.fullName)))
                 lineInfoToAdd.Cells.Add(GridHelper.CreateTextCell(po.ACCOUNT_REF))
                 lineInfoToAdd.Cells.Add(GridHelper.CreateTextCell(poSupplier))
                 lineInfoToAdd.Cells.Add(GridHelper.CreateTextCell(po.getLedgerDocumentDescription(PurchaseOrderModule.GetSystemSettings().showDetailsInLists)))

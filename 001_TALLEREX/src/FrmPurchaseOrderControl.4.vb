@@ -136,7 +136,7 @@ Partial Public Class FrmPurchaseOrderControl
                 ' The icon is set once per order and shared by all its line rows. Orders with no
                 ' documents get an empty image cell.
                 If Not order.documents Is Nothing AndAlso order.documents.Count > 0 Then
-                    TaxStatusIcon = ImageResources.GetImage10()
+                    TaxStatusIcon = Resources2.GetImage10()
                 End If
 
                 ' An order with no line items adds no row at all, so it does not appear in the

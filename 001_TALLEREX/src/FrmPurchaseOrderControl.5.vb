@@ -7,8 +7,8 @@ Imports Act.Shared.Collections
 Imports Act.Framework
 
 Imports AdvantageControls
-Imports PurchaseOrderFunctions
-Imports ProjectFunctions
+Imports TALLEREX.PurchaseOrderFunctions
+Imports TALLEREX.ProjectFunctions
 Imports Zenrorio.ASP.Reports.FilterSortSave
 Imports Zenrorio.ASP.BillingInvoiceFunctions
 
@@ -125,39 +125,39 @@ Partial Public Class FrmPurchaseOrderControl
 
     Private Sub ShowActualCostDetail(pca As ProjectCostAnalysis)
         Dim f As FrmProjectCostDetail = New FrmProjectCostDetail
-        f.MoveToLocation(80, 80)
-        f.LoadProject(pca.projectId)
-        f.LoadTitle(Format(pca.actualCosts, StringLookup.GetString(-1251587867)) & StringLookup.GetString(-1251657706))
+        f.SetFormSize(80, 80)
+        f.GetCompleteProject(pca.projectId)
+        f.SetHeading(Format(pca.actualCosts, StringLookup.GetString(-1251587867)) & StringLookup.GetString(-1251657706))
         ' Actual costs and revenue pass an explicit flag with different values. Committed and
         ' unapproved costs use the overload without one.
-        f.LoadPurchaseOrders(pca.actuals, True)
+        f.PopulateActualCostGrid(pca.actuals, True)
         f.ShowDialog()
     End Sub
 
     Private Sub ShowCommittedCostDetail(pca As ProjectCostAnalysis)
         Dim f As FrmProjectCostDetail = New FrmProjectCostDetail
-        f.MoveToLocation(80, 80)
-        f.LoadProject(pca.projectId)
-        f.LoadTitle(Format(pca.committedCosts, StringLookup.GetString(-1251587867)) & StringLookup.GetString(-1251657724))
-        f.LoadPurchaseOrders(pca.committed)
+        f.SetFormSize(80, 80)
+        f.GetCompleteProject(pca.projectId)
+        f.SetHeading(Format(pca.committedCosts, StringLookup.GetString(-1251587867)) & StringLookup.GetString(-1251657724))
+        f.PopulateFutureCostGrid(pca.committed)
         f.ShowDialog()
     End Sub
 
     Private Sub ShowUnapprovedCostDetail(pca As ProjectCostAnalysis)
         Dim f As FrmProjectCostDetail = New FrmProjectCostDetail
-        f.MoveToLocation(80, 80)
-        f.LoadProject(pca.projectId)
-        f.LoadTitle(Format(pca.unapprovedCosts, StringLookup.GetString(-1251587867)) & StringLookup.GetString(-1251655689))
-        f.LoadPurchaseOrders(pca.unapproved)
+        f.SetFormSize(80, 80)
+        f.GetCompleteProject(pca.projectId)
+        f.SetHeading(Format(pca.unapprovedCosts, StringLookup.GetString(-1251587867)) & StringLookup.GetString(-1251655689))
+        f.PopulateFutureCostGrid(pca.unapproved)
         f.ShowDialog()
     End Sub
 
     Private Sub ShowRevenueDetail(pca As ProjectCostAnalysis)
         Dim f As FrmProjectCostDetail = New FrmProjectCostDetail
-        f.MoveToLocation(80, 80)
-        f.LoadProject(pca.projectId)
-        f.LoadTitle(Format(pca.revenue, StringLookup.GetString(-1251587867)) & StringLookup.GetString(-1251655711))
-        f.LoadPurchaseOrders(pca.revenueItems, False)
+        f.SetFormSize(80, 80)
+        f.GetCompleteProject(pca.projectId)
+        f.SetHeading(Format(pca.revenue, StringLookup.GetString(-1251587867)) & StringLookup.GetString(-1251655711))
+        f.PopulateActualCostGrid(pca.revenueItems, False)
         f.ShowDialog()
     End Sub
 

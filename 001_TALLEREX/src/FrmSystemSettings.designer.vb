@@ -258,7 +258,7 @@ Partial Class FrmSystemSettings
         Me.FirstButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.FirstButton.BackColor = System.Drawing.SystemColors.Control
         Me.FirstButton.Cursor = System.Windows.Forms.Cursors.Hand
-        Me.FirstButton.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.FirstButton.DialogResult = System.Windows.Forms.DialogResult.None
         Me.FirstButton.FlatAppearance.BorderColor = System.Drawing.Color.White
         Me.FirstButton.FlatAppearance.MouseDownBackColor = System.Drawing.Color.MediumTurquoise
         Me.FirstButton.FlatAppearance.MouseOverBackColor = System.Drawing.Color.MediumTurquoise

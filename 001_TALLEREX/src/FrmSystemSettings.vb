@@ -54,7 +54,7 @@ Partial Public Class FrmSystemSettings
         CheckBox02.Checked = _currentSettings.enableDeliveryManagement
         CheckBox212.Checked = _currentSettings.showSagePoNumberInEmails
         CheckBox232.Checked = _currentSettings.dueDateMandatory
-        chkShowProductCodesInEmails.Checked = _currentSettings.showProductCodesInEmails
+        ShowProductCodesInEmailsCheckBox.Checked = _currentSettings.showProductCodesInEmails
         showNominalsInEmails.Checked = _currentSettings.showNominalsInEmails
         showDepartmentsInEmails.Checked = _currentSettings.showDepartmentsInEmails
         CheckBox20.Checked = _currentSettings.showProjectsInEmails
@@ -62,12 +62,12 @@ Partial Public Class FrmSystemSettings
         CheckBox04.Checked = _currentSettings.showPopupWhenMarkedComplete
         CheckBox05.Checked = _currentSettings.enableApprovalNotes
         CheckBox06.Checked = _currentSettings.disableEmailNotifications
-        chkIntegratePOImporterWithPOC.Checked = _currentSettings.integratePOImporterWithPOC
+        IntegratePOImporterCheckBox.Checked = _currentSettings.integratePOImporterWithPOC
         CheckBox08.Checked = _currentSettings.sendOvernightSageReconciliationEmail
         CheckBox09.Checked = _currentSettings.usePocIdAsSageOrderNumber
         CheckBox14.Checked = _currentSettings.overwriteOrderDateWithCreationDate
         CheckBox11.Checked = _currentSettings.allowNotes1And2ToBeUsable
-        chkPullThroughSupplierAnalysisValuesToNotes.Checked = _currentSettings.pullThroughSupplierAnalysisValuesToNotes
+        PullThroughSupplierAnalysisCheckBox.Checked = _currentSettings.pullThroughSupplierAnalysisValuesToNotes
         CheckBox132.Checked = _currentSettings.lockDescriptionForDefaultSageProductCodes
         CheckBox12.Checked = _currentSettings.disableTabSwitchingInDeliveryView
         CheckBox152.Checked = _currentSettings.automaticallyOrderNewPOs
@@ -111,9 +111,9 @@ Partial Public Class FrmSystemSettings
         SettingsGrid.Visible = _currentSettings.enableDeliveryManagement
         ' This checkbox is only shown when operation 55 is licensed. Its Checked value is loaded
         ' regardless.
-        chkIntegratePOImporterWithPOC.Visible = AdvantageCommonCode.Licencing.Licence.getLicence.isOperationLicensed(AdvantageCommonCode.Licencing.Operation.getOperationById(CType(55, AdvantageCommonCode.Licencing.OperationId)))
+        IntegratePOImporterCheckBox.Visible = AdvantageCommonCode.Licencing.Licence.getLicence.isOperationLicensed(AdvantageCommonCode.Licencing.Operation.getOperationById(CType(55, AdvantageCommonCode.Licencing.OperationId)))
 
-        chkRestrictSuppliers.Checked = _currentSettings.restrictSuppliers
+        RestrictSuppliersCheckBox.Checked = _currentSettings.restrictSuppliers
         ' A null field name, or any failure selecting it, falls back to the first entry. This
         ' requires SecondComboBox to already hold at least one item.
         Try
@@ -131,7 +131,7 @@ Partial Public Class FrmSystemSettings
 
         UpdateSupplierRestrictionVisibility()
 
-        chkRestrictProjects.Checked = _currentSettings.restrictProjects
+        RestrictProjectsCheckBox.Checked = _currentSettings.restrictProjects
         ' Cleared first so that loading again does not duplicate the statuses.
         OptionsListBox.Items.Clear()
         Dim pStatuses As List(Of ProjectStatus) = ProjectStatus.getProjectStatuses(Constants.AccountFilter.ProductionLive, False)
@@ -163,8 +163,8 @@ Partial Public Class FrmSystemSettings
         UpdateUnitControlsVisibility()
 
         CheckBox29.Checked = _currentSettings.automaticallyEmailSupplierOnceApproved
-        chkAutomaticallyEmailSupplierAfterUpdates.Checked = _currentSettings.automaticallyEmailSupplierAfterUpdates
-        chkCombinePOsIntoOnePdfPerSupplier.Checked = _currentSettings.combinePOsIntoOnePdfPerSupplier
+        AutoEmailSupplierAfterUpdatesCheckBox.Checked = _currentSettings.automaticallyEmailSupplierAfterUpdates
+        CombinePOsCheckBox.Checked = _currentSettings.combinePOsIntoOnePdfPerSupplier
         CheckBox322.Checked = _currentSettings.restrictToPurchaseNominalsThroughout
         _purchaseNominals = _currentSettings.purchaseNominals
 
@@ -184,13 +184,13 @@ Partial Public Class FrmSystemSettings
         ' actualsDate is used as an index, so it must be within ComboBox1's item range.
         ComboBox1.SelectedIndex = _currentSettings.actualsDate
         TextBox2.Text = _currentSettings.orderTakenByLabel
-        chkHideNominalDropdownOnHeader.Checked = _currentSettings.hideNominalDropdownOnLineItems
+        HideNominalDropdownCheckBox.Checked = _currentSettings.hideNominalDropdownOnLineItems
         CheckBox10.Checked = _currentSettings.hideDepartmentDropdownOnLineItems
         CheckBox112.Checked = _currentSettings.hideTaxCodeDropdownOnLineItems
         CheckBox30.Checked = _currentSettings.makeProjectAndCostCodeMandatoryOnHeader
-        chkShowPrepayLineItemButton.Checked = _currentSettings.showPrepayLineItemButton
+        ShowPrepayLineItemCheckBox.Checked = _currentSettings.showPrepayLineItemButton
         CheckBox5.Checked = _currentSettings.useHighValueApprovalTeam
-        tbxHighValueThreshold.Text = _currentSettings.highValueThreshold
+        HighValueThresholdTextBox.Text = _currentSettings.highValueThreshold
         ComboBox2.Items.Clear()
         ' Tracks whether any group matched the stored id, so that a fallback selection can be
         ' made.
@@ -209,7 +209,7 @@ Partial Public Class FrmSystemSettings
         If Not highValuesGroupFound Then
             ComboBox2.SelectedIndex = 0
         End If
-        chkRequireApprovalInOriginalTeam.Checked = _currentSettings.requireApprovalInOriginalTeam
+        RequireApprovalInOriginalTeamCheckBox.Checked = _currentSettings.requireApprovalInOriginalTeam
 
         UpdateHighValueControlsVisibility()
 
@@ -218,15 +218,15 @@ Partial Public Class FrmSystemSettings
 
         ' The blank first entry means "no default product" and stays selected unless a stock code
         ' matches.
-        cmbDefaultProduct.Items.Add(String.Empty)
-        cmbDefaultProduct.SelectedIndex = 0
+        DefaultProductComboBox.Items.Add(String.Empty)
+        DefaultProductComboBox.SelectedIndex = 0
         Dim products As List(Of ProductFunctions.ProductCode) = ProductFunctions.ProductCode.getProductCodes(Constants.AccountFilter.StockItems, False, True, Constants.OpenStatus.All, False, False, Nothing)
         For Each product As ProductFunctions.ProductCode In products
             ' The stored default is matched against each STOCK_CODE as it is added. With duplicate
             ' codes, the last match wins.
-            Dim productIndex As Integer = cmbDefaultProduct.Items.Add(product.STOCK_CODE)
+            Dim productIndex As Integer = DefaultProductComboBox.Items.Add(product.STOCK_CODE)
             If _currentSettings.defaultProduct = product.STOCK_CODE Then
-                cmbDefaultProduct.SelectedIndex = productIndex
+                DefaultProductComboBox.SelectedIndex = productIndex
             End If
         Next
 
@@ -238,7 +238,7 @@ Partial Public Class FrmSystemSettings
         CheckBox142.Checked = _currentSettings.supplierTelephoneNumberVisible
         CheckBox15.Checked = _currentSettings.supplierContactVisible
         TextBox10.Text = _currentSettings.supplierOrderNumberLabel
-        txbSupplierTelephoneNumberLabel.Text = _currentSettings.supplierTelephoneNumberLabel
+        SupplierTelephoneLabelTextBox.Text = _currentSettings.supplierTelephoneNumberLabel
         TextBox16.Text = _currentSettings.supplierContactLabel
         TextBox15.Text = _currentSettings.notesSectionHeading
         TextBox14.Text = _currentSettings.notes1Placeholder
@@ -258,9 +258,9 @@ Partial Public Class FrmSystemSettings
 
         UpdateAllowBlankProjectVisibility()
 
-        chkRestrictProductsByDefaultSupplier.Checked = _currentSettings.restrictProductsByDefaultSupplier
+        RestrictProductsByDefaultSupplierCheckBox.Checked = _currentSettings.restrictProductsByDefaultSupplier
         CheckBox32.Checked = _currentSettings.hideSuppliersOnHold
-        chkCarriageFromFirstLineItem.Checked = _currentSettings.setCarriageDepartmentFromFirstLineItem
+        SetCarriageDepartmentCheckBox.Checked = _currentSettings.setCarriageDepartmentFromFirstLineItem
         CheckBox342.Checked = _currentSettings.setDeliveryAddressToCompanyAddress
         priceChangeTolerance.Text = _currentSettings.priceChangeTolerance
         deliveryChangeTolerance.Text = _currentSettings.deliveryChangeTolerance

@@ -98,4 +98,9 @@ Partial Public Class HeaderData
         Return getHeaders(AccountFilter.None, reload).FirstOrDefault(Function(h) h.recordNumber = number)
     End Function
 
+    ''' <summary>The headers as the maker's server takes them.</summary>
+    Friend Shared Function toTransportHeaderDataList(headers As List(Of HeaderData)) As List(Of HeaderData)
+        Return New List(Of HeaderData)(If(headers, New List(Of HeaderData)))
+    End Function
+
 End Class

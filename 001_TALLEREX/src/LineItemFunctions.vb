@@ -17,6 +17,26 @@ Public Module LineItemFunctions
     Public Class LineItem
         Inherits SageDataObject
 
+        ' The line of a purchase order, as the purchase-order server keeps it.
+        Public ITEM_NUMBER As Integer
+        Public STOCK_CODE As String = String.Empty
+        Public DESCRIPTION As String = String.Empty
+        Public NOMINAL_CODE As String = String.Empty
+        Public DEPT_NUMBER As Integer
+        Public PROJECT_ID As Integer
+        Public COST_CODE_ID As Integer
+        Public QTY_ORDER As Decimal
+        Public QTY_DELIVERED As Decimal
+        Public QTY_INVOICED As Decimal
+        Public UNIT_PRICE As Decimal
+        Public NET_AMOUNT As Decimal
+        Public TAX_AMOUNT As Decimal
+        Public DUE_DATE As Date
+        Public isPrepayItem As Boolean
+        ''' <summary>The document the line belongs to; not sent with it.</summary>
+        <Newtonsoft.Json.JsonIgnore>
+        Public parentDocument As LedgerDocumentFunctions.LedgerDocument
+
 
         Private Shared ReadOnly itemTables As New Dictionary(Of LedgerDocumentFunctions.SageDocumentType, Integer) From {
             {LedgerDocumentFunctions.SageDocumentType.INVOICE, -1251516291},

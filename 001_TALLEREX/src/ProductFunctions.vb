@@ -9,6 +9,16 @@ Public Module ProductFunctions
     Public Class ProductCode
         Inherits SageDataObject
 
+        Public SUPPLIER_PART_NUMBER As String = String.Empty
+        Public STOCK_CAT As Integer
+
+        ''' <summary>The held product of that code; an unknown code throws RecoverableException.</summary>
+        Friend Shared Function getProductInfoFromList(ByVal stockCode As String) As ProductCode
+            Dim product = productCodeRecords.FirstOrDefault(Function(r) r.STOCK_CODE = stockCode)
+            If product Is Nothing Then Throw New AdvantageCommonCode.RecoverableException("There is no product " & stockCode & ".")
+            Return product
+        End Function
+
         Public STOCK_CODE As String = String.Empty
 
         Private Shared productCodeRecords As New List(Of ProductCode)

@@ -9,6 +9,15 @@ Public Module ProjectFunctions
     Public Class Project
         Inherits SageDataObject
 
+        Public PROJECT_ID As Integer
+
+        ''' <summary>The held project of that id; an unknown id throws RecoverableException.</summary>
+        Friend Shared Function getProjectFromList(ByVal id As Integer, ByVal includeInactive As Boolean) As Project
+            Dim project = projectRecords.FirstOrDefault(Function(r) r.PROJECT_ID = id)
+            If project Is Nothing Then Throw New AdvantageCommonCode.RecoverableException("There is no project " & id & ".")
+            Return project
+        End Function
+
         Public Reference As String = String.Empty
         Public NAME As String = String.Empty
         Public StatusPostings As Boolean
@@ -58,6 +67,8 @@ Public Module ProjectFunctions
     Public Class ProjectStatus
         Inherits SageDataObject
 
+        Public reference As String = String.Empty
+
         Private Shared projectStatusRecords As New List(Of ProjectStatus)
 
         ''' <summary>The project statuses, read from the accounts when none are held or a reload is asked for.</summary>
@@ -73,4 +84,53 @@ Public Module ProjectFunctions
 
     End Class
 
+    ''' <summary>A project's purchase costs: actual (received), committed (ordered, not received) and unapproved, with the items of each.</summary>
+    Public Class ProjectCostAnalysis
+        Public projectId As Integer
+        Public actualCosts As Decimal
+        Public committedCosts As Decimal
+        Public unapprovedCosts As Decimal
+        Public revenue As Decimal
+        Public budget As Decimal
+        Public actuals As New List(Of ProjectActualCostOrRevenue)
+        Public committed As New List(Of ProjectFutureCost)
+        Public unapproved As New List(Of ProjectFutureCost)
+        Public revenueItems As New List(Of ProjectActualCostOrRevenue)
+
+        ''' <summary>Actual and committed costs, with the unapproved ones when asked, less the budget when asked.</summary>
+        Friend Function getTotalCosts(includeUnapproved As Boolean, deductBudget As Boolean) As Decimal
+            Return actualCosts + committedCosts + If(includeUnapproved, unapprovedCosts, 0D) - If(deductBudget, budget, 0D)
+        End Function
+    End Class
+
+    ''' <summary>A posted cost or revenue of a project.</summary>
+    Public Class ProjectActualCostOrRevenue
+        Public projTranNumber As Integer
+        Public tranNumber As Integer
+        Public tranType As String = String.Empty
+        Public accountRef As String = String.Empty
+        Public tranDate As Date
+        Public reference As String = String.Empty
+        Public departmentNumber As Integer
+        Public quantity As Decimal
+        Public costCodeRef As String = String.Empty
+        Public details As String = String.Empty
+        Public netAmount As Decimal
+    End Class
+
+    ''' <summary>An ordered cost of a project not yet received.</summary>
+    Public Class ProjectFutureCost
+        Public orderNumber As Integer
+        Public productCode As String = String.Empty
+        Public ACCOUNT_REF As String = String.Empty
+        Public orderDate As Date
+        Public orderRef As String = String.Empty
+        Public DEPT_NUMBER As Integer
+        Public QTY_ORDER As Decimal
+        Public QTY_INVOICED As Decimal
+        Public UNIT_PRICE As Decimal
+        Public DISCOUNT_AMOUNT As Decimal
+        Public DESCRIPTION As String = String.Empty
+        Public costCodeId As Integer
+    End Class
 End Module

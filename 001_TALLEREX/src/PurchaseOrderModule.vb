@@ -230,7 +230,7 @@ Module PurchaseOrderModule
         LoadAuthorisationGroups()
         ProgressReporter2.ReportProgress(80, StringTable.Lookup(-1251821566), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251819551), 0, 0, 0)
-        currentUserRights = GetUserRightsForUser(Licence.getUser())
+        currentUserRights = If(GetUserRightsForUser(Licence.getUser()), New PurchaseOrderFunctions.PurchaseOrderUserRights)
         ' Users without rights set, or blocked users, are limited to their own orders, get no
         ' delivery or GRNI access, and lose the General tab.
         If currentUserRights Is Nothing OrElse Not currentUserRights.userRightsSet OrElse currentUserRights.accessBlocked Then
@@ -288,7 +288,7 @@ Module PurchaseOrderModule
         If Licence.getLicence().isActionLicensed(CType(8, ProductAction.ProductActions)) Then
             PurchaseOrderForm.ContentTabs.TabPages.Add(PurchaseOrderForm.GetReceiptsTab)
         End If
-        If Licence.getLicence().isActionLicensed(CType(1, ProductAction.ProductActions)) Then
+        If Licence.getLicence().isActionLicensed(CType(1, ProductAction.ProductActions)) AndAlso currentUserRights.userRightsSet Then
             PurchaseOrderForm.ContentTabs.TabPages.Add(PurchaseOrderForm.GeneralTab)
         End If
         ' The Analysis tab needs either of two licensed actions.
@@ -639,7 +639,7 @@ Module PurchaseOrderModule
             End If
         Else
             Try
-                l = JsonManipulation.getLimitedUserList()
+                l = JsonManipulation.getUsers()
 
                 For Each u As User In l
                     'apply all email addresses to be lower case
@@ -1478,7 +1478,7 @@ Module PurchaseOrderModule
                 ' template exactly in upper case.
                 filename = GetSystemSettings.pdfFilename.Replace("[SUBJECT]", thesubject)
                 filename = filename.Replace("[ACCOUNTNUMBER]", hd.ACCOUNT_REF)
-                epf.setPdfSummaryText(filename, Nothing)
+                epf.SetLocation(filename, Nothing)
                 epf.RunAndRelaunch()
             Else
                 successMessage = "Could not complete the PDF generation."

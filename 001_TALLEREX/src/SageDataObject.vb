@@ -158,4 +158,25 @@ Public Class SageDataObject
         Return OneBatch(ReadTable(Of T)(tableName).Where(Function(r) r.recordNumber >= start).Select(Function(r) New SageDataObjectWithHash(r, 0UI)).ToList())
     End Function
 
+    ''' <summary>Ticks (Selected) the records whose code is allowed, and clears the others.</summary>
+    Friend Shared Sub removeAllowedCodes(records As List(Of SageDataObject), allowedCodes As List(Of String))
+        For Each record In records
+            record.Selected = allowedCodes IsNot Nothing AndAlso allowedCodes.Contains(record.toCode())
+        Next
+    End Sub
+
+    ''' <summary>The codes of the records.</summary>
+    Friend Shared Function getFilteredObjects(records As List(Of SageDataObject)) As List(Of String)
+        Return records.Select(Function(r) r.toCode()).ToList()
+    End Function
+
+    ''' <summary>The settings screens' names for removeAllowedCodes and getFilteredObjects.</summary>
+    Friend Shared Sub populateSelectedList(records As List(Of SageDataObject), allowedCodes As List(Of String))
+        removeAllowedCodes(records, allowedCodes)
+    End Sub
+
+    Friend Shared Function populateSelectedList(records As List(Of SageDataObject)) As List(Of String)
+        Return getFilteredObjects(records)
+    End Function
+
 End Class

@@ -9,6 +9,19 @@ Public Module SupplierFunctions
     Public Class SupplierCode
         Inherits SageDataObject
 
+        Public ACCOUNT_REF As String = String.Empty
+        Public NAME As String = String.Empty
+        Public E_MAIL As String = String.Empty
+        Public E_MAIL2 As String = String.Empty
+        Public E_MAIL3 As String = String.Empty
+
+        ''' <summary>The held supplier of that account; an unknown account throws RecoverableException.</summary>
+        Friend Shared Function getSupplierByAccountRef(ByVal accountRef As String) As SupplierCode
+            Dim supplier = supplierCodeRecords.FirstOrDefault(Function(r) r.ACCOUNT_REF = accountRef)
+            If supplier Is Nothing Then Throw New AdvantageCommonCode.RecoverableException("There is no supplier " & accountRef & ".")
+            Return supplier
+        End Function
+
         Private Shared supplierCodeRecords As New List(Of SupplierCode)
 
         ''' <summary>The supplier accounts, read from the accounts when none are held or a reload is asked for.</summary>

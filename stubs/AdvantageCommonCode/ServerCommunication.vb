@@ -19,6 +19,27 @@ Namespace AdvantageCommonCode.ServerCommunication
             Return MakerServer.Answer(JObject.FromObject(request)).ToObject(Of T)()
         End Function
 
+        ''' <summary>Asks for the request's exchange to be logged in full (kept for the callers; the in-process server keeps no log).</summary>
+        Public Property enableExtraLogging As Boolean
+
+        ''' <summary>Sends the request; the reply carries the answer as JSON text.</summary>
+        Public Function send() As ServerReply
+            Return New ServerReply With {.message = MakerServer.Answer(JObject.FromObject(request)).ToString(Newtonsoft.Json.Formatting.None)}
+        End Function
+
+    End Class
+
+    ''' <summary>The server's raw reply: its answer as JSON text.</summary>
+    Public Class ServerReply
+        Public message As String
+    End Class
+
+    ''' <summary>The server could not be reached or answered with an error.</summary>
+    Public Class ServerCommunicationException
+        Inherits Exception
+        Public Sub New(message As String)
+            MyBase.New(message)
+        End Sub
     End Class
 
     ''' <summary>A request about the maker's background service and its tasks.</summary>
@@ -65,6 +86,11 @@ Namespace AdvantageCommonCode.ServerCommunication
         Public Shared Function Answer(request As JObject) As JObject
             SyncLock gate
                 Dim data = Load()
+                Dim purchaseOrderAnswer = PurchaseOrderServer.Answer(request, data)
+                If purchaseOrderAnswer IsNot Nothing Then
+                    Save(data)
+                    Return purchaseOrderAnswer
+                End If
                 Dim objectName = CStr(request("objectName"))
                 Dim command = If(CStr(request("command")), String.Empty)
                 Dim named = System.Text.RegularExpressions.Regex.Match(command, "^\*(set|retrieve|get)_(.+)\*$")

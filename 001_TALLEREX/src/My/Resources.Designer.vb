@@ -222,6 +222,36 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property CurrencyFormat() As String
+            Get
+                Return ResourceManager.GetString("CurrencyFormat")
+            End Get
+        End Property
+
+        Friend ReadOnly Property BasicDateFormat() As String
+            Get
+                Return ResourceManager.GetString("BasicDateFormat")
+            End Get
+        End Property
+
+        Friend ReadOnly Property Common_Sorry() As String
+            Get
+                Return ResourceManager.GetString("Common_Sorry")
+            End Get
+        End Property
+
+        Friend ReadOnly Property FrmRecallPO_NoM9PurchaseOrders() As String
+            Get
+                Return ResourceManager.GetString("FrmRecallPO_NoM9PurchaseOrders")
+            End Get
+        End Property
+
+        Friend ReadOnly Property FrmRecallPO_LoadingMemorisedError() As String
+            Get
+                Return ResourceManager.GetString("FrmRecallPO_LoadingMemorisedError")
+            End Get
+        End Property
+
     End Module
 
 End Namespace
