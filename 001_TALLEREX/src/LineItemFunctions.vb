@@ -19,10 +19,28 @@ Public Module LineItemFunctions
 
         ' ---- Sales order lines read by the BOM explorer ----
         Public ORDER_NUMBER As Integer
-        Public STOCK_CODE As String = String.Empty
-        Public QTY_ORDER As Double
-        Public QTY_DESPATCH As Double
+        Public QTY_DESPATCH As Decimal
         ' ---- end ----
+        ' The line of a purchase order, as the purchase-order server keeps it.
+        Public ITEM_NUMBER As Integer
+        Public STOCK_CODE As String = String.Empty
+        Public DESCRIPTION As String = String.Empty
+        Public NOMINAL_CODE As String = String.Empty
+        Public DEPT_NUMBER As Integer
+        Public PROJECT_ID As Integer
+        Public COST_CODE_ID As Integer
+        Public QTY_ORDER As Decimal
+        Public QTY_DELIVERED As Decimal
+        Public QTY_INVOICED As Decimal
+        Public UNIT_PRICE As Decimal
+        Public NET_AMOUNT As Decimal
+        Public TAX_AMOUNT As Decimal
+        Public DUE_DATE As Date
+        Public isPrepayItem As Boolean
+        ''' <summary>The document the line belongs to; not sent with it.</summary>
+        <Newtonsoft.Json.JsonIgnore>
+        Public parentDocument As LedgerDocumentFunctions.LedgerDocument
+
 
         Private Shared ReadOnly itemTables As New Dictionary(Of LedgerDocumentFunctions.SageDocumentType, Integer) From {
             {LedgerDocumentFunctions.SageDocumentType.INVOICE, -1251516291},
@@ -40,18 +58,12 @@ Public Module LineItemFunctions
         End Function
 
 
-        Public ITEM_NUMBER As Integer
         Public INVOICE_NUMBER As Integer
-        Public NOMINAL_CODE As String = String.Empty
-        Public DEPT_NUMBER As Integer
-        Public NET_AMOUNT As Decimal
         Public FULL_NET_AMOUNT As Decimal
-        Public TAX_AMOUNT As Decimal
         Public BASE_NET As Decimal
         Public BASE_FULL_NET As Decimal
         Public BASE_TAX As Decimal
         Public DELIVERY_DATE As Date
-        Public DUE_DATE As Date
 
         ''' <summary>Writes the line back to the item table of its kind of document.</summary>
         Friend Sub updateLineItem(ByVal documentType As LedgerDocumentFunctions.SageDocumentType)

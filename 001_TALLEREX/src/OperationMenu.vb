@@ -165,6 +165,8 @@ Friend Module OperationMenu
                     RunInSession(AddressOf YearEndFundDeptData.RunYearEndFix)
                 Case OperationId.LedgerTools
                     ToolsLauncher.ShowToolsDialog()
+                Case OperationId._PURCHASE_ORDERS
+                    PurchaseOrderModule.OpenPurchaseOrderControl()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -9,6 +9,9 @@ Public Module ProductFunctions
     Public Class ProductCode
         Inherits SageDataObject
 
+        Public SUPPLIER_PART_NUMBER As String = String.Empty
+        Public STOCK_CAT As Integer
+
         Public STOCK_CODE As String = String.Empty
 
         Private Shared productCodeRecords As New List(Of ProductCode)

@@ -9,11 +9,15 @@ Public Module SupplierFunctions
     Public Class SupplierCode
         Inherits SageDataObject
 
+        Public ACCOUNT_REF As String = String.Empty
+        Public NAME As String = String.Empty
+        Public E_MAIL As String = String.Empty
+        Public E_MAIL2 As String = String.Empty
+        Public E_MAIL3 As String = String.Empty
+
         Private Shared supplierCodeRecords As New List(Of SupplierCode)
 
         ' ---- delivery-address import ----
-        Public ACCOUNT_REF As String = String.Empty
-        Public NAME As String = String.Empty
         Public COUNTRY_CODE As String = String.Empty
 
         ''' <summary>The supplier held with this account reference; an unknown one is an error.</summary>
@@ -49,12 +53,12 @@ Public Module SupplierFunctions
 
         ''' <summary>The record number of the supplier account, 0 when there is none.</summary>
         Friend Shared Function getRecordNumberFromIndexByDirectFileAccess(ByVal accountRef As String) As Integer
-            Dim found = getSupplierByAccountRef(accountRef)
+            Dim found = getSupplierCodes(AccountFilter.None, False, True, True, True, Nothing, Nothing).FirstOrDefault(Function(s) s.ACCOUNT_REF = accountRef)
             Return If(found Is Nothing, 0, found.recordNumber)
         End Function
 
         Friend Shared Function getSupplierByAccountRef(ByVal accountRef As String) As SupplierCode
-            Return getSupplierCodes(AccountFilter.None, False, True, True, True, Nothing, Nothing).FirstOrDefault(Function(s) s.ACCOUNT_REF = accountRef)
+            Return findByAccountRef(accountRef)
         End Function
 
         Friend Shared Function loadSupplierCodesDirect(ByVal version As Integer) As List(Of SupplierCode)
