@@ -14,6 +14,15 @@ Public Module CustomerFunctions
         Public NAME As String = String.Empty
         Public CONTACT_NAME As String = String.Empty
         Public E_MAIL As String = String.Empty
+        ' ---- Invoice addresses and defaults (invoicing) ----
+        Public ADDRESS_1 As String = String.Empty
+        Public ADDRESS_2 As String = String.Empty
+        Public ADDRESS_3 As String = String.Empty
+        Public ADDRESS_4 As String = String.Empty
+        Public ADDRESS_5 As String = String.Empty
+        Public DEF_NOM_CODE As String = String.Empty
+        Public DEF_TAX_CODE As Integer
+        ' ---- end ----
 
         Private Shared customers As New List(Of Customer)
 
@@ -36,6 +45,11 @@ Public Module CustomerFunctions
 
         Public Overrides Function ToString() As String
             Return ACCOUNT_REF & " - " & NAME
+        End Function
+
+        ''' <summary>The customer held with that account reference, or Nothing.</summary>
+        Friend Shared Function findByAccountRef(ByVal accountRef As String) As Customer
+            Return customers.FirstOrDefault(Function(c) c.ACCOUNT_REF = accountRef)
         End Function
 
     End Class

@@ -41,4 +41,22 @@ Friend Module DatabaseConnector
         End If
     End Sub
 
+    ''' <summary>The payroll database's companies.</summary>
+    Friend Function GetCompanies() As List(Of PayrollCompany)
+        Return ReadRows("SELECT * FROM Company").Select(Function(row) New PayrollCompany(row)).ToList()
+    End Function
+
+    ''' <summary>The payroll database's employees.</summary>
+    Friend Function GetEmployees() As List(Of Employee)
+        Return ReadRows("SELECT * FROM Employees").Select(Function(row) New Employee(row)).ToList()
+    End Function
+
+    Private Function ReadRows(ByVal query As String) As IEnumerable(Of DataRow)
+        Dim table As New DataTable
+        Using adapter As New SqlDataAdapter(query, connection)
+            adapter.Fill(table)
+        End Using
+        Return table.Rows.Cast(Of DataRow)()
+    End Function
+
 End Module

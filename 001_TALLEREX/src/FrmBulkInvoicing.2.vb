@@ -468,7 +468,7 @@ Partial Public Class FrmBulkInvoicing
                     coll = eCollection.CollectionSiteReturn
 
                     'add collection site back into the collectionsite collection
-                    collection.siteCollections.Item(collIndex) = coll
+                    If collExists Then collection.siteCollections.Item(collIndex) = coll Else collection.siteCollections.Add(coll)
 
                     PreviewGrid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = coll.cb & StringTable.Lookup(-1251481603) & coll.cw
                     If coll.ab >= 0 And coll.aw >= 0 Then

@@ -12,7 +12,7 @@ Partial Public Class FrmBulkInvoicing
         ' matching, so it is billed per collection.
         Dim strFlatFeeList As List(Of String) = Split(AdvantageCommonCode.Settings.getValue("bulkBinInvoicingFlathireCodes"), ",").ToList()
 
-        For Each site In costDictionary.Keys
+        For Each site As BulkInvoicingFunctions.BinSite In costDictionary.Keys
 
             Dim currentInv As New SalesInvoiceFunctions.Invoice
 

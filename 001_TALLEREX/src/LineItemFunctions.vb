@@ -17,6 +17,37 @@ Public Module LineItemFunctions
     Public Class LineItem
         Inherits SageDataObject
 
+        ' ---- Invoice lines (invoicing) ----
+        Public STOCK_CODE As String = String.Empty
+        Public DESCRIPTION As String = String.Empty
+        Public QTY_ORDER As Double
+        Public UNIT_PRICE As Double
+        Public NET_AMOUNT As Double
+        Public TAX_AMOUNT As Double
+        Public TAX_RATE As Double
+        Public TAX_CODE As Integer
+        Public NOMINAL_CODE As String = String.Empty
+        Public DEPT_NUMBER As Integer
+        Public COMMENT_1 As String = String.Empty
+        Public COMMENT_2 As String = String.Empty
+
+        ''' <summary>The document the line belongs to.</summary>
+        <Newtonsoft.Json.JsonIgnore> Friend parentDocument As Object
+
+        Public Sub New()
+        End Sub
+
+        Friend Sub New(ByVal parentDocument As Object)
+            Me.parentDocument = parentDocument
+        End Sub
+
+        ''' <summary>The net amount is quantity times unit price, and the tax that at the line's tax rate, both to the penny.</summary>
+        Friend Sub updateNetAmount()
+            NET_AMOUNT = Math.Round(QTY_ORDER * UNIT_PRICE, 2)
+            TAX_AMOUNT = Math.Round(NET_AMOUNT * TAX_RATE / 100, 2)
+        End Sub
+        ' ---- end ----
+
 
         Private Shared ReadOnly itemTables As New Dictionary(Of LedgerDocumentFunctions.SageDocumentType, Integer) From {
             {LedgerDocumentFunctions.SageDocumentType.INVOICE, -1251516291},

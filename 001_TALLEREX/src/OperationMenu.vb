@@ -121,6 +121,8 @@ Friend Module OperationMenu
                     ServiceStatusViewer.ShowServiceStatus()
                 Case OperationId.AccountsUpdate
                     UpdateRunner.RunUpdateWithConfirmation()
+                Case OperationId.BulkInvoicing
+                    BulkInvoicing.RunBulkInvoicing()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

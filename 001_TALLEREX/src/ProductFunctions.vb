@@ -10,6 +10,11 @@ Public Module ProductFunctions
         Inherits SageDataObject
 
         Public STOCK_CODE As String = String.Empty
+        ' ---- Product details put on invoice lines ----
+        Public DESCRIPTION As String = String.Empty
+        Public NOMINAL_CODE As String = String.Empty
+        Public DEPT_NUMBER As Integer
+        ' ---- end ----
 
         Private Shared productCodeRecords As New List(Of ProductCode)
 
@@ -33,6 +38,11 @@ Public Module ProductFunctions
         Friend Shared Sub setProductCodes(ByVal list As List(Of ProductCode), ByVal replace As Boolean)
             productCodeRecords = If(list, New List(Of ProductCode))
         End Sub
+
+        ''' <summary>The product held with this stock code, or Nothing.</summary>
+        Friend Shared Function getProductInfoFromList(ByVal stockCode As String) As ProductCode
+            Return productCodeRecords.FirstOrDefault(Function(p) String.Equals(p.STOCK_CODE, stockCode, StringComparison.OrdinalIgnoreCase))
+        End Function
 
     End Class
 

@@ -9,6 +9,34 @@ Public Module SalesInvoiceFunctions
     Public Class Invoice
         Inherits SageDataObject
 
+        ' ---- Invoice header and lines (invoicing) ----
+        Public INVOICE_NUMBER As Integer
+        Public INVOICE_DATE As Date
+        Public ACCOUNT_REF As String = String.Empty
+        Public NAME As String = String.Empty
+        Public ADDRESS_1 As String = String.Empty
+        Public ADDRESS_2 As String = String.Empty
+        Public ADDRESS_3 As String = String.Empty
+        Public ADDRESS_4 As String = String.Empty
+        Public ADDRESS_5 As String = String.Empty
+        Public DELIVERY_NAME As String = String.Empty
+        Public DEL_ADDRESS_1 As String = String.Empty
+        Public DEL_ADDRESS_2 As String = String.Empty
+        Public DEL_ADDRESS_3 As String = String.Empty
+        Public DEL_ADDRESS_4 As String = String.Empty
+        Public DEL_ADDRESS_5 As String = String.Empty
+        Public CUST_ORDER_NUMBER As String = String.Empty
+        Public ITEMS_NET As Double
+        Public ITEMS_TAX As Double
+        Public lineItems As New List(Of LineItemFunctions.LineItem)
+
+        ''' <summary>The items' net and tax totals are the sums of the lines'.</summary>
+        Friend Sub calculateInvoiceTotals()
+            ITEMS_NET = lineItems.Sum(Function(l) l.NET_AMOUNT)
+            ITEMS_TAX = lineItems.Sum(Function(l) l.TAX_AMOUNT)
+        End Sub
+        ' ---- end ----
+
         Private Shared invoiceRecords As New List(Of Invoice)
 
         ''' <summary>The invoices, read from the accounts when none are held or a reload is asked for.</summary>

@@ -68,6 +68,11 @@ Namespace AdvantageCommonCode.ServerCommunication
                 Dim objectName = CStr(request("objectName"))
                 Dim command = If(CStr(request("command")), String.Empty)
                 Dim named = System.Text.RegularExpressions.Regex.Match(command, "^\*(set|retrieve|get)_(.+)\*$")
+                If command.StartsWith("bulkInvoicing_") Then
+                    Dim answered = BulkInvoicingServer.Answer(data, command, request)
+                    Save(data)
+                    Return answered
+                End If
                 If named.Success AndAlso named.Groups(1).Value = "set" Then
                     request.Remove("command")
                     data(named.Groups(2).Value) = request.ToString(Newtonsoft.Json.Formatting.None)

@@ -1,0 +1,110 @@
+Imports System.Windows.Forms
+Imports Newtonsoft.Json.Linq
+Imports TALLEREX.BulkInvoicingFunctions
+
+''' <summary>
+''' Invoicing: bulk bin-collection invoicing over the maker's server stand-in, consolidated billing,
+''' invoice file import, the sales-invoice CSV export and the online-invoicing integration.
+''' </summary>
+Public Class Issue12Tests
+    Implements IClassFixture(Of MainWindowFixture)
+
+    Private ReadOnly window As FrmMain = StartMainWindow()
+
+    ''' <summary>Runs the step, answering OK in the first dialog of that type it opens.</summary>
+    Private Shared Sub AnswerOk(Of T As Form)(ByVal stepToRun As Action)
+        Using answerer As New Timer With {.Interval = 50}
+            AddHandler answerer.Tick, Sub()
+                                          For Each dialog In Application.OpenForms.OfType(Of T)().ToList()
+                                              dialog.DialogResult = DialogResult.OK
+                                          Next
+                                      End Sub
+            answerer.Start()
+            stepToRun()
+        End Using
+    End Sub
+
+    ''' <summary>A route with two sites billed to one customer, and a month of collections on it.</summary>
+    Private Shared Function SetUpRoute(ByVal actualBins As Integer) As Route
+        File.Delete(ServerCommunication.MakerServer.DataFile)
+        CustomerFunctions.Customer.setCustomers(New List(Of CustomerFunctions.Customer) From {New CustomerFunctions.Customer With {.ACCOUNT_REF = "ACME", .NAME = "Acme Ltd", .DEF_NOM_CODE = "4000"}}, True, False)
+        ProductFunctions.ProductCode.setProductCodes(New List(Of ProductFunctions.ProductCode) From {New ProductFunctions.ProductCode With {.STOCK_CODE = "BIN", .DESCRIPTION = "Bin lift"}}, True)
+        BulkInvoicingClient.SaveRoute(New Route With {.name = "North", .active = True}, False)
+        For Each ref In {"S1", "S2"}
+            BulkInvoicingClient.SaveBinSite(New BinSite With {.ref = ref, .accountRef = "ACME", .name = "Depot " & ref, .products = New List(Of ProductPrice) From {New ProductPrice With {.productCode = "BIN", .price = 12.5D}}}, False)
+        Next
+        BulkInvoicingClient.LoadRoutes()
+        BulkInvoicingClient.LoadBinSites()
+        Dim route = BulkInvoicingFunctions.Route.getRoutes()(0)
+        BulkInvoicingClient.SaveBinCollections(route, 2026, 11, BinSite.getSites().Select(Function(s) New BinCollection With {.siteId = s.id, .productCode = "BIN", .siteCollections = New List(Of CollectionSite) From {
+            New CollectionSite With {.day = 3, .plannedBins = 2, .actualBins = actualBins, .actualWeight = 80},
+            New CollectionSite With {.day = 10, .plannedBins = 1, .actualBins = 1, .actualWeight = 40}}}).ToList())
+        Return route
+    End Function
+
+    Private Shared Function ServerData() As JObject
+        Return JObject.Parse(File.ReadAllText(ServerCommunication.MakerServer.DataFile))
+    End Function
+
+    <Fact>
+    Public Sub BulkInvoicingInDemoModeShowsOnlyTheWarning()
+        Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.BulkInvoicing), window))
+        Assert.NotEmpty(opened)
+        Assert.DoesNotContain(opened, Function(d) d.StartsWith("FrmBulkInvoicing:"))
+    End Sub
+
+    <Fact>
+    Public Sub BulkInvoicingCreatesTheMonthsInvoicesAndMarksTheCollections()
+        Dim route = SetUpRoute(2)
+        Using form As New FrmBulkInvoicing
+            form.Show()
+            form.MainTabControl.SelectedTab = form.SummaryTab
+            form.StartDatePicker.Value = New Date(2026, 11, 1)
+            form.EndDatePicker.Value = New Date(2026, 11, 30)
+            DialogsOpenedBy(Sub() form.EditSiteButton.PerformClick())
+        End Using
+        Dim invoices = CType(ServerData()("bulkInvoicing.invoices"), JArray)
+        Assert.Equal(2, invoices.Count)
+        Assert.Equal("Depot S1", CStr(invoices(0)("DELIVERY_NAME")))
+        Assert.Equal(2, invoices(0)("lineItems").Count())
+        Assert.Equal(37.5, CDbl(invoices(0)("ITEMS_NET")))
+        Assert.All(BulkInvoicingClient.LoadBinCollections(route, 2026, 11), Sub(c) Assert.True(c.invoicesCreated))
+    End Sub
+
+    <Fact>
+    Public Sub BulkInvoicingStopsWhileAVisitHasNoActuals()
+        Dim route = SetUpRoute(-1)
+        Using form As New FrmBulkInvoicing
+            form.Show()
+            form.MainTabControl.SelectedTab = form.SummaryTab
+            form.StartDatePicker.Value = New Date(2026, 11, 1)
+            Dim opened = DialogsOpenedBy(Sub() form.EditSiteButton.PerformClick())
+            Assert.Single(opened)
+        End Using
+        Assert.Null(ServerData()("bulkInvoicing.invoices"))
+        Assert.All(BulkInvoicingClient.LoadBinCollections(route, 2026, 11), Sub(c) Assert.False(c.invoicesCreated))
+    End Sub
+
+    <Fact>
+    Public Sub AddingADayToACollectionKeepsTheDaysThere()
+        Dim route = SetUpRoute(2)
+        Using form As New FrmBulkInvoicing
+            form.Show()
+            form.DatePicker.Value = New Date(2026, 11, 1)
+            form.RouteFilterBox.Items.Add(route)
+            form.RouteFilterBox.SelectedItem = route
+            Dim doubleClick = GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            AnswerOk(Of FrmEditCollectionSite)(Sub() doubleClick.Invoke(form.PreviewGrid, {New DataGridViewCellEventArgs(5, 0)}))
+            Dim collection = CType(form.PreviewGrid.Rows(0).Tag, BinCollection)
+            Assert.Equal({3, 10, 5}, collection.siteCollections.Select(Function(v) v.day).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheServerRefusesToDeleteASiteThatHasCollections()
+        SetUpRoute(2)
+        Dim response = BulkInvoicingClient.FetchBinSiteResponse(BinSite.getSites()(0))
+        Assert.False(response.operationSucceeded)
+    End Sub
+
+End Class
