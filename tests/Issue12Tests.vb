@@ -107,4 +107,31 @@ Public Class Issue12Tests
         Assert.False(response.operationSucceeded)
     End Sub
 
+    <Fact>
+    Public Sub SalesInvoiceExportStopsAtTheAccountsSession()
+        Dim folder = Path.Combine(DataFolder, "invoice-export")
+        Settings.setValue(StringTable.Lookup(-1251776207), folder)
+        Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.SalesInvoiceExport), window))
+        Assert.NotEmpty(opened)
+        Assert.True(Directory.Exists(folder))
+        Assert.Empty(Directory.GetFiles(folder))
+    End Sub
+
+    <Fact>
+    Public Sub AnExportedInvoiceHasItsLinesAndATotalPerTaxRate()
+        Dim folder = Path.Combine(DataFolder, "invoice-export")
+        Directory.CreateDirectory(folder)
+        Settings.setValue(StringTable.Lookup(-1251776207), folder)
+        Dim invoice As New SalesInvoiceExport.ExportInvoice(42, New Date(2026, 11, 30))
+        invoice.addCustomerDetails(New CustomerFunctions.Customer With {.ACCOUNT_REF = "ACME", .NAME = "Acme, Ltd"})
+        invoice.addLineItem(New SalesInvoiceExport.ExportLine(1, "BIN", 2, 25, 5, 12.5, "PO1", 20))
+        invoice.addLineItem(New SalesInvoiceExport.ExportLine(2, "FEE", 1, 10, 0, 10, "PO1", 0))
+        invoice.addLineItem(New SalesInvoiceExport.ExportLine(3, "BIN", 1, 12.5, 2.5, 12.5, "PO1", 20))
+        invoice.CreateCSVFileExport()
+        Dim lines = File.ReadAllLines(Path.Combine(folder, "42.csv"))
+        Assert.Contains(",ACME,""Acme, Ltd"",", lines(0))
+        Assert.Equal("3,BIN,1,12.50,12.50,20.00,2.50,PO1", lines(3))
+        Assert.Equal({"20.00,37.50,7.50", "0.00,10.00,0.00", "55.00"}, lines.Skip(4).ToArray())
+    End Sub
+
 End Class

@@ -18,6 +18,7 @@ Public Module LineItemFunctions
         Inherits SageDataObject
 
         ' ---- Invoice lines (invoicing) ----
+        Public ITEM_NUMBER As Integer
         Public STOCK_CODE As String = String.Empty
         Public DESCRIPTION As String = String.Empty
         Public QTY_ORDER As Double

@@ -51,12 +51,12 @@ Friend Module SalesInvoiceExport
         ProgressReporter2.ReportProgress(40, StringTable.Lookup(-1251775254), Nothing, Nothing, Nothing)
 
         Dim invoices As List(Of SalesInvoiceFunctions.Invoice) = SalesInvoiceFunctions.Invoice.getInvoices(TALLEREX.Constants.AccountFilter.None, False, importCount)
-        CustomerFunctions.Customer.getCustomers(TALLEREX.Constants.AccountFilter.None, False, True, TALLEREX.Constants.OpenStatus.All, categoriesToImportFrom)
+        Dim categoryCustomers As List(Of CustomerFunctions.Customer) = CustomerFunctions.Customer.getCustomers(TALLEREX.Constants.AccountFilter.None, False, True, TALLEREX.Constants.OpenStatus.All, categoriesToImportFrom)
 
         ProgressReporter2.ReportProgress(60, StringTable.Lookup(-1251775284), Nothing, Nothing, Nothing)
 
         'Lets add the line items into the invoices (in our class structure)
-        Dim theseInvs As List(Of ExportInvoice) = getInvoicesAndLineItems(invoices, categoriesToImportFrom)
+        Dim theseInvs As List(Of ExportInvoice) = getInvoicesAndLineItems(invoices, categoryCustomers.Select(Function(c) c.ACCOUNT_REF).ToList())
 
         ProgressReporter2.ReportProgress(80, StringTable.Lookup(-1251775325), Nothing, Nothing, Nothing)
 
@@ -121,7 +121,7 @@ Friend Module SalesInvoiceExport
         For Each inv As SalesInvoiceFunctions.Invoice In invoices
 
             ' The comparison is exact and case-sensitive, so an invoice is kept only when
-            ' ACCOUNT_REF equals an entry of the list as split.
+            ' ACCOUNT_REF is the account of one of the customers in the categories.
             If customers.Contains(inv.ACCOUNT_REF) Then
 
                 Dim newInvoice As New ExportInvoice(inv.INVOICE_NUMBER_FOR_INVOICES, inv.INVOICE_DATE)
@@ -268,7 +268,7 @@ Friend Module SalesInvoiceExport
 
     End Class
 
-    Friend NotInheritable Class ExportTotals
+    Partial Friend NotInheritable Class ExportTotals
 
         Private taxRate As Double
         Private netAmount As Double

@@ -30,6 +30,13 @@ Public Module SalesInvoiceFunctions
         Public ITEMS_TAX As Double
         Public lineItems As New List(Of LineItemFunctions.LineItem)
 
+        ''' <summary>The invoice's number, as its invoices' numbering gives it.</summary>
+        Friend ReadOnly Property INVOICE_NUMBER_FOR_INVOICES As Integer
+            Get
+                Return INVOICE_NUMBER
+            End Get
+        End Property
+
         ''' <summary>The items' net and tax totals are the sums of the lines'.</summary>
         Friend Sub calculateInvoiceTotals()
             ITEMS_NET = lineItems.Sum(Function(l) l.NET_AMOUNT)

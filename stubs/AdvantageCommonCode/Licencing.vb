@@ -81,6 +81,9 @@ Namespace AdvantageCommonCode
             WorkflowServiceStatus
             ServiceStatusViewer
             AccountsUpdate
+            SalesInvoiceExport
+            InvoiceFileImport
+            OnlineInvoicing
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
