@@ -134,4 +134,13 @@ Public Class Issue12Tests
         Assert.Equal({"20.00,37.50,7.50", "0.00,10.00,0.00", "55.00"}, lines.Skip(4).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub ConsolidatedBillingStopsAtTheAccountsSessionAndItsRunAtTheDemoGate()
+        Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.Consolidated_Billing), window))
+        Assert.NotEmpty(opened)
+        Assert.DoesNotContain(opened, Function(d) d.StartsWith("FrmConsolidatedBilling:"))
+        opened = DialogsOpenedBy(Sub() ConsolidatedBilling.ProcessSelectedInvoices(ConsolidatedBilling.SelectionMode2.processAllInvoicesToShow))
+        Assert.Single(opened)
+    End Sub
+
 End Class

@@ -11,6 +11,16 @@ Partial Public Module CustomErrors
             SageAccountsSession.GetAccountsObject(False, False)
         End Sub
 
+        ''' <summary>Reads the products into the held list (the accounts' own, special products included).</summary>
+        Friend Shared Function getProductCodeList() As List(Of ProductFunctions.ProductCode)
+            Return ProductFunctions.ProductCode.getProductCodes(TALLEREX.Constants.AccountFilter.None, False, True, TALLEREX.Constants.OpenStatus.All, True, True, Nothing)
+        End Function
+
+        ''' <summary>Reads the currencies into the held list.</summary>
+        Friend Shared Function getCurrencyList() As List(Of CurrencyFunctions.Currency)
+            Return CurrencyFunctions.Currency.getCurrencies(TALLEREX.Constants.AccountFilter.None, False)
+        End Function
+
     End Class
 
 End Module

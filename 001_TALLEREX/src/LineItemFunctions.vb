@@ -13,6 +13,12 @@ Public Module LineItemFunctions
         EST_FULL
     End Enum
 
+    ''' <summary>The order lines are sorted in.</summary>
+    Public Enum SortOrder
+        ASC
+        DESC
+    End Enum
+
     ''' <summary>A line item of a ledger document.</summary>
     Public Class LineItem
         Inherits SageDataObject
@@ -31,6 +37,34 @@ Public Module LineItemFunctions
         Public DEPT_NUMBER As Integer
         Public COMMENT_1 As String = String.Empty
         Public COMMENT_2 As String = String.Empty
+
+        ' ---- Consolidated billing ----
+        Public INVOICE_NUMBER As Integer
+        Public SERVICE_FLAG As Integer
+        Public JOB_REFERENCE As String = String.Empty
+        Public QTY_ALLOCATED As Double
+        Public QTY_DELIVERED As Double
+        Public QTY_DESPATCH As Double
+        Public QTY_INTRASTAT_CONFIRMED As Double
+        Friend taxCodeIsOverridden As Boolean
+
+        ''' <summary>A service line's text is its description.</summary>
+        Friend Property serviceItemText As String
+            Get
+                Return DESCRIPTION
+            End Get
+            Set(value As String)
+                DESCRIPTION = value
+            End Set
+        End Property
+
+        ''' <summary>The line's product, or a blank one for a code not held.</summary>
+        Friend ReadOnly Property lineProduct As ProductFunctions.ProductCode
+            Get
+                Return If(ProductFunctions.ProductCode.getProductInfoFromList(STOCK_CODE), New ProductFunctions.ProductCode With {.STOCK_CODE = STOCK_CODE})
+            End Get
+        End Property
+        ' ---- end ----
 
         ''' <summary>The document the line belongs to.</summary>
         <Newtonsoft.Json.JsonIgnore> Friend parentDocument As Object

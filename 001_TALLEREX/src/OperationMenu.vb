@@ -125,6 +125,8 @@ Friend Module OperationMenu
                     BulkInvoicing.RunBulkInvoicing()
                 Case OperationId.SalesInvoiceExport
                     SalesInvoiceExport.RunExport()
+                Case OperationId.Consolidated_Billing
+                    ConsolidatedBilling.ShowBillingForm()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

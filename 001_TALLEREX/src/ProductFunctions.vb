@@ -14,6 +14,7 @@ Public Module ProductFunctions
         Public DESCRIPTION As String = String.Empty
         Public NOMINAL_CODE As String = String.Empty
         Public DEPT_NUMBER As Integer
+        Public ITEM_TYPE As Integer
         ' ---- end ----
 
         Private Shared productCodeRecords As New List(Of ProductCode)
@@ -38,6 +39,18 @@ Public Module ProductFunctions
         Friend Shared Sub setProductCodes(ByVal list As List(Of ProductCode), ByVal replace As Boolean)
             productCodeRecords = If(list, New List(Of ProductCode))
         End Sub
+
+        ''' <summary>Whether the code is one of the accounts' special products (service and message lines).</summary>
+        Friend Shared Function isSpecialProduct(ByVal stockCode As String) As Boolean
+            Return getSpecialProductsListWithHash().Any(Function(p) CType(p.GetDataObject(), ProductCode).STOCK_CODE = stockCode)
+        End Function
+
+        ''' <summary>A service product is one of type 2 (the accounts' service items).</summary>
+        Friend ReadOnly Property isServiceProduct As Boolean
+            Get
+                Return ITEM_TYPE = 2
+            End Get
+        End Property
 
         ''' <summary>The product held with this stock code, or Nothing.</summary>
         Friend Shared Function getProductInfoFromList(ByVal stockCode As String) As ProductCode

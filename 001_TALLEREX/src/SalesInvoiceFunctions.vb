@@ -7,7 +7,7 @@ Public Module SalesInvoiceFunctions
 
     ''' <summary>A sales invoice.</summary>
     Public Class Invoice
-        Inherits SageDataObject
+        Inherits LedgerDocumentFunctions.LedgerDocument
 
         ' ---- Invoice header and lines (invoicing) ----
         Public INVOICE_NUMBER As Integer
@@ -36,6 +36,56 @@ Public Module SalesInvoiceFunctions
                 Return INVOICE_NUMBER
             End Get
         End Property
+
+        ' ---- Consolidated billing ----
+        Public INVOICE_TYPE_CODE As Integer
+        Public POSTED_CODE As Integer
+        Public ANALYSIS_1 As String = String.Empty
+        Public ANALYSIS_2 As String = String.Empty
+        Public ANALYSIS_3 As String = String.Empty
+        ''' <summary>The type the invoice is created as.</summary>
+        Friend theInvoiceType As Integer
+
+        Friend ReadOnly Property grossTotal As Double
+            Get
+                Return ITEMS_NET + ITEMS_TAX
+            End Get
+        End Property
+
+        ''' <summary>The invoice's description: the account and name, with the delivery name when asked for.</summary>
+        Friend Function getLedgerDocumentDescription(ByVal withDelivery As Boolean) As String
+            Return NAME & If(withDelivery AndAlso DELIVERY_NAME <> String.Empty, " / " & DELIVERY_NAME, String.Empty)
+        End Function
+
+        ''' <summary>Adds the line (first when asked) and makes the invoice its document.</summary>
+        Friend Sub addLineItem(ByVal item As LineItemFunctions.LineItem, ByVal first As Boolean)
+            item.parentDocument = Me
+            If first Then lineItems.Insert(0, item) Else lineItems.Add(item)
+        End Sub
+
+        ''' <summary>Sorts the lines by stock code.</summary>
+        Friend Sub sortLineItems(ByVal order As LineItemFunctions.SortOrder)
+            lineItems.Sort(Function(a, b) If(order = LineItemFunctions.SortOrder.DESC, -1, 1) * String.Compare(a.STOCK_CODE, b.STOCK_CODE, StringComparison.OrdinalIgnoreCase))
+        End Sub
+
+        ''' <summary>A service invoice that takes product lines becomes a product invoice.</summary>
+        Friend Sub switchServiceInvoiceToProductInvoice(ByVal isProductInvoice As Boolean)
+            If isProductInvoice Then theInvoiceType = LedgerDocumentFunctions.InvoiceTypes.PRODUCT
+        End Sub
+
+        ''' <summary>Creates the invoice, with its totals, in the accounts.</summary>
+        Friend Sub createInvoice()
+            calculateInvoiceTotals()
+            INVOICE_TYPE_CODE = If(theInvoiceType = 0, INVOICE_TYPE_CODE, theInvoiceType)
+            AddRecord(StringTable.Lookup(-1251488687))
+        End Sub
+
+        ''' <summary>Deletes the invoice from the accounts.</summary>
+        Friend Sub delete()
+            Dim records As Object = SageAccountsSession.GetAccountsObject(False, False).CreateObject(StringTable.Lookup(-1251488687))
+            If records.Edit(recordNumber) Then records.Delete()
+        End Sub
+        ' ---- end ----
 
         ''' <summary>The items' net and tax totals are the sums of the lines'.</summary>
         Friend Sub calculateInvoiceTotals()
