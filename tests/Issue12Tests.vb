@@ -143,4 +143,48 @@ Public Class Issue12Tests
         Assert.Single(opened)
     End Sub
 
+    ''' <summary>An invoice page of the fixed-column invoice file: header fields on lines 10 to 17, items from line 22 to the *** line, then carriage.</summary>
+    Private Shared Function InvoicePage(ByVal ParamArray items As String()) As InvoiceImporter
+        Dim page As New InvoiceImporter
+        Dim lines = Enumerable.Repeat(String.Empty, 22).ToList()
+        lines(10) = "      Acme Ltd"
+        lines(11) = "      1 High Street".PadRight(57) & "ACME"
+        lines(12) = String.Empty.PadRight(61) & "1042"
+        lines(13) = String.Empty.PadRight(61) & "2026-11-30"
+        lines(17) = String.Empty.PadRight(71) & "SI 1"
+        lines.AddRange(items)
+        lines.AddRange({" ***", String.Empty.PadRight(60) & "CARRIAGE".PadRight(10) & "7.50"})
+        lines.ForEach(Sub(l) page.AddLine(l))
+        Return page
+    End Function
+
+    Private Shared Function InvoiceItem(ByVal code As String, ByVal qty As Integer, ByVal volume As Integer, ByVal total As String) As String
+        Return "A1".PadRight(6) & "Skip hire".PadRight(29) & "JOB-7".PadRight(18) & code.PadRight(5) & qty.ToString().PadRight(5) & volume.ToString().PadRight(7) & total
+    End Function
+
+    <Fact>
+    Public Sub InvoiceFileImportStopsWhenNoFileIsChosen()
+        Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.InvoiceFileImport), window))
+        Assert.Single(opened)
+    End Sub
+
+    <Fact>
+    Public Sub AnInvoicePageBecomesAnInvoiceWithItsItemsAndCarriage()
+        ProductFunctions.ProductCode.setProductCodes(New List(Of ProductFunctions.ProductCode) From {New ProductFunctions.ProductCode With {.STOCK_CODE = "SKP"}}, True)
+        Dim invoice = CType(InvoicePage(InvoiceItem("SKP", 2, 6, "90.00"), InvoiceItem("SKP", 1, 3, "45.00")).BuildInvoice(), SalesInvoiceFunctions.Invoice)
+        Assert.Equal("ACME", invoice.ACCOUNT_REF)
+        Assert.Equal(1042, invoice.INVOICE_NUMBER)
+        Assert.Equal(New Date(2026, 11, 30), invoice.INVOICE_DATE)
+        Assert.Equal({45.0, 45.0}, invoice.lineItems.Select(Function(l) l.UNIT_PRICE).ToArray())
+        Assert.Equal(135.0, invoice.ITEMS_NET)
+        Assert.Equal(7.5, invoice.CARR_NET)
+    End Sub
+
+    <Fact>
+    Public Sub AnInvoiceItemOfAnUnknownProductStopsAtCreatingIt()
+        ProductFunctions.ProductCode.setProductCodes(New List(Of ProductFunctions.ProductCode), True)
+        Dim failure = Assert.Throws(Of RecoverableException)(Sub() InvoicePage(InvoiceItem("NEW", 1, 3, "45.00")).BuildInvoice())
+        Assert.Contains("[NEW]", failure.Message)
+    End Sub
+
 End Class

@@ -168,6 +168,12 @@ Public NotInheritable Class Constants
     ''' <summary>Keys of the program's own settings.</summary>
     Public NotInheritable Class Settings
         Public Const LOG_LEVEL As String = "LOG_LEVEL"
+        ' ---- Invoice file import ----
+        Public Const CARRIAGE_NOMINAL_CHARGE_CODE As String = "CARRIAGE_NOMINAL_CHARGE_CODE"
+        Public Const EMAIL_IMPORTED_INVOICES As String = "EMAIL_IMPORTED_INVOICES"
+        Public Const DEFAULT_PRODUCT_NOMINAL_CODE As String = "DEFAULT_PRODUCT_NOMINAL_CODE"
+        Public Const DEFAULT_PRODUCT_DEPARTMENT As String = "DEFAULT_PRODUCT_DEPARTMENT"
+        ' ---- end ----
     End Class
 
 End Class

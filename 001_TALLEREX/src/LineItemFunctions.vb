@@ -13,6 +13,15 @@ Public Module LineItemFunctions
         EST_FULL
     End Enum
 
+    ''' <summary>A row of pending order lines; for imported invoices its volume is what a customer's lines carry.</summary>
+    Public Class PendingOrderRow
+        Friend Property volume As Double
+
+        Friend Function getVolume() As Double
+            Return volume
+        End Function
+    End Class
+
     ''' <summary>The order lines are sorted in.</summary>
     Public Enum SortOrder
         ASC
@@ -61,7 +70,11 @@ Public Module LineItemFunctions
         ''' <summary>The line's product, or a blank one for a code not held.</summary>
         Friend ReadOnly Property lineProduct As ProductFunctions.ProductCode
             Get
-                Return If(ProductFunctions.ProductCode.getProductInfoFromList(STOCK_CODE), New ProductFunctions.ProductCode With {.STOCK_CODE = STOCK_CODE})
+                Try
+                    Return ProductFunctions.ProductCode.getProductInfoFromList(STOCK_CODE)
+                Catch ex As BillingFailureException
+                    Return New ProductFunctions.ProductCode With {.STOCK_CODE = STOCK_CODE}
+                End Try
             End Get
         End Property
         ' ---- end ----

@@ -127,6 +127,8 @@ Friend Module OperationMenu
                     SalesInvoiceExport.RunExport()
                 Case OperationId.Consolidated_Billing
                     ConsolidatedBilling.ShowBillingForm()
+                Case OperationId.InvoiceFileImport
+                    InvoiceFileImport.RunImport()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -40,6 +40,25 @@ Public Module ProductFunctions
             productCodeRecords = If(list, New List(Of ProductCode))
         End Sub
 
+        ''' <summary>The kinds of stock item.</summary>
+        Public Enum ItemType
+            PRODUCT = 1
+            SERVICE = 2
+        End Enum
+
+        ''' <summary>A new product takes the product defaults: its description is its code, with the default nominal code and department from the settings.</summary>
+        Friend Sub setDefaults()
+            If DESCRIPTION = String.Empty Then DESCRIPTION = STOCK_CODE
+            If NOMINAL_CODE = String.Empty Then NOMINAL_CODE = AdvantageCommonCode.Settings.getValue(TALLEREX.Constants.Settings.DEFAULT_PRODUCT_NOMINAL_CODE)
+            DEPT_NUMBER = CInt(Val(AdvantageCommonCode.Settings.getValue(TALLEREX.Constants.Settings.DEFAULT_PRODUCT_DEPARTMENT)))
+        End Sub
+
+        ''' <summary>Adds the product to the accounts and to the held list.</summary>
+        Friend Sub createProductRecordInSage()
+            AddRecord(StringTable.Lookup(-1251480705))
+            productCodeRecords.Add(Me)
+        End Sub
+
         ''' <summary>Whether the code is one of the accounts' special products (service and message lines).</summary>
         Friend Shared Function isSpecialProduct(ByVal stockCode As String) As Boolean
             Return getSpecialProductsListWithHash().Any(Function(p) CType(p.GetDataObject(), ProductCode).STOCK_CODE = stockCode)
@@ -52,9 +71,11 @@ Public Module ProductFunctions
             End Get
         End Property
 
-        ''' <summary>The product held with this stock code, or Nothing.</summary>
+        ''' <summary>The product held with this stock code; a code not held raises a BillingFailureException.</summary>
         Friend Shared Function getProductInfoFromList(ByVal stockCode As String) As ProductCode
-            Return productCodeRecords.FirstOrDefault(Function(p) String.Equals(p.STOCK_CODE, stockCode, StringComparison.OrdinalIgnoreCase))
+            Dim found = productCodeRecords.FirstOrDefault(Function(p) String.Equals(p.STOCK_CODE, stockCode, StringComparison.OrdinalIgnoreCase))
+            If found Is Nothing Then Throw New BillingFailureException("No product has the code " & stockCode)
+            Return found
         End Function
 
     End Class

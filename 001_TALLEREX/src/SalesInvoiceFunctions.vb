@@ -31,11 +31,23 @@ Public Module SalesInvoiceFunctions
         Public lineItems As New List(Of LineItemFunctions.LineItem)
 
         ''' <summary>The invoice's number, as its invoices' numbering gives it.</summary>
-        Friend ReadOnly Property INVOICE_NUMBER_FOR_INVOICES As Integer
+        Friend Property INVOICE_NUMBER_FOR_INVOICES As Integer
             Get
                 Return INVOICE_NUMBER
             End Get
+            Set(value As Integer)
+                INVOICE_NUMBER = value
+            End Set
         End Property
+
+        ' ---- Imported invoices: telephone, carriage and e-mail flag ----
+        Public CUST_TEL_NUMBER As String = String.Empty
+        Public CARR_NET As Double
+        Public CARR_TAX As Double
+        Public CARR_TAX_CODE As Integer
+        Public CARR_NOM_CODE As String = String.Empty
+        Public EMAILED As Integer
+        ' ---- end ----
 
         ' ---- Consolidated billing ----
         Public INVOICE_TYPE_CODE As Integer

@@ -17,6 +17,12 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property ERR_RECORD_READ_ERROR() As String
+            Get
+                Return ResourceManager.GetString("ERR_RECORD_READ_ERROR")
+            End Get
+        End Property
+
         Friend ReadOnly Property FILE_NOT_FOUND() As String
             Get
                 Return ResourceManager.GetString("FILE_NOT_FOUND")
