@@ -187,4 +187,71 @@ Public Class Issue12Tests
         Assert.Contains("[NEW]", failure.Message)
     End Sub
 
+    ''' <summary>The online-invoicing service stand-in on a free port of this machine, with two clients and three invoices, and the settings pointing at it.</summary>
+    Private Shared Function StartInvoicingService(ByVal token As String) As Invoicing.InvoicingService
+        Dim port = New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        port.Start()
+        Dim address = "http://127.0.0.1:" & CType(port.LocalEndpoint, Net.IPEndPoint).Port & "/api"
+        port.Stop()
+        Dim dataFile = Path.Combine(DataFolder, "invoicing-service.json")
+        File.WriteAllText(dataFile, "{token:'secret', clients:[{client_id:7, name:'Acme Ltd', currency:'GBP', custom_fields:{UCN:'ACME'}}, {client_id:8, name:'Bolt plc', currency:'GBP'}]," &
+            "invoices:[{invoice_id:1, client_id:7, number:'INV:-101', date:'2026-11-03', items:[{name:'Hire', unit_cost:'£50.00', quantity:2, tax1_name:'VAT', tax1_percent:20}]}," &
+            "{invoice_id:2, client_id:8, number:'INV:-102', date:'2026-11-20', items:[]}, {invoice_id:3, client_id:7, number:'INV:-103', date:'2026-12-02', items:[]}]}")
+        Settings.setValue(Constants.INVOICERA_SERVICE_URL, address)
+        Settings.setValue(Constants.INVOICERA_SECRET_ACCESS_TOKEN, token)
+        Return New Invoicing.InvoicingService(address, dataFile)
+    End Function
+
+    Private Shared Function CallPrivate(ByVal name As String, ByVal ParamArray arguments As Object()) As Object
+        Dim method = GetType(OpInvoiceraIntegration).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Try
+            Return method.Invoke(Nothing, arguments)
+        Catch ex As Reflection.TargetInvocationException
+            Throw ex.InnerException
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub OnlineInvoicingOpensAndItsRunStopsAtTheAccountsSession()
+        OperationMenu.ShowOperation(Operation.getOperationById(OperationId.OnlineInvoicing), window)
+        Dim integrationForm = Application.OpenForms.OfType(Of FrmInvoiceraIntegration)().Single()
+        Using service = StartInvoicingService("secret")
+            Dim opened = DialogsOpenedBy(Sub() OpInvoiceraIntegration.RunImport(New Date(2026, 11, 1), New Date(2026, 11, 30)))
+            Assert.Single(opened)
+        End Using
+        integrationForm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TheServiceGivesTheInvoicesOfTheDatesWithTheirClients()
+        OpInvoiceraIntegration.ShowForm()
+        Using service = StartInvoicingService("secret")
+            Dim invoices = CType(CallPrivate("getAllInvoicesFromService", New Date(2026, 11, 1), New Date(2026, 11, 30)), List(Of OpInvoiceraIntegration.InvoiceraInvoice))
+            Assert.Equal({101, 102}, invoices.Select(Function(i) i.getInvoiceNumber()).ToArray())
+            Assert.Equal("Bolt plc", invoices(1).client.name)
+            Assert.Equal("50.00", invoices(0).items.items(0).unit_cost_string.TrimStart("£"c))
+        End Using
+        Application.OpenForms.OfType(Of FrmInvoiceraIntegration)().ToList().ForEach(Sub(f) f.Close())
+    End Sub
+
+    <Fact>
+    Public Sub AWrongAccessTokenStopsTheRun()
+        OpInvoiceraIntegration.ShowForm()
+        Using service = StartInvoicingService("wrong")
+            Dim failure = Assert.Throws(Of FatalException)(Sub() CallPrivate("getAllInvoicesFromService", New Date(2026, 11, 1), New Date(2026, 11, 30)))
+            Assert.Contains("Invalid api token", failure.Message)
+        End Using
+        Application.OpenForms.OfType(Of FrmInvoiceraIntegration)().ToList().ForEach(Sub(f) f.Close())
+    End Sub
+
+    <Fact>
+    Public Sub AClientsNewAccountIsWrittenBackToTheService()
+        Using service = StartInvoicingService("secret")
+            Dim client As New OpInvoiceraIntegration.InvoiceraClient With {.client_id = 8, .name = "Bolt plc"}
+            client.setExtraField(OpInvoiceraIntegration.InvoiceraCustomField.INVOICERA_EXTRA_FIELD_UCN, "B-OLTPLC")
+            CallPrivate("updateClientOnline", client)
+        End Using
+        Assert.Contains("""VAT"": ""B-OLTPLC""", File.ReadAllText(Path.Combine(DataFolder, "invoicing-service.json")))
+    End Sub
+
 End Class

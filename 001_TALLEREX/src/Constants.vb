@@ -66,6 +66,7 @@ Public NotInheritable Class Constants
 
     Public Enum OpenStatus
         All
+        Open
     End Enum
 
     Public Enum AuditAction
@@ -166,6 +167,16 @@ Public NotInheritable Class Constants
     End Class
 
     ''' <summary>Keys of the program's own settings.</summary>
+    ' ---- Online-invoicing integration settings and the mark of the accounts it creates ----
+    Public Const INVOICERA_SERVICE_URL As String = "INVOICERA_SERVICE_URL"
+    Public Const INVOICERA_SECRET_ACCESS_TOKEN As String = "INVOICERA_SECRET_ACCESS_TOKEN"
+    Public Const ENABLE_INVOICERA_INTEGRATION_FOR_READ_ONLY As String = "ENABLE_INVOICERA_INTEGRATION_FOR_READ_ONLY"
+    Public Const HALT_INTEGRATION_WHEN_ERROR As String = "HALT_INTEGRATION_WHEN_ERROR"
+    Public Const DEFAULT_NOMINAL_CODE As String = "DEFAULT_NOMINAL_CODE"
+    Public Const DEFAULT_NOMINAL_CODE_WITH_ITEM_NAME As String = "DEFAULT_NOMINAL_CODE_WITH_ITEM_NAME"
+    Public Const ACCOUNT_CHAR_INVOICERA As String = "-"
+    ' ---- end ----
+
     Public NotInheritable Class Settings
         Public Const LOG_LEVEL As String = "LOG_LEVEL"
         ' ---- Invoice file import ----

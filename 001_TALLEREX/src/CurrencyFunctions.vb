@@ -11,6 +11,28 @@ Public Module CurrencyFunctions
 
         Public NUMBER As Integer
         Public CODE As String = String.Empty
+        Public EXCHANGE_RATE As Double = 1
+
+        ''' <summary>The currency's number.</summary>
+        Friend ReadOnly Property id As Integer
+            Get
+                Return NUMBER
+            End Get
+        End Property
+
+        ''' <summary>The held currency with that code; a code not held raises a RecoverableException.</summary>
+        Friend Shared Function getCurrencyFromList(ByVal code As String) As Currency
+            Dim found = currencyRecords.FirstOrDefault(Function(c) String.Equals(c.CODE, code, StringComparison.OrdinalIgnoreCase))
+            If found Is Nothing Then Throw New AdvantageCommonCode.RecoverableException("No currency has the code " & code)
+            Return found
+        End Function
+
+        ''' <summary>The held currency with that number; a number not held raises a RecoverableException.</summary>
+        Friend Shared Function getCurrencyById(ByVal id As Integer) As Currency
+            Dim found = currencyRecords.FirstOrDefault(Function(c) c.NUMBER = id)
+            If found Is Nothing Then Throw New AdvantageCommonCode.RecoverableException("No currency has the number " & id)
+            Return found
+        End Function
 
         Private Shared currencyRecords As New List(Of Currency)
 

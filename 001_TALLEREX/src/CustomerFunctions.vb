@@ -22,6 +22,12 @@ Public Module CustomerFunctions
         Public ADDRESS_5 As String = String.Empty
         Public DEF_NOM_CODE As String = String.Empty
         Public DEF_TAX_CODE As Integer
+        Public ANALYSIS_1 As String = String.Empty
+        Public ANALYSIS_2 As String = String.Empty
+        Public TELEPHONE As String = String.Empty
+        Public VAT_REG_NUMBER As String = String.Empty
+        Public CURRENCY As Integer
+        Public COUNTRY_CODE As String = String.Empty
         ' ---- end ----
 
         Private Shared customers As New List(Of Customer)
@@ -47,10 +53,37 @@ Public Module CustomerFunctions
             Return ACCOUNT_REF & " - " & NAME
         End Function
 
-        ''' <summary>The customer held with that account reference, or Nothing.</summary>
+        ''' <summary>The customer held with that account reference; a reference not held raises a BillingFailureException.</summary>
         Friend Shared Function findByAccountRef(ByVal accountRef As String) As Customer
-            Return customers.FirstOrDefault(Function(c) c.ACCOUNT_REF = accountRef)
+            Dim found = customers.FirstOrDefault(Function(c) c.ACCOUNT_REF = accountRef)
+            If found Is Nothing Then Throw New BillingFailureException("No customer has the account " & accountRef)
+            Return found
         End Function
+
+        ''' <summary>
+        ''' An account reference for a customer of the online-invoicing service: the name's first
+        ''' letter, the integration's mark and the next letters and digits of the name, upper case,
+        ''' eight characters at most; a number replaces the end until no held customer has it.
+        ''' </summary>
+        Friend Shared Function generateUniqueAccountRefFromNameInvoicera(ByVal name As String) As String
+            Dim letters As String = New String(If(name, String.Empty).ToUpperInvariant().Where(Function(c) Char.IsLetterOrDigit(c)).ToArray())
+            If letters = String.Empty Then letters = "X"
+            Dim baseRef As String = (letters.Substring(0, 1) & ACCOUNT_CHAR_INVOICERA & letters.Substring(1)).PadRight(2, "X"c)
+            baseRef = baseRef.Substring(0, Math.Min(8, baseRef.Length))
+            Dim candidate As String = baseRef
+            Dim counter As Integer = 0
+            While customers.Any(Function(c) c.ACCOUNT_REF = candidate)
+                counter += 1
+                candidate = baseRef.Substring(0, Math.Min(baseRef.Length, 8 - CStr(counter).Length)) & CStr(counter)
+            End While
+            Return candidate
+        End Function
+
+        ''' <summary>Adds the customer to the accounts' sales ledger and to the held list.</summary>
+        Friend Sub createSalesRecord()
+            AddRecord(StringTable.Lookup(-1251480591))
+            customers.Add(Me)
+        End Sub
 
     End Class
 

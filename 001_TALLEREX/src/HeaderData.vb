@@ -34,6 +34,20 @@ Partial Public Class HeaderData
     Public typeName As String = String.Empty
     Public username As String = String.Empty
     Public splits As New List(Of SplitData)
+    ' ---- Foreign-currency transactions (online invoicing) ----
+    Public currencyId As Integer
+    Public exchangeRate As Double = 1
+
+    ''' <summary>The net of the transaction's splits.</summary>
+    Friend Function getNetAmount() As Decimal
+        Return splits.Sum(Function(s) s.netAmount)
+    End Function
+
+    ''' <summary>The tax of the transaction's splits.</summary>
+    Friend Function getTaxAmount() As Decimal
+        Return splits.Sum(Function(s) s.taxAmount)
+    End Function
+    ' ---- end ----
 
     Private Shared headers As New List(Of HeaderData)
 

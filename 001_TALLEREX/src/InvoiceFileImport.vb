@@ -14,11 +14,13 @@ Friend Module InvoiceFileImport
         Dim volumes As New Dictionary(Of CustomerFunctions.Customer, List(Of LineItemFunctions.PendingOrderRow))
         Dim warnings As New Dictionary(Of Integer, List(Of String))
         For Each invoice In invoices
-            Dim customer = CustomerFunctions.Customer.findByAccountRef(invoice.ACCOUNT_REF)
-            If customer Is Nothing Then
-                warnings(invoice.INVOICE_NUMBER) = New List(Of String) From {"No customer has the account " & invoice.ACCOUNT_REF}
+            Dim customer As CustomerFunctions.Customer
+            Try
+                customer = CustomerFunctions.Customer.findByAccountRef(invoice.ACCOUNT_REF)
+            Catch ex As BillingFailureException
+                warnings(invoice.INVOICE_NUMBER) = New List(Of String) From {ex.Message}
                 Continue For
-            End If
+            End Try
             If Not volumes.ContainsKey(customer) Then volumes.Add(customer, New List(Of LineItemFunctions.PendingOrderRow))
             volumes(customer).AddRange(invoice.lineItems.Select(Function(l) New LineItemFunctions.PendingOrderRow With {.volume = Val(l.COMMENT_2)}))
             invoice.Selected = True

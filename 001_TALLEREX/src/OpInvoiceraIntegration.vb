@@ -1,6 +1,7 @@
 Imports TALLEREX.OpInvoiceraIntegration
 Imports TALLEREX.Constants
 Imports AdvantageCommonCode
+Imports Settings = AdvantageCommonCode.Settings
 Public Module OpInvoiceraIntegration
     Dim baseAppUrl As String = "aHR0cHM6Ly9hcG1xYS5hcHBsaWNhbnRwcm9fdGVzdC5jb20vYXBpL2Jvb2tfaXQ="
     Dim integrationFrm As FrmInvoiceraIntegration = Nothing
@@ -226,7 +227,7 @@ Public Module OpInvoiceraIntegration
         Dim count As Integer = 0
         Do
             pageNo += 1
-            invoiceRaResponse = retrieveServiceData(retrieveExternalApiData(baseAppUrl, Settings.getValue(INVOICERA_SECRET_ACCESS_TOKEN), getInvoiceRaFilterForDateRange(startDate, endDate, pageNo)))
+            invoiceRaResponse = retrieveServiceData(retrieveExternalApiData(invoicingServiceUrl(getInvoiceRaFilterForDateRange(startDate, endDate, pageNo)), String.Empty, Settings.getValue(INVOICERA_SECRET_ACCESS_TOKEN)))
             ' Any status other than "success" stops the whole import. The body text of the
             ' response is used as the error detail.
             If invoiceRaResponse.status <> "success" Then
@@ -262,7 +263,7 @@ Public Module OpInvoiceraIntegration
     End Function
 
     Private Function getClientFromService(customer_id As Integer) As InvoiceraClient
-        Return retrieveServiceData(retrieveExternalApiData(baseAppUrl, Settings.getValue(INVOICERA_SECRET_ACCESS_TOKEN), getInvoiceRaFilterForClient(customer_id))).client
+        Return retrieveServiceData(retrieveExternalApiData(invoicingServiceUrl(getInvoiceRaFilterForClient(customer_id)), String.Empty, Settings.getValue(INVOICERA_SECRET_ACCESS_TOKEN))).client
     End Function
 
     Private Function getInvoiceRaFilterForClient(id As Integer) As String
@@ -310,8 +311,8 @@ Public Module OpInvoiceraIntegration
     End Function
 
     Private Sub updateClientOnline(client As OpInvoiceraIntegration.InvoiceraClient)
-        Dim response As InvoiceraResponse = retrieveServiceData(retrieveExternalApiData(baseAppUrl, Settings.getValue(INVOICERA_SECRET_ACCESS_TOKEN), getInvoiceRaPayloadForClient(client)))
-        If Not response.status = 200 Then
+        Dim response As InvoiceraResponse = retrieveServiceData(retrieveExternalApiData(invoicingServiceUrl(getInvoiceRaPayloadForClient(client)), String.Empty, Settings.getValue(INVOICERA_SECRET_ACCESS_TOKEN)))
+        If Not response.status = "success" Then
             Throw New RecoverableException("Unable to update the Invoicera client " & client.client_id & " " + client.name + " with the UCN " + client.getExtraField(InvoiceraCustomField.INVOICERA_EXTRA_FIELD_UCN) + ".")
         End If
     End Sub
@@ -382,9 +383,8 @@ Public Module OpInvoiceraIntegration
     End Sub
 
     ''' <summary>
-    ''' Callers pass the base address, the access token and the query path, in that order. Here they
-    ''' arrive as theUrl, userName and password, so account_name carries the token and api_token
-    ''' carries the query path.
+    ''' Callers pass the service address with the query path, an empty account name and the access
+    ''' token, which goes as api_token.
     ''' </summary>
     Private Function retrieveExternalApiData(ByVal theUrl As String, ByVal userName As String, ByVal password As String) As String
         Dim maxAttempts As Integer = 0
@@ -398,7 +398,7 @@ Public Module OpInvoiceraIntegration
                     Dim data As New Collections.Specialized.NameValueCollection()
                     data.Add("api_token", password) ' Add any parameters
                     data.Add("account_name", userName) ' Add any parameters
-                    Dim response As Byte() = oClient.UploadValues(theUrl, "Get", data) ' Send request
+                    Dim response As Byte() = oClient.UploadValues(theUrl, "POST", data) ' Send request
                     Return System.Text.Encoding.UTF8.GetString(response)
                 End Using
             Catch ex As Exception

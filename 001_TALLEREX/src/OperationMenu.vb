@@ -129,6 +129,8 @@ Friend Module OperationMenu
                     ConsolidatedBilling.ShowBillingForm()
                 Case OperationId.InvoiceFileImport
                     InvoiceFileImport.RunImport()
+                Case OperationId.OnlineInvoicing
+                    OpInvoiceraIntegration.ShowForm()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

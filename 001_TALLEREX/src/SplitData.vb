@@ -5,6 +5,7 @@ Public Class SplitData
     Inherits SageDataObject
 
     Public fundNumber As Integer
+    Public ACCOUNT_REF As String = String.Empty
     Public HEADER_NUMBER As Integer
     Public splitId As Integer
     Public nominalCode As String = String.Empty
