@@ -48,9 +48,13 @@ Public Class Issue12Tests
 
     <Fact>
     Public Sub BulkInvoicingInDemoModeShowsOnlyTheWarning()
+        SetUpRoute(2)
+        Dim data = ServerData()
+        data("LOAD_ALL_CUSTOMERS") = "{customers:[{ACCOUNT_REF:'ACME', NAME:'Acme Ltd'}]}"
+        data("LOAD_ALL_PRODUCT_CODES") = "{products:[{STOCK_CODE:'BIN'}]}"
+        File.WriteAllText(ServerCommunication.MakerServer.DataFile, data.ToString())
         Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.BulkInvoicing), window))
-        Assert.NotEmpty(opened)
-        Assert.DoesNotContain(opened, Function(d) d.StartsWith("FrmBulkInvoicing:"))
+        Assert.Equal({"MessageBoxForm::WARNING!"}, opened)
     End Sub
 
     <Fact>
