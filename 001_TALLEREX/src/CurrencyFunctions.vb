@@ -20,6 +20,20 @@ Public Module CurrencyFunctions
         Public NUMBER As Integer
         Public CODE As String = String.Empty
 
+        ''' <summary>The currency's number.</summary>
+        Friend ReadOnly Property id As Integer
+            Get
+                Return NUMBER
+            End Get
+        End Property
+
+        ''' <summary>The held currency with that code; a code not held raises a RecoverableException.</summary>
+        Friend Shared Function getCurrencyFromList(ByVal code As String) As Currency
+            Dim found = currencyRecords.FirstOrDefault(Function(c) String.Equals(c.CODE, code, StringComparison.OrdinalIgnoreCase))
+            If found Is Nothing Then Throw New AdvantageCommonCode.RecoverableException("No currency has the code " & code)
+            Return found
+        End Function
+
         Private Shared currencyRecords As New List(Of Currency)
 
         ''' <summary>The currencies, read from the accounts when none are held or a reload is asked for.</summary>

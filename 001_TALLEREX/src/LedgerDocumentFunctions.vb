@@ -28,7 +28,9 @@ Public Module LedgerDocumentFunctions
 
         Public id As Integer
         Public ACCOUNT_REF As String = String.Empty
-        Public ORDER_NUMBER As Integer
+        Public ORDER_NUMBER As String
+        Public INVOICE_NUMBER As Integer
+        Public GDN_NUMBER As Integer
         Public ORDER_DATE As Date
         Public INVOICE_DATE As Date
         Public SUPP_ORDER_REF As String = String.Empty
@@ -157,6 +159,17 @@ Public Module LedgerDocumentFunctions
         End Property
 
         Public Property OpenDetailAfterDocLoads As Boolean
+    End Class
+
+    ''' <summary>The kinds of invoice by type code: 1 product, 2 service, 5 pro-forma; 3, 4, 6, 8 and 9 are not invoices to bill.</summary>
+    Public NotInheritable Class InvoiceTypes
+        Friend Const PRODUCT As Integer = 1
+        Friend Const SERVICE As Integer = 2
+        Friend Const PROFORMA As Integer = 5
+
+        Friend Shared Function isProformaInvoice(ByVal invoiceTypeCode As Integer) As Boolean
+            Return invoiceTypeCode = PROFORMA
+        End Function
     End Class
 
 End Module

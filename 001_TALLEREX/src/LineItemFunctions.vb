@@ -13,6 +13,24 @@ Public Module LineItemFunctions
         EST_FULL
     End Enum
 
+    ''' <summary>A row of pending order lines; for imported invoices its volume is what a customer's lines carry.</summary>
+    Public Class PendingOrderRow
+        Friend Property volume As Double
+
+        Friend Function getVolume() As Double
+            Return volume
+        End Function
+    End Class
+
+    ''' <summary>The order lines are sorted in.</summary>
+    Public Enum SortOrder
+        None = 0
+        Ascending = 1
+        Descending = 2
+        ASC = Ascending
+        DESC = Descending
+    End Enum
+
     ''' <summary>A line item of a ledger document.</summary>
     Public Class LineItem
         Inherits SageDataObject
@@ -40,6 +58,50 @@ Public Module LineItemFunctions
         ''' <summary>The document the line belongs to; not sent with it.</summary>
         <Newtonsoft.Json.JsonIgnore>
         Public parentDocument As LedgerDocumentFunctions.LedgerDocument
+        ' ---- Invoice lines (invoicing) ----
+        Public TAX_RATE As Double
+        Public TAX_CODE As Integer
+        Public COMMENT_1 As String = String.Empty
+        Public COMMENT_2 As String = String.Empty
+
+        ' ---- Consolidated billing ----
+        Public SERVICE_FLAG As Integer
+        Public JOB_REFERENCE As String = String.Empty
+        Public QTY_ALLOCATED As Double
+        Public QTY_INTRASTAT_CONFIRMED As Double
+        Friend taxCodeIsOverridden As Boolean
+
+        ''' <summary>A service line's text is its description.</summary>
+        Friend Property serviceItemText As String
+            Get
+                Return DESCRIPTION
+            End Get
+            Set(value As String)
+                DESCRIPTION = value
+            End Set
+        End Property
+
+        ''' <summary>The line's product, or a blank one for a code not held.</summary>
+        Friend ReadOnly Property lineProduct As ProductFunctions.ProductCode
+            Get
+                Try
+                    Return ProductFunctions.ProductCode.getProductInfoFromList(STOCK_CODE)
+                Catch ex As BillingFailureException
+                    Return New ProductFunctions.ProductCode With {.STOCK_CODE = STOCK_CODE}
+                End Try
+            End Get
+        End Property
+        ' ---- end ----
+
+
+        Public Sub New()
+        End Sub
+
+        Friend Sub New(ByVal parentDocument As Object)
+            Me.parentDocument = parentDocument
+        End Sub
+
+        ' ---- end ----
 
 
         Private Shared ReadOnly itemTables As New Dictionary(Of LedgerDocumentFunctions.SageDocumentType, Integer) From {
@@ -72,6 +134,8 @@ Public Module LineItemFunctions
 
         ''' <summary>The line's full and base amounts are set again from its net and tax amounts.</summary>
         Friend Sub updateNetAmount()
+            NET_AMOUNT = Math.Round(QTY_ORDER * UNIT_PRICE, 2)
+            TAX_AMOUNT = Math.Round(NET_AMOUNT * TAX_RATE / 100, 2)
             FULL_NET_AMOUNT = NET_AMOUNT
             BASE_NET = NET_AMOUNT
             BASE_FULL_NET = NET_AMOUNT

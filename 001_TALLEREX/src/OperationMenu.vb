@@ -167,6 +167,16 @@ Friend Module OperationMenu
                     ToolsLauncher.ShowToolsDialog()
                 Case OperationId._PURCHASE_ORDERS
                     PurchaseOrderModule.OpenPurchaseOrderControl()
+                Case OperationId.BulkInvoicing
+                    BulkInvoicing.RunBulkInvoicing()
+                Case OperationId.SalesInvoiceExport
+                    SalesInvoiceExport.RunExport()
+                Case OperationId.Consolidated_Billing
+                    ConsolidatedBilling.ShowBillingForm()
+                Case OperationId.InvoiceFileImport
+                    InvoiceFileImport.RunImport()
+                Case OperationId.OnlineInvoicing
+                    OpInvoiceraIntegration.ShowForm()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

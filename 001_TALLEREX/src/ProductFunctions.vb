@@ -13,6 +13,12 @@ Public Module ProductFunctions
         Public STOCK_CAT As Integer
 
         Public STOCK_CODE As String = String.Empty
+        ' ---- Product details put on invoice lines ----
+        Public DESCRIPTION As String = String.Empty
+        Public NOMINAL_CODE As String = String.Empty
+        Public DEPT_NUMBER As Integer
+        Public ITEM_TYPE As Integer
+        ' ---- end ----
 
         Private Shared productCodeRecords As New List(Of ProductCode)
 
@@ -43,7 +49,6 @@ Public Module ProductFunctions
         Public QTY_ON_ORDER As Double
         Public LAST_PURCHASE_PRICE As Double
         Public SALES_PRICE As Double
-        Public ITEM_TYPE As Integer
         Public PURCHASE_NOMINAL_CODE As String = String.Empty
 
         ''' <summary>The components of this product's bill of materials, by line number.</summary>
@@ -66,8 +71,14 @@ Public Module ProductFunctions
             End Get
         End Property
 
-        ''' <summary>The product held with this stock code, or Nothing.</summary>
+        ''' <summary>The product held with this stock code; a code not held raises a BillingFailureException.</summary>
         Friend Shared Function getProductInfoFromList(ByVal stockCode As String) As ProductCode
+            Dim found = productCodeRecords.FirstOrDefault(Function(p) String.Equals(p.STOCK_CODE, stockCode, StringComparison.OrdinalIgnoreCase))
+            If found Is Nothing Then Throw New BillingFailureException("No product has the code " & stockCode)
+            Return found
+        End Function
+
+        Private Shared Function heldProduct(ByVal stockCode As String) As ProductCode
             Return productCodeRecords.FirstOrDefault(Function(p) String.Equals(p.STOCK_CODE, stockCode, StringComparison.OrdinalIgnoreCase))
         End Function
 
@@ -78,7 +89,7 @@ Public Module ProductFunctions
             Next
             For Each bom In products.Where(Function(p) p.isBom)
                 For Each component In bom.components.Values
-                    Dim part = getProductInfoFromList(component.componentCode)
+                    Dim part = heldProduct(component.componentCode)
                     If part Is Nothing Then Continue For
                     If part.bomsBelongingTo Is Nothing Then part.bomsBelongingTo = New List(Of ProductCode)
                     If Not part.bomsBelongingTo.Contains(bom) Then part.bomsBelongingTo.Add(bom)
@@ -90,7 +101,7 @@ Public Module ProductFunctions
         Friend Function calculateMaxAssemble() As Integer
             Dim most As Integer = Integer.MaxValue
             For Each component In components.Values
-                Dim part = getProductInfoFromList(component.componentCode)
+                Dim part = heldProduct(component.componentCode)
                 If part Is Nothing OrElse component.quantity <= 0 Then Return 0
                 If part.isServiceProduct Then Continue For
                 Dim free As Double = part.QTY_IN_STOCK - part.QTY_ALLOCATED
@@ -112,7 +123,7 @@ Public Module ProductFunctions
             Get
                 Dim total As Double = 0
                 For Each component In components.Values
-                    Dim part = getProductInfoFromList(component.componentCode)
+                    Dim part = heldProduct(component.componentCode)
                     If part IsNot Nothing Then total += component.quantity * part.LAST_PURCHASE_PRICE
                 Next
                 Return Math.Round(total, 4)
@@ -128,7 +139,7 @@ Public Module ProductFunctions
             Dim details As String = STOCK_CODE & " " & Description
             If details.Length > 60 Then details = details.Substring(0, 60)
             For Each component In components.Values
-                Dim part = getProductInfoFromList(component.componentCode)
+                Dim part = heldProduct(component.componentCode)
                 If part Is Nothing OrElse part.isServiceProduct Then Continue For
                 Dim used As Decimal = CDec(component.quantity) * qty
                 StockUpdateFunctions.jnu(part, used, reference, details, transactionDate, StockUpdateFunctions.StockTransactionKind.STOCK_CONVERSION, part.LAST_PURCHASE_PRICE, 0, 0)
@@ -138,6 +149,31 @@ Public Module ProductFunctions
             QTY_IN_STOCK += qty
             Return qty & " x " & STOCK_CODE & " (" & QTY_IN_STOCK & ")"
         End Function
+        ''' <summary>The kinds of stock item.</summary>
+        Public Enum ItemType
+            PRODUCT = 1
+            SERVICE = 2
+        End Enum
+
+        ''' <summary>A new product takes the product defaults: its description is its code, with the default nominal code and department from the settings.</summary>
+        Friend Sub setDefaults()
+            If DESCRIPTION = String.Empty Then DESCRIPTION = STOCK_CODE
+            If NOMINAL_CODE = String.Empty Then NOMINAL_CODE = AdvantageCommonCode.Settings.getValue(TALLEREX.Constants.Settings.DEFAULT_PRODUCT_NOMINAL_CODE)
+            DEPT_NUMBER = CInt(Val(AdvantageCommonCode.Settings.getValue(TALLEREX.Constants.Settings.DEFAULT_PRODUCT_DEPARTMENT)))
+        End Sub
+
+        ''' <summary>Adds the product to the accounts and to the held list.</summary>
+        Friend Sub createProductRecordInSage()
+            AddRecord(StringTable.Lookup(-1251480705))
+            productCodeRecords.Add(Me)
+        End Sub
+
+        ''' <summary>Whether the code is one of the accounts' special products (service and message lines).</summary>
+        Friend Shared Function isSpecialProduct(ByVal stockCode As String) As Boolean
+            Return getSpecialProductsListWithHash().Any(Function(p) CType(p.GetDataObject(), ProductCode).STOCK_CODE = stockCode)
+        End Function
+
+
         ' ---- end bills of materials ----
 
     End Class

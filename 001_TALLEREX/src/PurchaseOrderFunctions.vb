@@ -81,14 +81,9 @@ Public Module PurchaseOrderFunctions
         End Function
 
 
-        Public ORDER_NUMBER As Integer
-        Public ACCOUNT_REF As String = String.Empty
-        Public INVOICE_NUMBER As String = String.Empty
         Public POSTED_CODE As Integer
-        Public ORDER_DATE As Date
         Public DELIVERY_DATE As Date
         Public DUE_DATE As Date
-        Public lineItems As New List(Of LineItemFunctions.LineItem)
 
         ''' <summary>The purchase orders from record number start on, each with its line items.</summary>
         Friend Shared Function loadPurchaseOrders(ByVal start As Integer) As List(Of PurchaseOrder)

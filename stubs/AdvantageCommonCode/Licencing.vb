@@ -99,6 +99,9 @@ Namespace AdvantageCommonCode
             PriorYearForecast
             YearEndFundDeptFix
             LedgerTools
+            SalesInvoiceExport
+            InvoiceFileImport
+            OnlineInvoicing
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
