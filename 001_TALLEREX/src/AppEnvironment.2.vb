@@ -8,6 +8,7 @@ Partial Module AppEnvironment
     ''' customer and supplier tools) that run through AppEnvironment.ModuleState.
     ''' </summary>
     Friend Enum MergeStep
+        ' The steps each workflow's loop moves through.
         NotDefined
         Start
         SelectCodes
@@ -27,24 +28,6 @@ Partial Module AppEnvironment
         CONFIRMATION
         CHECKING_RECORDS
         SYNCHRONISING_RECORDS
-        NextPressed
-        NEXT_STEP
-        Forward
-        Proceed
-        [CONTINUE]
-        ButtonPressOK
-        ACCEPTED
-        BackPressed
-        Back
-        GoBack
-        GO_BACK
-        PreviousPressed
-        PREVIOUS_STEP
-        ButtonPressBack
-        Rejected
-        CANCELLED
-        CANCEL_PROCESS
-        cancelButton
         ABORT_PROCESS
         AbortDoNothing
         doNothing
@@ -52,12 +35,32 @@ Partial Module AppEnvironment
         EXIT_PROCESS
         Completed
         Complete
-        completedOK
         FINISHED
         FinishedStateMachine
-        doneButton
-        searchbyNameButton
         stStandard
+        ' What a wizard dialog's buttons report: go on, go back, or cancel. Each workflow names
+        ' them in its own words, so every name of one button is the same value.
+        NextPressed
+        NEXT_STEP = NextPressed
+        Forward = NextPressed
+        Proceed = NextPressed
+        [CONTINUE] = NextPressed
+        ButtonPressOK = NextPressed
+        ACCEPTED = NextPressed
+        completedOK = NextPressed
+        doneButton = NextPressed
+        BackPressed
+        Back = BackPressed
+        GoBack = BackPressed
+        GO_BACK = BackPressed
+        PreviousPressed = BackPressed
+        PREVIOUS_STEP = BackPressed
+        ButtonPressBack = BackPressed
+        Rejected = BackPressed
+        CANCEL_PROCESS = BackPressed
+        searchbyNameButton = BackPressed
+        CANCELLED
+        cancelButton = CANCELLED
     End Enum
 
 End Module

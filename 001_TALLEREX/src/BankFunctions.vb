@@ -9,6 +9,9 @@ Public Module BankFunctions
     Public Class BankCode
         Inherits SageDataObject
 
+        Public ACCOUNT_REF As String = String.Empty
+        Public CURRENCY As Integer
+
         Private Shared bankCodeRecords As New List(Of BankCode)
 
         ''' <summary>The bank accounts, read from the accounts when none are held or a reload is asked for.</summary>

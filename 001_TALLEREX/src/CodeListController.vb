@@ -60,7 +60,7 @@ Friend Module CodeListController
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
             ' Changes are applied inside BeginUpdate, and both failure paths call AbortUpdate.
             ' updateSucceeded is set only after every item has been applied.
-            LateBindingHelper.BeginUpdate()
+            LateBindingHelper.CreateBackup()
             ApplyCodeChanges(CodeData.Codes)
             updateSucceeded = True
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Arrow
@@ -68,12 +68,12 @@ Friend Module CodeListController
         Catch actionException As ActionFailedException
             Logger.WriteLog(Logger.LogLevel.ERROR, actionException.GetType.Name + StringTable.Lookup(-1251484354) + actionException.Message, 0, 0, 0)
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Arrow
-            LateBindingHelper.AbortUpdate()
+            LateBindingHelper.RestoreBackup()
             System.Windows.Forms.MessageBox.Show(StringTable.Lookup(-1251763873) + actionException.GetType.Name + StringTable.Lookup(-1251484354) + actionException.Message + StringTable.Lookup(-1251763947), StringTable.Lookup(-1251764125), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
         Catch exception As System.Exception
             Logger.WriteLog(Logger.LogLevel.ERROR, exception.GetType.Name + StringTable.Lookup(-1251484354) + exception.Message, 0, 0, 0)
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Arrow
-            LateBindingHelper.AbortUpdate()
+            LateBindingHelper.RestoreBackup()
             System.Windows.Forms.MessageBox.Show(StringTable.Lookup(-1251764130) + exception.GetType.Name + StringTable.Lookup(-1251484354) + exception.Message + StringTable.Lookup(-1251763947), StringTable.Lookup(-1251764125), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
         End Try
         ' Clears the progress display once the apply attempt ends, whether or not it succeeded.
@@ -268,7 +268,7 @@ Friend Module CodeListController
         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251762631), 0, 0, 0)
         ' A failed check is only logged and no exception is raised, so the run continues and still
         ' counts as a success.
-        If Not CallByName(LateBindingHelper.QueryTable(StringTable.Lookup(-1251488605), New System.Collections.Generic.Dictionary(Of String, String) From {{StringTable.Lookup(-1251569308), item.OriginalCode}}, TALLEREX.Constants.LookupMode.ByKey).GetFirst(), StringTable.Lookup(-1251762663), CallType.Get) Then
+        If Not CallByName(LateBindingHelper.OpenRecord(StringTable.Lookup(-1251488605), New System.Collections.Generic.Dictionary(Of String, String) From {{StringTable.Lookup(-1251569308), item.OriginalCode}}, TALLEREX.Constants.LookupMode.ByKey).GetRecord(), StringTable.Lookup(-1251762663), CallType.Get) Then
             Logger.WriteLog(Logger.LogLevel.ERROR, StringTable.Lookup(-1251762686), 0, 0, 0)
         End If
     End Sub

@@ -93,7 +93,7 @@ Friend Module DepartmentMerge
         If Not OperationMenu.ShowDemoWarning() Then
             Try
                 Cursor.Current = Cursors.WaitCursor
-                LateBindingHelper.Prepare()
+                LateBindingHelper.CreateBackup()
                 MergeOne(mercanseDepartmentToMergeList, mercanseMergeIntoDepartment)
                 ' Reached only after every code is synced. A failure partway does not undo codes
                 ' already merged.
@@ -103,12 +103,12 @@ Friend Module DepartmentMerge
             Catch ex As ActionFailedException
                 Logger.WriteLog(Logger.LogLevel.ERROR, ex.GetType().Name & StringTable.Lookup(-1251484354) & ex.Message, 0, 0, 0)
                 Cursor.Current = Cursors.Arrow
-                LateBindingHelper.Reset()
+                LateBindingHelper.RestoreBackup()
                 MessageBox.Show(StringTable.Lookup(-1251763873) & ex.GetType().Name & StringTable.Lookup(-1251484354) & ex.Message & StringTable.Lookup(-1251763947), StringTable.Lookup(-1251764125), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Catch ex As Exception
                 Logger.WriteLog(Logger.LogLevel.ERROR, ex.GetType().Name & StringTable.Lookup(-1251484354) & ex.Message, 0, 0, 0)
                 Cursor.Current = Cursors.Arrow
-                LateBindingHelper.Reset()
+                LateBindingHelper.RestoreBackup()
                 MessageBox.Show(StringTable.Lookup(-1251764130) & ex.GetType().Name & StringTable.Lookup(-1251484354) & ex.Message & StringTable.Lookup(-1251763947), StringTable.Lookup(-1251764125), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End Try
 
@@ -277,6 +277,7 @@ Friend Module DepartmentMerge
 
             If Not CanAddDepartment(mercanseDepartmentToMergeList, mercanseMergeIntoDepartment) Then
                 MessageBox.Show(StringTable.Lookup(-1251800948), "Error: Merging Department codes", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                AppEnvironment.ModuleState = AppEnvironment.MergeStep.CANCELLED
                 frmMod = Nothing
                 Exit Sub
             End If

@@ -96,24 +96,64 @@ Public NotInheritable Class Constants
 
     ''' <summary>How records are looked up and what a change message does.</summary>
     Public Enum MessageKind
-        None
+        ''' <summary>The callers' names for the searches: one record by its key (None, Exact), every record whose field holds the value (Header, Multiple, Detail, Ledger), or a mapped index (Index).</summary>
+        None = KeySearch
         BatchSearch
-        Detail
-        Exact
-        FullScan
-        Header
-        Index
-        IndexedSearch
-        KeyedSearch
-        KeySearch
-        Ledger
+        Detail = BatchSearch
+        Exact = KeySearch
+        FullScan = 20
+        Header = FullScan
+        Index = IndexedSearch
+        IndexedSearch = 21
+        KeyedSearch = 22
+        KeySearch = 23
+        Ledger = BatchSearch
         Merge
-        Multiple
+        Multiple = BatchSearch
         Rename
         RenameAll
         [Single]
         Update
     End Enum
+
+    ''' <summary>How a record of the accounts is opened for the late-bound helpers: to read it or to change it.</summary>
+    Public Enum LookupMode
+        Read
+        ByKey = Read
+        sdoRead = Read
+        FindOnly = Read
+        View = Read
+        sdoDistinctRead = Read
+        Edit
+        Primary = Edit
+        Standard = Edit
+        sdoReadWrite = Edit
+    End Enum
+
+    ''' <summary>What a wizard's code list or merge list shows and is used for.</summary>
+    Public Enum FormMode
+        Edit
+        BOTH = Edit
+        Selection
+        Merge
+        MERGE_DEPARTMENTS = Merge
+        mbVan = Merge
+        mnProductCodes
+        STOCK_CODE_CHANGE
+        AccountRefAndName
+    End Enum
+
+    ''' <summary>An accounts flag field's two values.</summary>
+    Public Enum BinaryState
+        FALSE_VALUE = 0
+        TRUE_VALUE = 1
+    End Enum
+
+    ''' <summary>A grid check box cell's value as text.</summary>
+    Public NotInheritable Class CB
+        Public Const YES As String = "True"
+        Public Const NO As String = "False"
+    End Class
 
     ''' <summary>How a record's field is reached: by index, key, record or report, alone or split.</summary>
     Public Enum FieldKind

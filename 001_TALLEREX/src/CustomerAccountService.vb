@@ -193,7 +193,7 @@ Module CustomerAccountService
 
         ' Taken before ReleaseRecord so the record is not used after release.
         Dim salesRecordNumber As Integer = CInt(CallByName(record.GetInstance(), StringTable.Lookup(-1251512706), CallType.Get))
-        LateBindingHelper.ReleaseRecord(record)
+        LateBindingHelper.SaveRecord(record)
 
         SageDataSync.LoadRecords(StringTable.Lookup(-1251480591), StringTable.Lookup(-1251482664), customer.ACCOUNT_REF, MessageKind.Update,
             New List(Of ParameterModels.ChangeLogEntry) From {
@@ -351,7 +351,7 @@ Module CustomerAccountService
 
         ' The source record is released before the target is opened, so the two are never held in
         ' edit mode at once.
-        LateBindingHelper.ReleaseRecord(sourceRecord)
+        LateBindingHelper.SaveRecord(sourceRecord)
 
         targetRecord = LateBindingHelper.OpenRecord(StringTable.Lookup(-1251480591), New Dictionary(Of String, String) From {{StringTable.Lookup(-1251482664), customer.new_ACCOUNT_REF}}, LookupMode.Edit)
 
@@ -362,7 +362,7 @@ Module CustomerAccountService
                        CallByName(CallByName(CallByName(targetRecord.GetInstance(), StringTable.Lookup(-1251513020), CallType.Get), StringTable.Lookup(-1251482665), CallType.Get, balance.Key), StringTable.Lookup(-1251482678), CallType.Get) + balance.Value)
         Next
 
-        LateBindingHelper.ReleaseRecord(targetRecord)
+        LateBindingHelper.SaveRecord(targetRecord)
     End Sub
 
     ''' <summary>

@@ -78,7 +78,7 @@ Module CustomerDeduplicator
 
             Cursor.Current = Cursors.WaitCursor
 
-            LateBindingHelper.dumpDataFroList()
+            LateBindingHelper.CreateBackup()
 
             hasReallyData = False
 
@@ -106,12 +106,12 @@ Module CustomerDeduplicator
             Cursor.Current = Cursors.Arrow
             ' Both failure paths call this, paired with dumpDataFroList before the merge. The
             ' success path does not.
-            LateBindingHelper.returnToBoundList()
+            LateBindingHelper.RestoreBackup()
             MessageBox.Show("message_exceptionblurb_1 " & exFailed.GetType().Name & " - " & exFailed.Message & " message_exceptionblurb_2", "title_exceptionblurb", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Catch ex As Exception
             Logger.WriteLog(Logger.LogLevel.ERROR, ex.GetType().Name & " - " & ex.Message & " - last statement being executed: ", 0, 0, 0)
             Cursor.Current = Cursors.Arrow
-            LateBindingHelper.returnToBoundList()
+            LateBindingHelper.RestoreBackup()
             MessageBox.Show("message_exceptionblurb_1 " & ex.GetType().Name & " - " & ex.Message & " message_exceptionblurb_2", "title_exceptionblurb", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 

@@ -89,7 +89,7 @@ Module CustomerMerge
         If Not OperationMenu.ShowDemoWarning() Then
             Try
                 Cursor.Current = Cursors.WaitCursor
-                LateBindingHelper.Prepare()
+                LateBindingHelper.CreateBackup()
                 Dim hasFailures As Boolean = MergeCustomers(mergedCustomers, targetCustomer)
 
                 ' Set whenever MergeCustomers returns normally, even with per-account failures. If
@@ -105,12 +105,12 @@ Module CustomerMerge
                 Logger.WriteLog(Logger.LogLevel.ERROR, ex.GetType.Name & StringTable.Lookup(-1251484354) & ex.Message, 0, 0, 0)
                 Cursor.Current = Cursors.Arrow
                 ' Recover runs on every failed merge. The progress reset below still follows.
-                LateBindingHelper.Recover()
+                LateBindingHelper.RestoreBackup()
                 MessageBox.Show(StringTable.Lookup(-1251763873) & ex.GetType.Name & StringTable.Lookup(-1251484354) & ex.Message & StringTable.Lookup(-1251763947), StringTable.Lookup(-1251764125), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Catch ex As System.Exception
                 Logger.WriteLog(Logger.LogLevel.ERROR, ex.GetType.Name & StringTable.Lookup(-1251533523) & ex.Message & StringTable.Lookup(-1251489823), 0, 0, 0)
                 Cursor.Current = Cursors.Arrow
-                LateBindingHelper.Recover()
+                LateBindingHelper.RestoreBackup()
                 MessageBox.Show(StringTable.Lookup(-1251764130) & ex.GetType.Name & StringTable.Lookup(-1251484354) & ex.Message & StringTable.Lookup(-1251763947), StringTable.Lookup(-1251764125), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End Try
             ' Clears the progress shown during MergeCustomers on every path through this block.

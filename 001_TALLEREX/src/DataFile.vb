@@ -64,6 +64,11 @@ Friend Class DataFile
         Return Records
     End Function
 
+    ''' <summary>The record of that number (from 1).</summary>
+    Friend Function ReadRecord(ByVal number As Integer) As Byte()
+        Return ReadRecords(number, 1)(0)
+    End Function
+
     ''' <summary>The first record (numbered from 1) whose text in length bytes from offset is the key.</summary>
     Friend Shared Function sequentialSearch(ByVal records As List(Of Byte()), ByVal key As String, ByVal offset As Integer, ByVal length As Integer) As SearchResult
         Dim index As Integer = records.FindIndex(Function(r) DtaFileHelper.ReadField(r, offset, length) = key)

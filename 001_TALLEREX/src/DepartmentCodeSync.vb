@@ -78,7 +78,7 @@ Friend Module DepartmentCodeSync
         ' in _line until the new record is written.
         CallByName(db.GetRecord(), StringTable.Lookup(-1251534565), CallType.Get).GetFF("CHT_ACCOUNT_LINE").Value = String.Empty
         'write it
-        LateBindingHelper.CloseRecord(db)
+        LateBindingHelper.SaveRecord(db)
 
         'recreate with new reference
         Dim newRecordNumber As Integer = CType(c.new_DEPT_REF + 1, Integer)
@@ -86,7 +86,7 @@ Friend Module DepartmentCodeSync
         ' 12 writes to record 13.
         Dim newDb As LateBindingHelper.LateBoundObject = LateBindingHelper.OpenRecord(StringTable.Lookup(-1251480667), newRecordNumber, LookupMode.Primary)
         CallByName(newDb.GetRecord(), StringTable.Lookup(-1251534580), CallType.Get).GetFF("CHT_ACCOUNT_LINE").Value = _line
-        LateBindingHelper.CloseRecord(newDb)
+        LateBindingHelper.SaveRecord(newDb)
     End Sub
 
     ''' <summary>
@@ -112,7 +112,7 @@ Friend Module DepartmentCodeSync
 
         Dim db As LateBindingHelper.LateBoundObject = LateBindingHelper.OpenRecord(StringTable.Lookup(-1251480667), c.RecordNumber, LookupMode.Primary)
         CallByName(db.GetRecord(), StringTable.Lookup(-1251534628), CallType.Get).GetFF("CHT_ACCOUNT_LINE").Value = String.Empty
-        LateBindingHelper.CloseRecord(db)
+        LateBindingHelper.SaveRecord(db)
     End Sub
 
 #End Region

@@ -67,7 +67,7 @@ Friend Module DepartmentCodeSync2
 		If Not OperationMenu.ShowDemoWarning() Then
 			Try
 				Cursor.Current = Cursors.WaitCursor
-				LateBindingHelper.BeginChanges()
+				LateBindingHelper.CreateBackup()
 				ApplyCodeChanges()
 				updateCompleted = True
 				Cursor.Current = Cursors.Arrow
@@ -77,12 +77,12 @@ Friend Module DepartmentCodeSync2
 				Cursor.Current = Cursors.Arrow
 				' On failure the changes are rolled back and updateCompleted stays False, so the
 				' session closes without recording an update.
-				LateBindingHelper.RollbackChanges()
+				LateBindingHelper.RestoreBackup()
 				MessageBox.Show(StringTable.Lookup(-1251763873) & ex.[GetType]().Name & StringTable.Lookup(-1251484354) & ex.Message & StringTable.Lookup(-1251763947), StringTable.Lookup(-1251764125), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 			Catch ex As Exception
 				Logger.WriteLog(Logger.LogLevel.[ERROR], ex.[GetType]().Name & StringTable.Lookup(-1251484354) & ex.Message, 0, 0, 0)
 				Cursor.Current = Cursors.Arrow
-				LateBindingHelper.RollbackChanges()
+				LateBindingHelper.RestoreBackup()
 				MessageBox.Show(StringTable.Lookup(-1251764130) & ex.[GetType]().Name & StringTable.Lookup(-1251484354) & ex.Message & StringTable.Lookup(-1251763947), StringTable.Lookup(-1251764125), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 			End Try
 			' Resets the progress display after both success and failure.

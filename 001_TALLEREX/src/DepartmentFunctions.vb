@@ -47,6 +47,20 @@ Public Module DepartmentFunctions
             Return DEPT_REF & " - " & NAME
         End Function
 
+        ' The code edit and merge: the reference typed for the department (its own until
+        ' changed), and its grid row.
+        Private newRef As String
+        Friend codeGridRowNumber As Integer = -1
+
+        Friend Property new_DEPT_REF As String
+            Get
+                Return If(newRef, CStr(DEPT_REF))
+            End Get
+            Set(ByVal value As String)
+                newRef = value
+            End Set
+        End Property
+
     End Class
 
 End Module

@@ -121,6 +121,15 @@ Friend Module DtaFileHelper
         Array.Copy(bytes, 0, record, offset, length)
     End Sub
 
+    ''' <summary>Text cut or padded to length bytes, as WriteField puts it in a record.</summary>
+    Friend Function ToFixedBytes(ByVal text As String, ByVal length As Integer) As Byte()
+        Return System.Text.Encoding.Default.GetBytes(text.PadRight(length).Substring(0, length))
+    End Function
+
+    Friend Function BytesEqual(ByVal first As Byte(), ByVal second As Byte()) As Boolean
+        Return first.SequenceEqual(second)
+    End Function
+
     ''' <summary>The four-byte integer at offset, least significant byte first.</summary>
     Friend Function ReadInt32(ByVal record As Byte(), ByVal offset As Integer) As Integer
         Return BitConverter.ToInt32(record, offset)

@@ -715,7 +715,7 @@ Friend Module NominalAccountSync
     Private Function ModifySubNominalsTempStore(ByVal c As NominalFunctions.NominalCode, ByVal r As Dictionary(Of Integer, NominalFunctions.AccountRange), ByVal t As String) As Dictionary(Of Integer, NominalFunctions.AccountRange)
         Dim ret As Dictionary(Of Integer, NominalFunctions.AccountRange) = Nothing
 
-        If TALLEREX.SageDataObject.SupportsDirectRead(SageAccountsSession.GetCompanyVersion(), t) Then
+        If TALLEREX.SageDataObject.IsKnownObject(SageAccountsSession.GetCompanyVersion(), t) Then
             If t = StringTable.Lookup(-1251491097) Then
 
                 ret = GetNominalLeaves(c.new_ACCOUNT_REF)
@@ -882,7 +882,7 @@ Friend Module NominalAccountSync
 
         Dim ledg As Object = CallByName(SageAccountsSession.GetAccountsObject(False, False), StringTable.Lookup(-1251710739), CallType.Get, StringTable.Lookup(-1251491289))
 
-        CallByName(ledg, StringTable.Lookup(-1251501462), CallType.Method, TALLEREX.Constants.OpenMode.sdoRead)
+        CallByName(ledg, StringTable.Lookup(-1251501462), CallType.Method, TALLEREX.Constants.LookupMode.sdoRead)
         CallByName(ledg, StringTable.Lookup(-1251482562), CallType.Method)
 
         Do
@@ -987,7 +987,7 @@ Friend Module NominalAccountSync
                 {StringTable.Lookup(-1251482664), c.new_ACCOUNT_REF}}, TALLEREX.Constants.LookupMode.sdoDistinctRead)
 
             Dim tdb_t2 As Dictionary(Of String, Decimal) = GetNLvalues(ledg_t1)
-            LateBindingHelper.CloseRecord(ledg_t1)
+            LateBindingHelper.SaveRecord(ledg_t1)
             ledg_t1 = Nothing
             m_nominalTotals.Add(c.new_ACCOUNT_REF, tdb_t2)
 
@@ -1001,7 +1001,7 @@ Friend Module NominalAccountSync
                 Dim intTableTDBValue As Integer = CInt(CallByName(CallByName(CallByName(nl_cob_t1.GetRecord(), StringTable.Lookup(-1251710829), CallType.Get), StringTable.Lookup(-1251482665), CallType.Get, StringTable.Lookup(-1251476798)), StringTable.Lookup(-1251482678), CallType.Get))
                 Dim intTableTDCValue As Integer = CInt(CallByName(CallByName(CallByName(nl_cob_t1.GetRecord(), StringTable.Lookup(-1251710844), CallType.Get), StringTable.Lookup(-1251482665), CallType.Get, StringTable.Lookup(-1251476804)), StringTable.Lookup(-1251482678), CallType.Get))
 
-                LateBindingHelper.CloseRecord(nl_cob_t1)
+                LateBindingHelper.SaveRecord(nl_cob_t1)
                 nl_cob_t1 = Nothing
 
                 m_bankTotals.Add(c.new_ACCOUNT_REF, tdc_t2)
@@ -1074,8 +1074,8 @@ Friend Module NominalAccountSync
 
             ' The first period takes the earlier of the target's and the source's values, and a
             ' target value of 0 counts as unset. For example, a target of 3 and a source of 1 give
-            ' 1, and a target of 0 takes the source's value.
-            If m_bankFirstPeriods(c.new_ACCOUNT_REF) > fY_showing_oldref_end_re Or m_bankFirstPeriods(c.new_ACCOUNT_REF) = 0 Then
+            ' 1, and a target of 0 takes the source's value; an unset source changes nothing.
+            If fY_showing_oldref_end_re <> 0 And (m_bankFirstPeriods(c.new_ACCOUNT_REF) > fY_showing_oldref_end_re Or m_bankFirstPeriods(c.new_ACCOUNT_REF) = 0) Then
                 CallByName(CallByName(CallByName(cob_Aka.GetRecord(), StringTable.Lookup(-1251710916), CallType.Get), StringTable.Lookup(-1251482665), CallType.Get, StringTable.Lookup(-1251476798)), StringTable.Lookup(-1251482678), CallType.Let, fY_showing_oldref_end_re)
                 m_bankFirstPeriods(c.new_ACCOUNT_REF) = fY_showing_oldref_end_re
             End If

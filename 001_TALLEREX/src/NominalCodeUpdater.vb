@@ -83,7 +83,7 @@ Module NominalCodeUpdater
         If Not OperationMenu.ShowDemoWarning() Then
             Try
                 Cursor.Current = Cursors.WaitCursor
-                LateBindingHelper.StartDataAccess()
+                LateBindingHelper.CreateBackup()
                 ApplyNominalCodeChanges()
                 uploadSucceeded = True
                 Cursor.Current = Cursors.Arrow
@@ -94,12 +94,12 @@ Module NominalCodeUpdater
             Catch rex As ActionFailedException
                 Logger.WriteLog(Logger.LogLevel.ERROR, rex.GetType.Name + ": " + rex.Message, 0, 0, 0)
                 Cursor.Current = Cursors.Arrow
-                LateBindingHelper.AbortDataAccess()
+                LateBindingHelper.RestoreBackup()
                 MessageBox.Show("Recoverable " + rex.GetType.Name + ": " + rex.Message + " Please consult your documentation.", CS.exception_safe_exit, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Catch ex As Exception
                 Logger.WriteLog(Logger.LogLevel.ERROR, ex.GetType.Name + ": " + ex.Message, 0, 0, 0)
                 Cursor.Current = Cursors.Arrow
-                LateBindingHelper.AbortDataAccess()
+                LateBindingHelper.RestoreBackup()
                 MessageBox.Show(CS.error_occurred + ex.GetType.Name + ": " + ex.Message + " Please consult your documentation.", CS.exception_safe_exit, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End Try
             ' Clears the progress display whether the apply step succeeded or failed.

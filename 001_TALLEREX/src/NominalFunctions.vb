@@ -47,17 +47,132 @@ Public Module NominalFunctions
             Return ACCOUNT_REF & " - " & NAME
         End Function
 
+        ' The code edit and merge: the account's type, balance and inactive flag, the values typed
+        ' for it (its own until changed), its grid row, and its bank record.
+        Public ACCOUNT_TYPE As NominalAccountType
+        Public BALANCE As Decimal
+        Public INACTIVE_FLAG As Integer
+        Private newRef, newName As String
+        Private newInactive As Integer?
+        Friend codeGridRowNumber As Integer = -1
+
+        Friend Property new_ACCOUNT_REF As String
+            Get
+                Return If(newRef, ACCOUNT_REF)
+            End Get
+            Set(ByVal value As String)
+                newRef = value
+            End Set
+        End Property
+
+        Friend Property new_NAME As String
+            Get
+                Return If(newName, NAME)
+            End Get
+            Set(ByVal value As String)
+                newName = value
+            End Set
+        End Property
+
+        Friend Property new_INACTIVE_FLAG As Integer
+            Get
+                Return If(newInactive, INACTIVE_FLAG)
+            End Get
+            Set(ByVal value As Integer)
+                newInactive = value
+            End Set
+        End Property
+
+        Friend ReadOnly Property bankRecord As BankFunctions.BankCode
+            Get
+                Return BankFunctions.BankCode.getBankCodes(AccountFilter.All, False).FirstOrDefault(Function(b) b.ACCOUNT_REF = ACCOUNT_REF)
+            End Get
+        End Property
+
+        ''' <summary>Drops the held accounts, so the next call reads them afresh with nothing typed.</summary>
+        Friend Shared Sub resetList()
+            nominalCodeRecords = New List(Of NominalCode)
+        End Sub
+
+        Friend Shared Function nominalAccountTypeToString(ByVal type As NominalAccountType) As String
+            Return type.ToString().Substring(7)
+        End Function
+
     End Class
+
+    ''' <summary>A nominal account's kind.</summary>
+    Public Enum NominalAccountType
+        sdoTypeNormal
+        sdoTypeControl
+        sdoTypeBank
+    End Enum
 
     ''' <summary>A range of nominal accounts as a record of the accounts holds it.</summary>
     Public Class AccountRange
+        Implements IComparable(Of AccountRange)
+
+        ''' <summary>Ranges sort by their record number.</summary>
+        Public Function CompareTo(ByVal other As AccountRange) As Integer Implements IComparable(Of AccountRange).CompareTo
+            Return RecordNumber.CompareTo(other.RecordNumber)
+        End Function
+
         Public RecordNumber As Integer
         Public FromValue As Integer
         Public ToValue As Integer
         Public KeyValue As Integer
         Public OldFromValue As Integer
         Public OldToValue As Integer
-        Public nominal_idx As Integer
+
+        ' The names the nominal code merge gives the same values: the range's record, the records
+        ' before and after it (and their earlier values), and its key.
+        Friend Property nominal_idx As Integer
+            Get
+                Return RecordNumber
+            End Get
+            Set(ByVal value As Integer)
+                RecordNumber = value
+            End Set
+        End Property
+        Friend Property nominal_orig_usd_range_start As Integer
+            Get
+                Return FromValue
+            End Get
+            Set(ByVal value As Integer)
+                FromValue = value
+            End Set
+        End Property
+        Friend Property nominal_orig_usd_range_end As Integer
+            Get
+                Return ToValue
+            End Get
+            Set(ByVal value As Integer)
+                ToValue = value
+            End Set
+        End Property
+        Friend Property nominal_orig_usd_range_prev_start As Integer
+            Get
+                Return OldFromValue
+            End Get
+            Set(ByVal value As Integer)
+                OldFromValue = value
+            End Set
+        End Property
+        Friend Property nominal_orig_usd_range_prev_end As Integer
+            Get
+                Return OldToValue
+            End Get
+            Set(ByVal value As Integer)
+                OldToValue = value
+            End Set
+        End Property
+        Friend Property nominal_seq_no As Integer
+            Get
+                Return KeyValue
+            End Get
+            Set(ByVal value As Integer)
+                KeyValue = value
+            End Set
+        End Property
 
         Friend Sub SetRecordNumber(ByVal value As Integer)
             RecordNumber = value

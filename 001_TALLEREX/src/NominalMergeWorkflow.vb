@@ -79,7 +79,7 @@ Module NominalMergeWorkflow
 
         Try
             Cursor.Current = Cursors.WaitCursor
-            LateBindingHelper.Prepare()
+            LateBindingHelper.CreateBackup()
             ' No exception from the merge leaves this method. Both handlers abort late binding and
             ' show a message instead, and userMadeChanges stays False.
             MergeCodes(selectedUserCodes, selectedMasterCode)
@@ -93,7 +93,7 @@ Module NominalMergeWorkflow
         Catch ource As ActionFailedException
             Logger.WriteLog(Logger.LogLevel.ERROR, ource.GetType().Name & ": " & ource.Message, 0, 0, 0)
             Cursor.Current = Cursors.Arrow
-            LateBindingHelper.Abort()
+            LateBindingHelper.RestoreBackup()
             MessageBox.Show("Code merge failed on nominal code:" & ControlChars.CrLf & _
             ource.GetType().Name & ": " & ource.Message & ControlChars.CrLf & ControlChars.CrLf & "Please take a backup of your database immediately, " &
             "fix the problem and try again", "Nominal Code Merge failed", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -101,7 +101,7 @@ Module NominalMergeWorkflow
         Catch ex As Exception
             Logger.WriteLog(Logger.LogLevel.ERROR, ex.GetType().Name & ": " & ex.Message, 0, 0, 0)
             Cursor.Current = Cursors.Arrow
-            LateBindingHelper.Abort()
+            LateBindingHelper.RestoreBackup()
             MessageBox.Show("Nominal code merging failed:" & ControlChars.CrLf & ex.GetType().Name & ": " & ex.Message & ControlChars.CrLf & ControlChars.CrLf & "Please take a backup of your database immediately, fix the problem and try again",
                             "Nominal Code Merge failed", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try

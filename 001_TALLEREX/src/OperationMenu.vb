@@ -121,6 +121,16 @@ Friend Module OperationMenu
                     ServiceStatusViewer.ShowServiceStatus()
                 Case OperationId.AccountsUpdate
                     UpdateRunner.RunUpdateWithConfirmation()
+                Case OperationId.NominalCodeEdit
+                    NominalCodeUpdater.RunNominalCodeUpdate()
+                Case OperationId.NominalCodeMerge
+                    NominalMergeWorkflow.RunMergeWizard()
+                Case OperationId.DepartmentCodeEdit
+                    DepartmentCodeSync2.SyncDepartmentCodes()
+                Case OperationId.DepartmentCodeMerge
+                    DepartmentMerge.Run()
+                Case OperationId.CodeListEdit
+                    CodeListController.RunCodeListWorkflow()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -88,7 +88,7 @@ Friend Module ProductMergeWorkflow
         If Not OperationMenu.ShowDemoWarning() Then
             Try
                 Cursor.Current = Cursors.WaitCursor
-                LateBindingHelper.BeginOperation()
+                LateBindingHelper.CreateBackup()
 
                 MergeCodes(selectedCodes, targetCode)
 
@@ -102,12 +102,12 @@ Friend Module ProductMergeWorkflow
                 Logger.WriteLog(Logger.LogLevel.ERROR, ex.GetType().Name & ", " & ex.Message, 0, 0, 0)
                 Cursor.Current = Cursors.Arrow
                 ' Rolls back the work begun by BeginOperation before the user is told.
-                LateBindingHelper.UndoOperation()
+                LateBindingHelper.RestoreBackup()
                 MessageBox.Show("An error with operation merge occured, error:" + vbNewLine + ex.GetType.Name & ", " & ex.Message + vbNewLine + "operation will be undo", "Rename Product Codes", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Catch ex As Exception
                 Logger.WriteLog(Logger.LogLevel.ERROR, ex.GetType().Name & ", " & ex.Message, 0, 0, 0)
                 Cursor.Current = Cursors.Arrow
-                LateBindingHelper.UndoOperation()
+                LateBindingHelper.RestoreBackup()
                 MessageBox.Show("An error with operation merge occured, error:" + vbNewLine + ex.GetType.Name & ", " & ex.Message + vbNewLine + "operation will be undo", "Rename Product Codes", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End Try
 

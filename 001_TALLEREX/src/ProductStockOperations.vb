@@ -27,7 +27,7 @@ Module ProductStockOperations
     Friend Sub ValidateProductExists(ByVal productCode As TALLEREX.ProductFunctions.ProductCode)
         ' Looks the product up by its current stock code only. A product that is not found is
         ' logged as an error, and no exception is raised.
-        If Not CallByName(LateBindingHelper.FindRecords(StringTable.Lookup(-1251480705), New Dictionary(Of String, String) From {{StringTable.Lookup(-1251491708), productCode.STOCK_CODE}}, TALLEREX.Constants.LookupMode.FindOnly).Target(), StringTable.Lookup(-1251863495), CallType.Get) Then
+        If Not CallByName(LateBindingHelper.OpenRecord(StringTable.Lookup(-1251480705), New Dictionary(Of String, String) From {{StringTable.Lookup(-1251491708), productCode.STOCK_CODE}}, TALLEREX.Constants.LookupMode.FindOnly).GetRecord(), StringTable.Lookup(-1251863495), CallType.Get) Then
             Logger.WriteLog(Logger.LogLevel.ERROR, StringTable.Lookup(-1251863518), 0, 0, 0)
         End If
     End Sub

@@ -127,7 +127,7 @@ Module SageAccountFiles
     Private Sub UpdateNominalRecord(ByVal folder As String, ByVal code As NominalFunctions.NominalCode, ByVal recordNumber As Integer)
         Dim nominalFile As New DataFile(folder + StringTable.Lookup(-1251515397), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.NOMINAL))
         Dim record As Byte() = nominalFile.ReadRecord(recordNumber)
-        DtaFileHelper.WriteField(record, code.new_ACCOUNT_REF, 0, 8)
+        DtaFileHelper.WriteField(record, (code.new_ACCOUNT_REF + Space(8)).Substring(0, 8), 0, 8)
         nominalFile.WriteRecord(record, recordNumber, DataFile.WriteMode.Overwrite)
     End Sub
 

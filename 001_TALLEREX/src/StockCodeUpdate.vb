@@ -106,7 +106,7 @@ Module StockCodeUpdate
 
                 ' The backup must come before the amendment. Any exception below restores the
                 ' older backup, and the message tells the user nothing changed.
-                LateBindingHelper.backupDataFiles()
+                LateBindingHelper.CreateBackup()
 
                 processCodeChanges_3_doAmendment()
 
@@ -121,7 +121,7 @@ Module StockCodeUpdate
 
                 Cursor.Current = Cursors.Arrow
 
-                LateBindingHelper.reinstateOlderBackup()
+                LateBindingHelper.RestoreBackup()
 
                 MessageBox.Show("A Sage Error of type " & ex.GetType.Name & " " & ex.Message & TALLEREX.Constants.CR & "There Has Been No Change To The Code ", "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
@@ -130,7 +130,7 @@ Module StockCodeUpdate
 
                 Cursor.Current = Cursors.Arrow
 
-                LateBindingHelper.reinstateOlderBackup()
+                LateBindingHelper.RestoreBackup()
 
                 MessageBox.Show("A Error of type " & ex.GetType.Name & " " & ex.Message & TALLEREX.Constants.CR & "There Has Been No Change To The Code ", "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End Try

@@ -112,7 +112,7 @@ Friend Module SupplierCodeUpdater
             Try
                 Cursor.Current = Cursors.WaitCursor
 
-                LateBindingHelper.ReleaseCompanyInfo()
+                LateBindingHelper.CreateBackup()
 
                 makeChanges()
 
@@ -127,12 +127,12 @@ Friend Module SupplierCodeUpdater
             Catch pEx As ActionFailedException
                 Logger.WriteLog(Logger.LogLevel.ERROR, pEx.GetType.Name & StringTable.Lookup(-1251484354) & pEx.Message, 0, 0, 0)
                 Cursor.Current = Cursors.Arrow
-                LateBindingHelper.ReleaseSage()
+                LateBindingHelper.RestoreBackup()
                 MessageBox.Show(StringTable.Lookup(-1251763873) & pEx.GetType.Name & StringTable.Lookup(-1251484354) & pEx.Message & StringTable.Lookup(-1251763947), StringTable.Lookup(-1251764125), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Catch pEx As Exception
                 Logger.WriteLog(Logger.LogLevel.ERROR, pEx.GetType.Name & StringTable.Lookup(-1251484354) & pEx.Message, 0, 0, 0)
                 Cursor.Current = Cursors.Arrow
-                LateBindingHelper.ReleaseSage()
+                LateBindingHelper.RestoreBackup()
                 MessageBox.Show(StringTable.Lookup(-1251764130) & pEx.GetType.Name & StringTable.Lookup(-1251484354) & pEx.Message & StringTable.Lookup(-1251763947), StringTable.Lookup(-1251764125), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End Try
 

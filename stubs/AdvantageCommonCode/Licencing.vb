@@ -81,6 +81,11 @@ Namespace AdvantageCommonCode
             WorkflowServiceStatus
             ServiceStatusViewer
             AccountsUpdate
+            NominalCodeEdit
+            NominalCodeMerge
+            DepartmentCodeEdit
+            DepartmentCodeMerge
+            CodeListEdit
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
