@@ -1,5 +1,7 @@
 Imports System.Reflection
 Imports System.Windows.Forms
+Imports TALLEREX.DepartmentFunctions
+Imports TALLEREX.NominalFunctions
 
 ''' <summary>
 ''' Code maintenance: nominal and department code edit and merge, the code-list edit, and the
@@ -10,12 +12,79 @@ Public Class Issue5Tests
 
     Private ReadOnly window As FrmMain = StartMainWindow()
 
+    ''' <summary>
+    ''' Runs a private step of a workflow; each wizard dialog it opens is worked by act (after the
+    ''' timer's tick, so that a message it raises is closed in turn), any other window closed.
+    ''' </summary>
+    Friend Shared Function Drive(ByVal workflow As Type, ByVal stepName As String, ByVal act As Action(Of WizardDialog)) As List(Of String)
+        Dim runStep = workflow.GetMethod(stepName, BindingFlags.NonPublic Or BindingFlags.Static)
+        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Dim opened As New List(Of String)
+        Using timer As New Timer With {.Interval = 50}
+            AddHandler timer.Tick, Sub()
+                                       For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(w) Not known.Contains(w)).ToList()
+                                           known.Add(f)
+                                           opened.Add(f.GetType().Name)
+                                           If TypeOf f Is WizardDialog Then f.BeginInvoke(Sub() act(CType(f, WizardDialog))) Else f.Close()
+                                       Next
+                                   End Sub
+            timer.Start()
+            runStep.Invoke(Nothing, Nothing)
+        End Using
+        Return opened
+    End Function
+
     <Fact>
     Public Sub CodeJobsStopAtTheAccountsSession()
         For Each id In {OperationId.NominalCodeEdit, OperationId.NominalCodeMerge, OperationId.DepartmentCodeEdit, OperationId.DepartmentCodeMerge, OperationId.CodeListEdit}
             Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(id), window))
-            Console.WriteLine(id.ToString() & ": " & String.Join(" | ", opened))
+            ' the exclusive run cannot open the accounts: said, and the job goes no further
+            Assert.Equal({"MessageBoxForm::", "MessageBoxForm::" & id.ToString()}, opened)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub NominalCodeGridRefusesAShortCodeAndKeepsATypedName()
+        NominalCode.setNominalCodes(New List(Of NominalCode) From {New NominalCode With {.ACCOUNT_REF = "4000", .NAME = "Sales"}, New NominalCode With {.ACCOUNT_REF = "4001", .NAME = "Other"}})
+        Dim opened = Drive(GetType(NominalCodeUpdater), "ShowCodeList", Sub(d)
+                                                                              Dim grid = CType(d, FrmCodeList).DataGridView1
+                                                                              grid.Rows(0).Cells(0).Value = "12"
+                                                                              grid.Rows(1).Cells(1).Value = "Other sales"
+                                                                              d.Finish(AppEnvironment.MergeStep.NextPressed)
+                                                                          End Sub)
+        Dim codes = NominalCode.getNominalCodes(TALLEREX.Constants.AccountFilter.All, False, False, Nothing)
+        Assert.Equal({"FrmCodeList", "MessageBoxForm"}, opened)
+        Assert.Equal("4000", codes(0).new_ACCOUNT_REF)
+        Assert.Equal("Other sales", codes(1).new_NAME)
+        Assert.Equal(AppEnvironment.MergeStep.CONTINUE, AppEnvironment.ModuleState)
+        Assert.True(NominalCodeUpdater.HasPendingChanges())
+    End Sub
+
+    <Fact>
+    Public Sub NominalMergeRules()
+        Dim a = New NominalCode With {.ACCOUNT_REF = "4000"}, b = New NominalCode With {.ACCOUNT_REF = "4001"}
+        Dim control1 = New NominalCode With {.ACCOUNT_REF = "1100", .ACCOUNT_TYPE = NominalAccountType.sdoTypeControl}
+        Dim control2 = New NominalCode With {.ACCOUNT_REF = "1101", .ACCOUNT_TYPE = NominalAccountType.sdoTypeControl}
+        Assert.True(NominalMergeWorkflow.CanMerge(New List(Of NominalCode) From {a}, b))
+        Assert.False(NominalMergeWorkflow.CanMerge(New List(Of NominalCode), b))
+        Assert.False(NominalMergeWorkflow.CanMerge(New List(Of NominalCode) From {a, b}, b))
+        Assert.False(NominalMergeWorkflow.CanMerge(New List(Of NominalCode) From {control1}, control2))
+        Assert.True(NominalMergeWorkflow.CanMerge(New List(Of NominalCode) From {a}, control2))
+    End Sub
+
+    <Fact>
+    Public Sub DepartmentMergeIntoOneOfItsSourcesIsRefusedAndCancelled()
+        DepartmentCode.setDepartmentCodes(New List(Of DepartmentCode) From {New DepartmentCode With {.DEPT_REF = 1, .NAME = "North"}, New DepartmentCode With {.DEPT_REF = 2, .NAME = "South"}})
+        Dim opened = Drive(GetType(DepartmentMerge), "SelectCodesForMerging", Sub(d)
+                                                                                      Dim merge = CType(d, FrmMergeCodeList)
+                                                                                      merge.lvCodeToMerge.Items(0).Selected = True
+                                                                                      merge.lvCodeToMerge.Items(1).Selected = True
+                                                                                      merge.lvMergeIntoCode.Items(1).Selected = True
+                                                                                      d.Finish(AppEnvironment.MergeStep.NextPressed)
+                                                                                  End Sub)
+        ' the refusal is said and the merge goes no further: no confirmation, nothing merged
+        Assert.Equal({"FrmMergeCodeList", "MessageBoxForm"}, opened)
+        Assert.Equal(AppEnvironment.MergeStep.CANCELLED, AppEnvironment.ModuleState)
     End Sub
 
 End Class
