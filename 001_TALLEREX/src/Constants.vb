@@ -96,24 +96,26 @@ Public NotInheritable Class Constants
 
     ''' <summary>How records are looked up and what a change message does.</summary>
     Public Enum MessageKind
-        ''' <summary>The callers' names for the searches: one record by its key (None, Exact), every record whose field holds the value (Header, Multiple, Detail, Ledger), or a mapped index (Index).</summary>
+        ' The callers' names for the searches: one record by its key field; every record whose
+        ' field holds the value (or, for the all-fields name, matches each entry's pattern), read in
+        ' batches or by walking the object; or the records a mapped index names.
+        KeySearch = 0
         None = KeySearch
-        BatchSearch
-        Detail = BatchSearch
         Exact = KeySearch
-        FullScan = 20
-        Header = FullScan
-        Index = IndexedSearch
-        IndexedSearch = 21
-        KeyedSearch = 22
-        KeySearch = 23
+        Update = KeySearch
+        BatchSearch = 1
+        Detail = BatchSearch
         Ledger = BatchSearch
-        Merge
         Multiple = BatchSearch
-        Rename
-        RenameAll
-        [Single]
-        Update
+        Rename = BatchSearch
+        RenameAll = BatchSearch
+        [Single] = BatchSearch
+        FullScan = 2
+        Header = FullScan
+        IndexedSearch = 3
+        Index = IndexedSearch
+        Merge = IndexedSearch
+        KeyedSearch = 4
     End Enum
 
     ''' <summary>How a record of the accounts is opened for the late-bound helpers: to read it or to change it.</summary>
@@ -142,6 +144,15 @@ Public NotInheritable Class Constants
         STOCK_CODE_CHANGE
         AccountRefAndName
     End Enum
+
+    ''' <summary>The databases kept beside the accounts.</summary>
+    Public NotInheritable Class DBNames
+        Public Const ECOMMERCE_EXTENDED As String = "ECOMMERCE_EXTENDED"
+    End Class
+
+    ''' <summary>A line break in a message; a grid check box cell's ticked value as text.</summary>
+    Public Const CR As String = vbCrLf
+    Public Const YES_LONG As String = CB.YES
 
     ''' <summary>An accounts flag field's two values.</summary>
     Public Enum BinaryState
@@ -208,6 +219,7 @@ Public NotInheritable Class Constants
     ''' <summary>Keys of the program's own settings.</summary>
     Public NotInheritable Class Settings
         Public Const LOG_LEVEL As String = "LOG_LEVEL"
+        Public Const SAGE_USER_FOLDER As String = "SAGE_USER_FOLDER"
     End Class
 
 End Class

@@ -66,6 +66,24 @@ Friend Module DtaFileHelper
         USAGE
     End Enum
 
+    ''' <summary>
+    ''' The stage of an account change the data-file rewrites run at: SYNC before the change
+    ''' (Before), AUTO after it (After); RENAME a code change (Initiate), MERGE a merge (Migrate);
+    ''' CREATE_NEW_SAGE_RECORDS writes the renamed records.
+    ''' </summary>
+    Friend Enum AccountStage
+        None
+        SYNC
+        Before = SYNC
+        AUTO
+        After = AUTO
+        RENAME
+        Initiate = RENAME
+        MERGE
+        Migrate = MERGE
+        CREATE_NEW_SAGE_RECORDS
+    End Enum
+
     Friend Enum RecordField
         AccountReference
         CommAddress

@@ -47,6 +47,17 @@ Friend Module AppServices
 
 End Module
 
+''' <summary>The entry screen's names for the code and name filters.</summary>
+Friend NotInheritable Class FrmEntry
+    Friend Shared Sub CodeNames_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+        KeyPressFilter.GetDefault().CodeKeyPress(sender, e)
+    End Sub
+
+    Friend Shared Sub CodeNames_EntryField_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+        KeyPressFilter.GetDefault().NameKeyPress(sender, e)
+    End Sub
+End Class
+
 ''' <summary>The main window hands the grids the same filters.</summary>
 Partial Class FrmMain
     Friend Sub CodeKeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)

@@ -131,6 +131,10 @@ Friend Module OperationMenu
                     DepartmentMerge.Run()
                 Case OperationId.CodeListEdit
                     CodeListController.RunCodeListWorkflow()
+                Case OperationId.MergeProductCodes
+                    ProductMergeWorkflow.RunMergeWorkflow()
+                Case OperationId.ChangeStockCodes
+                    StockCodeUpdate.RunStockUpdate()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

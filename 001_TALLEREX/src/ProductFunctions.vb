@@ -34,6 +34,60 @@ Public Module ProductFunctions
             productCodeRecords = If(list, New List(Of ProductCode))
         End Sub
 
+        ' The stock code edit and product merge: stock levels, the inactive flag, the values typed
+        ' for the product (its own until changed) and its grid row.
+        Public QTY_IN_STOCK, QTY_ALLOCATED As Decimal
+        Public INACTIVE_FLAG As Integer
+        Private newCode, newDescription As String
+        Private newInactive As Integer?
+        Friend codeGridRowNumber As Integer = -1
+
+        Friend Property new_STOCK_CODE As String
+            Get
+                Return If(newCode, STOCK_CODE)
+            End Get
+            Set(ByVal value As String)
+                newCode = value
+            End Set
+        End Property
+
+        Friend Property new_DESCRIPTION As String
+            Get
+                Return If(newDescription, Description)
+            End Get
+            Set(ByVal value As String)
+                newDescription = value
+            End Set
+        End Property
+
+        Friend Property new_INACTIVE_FLAG As Integer
+            Get
+                Return If(newInactive, INACTIVE_FLAG)
+            End Get
+            Set(ByVal value As Integer)
+                newInactive = value
+            End Set
+        End Property
+
+        ''' <summary>Drops the held products, so the next call reads them afresh with nothing typed.</summary>
+        Friend Shared Sub resetList()
+            productCodeRecords = New List(Of ProductCode)
+        End Sub
+
+        Friend Shared Function getProductFromLookup(ByVal stockCode As String) As ProductCode
+            Return productCodeRecords.FirstOrDefault(Function(p) p.STOCK_CODE = stockCode)
+        End Function
+
+        ''' <summary>Renames the products' codes in the stock data file, old code to new.</summary>
+        Friend Shared Sub updateProductCodesFileByDirectFileAccess(ByVal changes As List(Of ParameterModels.ChangeLogEntry))
+            SageDataSync.UpdateFileRecords("", CStr(CInt(DtaFileHelper.Sage50AccountsDtaFile.STOCK)), 30, True, changes)
+        End Sub
+
+        ''' <summary>Writes the product back to the accounts.</summary>
+        Friend Sub updateProductRecordInSage()
+            UpdateRecord(StringTable.Lookup(-1251480705))
+        End Sub
+
     End Class
 
     ''' <summary>A stock category.</summary>

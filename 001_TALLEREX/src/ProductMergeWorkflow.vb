@@ -220,6 +220,11 @@ Friend Module ProductMergeWorkflow
             ' A blank entry separates each move in the log.
             Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)
             Logger.WriteLog(Logger.LogLevel.INFO, "Connecting WCS for reason: Move Product Code " & pc.STOCK_CODE & " (" & pc.DESCRIPTION & ") to " & d.STOCK_CODE & " (" & d.DESCRIPTION & ")", 0, 0, 0)
+            ' The move itself: the product's record and folder take the target's code.
+            pc.new_STOCK_CODE = d.STOCK_CODE
+            ProductStockOperations.ValidateProductExists(pc)
+            ProductStockOperations.SubmitStockCodeChange(pc)
+            ProductStockOperations.QueueStockCodeChange(pc)
         Next
 
     End Sub
@@ -250,6 +255,7 @@ Friend Module ProductMergeWorkflow
             If Not CanAddCode(selectedCodes, targetCode) Then
                 MessageBox.Show("Please select target stock code not within source stock code list" & vbNewLine & _
                                 "Or select 1 distinct source stock code", "Rename Product Codes", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                AppEnvironment.ModuleState = AppEnvironment.MergeStep.Cancelled
                 frmMergeCodeList = Nothing : Exit Sub
             End If
 

@@ -93,8 +93,8 @@ Module Sage50AccountFiles
             ' Communication entries are renamed only for company version 17 or later, and only in
             ' AUTO.
             If SageAccountsSession.GetCompanyVersion() >= 17 Then
-                DtaFileHelpers.ReplaceCommunicationIndexEntry(directory, DtaFileHelpers.LockMode.None, customer.ACCOUNT_REF, customer.new_ACCOUNT_REF)
-                DtaFileHelpers.ReplaceCommunicationAddress(directory, DtaFileHelpers.LockMode.None, customer.ACCOUNT_REF, customer.new_ACCOUNT_REF)
+                DtaFileHelpers.ReplaceCommunicationIndexEntry(directory, LockMode.None, customer.ACCOUNT_REF, customer.new_ACCOUNT_REF)
+                DtaFileHelpers.ReplaceCommunicationAddress(directory, LockMode.None, customer.ACCOUNT_REF, customer.new_ACCOUNT_REF)
             End If
             ' ReplacePriceEntries must run first, because UpdatePriceIndex is given the rows it
             ' returns.

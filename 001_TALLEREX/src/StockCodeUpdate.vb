@@ -270,14 +270,14 @@ Module StockCodeUpdate
 
             'Stock state
             If prodCode.STOCK_CODE <> prodCode.new_STOCK_CODE Then
-                ' A code change takes precedence. When the code differs, only the old and new code
-                ' are queued, and the description appears in the summary text only.
+                ' A code change and a description change are queued as entries of their own.
                 aForm.repairOutput.Items.Add("Change " & prodCode.STOCK_CODE & " - " & prodCode.DESCRIPTION & " to " & prodCode.new_STOCK_CODE & " - " & prodCode.new_DESCRIPTION & "")
                 Dim q As New PendingChange
                 q.StockCode = prodCode.STOCK_CODE
                 q.NewStockCode = prodCode.new_STOCK_CODE
                 PendingChanges.Add(q)
-            ElseIf prodCode.DESCRIPTION <> prodCode.new_DESCRIPTION Then
+            End If
+            If prodCode.DESCRIPTION <> prodCode.new_DESCRIPTION Then
                 aForm.repairOutput.Items.Add("Change Description of " & prodCode.STOCK_CODE & " from " & prodCode.DESCRIPTION & " to " & prodCode.new_DESCRIPTION & "")
                 Dim q As New PendingChange
                 q.StockCode = prodCode.STOCK_CODE
@@ -487,8 +487,9 @@ Module StockCodeUpdate
                 Dim flds As New List(Of ParameterModels.ChangeLogEntry)
                 flds.Add(New ParameterModels.ChangeLogEntry("", CStr(prod.INACTIVE_FLAG), CStr(prod.new_INACTIVE_FLAG)))
 
-                ' The flag change is written immediately, locating the record by new_STOCK_CODE.
-                SageDataSync.LoadRecords("", "STOCK_CODE", prod.new_STOCK_CODE, TALLEREX.Constants.MessageKind.None, flds, Nothing)
+                ' The flag change is written immediately, locating the record by the code it still
+                ' has: renames are written after the loop.
+                SageDataSync.LoadRecords("", "STOCK_CODE", prod.STOCK_CODE, TALLEREX.Constants.MessageKind.None, flds, Nothing)
 
             End If
 
@@ -558,7 +559,7 @@ Module StockCodeUpdate
             ProgressReporter2.ReportProgress(80, "", Nothing, Nothing, Nothing)
             Application.DoEvents()
 
-            StockCodeChangeExporter.ExportStockCodeChanges(changeEntries, DtaFileHelper.AccountStage.None)
+            StockCodeChangeExporter.ExportStockCodeChanges(changeEntries, DtaFileHelper.AccountStage.CREATE_NEW_SAGE_RECORDS)
             ProgressReporter2.ReportProgress(100, "", Nothing, Nothing, Nothing)
             Application.DoEvents()
 

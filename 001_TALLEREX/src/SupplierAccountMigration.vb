@@ -86,8 +86,8 @@ Module SupplierAccountMigration
         If stage = AccountStage.RENAME Then
             ' Communication entries are renamed only for company data version 17 or later.
             If SageAccountsSession.GetCompanyVersion() >= 17 Then
-                DtaFileHelpers.ReplaceCommunicationIndexEntry(data_path, DtaFileHelpers.LockMode.EXCLUSIVE, supp.ACCOUNT_REF, supp.new_ACCOUNT_REF)
-                DtaFileHelpers.ReplaceCommunicationAddress(data_path, DtaFileHelpers.LockMode.EXCLUSIVE, supp.ACCOUNT_REF, supp.new_ACCOUNT_REF)
+                DtaFileHelpers.ReplaceCommunicationIndexEntry(data_path, LockMode.EXCLUSIVE, supp.ACCOUNT_REF, supp.new_ACCOUNT_REF)
+                DtaFileHelpers.ReplaceCommunicationAddress(data_path, LockMode.EXCLUSIVE, supp.ACCOUNT_REF, supp.new_ACCOUNT_REF)
             End If
             ' The entries returned here are passed to the price index update, so these two calls
             ' must stay in this order.

@@ -48,8 +48,8 @@ Public Class FrmCodeList
     Friend ReadOnly dgvCodes, Grid As DataGridView
     Friend ReadOnly MergeButton As New Button With {.Name = "btnMerge", .Text = "Merge", .Visible = False}
     ''' <summary>What the list is for, and its code column's limits, as the workflows set them.</summary>
-    Friend Mode, ModuleId, columnsShown, maintenanceType As TALLEREX.Constants.FormMode
-    Friend noOfColumns, MaxInputLength, MaxCodeLength, inactiveColWidth As Integer
+    Friend Mode, ModuleId, columnsShown, maintenanceType, gridLockMode As TALLEREX.Constants.FormMode
+        Friend noOfColumns, MaxInputLength, MaxCodeLength, inactiveColWidth, iColsFixed As Integer
 
     Public Sub New()
         dgvCodes = DataGridView1 : Grid = DataGridView1
@@ -67,7 +67,7 @@ Public Class FrmMergeCodeList
     Friend ReadOnly lvCodeToMerge As ListView = NewList()
     Friend ReadOnly lvMergeIntoCode As ListView = NewList()
     Friend ReadOnly ListViewCodes, ListViewS, lvSupplierCodeList, ListViewPrimaryCode, ListViewT, new_lvSupplierCodeList As ListView
-    Friend Mode, formName As TALLEREX.Constants.FormMode
+    Friend Mode, formName, OriginalSystemConstant As TALLEREX.Constants.FormMode
 
     Public Sub New()
         ListViewCodes = lvCodeToMerge : ListViewS = lvCodeToMerge : lvSupplierCodeList = lvCodeToMerge
@@ -105,6 +105,10 @@ Public Class FrmConfirmation
     End Sub
 
     Friend Function ConfirmationList() As ListBox
+        Return List
+    End Function
+
+    Friend Function frmConfirmation_PictureBox_treeview() As ListBox
         Return List
     End Function
 

@@ -86,6 +86,8 @@ Namespace AdvantageCommonCode
             DepartmentCodeEdit
             DepartmentCodeMerge
             CodeListEdit
+            MergeProductCodes
+            ChangeStockCodes
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
