@@ -11,7 +11,7 @@ Public Class Issue6Tests
 
     <Fact>
     Public Sub CodeJobsStopAtTheAccountsSession()
-        For Each id In {OperationId.MergeProductCodes, OperationId.ChangeStockCodes}
+        For Each id In {OperationId.MergeProductCodes, OperationId.ChangeStockCodes, OperationId.ChangeSupplierCodes, OperationId.MergeSupplierCodes}
             Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(id), window))
             Assert.Equal({"MessageBoxForm::", "MessageBoxForm::" & id.ToString()}, opened)
         Next
@@ -43,6 +43,20 @@ Public Class Issue6Tests
                                                                                                    merge.ListViewT.Items(1).Selected = True
                                                                                                    d.Finish(AppEnvironment.MergeStep.Accepted)
                                                                                                End Sub)
+        Assert.Equal({"FrmMergeCodeList", "MessageBoxForm"}, opened)
+        Assert.Equal(AppEnvironment.MergeStep.Cancelled, AppEnvironment.ModuleState)
+    End Sub
+
+    <Fact>
+    Public Sub SupplierMergeOfAnotherCurrencyIsRefusedAndCancelled()
+        SupplierFunctions.SupplierCode.setSupplierCodes(New List(Of SupplierFunctions.SupplierCode) From {
+            New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "ACME", .CURRENCY = 1}, New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "BOLTCO", .CURRENCY = 2}}, True)
+        Dim opened = Issue5Tests.Drive(GetType(SupplierMergeHelper), "ShowCodeListDialog", Sub(d)
+                                                                                               Dim merge = CType(d, FrmMergeCodeList)
+                                                                                               merge.lvSupplierCodeList.Items(0).Selected = True
+                                                                                               merge.new_lvSupplierCodeList.Items(1).Selected = True
+                                                                                               d.Finish(AppEnvironment.MergeStep.NextPressed)
+                                                                                           End Sub)
         Assert.Equal({"FrmMergeCodeList", "MessageBoxForm"}, opened)
         Assert.Equal(AppEnvironment.MergeStep.Cancelled, AppEnvironment.ModuleState)
     End Sub

@@ -134,7 +134,7 @@ Module CustomerDeduplicator
         ' Caches and mappings are cleared before each group, so a group never sees cached state
         ' left by the previous group.
         Sage50AccountFiles.ResetState()
-        SageDataSync.TableMapping.ClearMappings()
+        SageDataSync.TableMapping.Clear()
         Sage50AccountFiles.ClearCaches()
 
         For Each customerToMerge In customerList

@@ -242,7 +242,7 @@ Module CustomerMerge
 
         ' State, mappings and caches are prepared once, before any account is changed.
         Sage50AccountFiles.ResetState()
-        SageDataSync.TableMapping.Load()
+        SageDataSync.TableMapping.Clear()
         Sage50AccountFiles.ClearCaches()
         For Each customer As TALLEREX.CustomerFunctions.Customer In customers
             ' Percent done after this account. For example, the 2nd of 4 gives (1+1)*100/4 = 50,

@@ -139,6 +139,15 @@ Friend Module DtaFileHelper
         Array.Copy(bytes, 0, record, offset, length)
     End Sub
 
+    Friend Sub setByteInByteArray(ByVal record As Byte(), ByVal offset As Integer, ByVal value As Byte)
+        record(offset) = value
+    End Sub
+
+    ''' <summary>Text padded with spaces and cut to length characters.</summary>
+    Friend Function fixStringLength(ByVal text As String, ByVal length As Integer) As String
+        Return text.PadRight(length).Substring(0, length)
+    End Function
+
     ''' <summary>Text cut or padded to length bytes, as WriteField puts it in a record.</summary>
     Friend Function ToFixedBytes(ByVal text As String, ByVal length As Integer) As Byte()
         Return System.Text.Encoding.Default.GetBytes(text.PadRight(length).Substring(0, length))

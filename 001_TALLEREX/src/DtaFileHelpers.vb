@@ -312,6 +312,21 @@ Partial Friend Module DtaFileHelpers
     ''' This renames index records of one kind whose 30-character name matches a change's old value.
     ''' Only the first matching change is applied to each record.
     ''' </summary>
+    ''' <summary>
+    ''' A merged delivery address's name that none of the used names has: the name itself (without
+    ''' its padding), else the name with the lowest number from 2 on after it.
+    ''' </summary>
+    Friend Function ApplyPriceChanges(ByVal name As String, ByVal usedNames As List(Of String)) As String
+        Dim baseName As String = name.TrimEnd(" "c, Chr(0))
+        Dim candidate As String = baseName
+        Dim number As Integer = 1
+        Do While usedNames.Contains(candidate)
+            number += 1
+            candidate = baseName & " " & number
+        Loop
+        Return candidate
+    End Function
+
     Friend Sub ApplyPriceChanges(ByVal directory As String, ByVal changes As List(Of ParameterModels.ChangeLogEntry))
         If priceIndexFile Is Nothing Then
             priceIndexFile = New DataFile(directory & StringTable.Lookup(-1251862074), DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.PRICEIDX))

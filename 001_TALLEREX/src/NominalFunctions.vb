@@ -111,6 +111,29 @@ Public Module NominalFunctions
     Public Class AccountRange
         Implements IComparable(Of AccountRange)
 
+        ' The customer code change's names for the same values.
+        Friend Function GetNumber() As Integer
+            Return RecordNumber
+        End Function
+        Friend Function GetPrevious() As Integer
+            Return FromValue
+        End Function
+        Friend Function GetNext() As Integer
+            Return ToValue
+        End Function
+        Friend Sub SetPrevious(ByVal value As Integer)
+            FromValue = value
+        End Sub
+        Friend Sub SetNext(ByVal value As Integer)
+            ToValue = value
+        End Sub
+        Friend Sub SetOriginalPrevious(ByVal value As Integer)
+            OldFromValue = value
+        End Sub
+        Friend Sub SetOriginalNext(ByVal value As Integer)
+            OldToValue = value
+        End Sub
+
         ''' <summary>Ranges sort by their record number.</summary>
         Public Function CompareTo(ByVal other As AccountRange) As Integer Implements IComparable(Of AccountRange).CompareTo
             Return RecordNumber.CompareTo(other.RecordNumber)

@@ -135,6 +135,10 @@ Friend Module OperationMenu
                     ProductMergeWorkflow.RunMergeWorkflow()
                 Case OperationId.ChangeStockCodes
                     StockCodeUpdate.RunStockUpdate()
+                Case OperationId.ChangeSupplierCodes
+                    SupplierCodeUpdater.Run()
+                Case OperationId.MergeSupplierCodes
+                    SupplierMergeHelper.RunMerge()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -780,6 +780,11 @@ Friend Module SageDataSync
       If found Is Nothing Then Throw New SyncAbortException()
       Return found
     End Function
+
+    ''' <summary>Forgets every mapping, so a new run builds them afresh.</summary>
+    Friend Shared Sub Clear()
+      _mappings.Clear()
+    End Sub
   End Class
 
   ''' <summary>

@@ -40,12 +40,12 @@ Module SupplierAccountMigration
     ''' here restores that order, and purchase.dax is sorted only if one of its rows changed.
     ''' </summary>
     Friend Sub RebuildAllIndexes()
-        WriteLog(LogLevel.TRACE, "Renaming supplier files - " & Now.ToString("dd-MMM-yyyy HH:mm:ss") & " (Purchase index)")
+        Logger.WriteLog(LogLevel.TRACE, "Renaming supplier files - " & Now.ToString("dd-MMM-yyyy HH:mm:ss") & " (Purchase index)", 0, 0, 0)
         ClearPurchaseIndex()
-        WriteLog(LogLevel.TRACE, "Renaming supplier files - " & Now.ToString("dd-MMM-yyyy HH:mm:ss") & " (Purchase delivery address index)")
+        Logger.WriteLog(LogLevel.TRACE, "Renaming supplier files - " & Now.ToString("dd-MMM-yyyy HH:mm:ss") & " (Purchase delivery address index)", 0, 0, 0)
         ClearDaIndex()
         If has_renamed_account = True Then
-            WriteLog(LogLevel.TRACE, "Renaming supplier files - " & Now.ToString("dd-MMM-yyyy HH:mm:ss") & " (Purchase delivery address account index)")
+            Logger.WriteLog(LogLevel.TRACE, "Renaming supplier files - " & Now.ToString("dd-MMM-yyyy HH:mm:ss") & " (Purchase delivery address account index)", 0, 0, 0)
             ClearAccountIndex()
         End If
         DtaFileHelpers.FlushPendingFiles()
@@ -53,10 +53,10 @@ Module SupplierAccountMigration
 
     Friend Sub MarkPurchaseRecord(ByVal record_no As Integer)
         Dim data_path As String = Settings.getValue("sage50_data_path") + "\"
-        If pur_file Is Nothing Then pur_file = New DataFile(data_path + "Purch.dta", getFileDefinition(Sage50AccountsDtaFile.PURCHASE))
-        Dim DataArray() As Byte = pur_file.readDtaRecord(record_no)
-        setByteInByteArray(DataArray, getFieldPosition(RecordField.PURCHASE_DA_FLAG), 1)
-        pur_file.writeDtaFile(DataArray, record_no, DataFile.WriteMode.OVERWRITE)
+        If pur_file Is Nothing Then pur_file = New DataFile(data_path + "Purch.dta", DtaFileHelper.GetRecordLength(Sage50AccountsDtaFile.PURCHASE))
+        Dim DataArray() As Byte = pur_file.ReadRecord(record_no)
+        setByteInByteArray(DataArray, DtaFileHelper.GetFieldOffset(RecordField.PURCHASE_DA_FLAG), 1)
+        pur_file.WriteRecord(DataArray, record_no, DataFile.WriteMode.OVERWRITE)
     End Sub
 
     ''' <summary>
@@ -66,8 +66,8 @@ Module SupplierAccountMigration
     ''' entries.
     ''' </summary>
     Friend Sub ChangeSupplierAccount(ByVal supp As SupplierFunctions.SupplierCode, ByVal stage As AccountStage)
-        WriteLog(LogLevel.NONE, "")
-        WriteLog(LogLevel.INFO, "Renaming code " & supp.ACCOUNT_REF & " to " & supp.new_ACCOUNT_REF)
+        Logger.WriteLog(LogLevel.NONE, "", 0, 0, 0)
+        Logger.WriteLog(LogLevel.INFO, "Renaming code " & supp.ACCOUNT_REF & " to " & supp.new_ACCOUNT_REF, 0, 0, 0)
         Dim data_path As String = Settings.getValue("sage50_data_path") + "\"
         Dim renumbered_das As Dictionary(Of Integer, Integer)
         Select Case stage
@@ -99,40 +99,40 @@ Module SupplierAccountMigration
 
     Private Sub rename_purchase_record(ByVal data_path As String, ByVal supp As SupplierFunctions.SupplierCode, ByVal record_index As Integer)
         ''----------- Purch file---------------
-        If pur_file Is Nothing Then pur_file = New DataFile(data_path + "Purch.dta", getFileDefinition(Sage50AccountsDtaFile.PURCHASE))
-        Dim DataArray() As Byte = pur_file.readDtaRecord(record_index)
-        setBytesInByteArray(DataArray, supp.new_ACCOUNT_REF, 0, 8)
-        pur_file.writeDtaFile(DataArray, record_index, DataFile.WriteMode.OVERWRITE)
+        If pur_file Is Nothing Then pur_file = New DataFile(data_path + "Purch.dta", DtaFileHelper.GetRecordLength(Sage50AccountsDtaFile.PURCHASE))
+        Dim DataArray() As Byte = pur_file.ReadRecord(record_index)
+        DtaFileHelper.WriteField(DataArray, supp.new_ACCOUNT_REF, 0, 8)
+        pur_file.WriteRecord(DataArray, record_index, DataFile.WriteMode.OVERWRITE)
     End Sub
 
     Private Function rename_purchase_index(ByVal data_path As String, ByVal supp As SupplierFunctions.SupplierCode) As Object
         Dim temp_byte_array() As Byte
 
-        If pur_ix_file Is Nothing Then pur_ix_file = New DataFile(data_path + "purindex.idx", getFileDefinition(Sage50AccountsDtaFile.PURINDEX))
-        Dim acc_ix_rows As List(Of Byte()) = pur_ix_file.readDtaFile(-1, -1)
+        If pur_ix_file Is Nothing Then pur_ix_file = New DataFile(data_path + "purindex.idx", DtaFileHelper.GetRecordLength(Sage50AccountsDtaFile.PURINDEX))
+        Dim acc_ix_rows As List(Of Byte()) = pur_ix_file.ReadRecords(-1, -1)
         Dim index_acc_ref As Integer
         index_acc_ref = get_index_account(acc_ix_rows, supp)
 
         ' The record number is read from offset 9 before the row's key is overwritten.
-        Dim new_index As Integer = getIntegerFromByteArray(acc_ix_rows(index_acc_ref), 9)
+        Dim new_index As Integer = DtaFileHelper.ReadInt32(acc_ix_rows(index_acc_ref), 9)
 
         temp_byte_array = acc_ix_rows(index_acc_ref)
-        setBytesInByteArray(temp_byte_array, supp.new_ACCOUNT_REF.PadRight(8), 0, 8)
+        DtaFileHelper.WriteField(temp_byte_array, supp.new_ACCOUNT_REF.PadRight(8), 0, 8)
 
         acc_ix_rows(index_acc_ref) = temp_byte_array
         ' Records are written at list position plus one, here and in every other write in this
         ' module.
-        pur_ix_file.writeDtaFile(acc_ix_rows(index_acc_ref), index_acc_ref + 1, DataFile.WriteMode.NORMAL)
+        pur_ix_file.WriteRecord(acc_ix_rows(index_acc_ref), index_acc_ref + 1, DataFile.WriteMode.OVERWRITE)
         Return new_index
     End Function
 
     Friend Sub ClearPurchaseIndex()
         Dim data_path As String = Settings.getValue("sage50_data_path") + "\"
-        If pur_ix_file Is Nothing Then pur_ix_file = New DataFile(data_path + "purindex.idx", getFileDefinition(Sage50AccountsDtaFile.PURINDEX))
-        pur_ix_file.readDtaFile(-1, -1)
+        If pur_ix_file Is Nothing Then pur_ix_file = New DataFile(data_path + "purindex.idx", DtaFileHelper.GetRecordLength(Sage50AccountsDtaFile.PURINDEX))
+        pur_ix_file.ReadRecords(-1, -1)
         ' Sort key: the 8-byte account ref at offset 0.
         pur_ix_file.sortRecords(0, 8)
-        pur_ix_file.saveFile()
+        pur_ix_file.Save()
     End Sub
 
     Private Function get_index_account(ByRef purch_index_rows As List(Of Byte()), ByVal supp As SupplierFunctions.SupplierCode) As Integer
@@ -143,7 +143,7 @@ Module SupplierAccountMigration
         Dim act_ref As String = (supp.ACCOUNT_REF + Space(8)).Substring(0, 8)
 
         For i As Integer = 0 To purch_index_rows.Count - 1
-            If getStringFromByteArray(purch_index_rows(i), 0, 8) = act_ref Then
+            If DtaFileHelper.ReadField(purch_index_rows(i), 0, 8) = act_ref Then
                 get_index_account = i
                 Return i
             End If
@@ -158,7 +158,7 @@ Module SupplierAccountMigration
             b_has_swaped = False
             For i = 0 To pur_rows.Count - 2
                 For j = i + 1 To pur_rows.Count - 1
-                    If getStringFromByteArray(pur_rows(i), 0, 8) > getStringFromByteArray(pur_rows(j), 0, 8) Then
+                    If DtaFileHelper.ReadField(pur_rows(i), 0, 8) > DtaFileHelper.ReadField(pur_rows(j), 0, 8) Then
                         'If tmp data is greater than j data, swap it
                         Dim tmp_query As Byte() = pur_rows(i)
                         pur_rows(i) = pur_rows(j)
@@ -192,11 +192,11 @@ Module SupplierAccountMigration
         Dim dai_rows As List(Of Byte())
         Dim dai_row As Byte()
         Dim renumbered As New Dictionary(Of Integer, Integer)
-        If pur_dai_ix_file Is Nothing Then pur_dai_ix_file = New DataFile(data_path + "purchase.dai", getFileDefinition(Sage50AccountsDtaFile.PURDAIDX))
-        dai_rows = pur_dai_ix_file.readDtaFile(-1, -1)
+        If pur_dai_ix_file Is Nothing Then pur_dai_ix_file = New DataFile(data_path + "purchase.dai", DtaFileHelper.GetRecordLength(Sage50AccountsDtaFile.PURDAIDX))
+        dai_rows = pur_dai_ix_file.ReadRecords(-1, -1)
         Dim old_number As Integer
         For i = 0 To dai_rows.Count - 1
-            If getStringFromByteArray(dai_rows(i), 0, 8) = supp.ACCOUNT_REF.PadRight(8) Then
+            If DtaFileHelper.ReadField(dai_rows(i), 0, 8) = supp.ACCOUNT_REF.PadRight(8) Then
                 ' A row whose number is not numeric raises InvalidCastException and is left
                 ' unchanged.
                 Try
@@ -209,12 +209,12 @@ Module SupplierAccountMigration
                     If da_number <> old_number Then
                         ' The number is stored as 4 zero-padded digits at bytes 8 to 11, so 7
                         ' becomes "0007".
-                        setBytesInByteArray(dai_row, CStr(da_number).PadLeft(4, "0"c), 8, 4)
+                        DtaFileHelper.WriteField(dai_row, CStr(da_number).PadLeft(4, "0"c), 8, 4)
                         renumbered.Add(old_number, da_number)
                     End If
-                    setBytesInByteArray(dai_row, supp.new_ACCOUNT_REF.PadRight(8), 0, 8)
+                    DtaFileHelper.WriteField(dai_row, supp.new_ACCOUNT_REF.PadRight(8), 0, 8)
                     dai_rows(i) = dai_row
-                    pur_dai_ix_file.writeDtaFile(dai_row, i + 1, DataFile.WriteMode.OVERWRITE)
+                    pur_dai_ix_file.WriteRecord(dai_row, i + 1, DataFile.WriteMode.OVERWRITE)
                 Catch ex As InvalidCastException
                 End Try
             End If
@@ -229,8 +229,8 @@ Module SupplierAccountMigration
         Dim used_names As List(Of String)
         Dim j As Integer
         ' Unlike the index files, this file is opened per call and not cached.
-        Dim pur_da_file As New DataFile(data_path + "purchase_da.dta", getFileDefinition(Sage50AccountsDtaFile.PURDA))
-        da_rows = pur_da_file.readDtaFile(-1, -1)
+        Dim pur_da_file As New DataFile(data_path + "purchase_da.dta", DtaFileHelper.GetRecordLength(Sage50AccountsDtaFile.PURDA))
+        da_rows = pur_da_file.ReadRecords(-1, -1)
         used_names = New List(Of String)
         Dim existing_row As Byte()
         Dim da_number As Integer
@@ -239,35 +239,35 @@ Module SupplierAccountMigration
         ' them, so merged addresses avoid those names.
         For j = 0 To da_rows.Count - 1
             existing_row = da_rows(j)
-            If getStringFromByteArray(existing_row, 0, 8) = supp.new_ACCOUNT_REF.PadRight(8) Then
-                used_names.Add(DtaFileHelpers.ApplyPriceChanges(getStringFromByteArray(existing_row, getFieldPosition(RecordField.PUR_DA_NAME), 60), used_names))
+            If DtaFileHelper.ReadField(existing_row, 0, 8) = supp.new_ACCOUNT_REF.PadRight(8) Then
+                used_names.Add(DtaFileHelpers.ApplyPriceChanges(DtaFileHelper.ReadField(existing_row, DtaFileHelper.GetFieldOffset(RecordField.PUR_DA_NAME), 60), used_names))
             End If
         Next
         For i = 0 To da_rows.Count - 1
             da_row = da_rows(i)
-            If getStringFromByteArray(da_row, 0, 8) = supp.ACCOUNT_REF.PadRight(8) Then
-                setBytesInByteArray(da_row, supp.new_ACCOUNT_REF.PadRight(8), 0, 8)
+            If DtaFileHelper.ReadField(da_row, 0, 8) = supp.ACCOUNT_REF.PadRight(8) Then
+                DtaFileHelper.WriteField(da_row, supp.new_ACCOUNT_REF.PadRight(8), 0, 8)
                 ' The account ref is held twice in each row, at offset 0 and in
                 ' PUR_DA_ACCOUNT_REF, and both must change.
-                setBytesInByteArray(da_row, supp.new_ACCOUNT_REF.PadRight(8), getFieldPosition(RecordField.PUR_DA_ACCOUNT_REF), 8)
+                DtaFileHelper.WriteField(da_row, supp.new_ACCOUNT_REF.PadRight(8), DtaFileHelper.GetFieldOffset(RecordField.PUR_DA_ACCOUNT_REF), 8)
                 da_number = get_da_number(da_row)
                 ' Applies the same renumbering as the .dai index, so each address row still
                 ' matches its index row.
                 If renumbered.ContainsKey(da_number) Then
-                    setBytesInByteArray(da_row, CStr(renumbered(da_number)).PadLeft(4, "0"c), 8, 4)
+                    DtaFileHelper.WriteField(da_row, CStr(renumbered(da_number)).PadLeft(4, "0"c), 8, 4)
                 End If
                 If stage = AccountStage.MERGE Then
-                    If da_row(getFieldPosition(RecordField.PUR_DA_DEFAULT_FLAG)) = 2 Then
-                        da_row(getFieldPosition(RecordField.PUR_DA_DEFAULT_FLAG)) = 1
+                    If da_row(DtaFileHelper.GetFieldOffset(RecordField.PUR_DA_DEFAULT_FLAG)) = 2 Then
+                        da_row(DtaFileHelper.GetFieldOffset(RecordField.PUR_DA_DEFAULT_FLAG)) = 1
                     End If
                     ' Each chosen name goes into used_names, so later rows in the same merge also
                     ' avoid it.
-                    unique_name = DtaFileHelpers.ApplyPriceChanges(getStringFromByteArray(da_row, getFieldPosition(RecordField.PUR_DA_NAME), 60), used_names)
+                    unique_name = DtaFileHelpers.ApplyPriceChanges(DtaFileHelper.ReadField(da_row, DtaFileHelper.GetFieldOffset(RecordField.PUR_DA_NAME), 60), used_names)
                     ' The name field is padded with NUL bytes, not spaces, to 60 bytes.
-                    setBytesInByteArray(da_row, unique_name.PadRight(60, Chr(0)), getFieldPosition(RecordField.PUR_DA_NAME), 60)
+                    DtaFileHelper.WriteField(da_row, unique_name.PadRight(60, Chr(0)), DtaFileHelper.GetFieldOffset(RecordField.PUR_DA_NAME), 60)
                     used_names.Add(unique_name)
                 End If
-                pur_da_file.writeDtaFile(da_row, i + 1, DataFile.WriteMode.OVERWRITE)
+                pur_da_file.WriteRecord(da_row, i + 1, DataFile.WriteMode.OVERWRITE)
                 da_rows(i) = da_row
             End If
         Next
@@ -275,17 +275,17 @@ Module SupplierAccountMigration
 
     Friend Sub ClearDaIndex()
         Dim data_path As String = Settings.getValue("sage50_data_path") + "\"
-        If pur_dai_ix_file Is Nothing Then pur_dai_ix_file = New DataFile(data_path + "purchase.dai", getFileDefinition(Sage50AccountsDtaFile.PURDAIDX))
-        pur_dai_ix_file.readDtaFile(-1, -1)
+        If pur_dai_ix_file Is Nothing Then pur_dai_ix_file = New DataFile(data_path + "purchase.dai", DtaFileHelper.GetRecordLength(Sage50AccountsDtaFile.PURDAIDX))
+        pur_dai_ix_file.ReadRecords(-1, -1)
         ' The 12-byte key is the account ref plus the 4-digit da number, so one account's
         ' addresses sort in number order.
         pur_dai_ix_file.sortRecords(0, 12)
-        pur_dai_ix_file.saveFile()
+        pur_dai_ix_file.Save()
     End Sub
 
     Private Function da_number_exists(ByVal dai_rows As List(Of Byte()), ByVal da_number As Integer, ByVal account_ref As String) As Boolean
         For i As Integer = 0 To dai_rows.Count - 1
-            If getStringFromByteArray(dai_rows(i), 0, 8) = account_ref.PadRight(8) Then
+            If DtaFileHelper.ReadField(dai_rows(i), 0, 8) = account_ref.PadRight(8) Then
                 Try
                     If get_da_number(dai_rows(i)) = da_number Then
                         Return True
@@ -298,16 +298,16 @@ Module SupplierAccountMigration
     End Function
 
     Private Sub rename_pur_da_account_index(ByVal data_path As String, ByVal supp As SupplierFunctions.SupplierCode)
-        If pur_da_account_ix_file Is Nothing Then pur_da_account_ix_file = New DataFile(data_path + "purchase.dax", getFileDefinition(Sage50AccountsDtaFile.PURCHASEDA_ACCOUNT_INDEX))
-        Dim ix_rows As List(Of Byte()) = pur_da_account_ix_file.readDtaFile(-1, -1)
+        If pur_da_account_ix_file Is Nothing Then pur_da_account_ix_file = New DataFile(data_path + "purchase.dax", DtaFileHelper.GetRecordLength(Sage50AccountsDtaFile.PURCHASEDA_ACCOUNT_INDEX))
+        Dim ix_rows As List(Of Byte()) = pur_da_account_ix_file.ReadRecords(-1, -1)
         For i As Integer = 0 To ix_rows.Count - 1
             ' Every row of the old account is renamed, since one account can have several delivery
             ' addresses.
-            If getStringFromByteArray(ix_rows(i), 0, 8) = supp.ACCOUNT_REF.PadRight(8) Then
+            If DtaFileHelper.ReadField(ix_rows(i), 0, 8) = supp.ACCOUNT_REF.PadRight(8) Then
                 Dim ix_row As Byte() = ix_rows(i)
-                setBytesInByteArray(ix_row, supp.new_ACCOUNT_REF.PadRight(8), 0, 8)
+                DtaFileHelper.WriteField(ix_row, supp.new_ACCOUNT_REF.PadRight(8), 0, 8)
                 ix_rows(i) = ix_row
-                pur_da_account_ix_file.writeDtaFile(ix_row, i + 1, DataFile.WriteMode.OVERWRITE)
+                pur_da_account_ix_file.WriteRecord(ix_row, i + 1, DataFile.WriteMode.OVERWRITE)
                 has_renamed_account = True
             End If
         Next
@@ -315,10 +315,10 @@ Module SupplierAccountMigration
 
     Friend Sub ClearAccountIndex()
         Dim data_path As String = Settings.getValue("sage50_data_path") + "\"
-        If pur_da_account_ix_file Is Nothing Then pur_da_account_ix_file = New DataFile(data_path + "purchase.dax", getFileDefinition(Sage50AccountsDtaFile.PURCHASEDA_ACCOUNT_INDEX))
-        pur_da_account_ix_file.readDtaFile(-1, -1)
+        If pur_da_account_ix_file Is Nothing Then pur_da_account_ix_file = New DataFile(data_path + "purchase.dax", DtaFileHelper.GetRecordLength(Sage50AccountsDtaFile.PURCHASEDA_ACCOUNT_INDEX))
+        pur_da_account_ix_file.ReadRecords(-1, -1)
         pur_da_account_ix_file.sortRecords(0, 8)
-        pur_da_account_ix_file.saveFile()
+        pur_da_account_ix_file.Save()
     End Sub
 
     Private Sub pur_dai_ix_sort(ByRef dai_ix_rows As List(Of Byte()))
@@ -332,7 +332,7 @@ Module SupplierAccountMigration
                     Try
                         Dim first_number As Integer = get_da_number(dai_ix_rows(i))
                         Dim second_number As Integer = get_da_number(dai_ix_rows(j))
-                        If getStringFromByteArray(dai_ix_rows(i), 0, 8) > getStringFromByteArray(dai_ix_rows(j), 0, 8) Or getStringFromByteArray(dai_ix_rows(i), 0, 8) = getStringFromByteArray(dai_ix_rows(j), 0, 8) And first_number > second_number Then
+                        If DtaFileHelper.ReadField(dai_ix_rows(i), 0, 8) > DtaFileHelper.ReadField(dai_ix_rows(j), 0, 8) Or DtaFileHelper.ReadField(dai_ix_rows(i), 0, 8) = DtaFileHelper.ReadField(dai_ix_rows(j), 0, 8) And first_number > second_number Then
                             'If tmp data is greater than j data, swap it
                             tmp_query = dai_ix_rows(i)
                             dai_ix_rows(i) = dai_ix_rows(j)
@@ -376,7 +376,7 @@ Module SupplierAccountMigration
             b_has_swaped = False
             For i = 0 To dai_rows.Count - 2
                 For j = i + 1 To dai_rows.Count - 1
-                    If getStringFromByteArray(dai_rows(i), 0, 8) > getStringFromByteArray(dai_rows(j), 0, 8) Then
+                    If DtaFileHelper.ReadField(dai_rows(i), 0, 8) > DtaFileHelper.ReadField(dai_rows(j), 0, 8) Then
                         'If tmp data is greater than j data, swap it
                         Dim tmp_query As Byte() = dai_rows(i)
                         dai_rows(i) = dai_rows(j)

@@ -232,28 +232,28 @@ Module SupplierAccountOps
             Dim thereWasAChange As Boolean = False
             ' The links as they were are kept before any change, so the submitted range carries
             ' both its old and its new links.
-            ranges(i).OriginalPreviousIndex = ranges(i).PreviousIndex
-            ranges(i).OriginalNextIndex = ranges(i).NextIndex
+            ranges(i).OldFromValue = ranges(i).FromValue
+            ranges(i).OldToValue = ranges(i).ToValue
 
             ' The first range has no previous range.
             If i = 0 Then
-                If ranges(i).PreviousIndex <> 0 Then
-                    ranges(i).PreviousIndex = 0
+                If ranges(i).FromValue <> 0 Then
+                    ranges(i).FromValue = 0
                     thereWasAChange = True
                 End If
-            ElseIf ranges(i).PreviousIndex <> ranges(i - 1).Position Then
-                ranges(i).PreviousIndex = ranges(i - 1).Position
+            ElseIf ranges(i).FromValue <> ranges(i - 1).RecordNumber Then
+                ranges(i).FromValue = ranges(i - 1).RecordNumber
                 thereWasAChange = True
             End If
 
             ' The last range has no next range.
             If i = ranges.Count - 1 Then
-                If ranges(i).NextIndex <> 0 Then
-                    ranges(i).NextIndex = 0
+                If ranges(i).ToValue <> 0 Then
+                    ranges(i).ToValue = 0
                     thereWasAChange = True
                 End If
-            ElseIf ranges(i).NextIndex <> ranges(i + 1).Position Then
-                ranges(i).NextIndex = ranges(i + 1).Position
+            ElseIf ranges(i).ToValue <> ranges(i + 1).RecordNumber Then
+                ranges(i).ToValue = ranges(i + 1).RecordNumber
                 thereWasAChange = True
             End If
 
@@ -279,7 +279,7 @@ Module SupplierAccountOps
         End If
         ' These are the first position, the last position and the count of the sorted list.
         ' Positions 5, 9 and 14 give 5, 14 and 3.
-        SageDataSync.LoadRecords(StringTable.Lookup(-1251480605), StringTable.Lookup(-1251482664), supplier.new_ACCOUNT_REF, MessageKind.Header, New List(Of ParameterModels.ChangeLogEntry) From {New ParameterModels.ChangeLogEntry(StringTable.Lookup(-1251500127), String.Empty, CStr(ranges(0).Position)), New ParameterModels.ChangeLogEntry(StringTable.Lookup(-1251500146), String.Empty, CStr(ranges(ranges.Count - 1).Position)), New ParameterModels.ChangeLogEntry(StringTable.Lookup(-1251502518), String.Empty, CStr(ranges.Count))}, Nothing)
+        SageDataSync.LoadRecords(StringTable.Lookup(-1251480605), StringTable.Lookup(-1251482664), supplier.new_ACCOUNT_REF, MessageKind.Header, New List(Of ParameterModels.ChangeLogEntry) From {New ParameterModels.ChangeLogEntry(StringTable.Lookup(-1251500127), String.Empty, CStr(ranges(0).RecordNumber)), New ParameterModels.ChangeLogEntry(StringTable.Lookup(-1251500146), String.Empty, CStr(ranges(ranges.Count - 1).RecordNumber)), New ParameterModels.ChangeLogEntry(StringTable.Lookup(-1251502518), String.Empty, CStr(ranges.Count))}, Nothing)
     End Sub
 
     ''' <summary>

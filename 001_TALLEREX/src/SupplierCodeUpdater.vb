@@ -475,7 +475,7 @@ Friend Module SupplierCodeUpdater
 
         SupplierAccountMigration.ResetState()
 
-        SageDataSync.TableMapping.Reset()
+        SageDataSync.TableMapping.Clear()
 
         SupplierAccountMigration.ClearFileHandles()
 

@@ -341,6 +341,7 @@ Module SupplierMergeHelper
             ' Validate if currencies are the same
             If Not AllSameCurrency(selectedCodes, targetCode) Then
                 MessageBox.Show("One or more supplier codes do not match the currency of the supplier code to merged to.", "Validation Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                AppEnvironment.ModuleState = AppEnvironment.MergeStep.Cancelled
                 form = Nothing
                 Return
             End If

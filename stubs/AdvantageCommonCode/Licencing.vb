@@ -88,6 +88,8 @@ Namespace AdvantageCommonCode
             CodeListEdit
             MergeProductCodes
             ChangeStockCodes
+            ChangeSupplierCodes
+            MergeSupplierCodes
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
