@@ -11,10 +11,23 @@ Public Class Issue6Tests
 
     <Fact>
     Public Sub CodeJobsStopAtTheAccountsSession()
-        For Each id In {OperationId.MergeProductCodes, OperationId.ChangeStockCodes, OperationId.ChangeSupplierCodes, OperationId.MergeSupplierCodes}
+        For Each id In {OperationId.MergeProductCodes, OperationId.ChangeStockCodes, OperationId.ChangeSupplierCodes, OperationId.MergeSupplierCodes, OperationId.RemoveDuplicateCustomers, OperationId.MergeCustomers}
             Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(id), window))
             Assert.Equal({"MessageBoxForm::", "MessageBoxForm::" & id.ToString()}, opened)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub DuplicateCustomersMatchOnEMailWhateverItsCase()
+        Dim customers = New List(Of CustomerFunctions.Customer) From {
+            New CustomerFunctions.Customer With {.ACCOUNT_REF = "ANN01", .E_MAIL = "Ann@Example.com"},
+            New CustomerFunctions.Customer With {.ACCOUNT_REF = "ANN02", .E_MAIL = "ANN@EXAMPLE.COM"},
+            New CustomerFunctions.Customer With {.ACCOUNT_REF = "BOB01", .E_MAIL = "bob@example.com"}}
+        AddressFunctions.SageAddress.setAddresses(AddressFunctions.SageAddressTypes.CUSTOMER, New List(Of AddressFunctions.SageAddress), True)
+        Dim filter = GetType(CustomerDeduplicator).GetMethod("filterDuplicateCustomers", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim groups = CType(filter.Invoke(Nothing, {customers, New List(Of String) From {"add"}}), SortedDictionary(Of CustomerFunctions.Customer, List(Of CustomerFunctions.Customer)))
+        Assert.Equal("ANN01", groups.Keys.Single().ACCOUNT_REF)
+        Assert.Equal("ANN02", groups.Values.Single().Single().ACCOUNT_REF)
     End Sub
 
     <Fact>

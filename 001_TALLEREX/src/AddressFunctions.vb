@@ -23,6 +23,9 @@ Public Module AddressFunctions
             {SageAddressTypes.SUPPLIER, -1251857402}}
         Private Shared ReadOnly addresses As New Dictionary(Of SageAddressTypes, List(Of SageAddress))
 
+        ' The account an address belongs to, and what the duplicate removal compares.
+        Public ACCOUNT_REF, addressLine1, addressLine2, addressLine3, addressLine4, email, contact, telephone, telephone2 As String
+
         ''' <summary>The addresses of one kind, read from the accounts when none are held or a reload is asked for.</summary>
         Friend Shared Function getAddresses(ByVal filter As AccountFilter, ByVal addressType As SageAddressTypes, ByVal reload As Boolean, ByVal excluded As List(Of String)) As List(Of SageAddress)
             If reload OrElse Not addresses.ContainsKey(addressType) Then addresses(addressType) = ReadTable(Of SageAddress)(StringTable.Lookup(addressTables(addressType)))

@@ -371,8 +371,8 @@ Module CustomerDeduplicator
                     sField1 = cust_1.E_MAIL
 
                     ' The main e-mail is compared against all three e-mail fields of the second
-                    ' customer. Only the first customer's value is lowercased.
-                    If Not sField1.Trim().Equals(String.Empty) AndAlso (sField1.ToLower().Equals(cust_2.E_MAIL) OrElse sField1.ToLower().Equals(cust_2.E_MAIL2) OrElse sField1.ToLower().Equals(cust_2.E_MAIL3)) Then
+                    ' customer, both lowercased.
+                    If Not sField1.Trim().Equals(String.Empty) AndAlso (sField1.ToLower().Equals(LCase(cust_2.E_MAIL)) OrElse sField1.ToLower().Equals(LCase(cust_2.E_MAIL2)) OrElse sField1.ToLower().Equals(LCase(cust_2.E_MAIL3))) Then
                         emailMatch = True
                     End If
 
@@ -387,7 +387,7 @@ Module CustomerDeduplicator
 
                             'loop through the second customers addresses
                             For Each sadderess2 In cust_2.associatedAddresses
-                                If sField1.ToLower().Equals(sadderess2.email) Then
+                                If sField1.ToLower().Equals(LCase(sadderess2.email)) Then
                                     'if addressd match break out
                                     emailMatch = True
                                     Exit For
@@ -401,7 +401,7 @@ Module CustomerDeduplicator
 
                             ' An associated-address e-mail also counts if it equals one of the
                             ' second customer's main e-mails.
-                            If sField1.ToLower().Equals(cust_2.E_MAIL) OrElse sField1.ToLower().Equals(cust_2.E_MAIL2) OrElse sField1.ToLower().Equals(cust_2.E_MAIL3) Then
+                            If sField1.ToLower().Equals(LCase(cust_2.E_MAIL)) OrElse sField1.ToLower().Equals(LCase(cust_2.E_MAIL2)) OrElse sField1.ToLower().Equals(LCase(cust_2.E_MAIL3)) Then
                                 'are same so get out
                                 emailMatch = True
                                 Exit For

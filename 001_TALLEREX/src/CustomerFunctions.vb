@@ -9,6 +9,7 @@ Public Module CustomerFunctions
     ''' <summary>A customer account.</summary>
     Public Class Customer
         Inherits SageDataObject
+        Implements IComparable(Of Customer)
 
         Public ACCOUNT_REF As String = String.Empty
         Public NAME As String = String.Empty
@@ -24,7 +25,7 @@ Public Module CustomerFunctions
         End Sub
 
         ''' <summary>The customers, read from the accounts when none are held or a reload is asked for.</summary>
-        Friend Shared Function getCustomers(ByVal filter As AccountFilter, ByVal reload As Boolean, ByVal includeInactive As Boolean, ByVal status As OpenStatus, ByVal excluded As List(Of String)) As List(Of Customer)
+        Friend Shared Function getCustomers(Optional ByVal filter As AccountFilter = AccountFilter.All, Optional ByVal reload As Boolean = False, Optional ByVal includeInactive As Boolean = False, Optional ByVal status As OpenStatus = OpenStatus.All, Optional ByVal excluded As List(Of String) = Nothing) As List(Of Customer)
             If reload OrElse customers.Count = 0 Then customers = ReadTable(Of Customer)(StringTable.Lookup(-1251480591))
             Return customers.Where(Function(c) excluded Is Nothing OrElse Not excluded.Contains(c.ACCOUNT_REF)).ToList()
         End Function
@@ -36,6 +37,37 @@ Public Module CustomerFunctions
 
         Public Overrides Function ToString() As String
             Return ACCOUNT_REF & " - " & NAME
+        End Function
+
+        ' The duplicate removal and merge: the account's other fields compared, the code typed
+        ' for it (its own until changed), its addresses.
+        Public ADDRESS_1, ADDRESS_2, ADDRESS_3, ADDRESS_4, E_MAIL2, E_MAIL3, TELEPHONE, TELEPHONE_2 As String
+        Public CURRENCY As Integer
+        Private newRef As String
+
+        Friend Property new_ACCOUNT_REF As String
+            Get
+                Return If(newRef, ACCOUNT_REF)
+            End Get
+            Set(ByVal value As String)
+                newRef = value
+            End Set
+        End Property
+
+        ''' <summary>Customers sort by their account code, as the duplicate groups are keyed.</summary>
+        Public Function CompareTo(ByVal other As Customer) As Integer Implements IComparable(Of Customer).CompareTo
+            Return String.Compare(ACCOUNT_REF, other.ACCOUNT_REF, StringComparison.OrdinalIgnoreCase)
+        End Function
+
+        Friend ReadOnly Property associatedAddresses As List(Of AddressFunctions.SageAddress)
+            Get
+                Return AddressFunctions.SageAddress.getAddresses(AccountFilter.All, AddressFunctions.SageAddressTypes.CUSTOMER, False, Nothing).Where(Function(a) a.ACCOUNT_REF = ACCOUNT_REF).ToList()
+            End Get
+        End Property
+
+        ''' <summary>The value a match field compares: the contact for the salutation fields; the others compare their own fields.</summary>
+        Friend Function getField(ByVal matchField As String) As Object
+            Return If(matchField.Contains("salu"), CONTACT_NAME, Nothing)
         End Function
 
     End Class

@@ -139,6 +139,10 @@ Friend Module OperationMenu
                     SupplierCodeUpdater.Run()
                 Case OperationId.MergeSupplierCodes
                     SupplierMergeHelper.RunMerge()
+                Case OperationId.RemoveDuplicateCustomers
+                    CustomerDeduplicator.removeDuplicatesFromList()
+                Case OperationId.MergeCustomers
+                    CustomerMerge.RunMerge()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

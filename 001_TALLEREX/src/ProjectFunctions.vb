@@ -26,6 +26,11 @@ Public Module ProjectFunctions
             Return ReadBatch(Of Project)(StringTable.Lookup(-1251480727), start)
         End Function
 
+        ''' <summary>Every project of the customer's old code takes the new code.</summary>
+        Friend Shared Sub updateCustomerCodeForAllProjects(ByVal oldCode As String, ByVal newCode As String)
+            SageDataSync.LoadRecords(StringTable.Lookup(-1251480727), "ACCOUNT_REF", oldCode, MessageKind.Multiple, New List(Of ParameterModels.ChangeLogEntry) From {New ParameterModels.ChangeLogEntry("ACCOUNT_REF", oldCode, newCode)}, Nothing)
+        End Sub
+
         ''' <summary>Keeps the list the server handed over in place of the one held.</summary>
         Friend Shared Sub setProjects(ByVal list As List(Of Project))
             projectRecords = If(list, New List(Of Project))

@@ -54,11 +54,11 @@ Module Sage50AccountFiles
     Friend Sub MarkSalesRecord(ByVal line As Integer)
         Dim directory As String = Settings.getValue("SAGEACCOUNTSDIRECTORY") & "\"
         If sales Is Nothing Then
-            sales = New DataFile(directory & "SALES.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALES))
+            sales = New DataFile(directory & "SALES.DTA", DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SALES))
         End If
-        Dim bytes As Byte() = sales.readRow(line)
-        DtaFileHelper.cwv(bytes, DtaFileHelper.cwu(DtaFileHelper.RecordField.POSTED), 2) 'posted
-        DtaFileHelper.cwv(bytes, DtaFileHelper.cwu(DtaFileHelper.RecordField.STATUS), 1)
+        Dim bytes As Byte() = sales.ReadRecord(line)
+        DtaFileHelper.setByteInByteArray(bytes, DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.POSTED), 2) 'posted
+        DtaFileHelper.setByteInByteArray(bytes, DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.STATUS), 1)
         sales.WriteRecord(bytes, line, DataFile.WriteMode.UNLOCKED)
     End Sub
 
@@ -113,12 +113,12 @@ Module Sage50AccountFiles
     ''' </summary>
     Private Function writeSalesIndex(directory As String, customer As Customer) As Object
         If salindex Is Nothing Then
-            salindex = New DataFile(directory & "SALINDEX.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALINDEX))
+            salindex = New DataFile(directory & "SALINDEX.DTA", DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SALINDEX))
         End If
         Dim bytes As List(Of Byte()) = salindex.ReadRecords(-1, -1)
         Dim line As Integer = lineNumberSearchCustomerIndex(bytes, customer)
         Dim anumber1 As Integer = DtaFileHelper.ReadInt32(bytes(line), 9)
-        DtaFileHelper.cwu(bytes(line), customer.new_ACCOUNT_REF.PadRight(8), 0, 8)
+        DtaFileHelper.WriteField(bytes(line), customer.new_ACCOUNT_REF.PadRight(8), 0, 8)
         ' This is the only rename in this module written with WriteMode.LOCKED.
         salindex.WriteRecord(bytes(line), line + 1, DataFile.WriteMode.LOCKED)
         Return anumber1
@@ -130,11 +130,11 @@ Module Sage50AccountFiles
     Friend Sub ClearSalesIndex()
         Dim directory As String = Settings.getValue("SAGEACCOUNTSDIRECTORY") & "\"
         If salindex Is Nothing Then
-            salindex = New DataFile(directory & "SALINDEX.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALINDEX))
+            salindex = New DataFile(directory & "SALINDEX.DTA", DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SALINDEX))
         End If
         salindex.ReadRecords(-1, -1)
-        salindex.flushMatchInfo(0, 8)
-        salindex.flushHeader()
+        salindex.SortRecords(0, 8)
+        salindex.Save()
     End Sub
 #Region " Methods to update SalesDaIdx.DTA "
 
@@ -144,11 +144,11 @@ Module Sage50AccountFiles
     ''' "ABCDEFGH". Throws when no row matches.
     ''' </summary>
     Private Function lineNumberSearchCustomerIndex(ByRef bytes As List(Of Byte()), customer As Customer) As Integer
-        Dim customer8 As String = DtaFileHelper.cwu(customer.ACCOUNT_REF, 8)
+        Dim customer8 As String = DtaFileHelper.fixStringLength(customer.ACCOUNT_REF, 8)
         Dim customer18 As String = (customer.ACCOUNT_REF & Space(8)).Substring(0, 8)
         Dim line As Integer
         For line = 0 To bytes.Count - 1
-            If DtaFileHelper.cwu(bytes(line), 0, 8) = customer18 Then
+            If DtaFileHelper.ReadField(bytes(line), 0, 8) = customer18 Then
                 Return line
             End If
         Next
@@ -173,10 +173,10 @@ Module Sage50AccountFiles
 
     Private Sub writeSales(directory As String, customer As Customer, line As Integer)
         If sales Is Nothing Then
-            sales = New DataFile(directory & "SALES.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALES))
+            sales = New DataFile(directory & "SALES.DTA", DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SALES))
         End If
-        Dim bytes As Byte() = sales.readRow(line)
-        DtaFileHelper.cwu(bytes, customer.new_ACCOUNT_REF, 0, 8)
+        Dim bytes As Byte() = sales.ReadRecord(line)
+        DtaFileHelper.WriteField(bytes, customer.new_ACCOUNT_REF.PadRight(8), 0, 8)
         sales.WriteRecord(bytes, line, DataFile.WriteMode.UNLOCKED)
     End Sub
 
@@ -191,13 +191,13 @@ Module Sage50AccountFiles
     Private Function writeSaldaidx(directory As String, customer As Customer) As Dictionary(Of Integer, Integer)
         Dim dictionary As New Dictionary(Of Integer, Integer)
         If saldaidx Is Nothing Then
-            saldaidx = New DataFile(directory & "SALDAIDX.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALDAIDX))
+            saldaidx = New DataFile(directory & "SALDAIDX.DTA", DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SALDAIDX))
         End If
         Dim rows As List(Of Byte()) = saldaidx.ReadRecords(-1, -1)
         Dim line As Integer
 
         For line = 0 To rows.Count - 1
-            If DtaFileHelper.cwu(rows(line), 0, 8) = customer.ACCOUNT_REF.PadRight(8) Then
+            If DtaFileHelper.ReadField(rows(line), 0, 8) = customer.ACCOUNT_REF.PadRight(8) Then
                 Dim bytes As Byte() = rows(line)
                 ' A row whose number is not numeric text raises InvalidCastException and is left
                 ' entirely unchanged, keeping the old reference.
@@ -211,11 +211,11 @@ Module Sage50AccountFiles
 
                     If idxValueCurr <> prevRow Then
                         ' Written zero-padded to four characters, so 5 becomes "0005".
-                        DtaFileHelper.cwu(bytes, CStr(idxValueCurr).PadLeft(4, "0"c), 8, 4)
+                        DtaFileHelper.WriteField(bytes, CStr(idxValueCurr).PadLeft(4, "0"c), 8, 4)
                         dictionary.Add(prevRow, idxValueCurr)
                     End If
 
-                    DtaFileHelper.cwu(bytes, customer.new_ACCOUNT_REF.PadRight(8), 0, 8)
+                    DtaFileHelper.WriteField(bytes, customer.new_ACCOUNT_REF.PadRight(8), 0, 8)
                     ' The list is updated in place so later rows of the old customer see this row
                     ' under the new reference. That keeps two moved rows from taking the same free
                     ' number.
@@ -236,11 +236,11 @@ Module Sage50AccountFiles
     Friend Sub ClearDayIndex()
         Dim directory As String = Settings.getValue("SAGEACCOUNTSDIRECTORY") & "\"
         If saldaidx Is Nothing Then
-            saldaidx = New DataFile(directory & "SALDAIDX.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALDAIDX))
+            saldaidx = New DataFile(directory & "SALDAIDX.DTA", DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SALDAIDX))
         End If
         saldaidx.ReadRecords(-1, -1)
-        saldaidx.flushMatchInfo(0, 12)
-        saldaidx.flushHeader()
+        saldaidx.SortRecords(0, 12)
+        saldaidx.Save()
     End Sub
 
 
@@ -250,7 +250,7 @@ Module Sage50AccountFiles
     ''' </summary>
     Private Function RowAccRefMatch(ByVal rows As List(Of Byte()), idxValueNext As Integer, ByVal new_account_ref As String) As Boolean
         For line = 0 To rows.Count - 1
-            If DtaFileHelper.cwu(rows(line), 0, 8) = new_account_ref.PadRight(8) Then
+            If DtaFileHelper.ReadField(rows(line), 0, 8) = new_account_ref.PadRight(8) Then
                 Try
                     If getNominalAccRefFromSaldaidxBytes(rows(line)) = idxValueNext Then
                         Return True
@@ -269,7 +269,7 @@ Module Sage50AccountFiles
     ''' Opens SALDA.DTA afresh on every call instead of using a cached handle.
     ''' </summary>
     Private Sub writeSalDa(directory As String, customer As Customer, saldaIdxDict As Dictionary(Of Integer, Integer), behaviour As DtaFileHelper.AccountStage)
-        Dim saldacc As New DataFile(directory & "SALDA.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALDA))
+        Dim saldacc As New DataFile(directory & "SALDA.DTA", DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SALDA))
 
         Dim saldaBytesList As List(Of Byte()) = saldacc.ReadRecords(-1, -1)
         Dim glCodes As New List(Of String)
@@ -280,8 +280,8 @@ Module Sage50AccountFiles
         ' pass sees them.
         For index As Integer = 0 To saldaBytesList.Count - 1
             Dim line As Byte() = saldaBytesList(index)
-            If DtaFileHelper.cwu(line, 0, 8) = customer.new_ACCOUNT_REF.PadRight(8) Then
-                glCodes.Add(DtaFileHelpers.ApplyPriceChanges(DtaFileHelper.cwu(line, DtaFileHelper.cwu(DtaFileHelper.RecordField.G_NL), 60), glCodes))
+            If DtaFileHelper.ReadField(line, 0, 8) = customer.new_ACCOUNT_REF.PadRight(8) Then
+                glCodes.Add(DtaFileHelpers.ApplyPriceChanges(DtaFileHelper.ReadField(line, DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.G_NL), 60), glCodes))
             End If
         Next
 
@@ -289,20 +289,20 @@ Module Sage50AccountFiles
             Dim bytes As Byte() = saldaBytesList(lineNumber)
             ' Renames the reference both at offset 0 and at TUBMATCH, then renumbers bytes 8 to 11
             ' when writeSaldaidx moved that number.
-            If DtaFileHelper.cwu(bytes, 0, 8) = customer.ACCOUNT_REF.PadRight(8) Then
-                DtaFileHelper.cwu(bytes, customer.new_ACCOUNT_REF.PadRight(8), 0, 8)
-                DtaFileHelper.cwu(bytes, customer.new_ACCOUNT_REF.PadRight(8), DtaFileHelper.cwu(DtaFileHelper.RecordField.TUBMATCH), 8)
+            If DtaFileHelper.ReadField(bytes, 0, 8) = customer.ACCOUNT_REF.PadRight(8) Then
+                DtaFileHelper.WriteField(bytes, customer.new_ACCOUNT_REF.PadRight(8), 0, 8)
+                DtaFileHelper.WriteField(bytes, customer.new_ACCOUNT_REF.PadRight(8), DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.TUBMATCH), 8)
                 Dim idxValueCurr As Integer = getNominalAccRefFromSaldaidxBytes(bytes)
                 If saldaIdxDict.ContainsKey(idxValueCurr) Then
-                    DtaFileHelper.cwu(bytes, CStr(saldaIdxDict(idxValueCurr)).PadLeft(4, "0"c), 8, 4)
+                    DtaFileHelper.WriteField(bytes, CStr(saldaIdxDict(idxValueCurr)).PadLeft(4, "0"c), 8, 4)
                 End If
                 ' SYNC only: record type 2 becomes 1, and G_NL is recomputed against every code
                 ' collected so far and padded with NUL to 60 characters. Each new code is added to
                 ' the list before the next row is handled.
                 If behaviour = DtaFileHelper.AccountStage.SYNC Then
-                    If bytes(DtaFileHelper.cwu(DtaFileHelper.RecordField.RECTYPE)) = 2 Then bytes(DtaFileHelper.cwu(DtaFileHelper.RecordField.RECTYPE)) = 1
-                    Dim glCode As String = DtaFileHelpers.ApplyPriceChanges(DtaFileHelper.cwu(bytes, DtaFileHelper.cwu(DtaFileHelper.RecordField.G_NL), 60), glCodes)
-                    DtaFileHelper.cwu(bytes, glCode.PadRight(60, Chr(0)), DtaFileHelper.cwu(DtaFileHelper.RecordField.G_NL), 60)
+                    If bytes(DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.RECTYPE)) = 2 Then bytes(DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.RECTYPE)) = 1
+                    Dim glCode As String = DtaFileHelpers.ApplyPriceChanges(DtaFileHelper.ReadField(bytes, DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.G_NL), 60), glCodes)
+                    DtaFileHelper.WriteField(bytes, glCode.PadRight(60, Chr(0)), DtaFileHelper.GetFieldOffset(DtaFileHelper.RecordField.G_NL), 60)
                     glCodes.Add(glCode)
                 End If
                 saldacc.WriteRecord(bytes, lineNumber + 1, DataFile.WriteMode.UNLOCKED)
@@ -320,15 +320,15 @@ Module Sage50AccountFiles
     ''' </summary>
     Private Sub writeSaldaccountidx(directory As String, customer As Customer)
         If saldaccountidx Is Nothing Then
-            saldaccountidx = New DataFile(directory & "SALESDA.ACCOUNT.INDEX.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALESDA_ACCOUNT_INDEX))
+            saldaccountidx = New DataFile(directory & "SALESDA.ACCOUNT.INDEX.DTA", DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SALESDA_ACCOUNT_INDEX))
         End If
 
         Dim bytes As List(Of Byte()) = saldaccountidx.ReadRecords(-1, -1)
 
         For line As Integer = 0 To bytes.Count - 1
-            If DtaFileHelper.cwu(bytes(line), 0, 8) = customer.ACCOUNT_REF.PadRight(8) Then
+            If DtaFileHelper.ReadField(bytes(line), 0, 8) = customer.ACCOUNT_REF.PadRight(8) Then
                 Dim row As Byte() = bytes(line)
-                DtaFileHelper.cwu(row, customer.new_ACCOUNT_REF.PadRight(8), 0, 8)
+                DtaFileHelper.WriteField(row, customer.new_ACCOUNT_REF.PadRight(8), 0, 8)
                 bytes(line) = row
                 saldaccountidx.WriteRecord(row, line + 1, DataFile.WriteMode.UNLOCKED)
                 'Indicate that Customer has been updated
@@ -343,11 +343,11 @@ Module Sage50AccountFiles
     Friend Sub ClearAccountIndex()
         Dim directory As String = Settings.getValue("SAGEACCOUNTSDIRECTORY") & "\"
         If saldaccountidx Is Nothing Then
-            saldaccountidx = New DataFile(directory & "SALESDA.ACCOUNT.INDEX.DTA", DtaFileHelper.cwu(DtaFileHelper.Sage50AccountsDtaFile.SALESDA_ACCOUNT_INDEX))
+            saldaccountidx = New DataFile(directory & "SALESDA.ACCOUNT.INDEX.DTA", DtaFileHelper.GetRecordLength(DtaFileHelper.Sage50AccountsDtaFile.SALESDA_ACCOUNT_INDEX))
         End If
         saldaccountidx.ReadRecords(-1, -1)
-        saldaccountidx.flushMatchInfo(0, 8) 'resets the number of tidy lines to 0
-        saldaccountidx.flushHeader()
+        saldaccountidx.SortRecords(0, 8) 'resets the number of tidy lines to 0
+        saldaccountidx.Save()
     End Sub
 #End Region
 

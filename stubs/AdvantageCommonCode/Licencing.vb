@@ -90,6 +90,8 @@ Namespace AdvantageCommonCode
             ChangeStockCodes
             ChangeSupplierCodes
             MergeSupplierCodes
+            RemoveDuplicateCustomers
+            MergeCustomers
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
