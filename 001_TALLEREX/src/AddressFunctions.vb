@@ -57,6 +57,8 @@ Public Module AddressFunctions
         End Sub
         ' ---- end ----
 
+        ' The account an address belongs to, and what the duplicate removal compares.
+        Public ACCOUNT_REF As String
 
         ''' <summary>The addresses of one kind, read from the accounts when none are held or a reload is asked for.</summary>
         Friend Shared Function getAddresses(ByVal filter As AccountFilter, ByVal addressType As SageAddressTypes, ByVal reload As Boolean, ByVal excluded As List(Of String)) As List(Of SageAddress)

@@ -100,24 +100,75 @@ Public NotInheritable Class Constants
 
     ''' <summary>How records are looked up and what a change message does.</summary>
     Public Enum MessageKind
-        None
-        BatchSearch
-        Detail
-        Exact
-        FullScan
-        Header
-        Index
-        IndexedSearch
-        KeyedSearch
-        KeySearch
-        Ledger
-        Merge
-        Multiple
-        Rename
-        RenameAll
-        [Single]
-        Update
+        ' The callers' names for the searches: one record by its key field; every record whose
+        ' field holds the value (or, for the all-fields name, matches each entry's pattern), read in
+        ' batches or by walking the object; or the records a mapped index names.
+        KeySearch = 0
+        None = KeySearch
+        Exact = KeySearch
+        Update = KeySearch
+        BatchSearch = 1
+        Detail = BatchSearch
+        Ledger = BatchSearch
+        Multiple = BatchSearch
+        Rename = BatchSearch
+        RenameAll = BatchSearch
+        [Single] = BatchSearch
+        FullScan = 2
+        Header = FullScan
+        IndexedSearch = 3
+        Index = IndexedSearch
+        Merge = IndexedSearch
+        KeyedSearch = 4
     End Enum
+
+    ''' <summary>How a record of the accounts is opened for the late-bound helpers: to read it or to change it.</summary>
+    Public Enum LookupMode
+        Read
+        ByKey = Read
+        sdoRead = Read
+        FindOnly = Read
+        View = Read
+        sdoDistinctRead = Read
+        Edit
+        Primary = Edit
+        Standard = Edit
+        sdoReadWrite = Edit
+    End Enum
+
+    ''' <summary>What a wizard's code list or merge list shows and is used for.</summary>
+    Public Enum FormMode
+        Edit
+        BOTH = Edit
+        Selection
+        Merge
+        MERGE_DEPARTMENTS = Merge
+        mbVan = Merge
+        mnProductCodes
+        STOCK_CODE_CHANGE
+        AccountRefAndName
+    End Enum
+
+    ''' <summary>The databases kept beside the accounts.</summary>
+    Public NotInheritable Class DBNames
+        Public Const ECOMMERCE_EXTENDED As String = "ECOMMERCE_EXTENDED"
+    End Class
+
+    ''' <summary>A line break in a message; a grid check box cell's ticked value as text.</summary>
+    Public Const CR As String = vbCrLf
+    Public Const YES_LONG As String = CB.YES
+
+    ''' <summary>An accounts flag field's two values.</summary>
+    Public Enum BinaryState
+        FALSE_VALUE = 0
+        TRUE_VALUE = 1
+    End Enum
+
+    ''' <summary>A grid check box cell's value as text.</summary>
+    Public NotInheritable Class CB
+        Public Const YES As String = "True"
+        Public Const NO As String = "False"
+    End Class
 
     ''' <summary>How a record's field is reached: by index, key, record or report, alone or split.</summary>
     Public Enum FieldKind
@@ -189,13 +240,9 @@ Public NotInheritable Class Constants
         Public Const DEFAULT_PRODUCT_NOMINAL_CODE As String = "DEFAULT_PRODUCT_NOMINAL_CODE"
         Public Const DEFAULT_PRODUCT_DEPARTMENT As String = "DEFAULT_PRODUCT_DEPARTMENT"
         ' ---- end ----
+        Public Const SAGE_USER_FOLDER As String = "SAGE_USER_FOLDER"
     End Class
 
-
-    ''' <summary>How a late-bound data object is opened.</summary>
-    Public Enum LookupMode
-        Standard
-    End Enum
     ' ---- The purchase-order control's names ----
 
     Public Const commaSeperator As String = ","

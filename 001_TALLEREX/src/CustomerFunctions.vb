@@ -9,6 +9,7 @@ Public Module CustomerFunctions
     ''' <summary>A customer account.</summary>
     Public Class Customer
         Inherits SageDataObject
+        Implements IComparable(Of Customer)
 
         ' Whether reading a customer leaves out its full data (while a document is open in the editor).
         Private Shared suppressLoadFullData As Boolean
@@ -47,7 +48,7 @@ Public Module CustomerFunctions
         End Sub
 
         ''' <summary>The customers, read from the accounts when none are held or a reload is asked for.</summary>
-        Friend Shared Function getCustomers(ByVal filter As AccountFilter, ByVal reload As Boolean, ByVal includeInactive As Boolean, ByVal status As OpenStatus, ByVal excluded As List(Of String)) As List(Of Customer)
+        Friend Shared Function getCustomers(Optional ByVal filter As AccountFilter = AccountFilter.All, Optional ByVal reload As Boolean = False, Optional ByVal includeInactive As Boolean = False, Optional ByVal status As OpenStatus = OpenStatus.All, Optional ByVal excluded As List(Of String) = Nothing) As List(Of Customer)
             If reload OrElse customers.Count = 0 Then customers = ReadTable(Of Customer)(StringTable.Lookup(-1251480591))
             Return customers.Where(Function(c) excluded Is Nothing OrElse Not excluded.Contains(c.ACCOUNT_REF)).ToList()
         End Function
@@ -134,6 +135,36 @@ Public Module CustomerFunctions
             AddRecord(StringTable.Lookup(-1251480591))
             customers.Add(Me)
         End Sub
+
+        ' The duplicate removal and merge: the account's other fields compared, the code typed
+        ' for it (its own until changed), its addresses.
+        Public E_MAIL2, E_MAIL3, TELEPHONE_2 As String
+        Private newRef As String
+
+        Friend Property new_ACCOUNT_REF As String
+            Get
+                Return If(newRef, ACCOUNT_REF)
+            End Get
+            Set(ByVal value As String)
+                newRef = value
+            End Set
+        End Property
+
+        ''' <summary>Customers sort by their account code, as the duplicate groups are keyed.</summary>
+        Public Function CompareTo(ByVal other As Customer) As Integer Implements IComparable(Of Customer).CompareTo
+            Return String.Compare(ACCOUNT_REF, other.ACCOUNT_REF, StringComparison.OrdinalIgnoreCase)
+        End Function
+
+        Friend ReadOnly Property associatedAddresses As List(Of AddressFunctions.SageAddress)
+            Get
+                Return AddressFunctions.SageAddress.getAddresses(AccountFilter.All, AddressFunctions.SageAddressTypes.CUSTOMER, False, Nothing).Where(Function(a) a.ACCOUNT_REF = ACCOUNT_REF).ToList()
+            End Get
+        End Property
+
+        ''' <summary>The value a match field compares: the contact for the salutation fields; the others compare their own fields.</summary>
+        Friend Function getField(ByVal matchField As String) As Object
+            Return If(matchField.Contains("salu"), CONTACT_NAME, Nothing)
+        End Function
 
     End Class
 

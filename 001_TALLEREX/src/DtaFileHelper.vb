@@ -66,6 +66,24 @@ Friend Module DtaFileHelper
         USAGE
     End Enum
 
+    ''' <summary>
+    ''' The stage of an account change the data-file rewrites run at: SYNC before the change
+    ''' (Before), AUTO after it (After); RENAME a code change (Initiate), MERGE a merge (Migrate);
+    ''' CREATE_NEW_SAGE_RECORDS writes the renamed records.
+    ''' </summary>
+    Friend Enum AccountStage
+        None
+        SYNC
+        Before = SYNC
+        AUTO
+        After = AUTO
+        RENAME
+        Initiate = RENAME
+        MERGE
+        Migrate = MERGE
+        CREATE_NEW_SAGE_RECORDS
+    End Enum
+
     Friend Enum RecordField
         AccountReference
         CommAddress
@@ -121,6 +139,24 @@ Friend Module DtaFileHelper
         Dim bytes As Byte() = System.Text.Encoding.Default.GetBytes(text.PadRight(length).Substring(0, length))
         Array.Copy(bytes, 0, record, offset, length)
     End Sub
+
+    Friend Sub setByteInByteArray(ByVal record As Byte(), ByVal offset As Integer, ByVal value As Byte)
+        record(offset) = value
+    End Sub
+
+    ''' <summary>Text padded with spaces and cut to length characters.</summary>
+    Friend Function fixStringLength(ByVal text As String, ByVal length As Integer) As String
+        Return text.PadRight(length).Substring(0, length)
+    End Function
+
+    ''' <summary>Text cut or padded to length bytes, as WriteField puts it in a record.</summary>
+    Friend Function ToFixedBytes(ByVal text As String, ByVal length As Integer) As Byte()
+        Return System.Text.Encoding.Default.GetBytes(text.PadRight(length).Substring(0, length))
+    End Function
+
+    Friend Function BytesEqual(ByVal first As Byte(), ByVal second As Byte()) As Boolean
+        Return first.SequenceEqual(second)
+    End Function
 
     ''' <summary>The four-byte integer at offset, least significant byte first.</summary>
     Friend Function ReadInt32(ByVal record As Byte(), ByVal offset As Integer) As Integer

@@ -177,6 +177,28 @@ Friend Module OperationMenu
                     InvoiceFileImport.RunImport()
                 Case OperationId.OnlineInvoicing
                     OpInvoiceraIntegration.ShowForm()
+                Case OperationId.NominalCodeEdit
+                    NominalCodeUpdater.RunNominalCodeUpdate()
+                Case OperationId.NominalCodeMerge
+                    NominalMergeWorkflow.RunMergeWizard()
+                Case OperationId.DepartmentCodeEdit
+                    DepartmentCodeSync2.SyncDepartmentCodes()
+                Case OperationId.DepartmentCodeMerge
+                    DepartmentMerge.Run()
+                Case OperationId.CodeListEdit
+                    CodeListController.RunCodeListWorkflow()
+                Case OperationId.MergeProductCodes
+                    ProductMergeWorkflow.RunMergeWorkflow()
+                Case OperationId.ChangeStockCodes
+                    StockCodeUpdate.RunStockUpdate()
+                Case OperationId.ChangeSupplierCodes
+                    SupplierCodeUpdater.Run()
+                Case OperationId.MergeSupplierCodes
+                    SupplierMergeHelper.RunMerge()
+                Case OperationId.RemoveDuplicateCustomers
+                    CustomerDeduplicator.removeDuplicatesFromList()
+                Case OperationId.MergeCustomers
+                    CustomerMerge.RunMerge()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -102,6 +102,17 @@ Namespace AdvantageCommonCode
             SalesInvoiceExport
             InvoiceFileImport
             OnlineInvoicing
+            NominalCodeEdit
+            NominalCodeMerge
+            DepartmentCodeEdit
+            DepartmentCodeMerge
+            CodeListEdit
+            MergeProductCodes
+            ChangeStockCodes
+            ChangeSupplierCodes
+            MergeSupplierCodes
+            RemoveDuplicateCustomers
+            MergeCustomers
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
