@@ -9,6 +9,8 @@ Public Module BankFunctions
     Public Class BankCode
         Inherits SageDataObject
 
+        Public ACCOUNT_REF As String = String.Empty
+
         Private Shared bankCodeRecords As New List(Of BankCode)
 
         ''' <summary>The bank accounts, read from the accounts when none are held or a reload is asked for.</summary>

@@ -9,6 +9,12 @@ Public Module CategoryFunctions
     Public Class Category
         Inherits SageDataObject
 
+        Public coaNumber As Integer
+        Public nomCategory As NominalCategory
+        Public NAME As String = String.Empty
+        Public LOW As Integer
+        Public HIGH As Integer
+
         Private Shared categoryRecords As New List(Of Category)
 
         ''' <summary>The categories, read from the accounts when none are held or a reload is asked for.</summary>

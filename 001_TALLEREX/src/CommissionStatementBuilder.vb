@@ -12,6 +12,7 @@ Module CommissionStatementBuilder
         ''' </summary>
         _print
         publish_to_internet
+        FiscalYear = publish_to_internet
     End Enum
 
     ''' <summary>
@@ -41,11 +42,6 @@ Module CommissionStatementBuilder
     Private Function getDefaultStart() As DateTime
         Dim startMonth As Integer = Settings.getNumericValue(Settings.STARTING_MONTH_OF_FINANCIAL_YEAR)
         Dim filterYear As Integer = Today.Year
-
-        ' From April onward the year starts one higher before the month adjustment below.
-        If Today.Month > 3 Then
-            filterYear = filterYear + 1
-        End If
 
         ' Steps back from the financial-year start month in threes until it falls before the
         ' current month, then wraps into the previous year if it drops below 1. For example, in
@@ -486,6 +482,7 @@ Module CommissionStatementBuilder
                         Case "r"
 
                             Dim valueSplit() As String = Split(hd.DETAILS, " ")
+                            If UBound(valueSplit) >= 1 AndAlso valueSplit(1) = "boxes" Then Continue For
                             units = 0
 
                             Try

@@ -170,4 +170,12 @@ Public NotInheritable Class Constants
         Public Const LOG_LEVEL As String = "LOG_LEVEL"
     End Class
 
+    ''' <summary>The profit and loss categories of a chart of accounts, in the order the reports list them.</summary>
+    Public Enum NominalCategory
+        Sales
+        Purchases
+        DirectExpenses
+        Overheads
+    End Enum
+
 End Class

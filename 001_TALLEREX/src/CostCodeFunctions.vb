@@ -41,6 +41,11 @@ Public Module CostCodeFunctions
             Return If(costCodeRecords.FirstOrDefault(Function(r) r.Reference = reference), New CostCode())
         End Function
 
+        ''' <summary>The cost code held with that record number.</summary>
+        Friend Shared Function getCostCodeFromList(ByVal id As Integer, ByVal reload As Boolean) As CostCode
+            Return costCodeRecords.First(Function(r) r.recordNumber = id)
+        End Function
+
         Public Overrides Function ToString() As String
             Return If(Reference = String.Empty, String.Empty, Reference & " - " & NAME)
         End Function

@@ -6,6 +6,11 @@ Partial Public Module CustomErrors
         Friend Shared Sub Reset()
         End Sub
 
+        ''' <summary>Called before the report data is read again; the marker holds nothing to clear.</summary>
+        Friend Shared Sub cleanCache()
+            Reset()
+        End Sub
+
         ''' <summary>Makes sure the open session holds the accounts' data objects; with none connected this refuses.</summary>
         Friend Shared Sub getAllSdoObjects()
             SageAccountsSession.GetAccountsObject(False, False)

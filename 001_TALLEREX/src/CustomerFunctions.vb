@@ -38,6 +38,11 @@ Public Module CustomerFunctions
             Return ACCOUNT_REF & " - " & NAME
         End Function
 
+        ''' <summary>The customer held with that account reference, or Nothing.</summary>
+        Friend Shared Function findByAccountRef(ByVal accountRef As String) As Customer
+            Return customers.FirstOrDefault(Function(c) c.ACCOUNT_REF = accountRef)
+        End Function
+
     End Class
 
 End Module

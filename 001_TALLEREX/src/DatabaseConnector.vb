@@ -41,4 +41,58 @@ Friend Module DatabaseConnector
         End If
     End Sub
 
+    ''' <summary>The payslip creator's database: on the local server named (the instance folder's name is
+    ''' the database), with Windows sign-in.</summary>
+    Friend Function GetSecureDatabaseAccess(ByVal sqlInstance As String, ByVal serverName As String) As AdvantageCommonCode.SecureDatabaseAccess
+        Return AdvantageCommonCode.SecureDatabaseAccess.getConnection(serverName, IO.Path.GetFileName(sqlInstance.TrimEnd("\"c)), String.Empty, String.Empty)
+    End Function
+
+    ''' <summary>The database named by dataPath (server\database); connectionType names how it is reached.</summary>
+    Friend Function Connect(ByVal dataPath As String, ByVal connectionType As String) As AdvantageCommonCode.SecureDatabaseAccess
+        Dim parts As String() = dataPath.Split("\"c)
+        Return AdvantageCommonCode.SecureDatabaseAccess.getConnection(parts(0), parts(parts.Length - 1), String.Empty, String.Empty)
+    End Function
+
+    ''' <summary>Today's date on the database server.</summary>
+    Friend Function getCurrentDate() As Date
+        Using command As New SqlCommand("SELECT CONVERT(date, GETDATE())", connection)
+            Return CDate(command.ExecuteScalar())
+        End Using
+    End Function
+
+    ''' <summary>Posts the summary's rate lines (reference, rate, units) as one person's timesheet for the
+    ''' period; True when every line was written.</summary>
+    Friend Function isLegal(ByVal summary As TimesheetRateSummary) As Boolean
+        Dim written As Integer = 0
+        For Each line In summary.GetSummaries()
+            Using command As New SqlCommand("INSERT INTO Timesheets (PayrollReference, PeriodStart, RateReference, Rate, Units) VALUES (@payroll, @start, @reference, @rate, @units)", connection)
+                command.Parameters.AddWithValue("@payroll", summary.GetPeriodLabel())
+                command.Parameters.AddWithValue("@start", summary.GetPeriodStart())
+                command.Parameters.AddWithValue("@reference", line.GetAccountRef())
+                command.Parameters.AddWithValue("@rate", line.GetCreditLimit())
+                command.Parameters.AddWithValue("@units", line.GetBalance())
+                written += command.ExecuteNonQuery()
+            End Using
+        Next
+        Return written = summary.GetSummaries().Count
+    End Function
+
+    ''' <summary>The payroll database's companies.</summary>
+    Friend Function GetCompanies() As List(Of PayrollCompany)
+        Return ReadRows("SELECT * FROM Company").Select(Function(row) New PayrollCompany(row)).ToList()
+    End Function
+
+    ''' <summary>The payroll database's employees.</summary>
+    Friend Function GetEmployees() As List(Of Employee)
+        Return ReadRows("SELECT * FROM Employees").Select(Function(row) New Employee(row)).ToList()
+    End Function
+
+    Private Function ReadRows(ByVal query As String) As IEnumerable(Of DataRow)
+        Dim table As New DataTable
+        Using adapter As New SqlDataAdapter(query, connection)
+            adapter.Fill(table)
+        End Using
+        Return table.Rows.Cast(Of DataRow)()
+    End Function
+
 End Module

@@ -2,6 +2,10 @@ Imports System.Windows.Forms
 Public Class FrmPayrollExporter
     Inherits AdvantageControls.FrmAdvantageBaseForm
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     ''' <summary>
     ''' Each click builds a fresh runner; none is kept on the form.
     ''' </summary>

@@ -43,6 +43,30 @@ Public Module NominalFunctions
             Return nominalCodeRecords.FirstOrDefault(Function(r) r.ACCOUNT_REF = accountRef)
         End Function
 
+        ''' <summary>The nominal accounts held whose codes, as numbers, lie from low to high.</summary>
+        Friend Shared Function getNominalCodesInRange(ByVal low As String, ByVal high As String) As List(Of NominalCode)
+            Return nominalCodeRecords.Where(Function(r) Val(r.ACCOUNT_REF) >= Val(low) AndAlso Val(r.ACCOUNT_REF) <= Val(high)).ToList()
+        End Function
+
+        ''' <summary>Whether the account is one of the bank accounts held.</summary>
+        Friend Function isBankAccount() As Boolean
+            Return BankFunctions.BankCode.getBankCodes(AccountFilter.None, False).Any(Function(b) b.ACCOUNT_REF = ACCOUNT_REF)
+        End Function
+
+        ''' <summary>Whether the setup record names the account as a control account of that kind.</summary>
+        Friend Function isDebtorsControlAccount() As Boolean
+            Return SetupDataFunctions.SetupData.getSetupData(AccountFilter.None, False).DEBTORS_CONTROL = ACCOUNT_REF
+        End Function
+        Friend Function isCreditorsControlAccount() As Boolean
+            Return SetupDataFunctions.SetupData.getSetupData(AccountFilter.None, False).CREDITORS_CONTROL = ACCOUNT_REF
+        End Function
+        Friend Function isSalesTaxControlAccount() As Boolean
+            Return SetupDataFunctions.SetupData.getSetupData(AccountFilter.None, False).SALES_TAX_CONTROL = ACCOUNT_REF
+        End Function
+        Friend Function isPurchaseTaxControlAccount() As Boolean
+            Return SetupDataFunctions.SetupData.getSetupData(AccountFilter.None, False).PURCHASE_TAX_CONTROL = ACCOUNT_REF
+        End Function
+
         Public Overrides Function ToString() As String
             Return ACCOUNT_REF & " - " & NAME
         End Function

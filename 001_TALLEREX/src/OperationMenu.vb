@@ -121,6 +121,26 @@ Friend Module OperationMenu
                     ServiceStatusViewer.ShowServiceStatus()
                 Case OperationId.AccountsUpdate
                     UpdateRunner.RunUpdateWithConfirmation()
+                Case OperationId.ProjectReports
+                    ProjectReportModule.ShowReports()
+                Case OperationId.ProjectCostReport
+                    CostReportExport.ShowReportForm()
+                Case OperationId.ProjectEditor
+                    ProjectEditor.OpenProjectEditor()
+                Case OperationId.CommissionStatements
+                    CommissionStatementBuilder.ShowStatementDialog()
+                Case OperationId.Payslips
+                    PayslipExport.ShowPayslips()
+                Case OperationId.PayrollExporter
+                    Dim payrollForm As New FrmPayrollExporter
+                    payrollForm.ShowDialog()
+                Case OperationId.PurchaseOrderTotals
+                    RangeExporter.RunExport()
+                Case OperationId.CustomerAnalysis
+                    Dim csvExporter As New ReportCsvExporter
+                    csvExporter.ExportCsv()
+                Case OperationId.CostingTimesheetSync
+                    TimesheetProcessor.SendCostingTimesheets()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -40,6 +40,9 @@ Public Class Employee
     Public directPaymentPeriod As String = String.Empty
     Public holsEntitlementPlus As Decimal
     Public holsTakenPlusBooked As Decimal
+    Public isLeaverCurrently As Boolean
+    Public isOnHold As Boolean
+    Public payslipPassword As String = String.Empty
     Public employeePaymentsForPayslip As New List(Of EmployeePaymentForPayslip)
     Public employeeDeductionsForPayslip As New List(Of EmployeeDeductionForPayslip)
     Public employeeAttachments As New List(Of EmployeeAttachment)

@@ -32,7 +32,7 @@ Module PayslipExport
         ' This needs sda, so it can only run after the pre-req check has returned True.
         Dim unclaimed As DataTable = GetUnclaimedPayDates()
         frm = New EmployeeListForm(unclaimed)
-        Dim empList As List(Of Employee) = LoadEmployees(CDate(frm.cmbPayDate.SelectedItem))
+        Dim empList As List(Of Employee) = LoadEmployees(CDate(frm.cboDate.SelectedItem))
         frm.LoadEmployees(empList)
         frm.ShowDialog()
     End Sub

@@ -12,6 +12,27 @@ Public Module ProjectFunctions
         Public Reference As String = String.Empty
         Public NAME As String = String.Empty
         Public StatusPostings As Boolean
+        Public ProjectID As Integer
+        Public StartDate As Date
+        Public Description As String = String.Empty
+        Public CustomerReference As String = String.Empty
+        Public OrderNumber As String = String.Empty
+        Public StatusReference As String = String.Empty
+        Public Memo As String = String.Empty
+
+        ''' <summary>The project held with that id; none found throws.</summary>
+        Friend Shared Function getProjectFromList(ByVal id As Integer, ByVal reload As Boolean) As Project
+            Return projectRecords.First(Function(r) r.ProjectID = id)
+        End Function
+
+        Friend Function getMemo() As String
+            Return Memo
+        End Function
+
+        ''' <summary>Writes the project's fields back to its accounts record.</summary>
+        Friend Sub update()
+            UpdateRecord(StringTable.Lookup(-1251480727))
+        End Sub
 
         Private Shared projectRecords As New List(Of Project)
 
@@ -58,6 +79,14 @@ Public Module ProjectFunctions
     Public Class ProjectStatus
         Inherits SageDataObject
 
+        Public id As Integer
+        Public Reference As String = String.Empty
+
+        ''' <summary>The status held with that reference, or Nothing.</summary>
+        Friend Shared Function getProjectStatusByReference(ByVal reference As String) As ProjectStatus
+            Return projectStatusRecords.FirstOrDefault(Function(r) r.Reference = reference)
+        End Function
+
         Private Shared projectStatusRecords As New List(Of ProjectStatus)
 
         ''' <summary>The project statuses, read from the accounts when none are held or a reload is asked for.</summary>
@@ -71,6 +100,20 @@ Public Module ProjectFunctions
             projectStatusRecords = If(list, New List(Of ProjectStatus))
         End Sub
 
+    End Class
+
+    ''' <summary>A project's costs and revenue as the maker's server sums them.</summary>
+    Public Class ProjectCostAnalysis
+        Public projectId As Integer
+        Public actualCosts As Decimal
+        Public committedCosts As Decimal
+        Public revenue As Decimal
+
+        ''' <summary>The actual and committed costs raised by the uplift percentage (the pair's value);
+        ''' the pair's key names the uplift and is not needed for the sum.</summary>
+        Friend Function getUpliftedCost(ByVal uplift As KeyValuePair(Of String, Decimal)) As Decimal
+            Return (actualCosts + committedCosts) * (1 + uplift.Value / 100)
+        End Function
     End Class
 
 End Module

@@ -671,7 +671,7 @@ Module ProjectReportModule
         Dim results As ReportSheetBuilder = New ReportSheetBuilder
         Dim row As AdvantageCommonCode.SpreadsheetRow
 
-        For Each split In splits
+        For Each split As TALLEREX.SplitData In splits
             Dim dblOutAmount As Decimal = 0
             Dim dblInAmount As Decimal = 0
             Dim dblSplitAmount As Decimal = 0

@@ -20,6 +20,11 @@ Partial Module PurchaseOrderUtilities
             _threadCount = If(context Is Nothing, 0, context.GetValue())
         End Sub
 
+        ''' <summary>The calling thread's context, to hand to work run on another thread.</summary>
+        Friend Shared Function ahw() As ValueHolder
+            Return New ValueHolder(_threadCount)
+        End Function
+
     End Class
 
 End Module

@@ -354,7 +354,7 @@ Module RangeExporter
                 Me._lineAmount.ToString(USA_ENGLISH_CULTURE) & StringTable.Lookup(-1251773339) &
                 Me._salesTax.ToString(USA_ENGLISH_CULTURE) & StringTable.Lookup(-1251773339) &
                 Me._orderDate & StringTable.Lookup(-1251773339) &
-                Me._user & StringTable.Lookup(-1251773339) & vbNewLine
+                Me._user & vbNewLine
         End Function
     End Class
 

@@ -495,4 +495,64 @@ Friend NotInheritable Class ReportSheetBuilder
 
     End Sub
 
+    ' The report module's names for the members above: the out, in and net totals are the hours,
+    ' credits and cost footer totals; the set and reverse calls build the headings and footers.
+    Friend Property AmountSplitOut As Decimal
+        Get
+            Return FooterTotalHours
+        End Get
+        Set(ByVal Value As Decimal)
+            FooterTotalHours = Value
+        End Set
+    End Property
+    Friend Property AmountSplitIn As Decimal
+        Get
+            Return FooterTotalCredits
+        End Get
+        Set(ByVal Value As Decimal)
+            FooterTotalCredits = Value
+        End Set
+    End Property
+    Friend Property AmountSplit As Decimal
+        Get
+            Return FooterTotalCost
+        End Get
+        Set(ByVal Value As Decimal)
+            FooterTotalCost = Value
+        End Set
+    End Property
+    Friend Sub setPrognosis(ByVal Value As ProjectFunctions.Project)
+        SetProject(Value) : Set_Heading()
+    End Sub
+    Friend Sub setTotalsToZero()
+        FooterTotalHours = 0 : FooterTotalCredits = 0 : FooterTotalCost = 0
+    End Sub
+    Friend Sub setDepartmentCode(ByVal Value As DepartmentFunctions.DepartmentCode)
+        SetDepartment(Value)
+    End Sub
+    Friend Sub setParameters(ByVal currentLine As OrderLine)
+        Set_HeadingDepartment(currentLine)
+    End Sub
+    Friend Sub setCoa(ByVal chart As ChartData, ByVal category As NominalCategory)
+        Set_Heading(chart, category)
+    End Sub
+    Friend Sub reverseNominalType()
+        Set_HeadingAccount()
+    End Sub
+    Friend Sub reverseMinusCategory()
+        Set_Footer()
+    End Sub
+    Friend Sub reverseMinusTotal()
+        Set_CostFooter()
+    End Sub
+    Friend Sub setZeroTotal(ByVal includeBlankColumns As Boolean)
+        Set_DepartmentFooter(includeBlankColumns)
+    End Sub
+    Friend Sub setZeroTotalIn(ByVal includeBlankColumns As Boolean)
+        Set_ProjectFooter(includeBlankColumns)
+    End Sub
+    Friend Sub setZeroTotalOut(ByVal includeBlankColumns As Boolean)
+        Set_NominalFooter(includeBlankColumns)
+    End Sub
+
 End Class

@@ -12,6 +12,10 @@ Public Module SetupDataFunctions
         Public CHARITY_ENABLED As Integer
         Public QTY_DP As Integer = 2
         Public UNIT_DP As Integer = 2
+        Public DEBTORS_CONTROL As String = String.Empty
+        Public CREDITORS_CONTROL As String = String.Empty
+        Public SALES_TAX_CONTROL As String = String.Empty
+        Public PURCHASE_TAX_CONTROL As String = String.Empty
 
         ''' <summary>The decimal places of quantities; the accounts' 2 until the setup record is read.</summary>
         Friend Shared Function getQuantityDecimalPlaces() As Integer

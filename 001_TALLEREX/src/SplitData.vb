@@ -22,6 +22,38 @@ Public Class SplitData
     Public projectOnlyTransactionType As String = String.Empty
     Public type As String = String.Empty
     Public typeAsSdoInteger As Integer
+    Public costCodeId As Integer
+    Public projectId As Integer
+    Public transactionDate As Date
+
+    ''' <summary>The split's transaction number and nominal code under the report's names.</summary>
+    Friend ReadOnly Property TRAN_NUMBER As Integer
+        Get
+            Return recordNumber
+        End Get
+    End Property
+    Friend ReadOnly Property NOMINAL_CODE As String
+        Get
+            Return nominalCode
+        End Get
+    End Property
+
+    ''' <summary>Sales ledger types (1 to 5) and purchase ledger types (6 to 10).</summary>
+    Friend Function isCustomerTransaction() As Boolean
+        Return typeAsSdoInteger >= 1 AndAlso typeAsSdoInteger <= 5
+    End Function
+    Friend Function isSupplierTransaction() As Boolean
+        Return typeAsSdoInteger >= 6 AndAlso typeAsSdoInteger <= 10
+    End Function
+
+    ''' <summary>The splits held that post to the nominal account, in the department (-1: any), for one of
+    ''' the projects, dated within the criteria's start and end dates.</summary>
+    Friend Shared Function getSplitsForNominalAccount(ByVal nominal As NominalFunctions.NominalCode, ByVal reload As Boolean, ByVal departmentRef As Integer, ByVal projects As List(Of ProjectFunctions.Project), ByVal criteria As ReportCriteria) As List(Of SplitData)
+        Dim projectIds = projects.Select(Function(p) p.ProjectID).ToList()
+        Return getSplits(AccountFilter.None, reload).Where(Function(s) s.nominalCode = nominal.ACCOUNT_REF AndAlso
+            (departmentRef = -1 OrElse s.departmentCode = departmentRef) AndAlso projectIds.Contains(s.projectId) AndAlso
+            s.transactionDate >= criteria.StartDate AndAlso s.transactionDate <= criteria.EndDate).ToList()
+    End Function
 
     Private Shared splitDataRecords As New List(Of SplitData)
 

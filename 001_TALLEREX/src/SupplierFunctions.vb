@@ -9,6 +9,16 @@ Public Module SupplierFunctions
     Public Class SupplierCode
         Inherits SageDataObject
 
+        Public ACCOUNT_REF As String = String.Empty
+        Public NAME As String = String.Empty
+        Public ADDRESS_1 As String = String.Empty
+        Public ADDRESS_2 As String = String.Empty
+        Public ADDRESS_3 As String = String.Empty
+        Public ADDRESS_4 As String = String.Empty
+        Public ADDRESS_5 As String = String.Empty
+        Public E_MAIL As String = String.Empty
+        Public ANALYSIS_1 As String = String.Empty
+
         Private Shared supplierCodeRecords As New List(Of SupplierCode)
 
         ''' <summary>The supplier accounts, read from the accounts when none are held or a reload is asked for.</summary>
@@ -26,6 +36,18 @@ Public Module SupplierFunctions
         Friend Shared Sub setSupplierCodes(ByVal list As List(Of SupplierCode), ByVal replace As Boolean)
             supplierCodeRecords = If(list, New List(Of SupplierCode))
         End Sub
+
+        ''' <summary>The supplier held with that account reference (read from the accounts when none are held), or Nothing.</summary>
+        Friend Shared Function getSupplierByAccountRef(ByVal accountRef As String) As SupplierCode
+            Return getSupplierCodes(AccountFilter.None, False, True, True, True, Nothing, Nothing).FirstOrDefault(Function(s) s.ACCOUNT_REF = accountRef)
+        End Function
+        Friend Shared Function findByAccountRef(ByVal accountRef As String) As SupplierCode
+            Return getSupplierByAccountRef(accountRef)
+        End Function
+
+        Public Overrides Function ToString() As String
+            Return If(ACCOUNT_REF = String.Empty, String.Empty, ACCOUNT_REF & " - " & NAME)
+        End Function
 
     End Class
 

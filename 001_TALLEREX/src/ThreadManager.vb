@@ -539,6 +539,8 @@ Friend NotInheritable Class OrderLine
     Friend Enum OrderLineKind
         OpenSalesOrder
         NewSalesOrder
+        CoA = OpenSalesOrder
+        Category = NewSalesOrder
     End Enum
 
 #Region "Constructor"

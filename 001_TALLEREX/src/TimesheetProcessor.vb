@@ -31,7 +31,7 @@ Module TimesheetProcessor
 
         ' Clears the shared rate table read through GetRateTable, so rates from an earlier build
         ' do not carry over. It is recreated below on first use.
-        TimesheetRateSummary.SetEntryHours(CType(Nothing, Dictionary(Of Integer, TALLEREX.CreateTimesheetRate)))
+        TimesheetRateSummary.SetRateTable(CType(Nothing, Dictionary(Of Integer, TALLEREX.CreateTimesheetRate)))
         For Each createTimesheetMessage As TALLEREX.CreateTimesheetMessage In LoadTimesheetMessages()
 
             Dim processDate As Date = AddProcessDays(createTimesheetMessage.startDate, createTimesheetMessage.processDateSetting)
@@ -67,7 +67,7 @@ Module TimesheetProcessor
                 Logger.WriteLog(Logger.LogLevel.TRACE, "ADDING " & createTimesheetMessage.rateId & " to the timesheet import dictionary", 65504, 0, 0)
                 uniqueImportResource.GetEntryHours().Add(createTimesheetMessage.rateId, daysEntries)
                 If TimesheetRateSummary.GetRateTable() Is Nothing Then
-                    TimesheetRateSummary.SetEntryHours(New Dictionary(Of Integer, TALLEREX.CreateTimesheetRate))
+                    TimesheetRateSummary.SetRateTable(New Dictionary(Of Integer, TALLEREX.CreateTimesheetRate))
                 End If
                 ' The first rate seen for a rate id is kept. Later messages with the same id do
                 ' not replace it.
@@ -134,7 +134,7 @@ Module TimesheetProcessor
 
         Dim list As New List(Of TALLEREX.CreateTimesheetMessage)
 
-        Dim dtCreateTimesheet As DataTable = AppEnvironment.MainController.dlg(StringTable.Lookup(-1251979945), Nothing, 0)
+        Dim dtCreateTimesheet As DataTable = AppEnvironment.MainController.LoadTable(StringTable.Lookup(-1251979945), Nothing, 0)
 
         For Each drCreateTimesheet As DataRow In dtCreateTimesheet.Rows
             Dim createTimesheetMessage As TALLEREX.CreateTimesheetMessage = Newtonsoft.Json.JsonConvert.DeserializeObject(Of TALLEREX.CreateTimesheetMessage)(drCreateTimesheet.Item("Data"), AppEnvironment.JsonSettings)
@@ -153,7 +153,7 @@ Module TimesheetProcessor
 
         Dim query As String = StringTable.Lookup(-1251980033)
         Dim parameters As New List(Of Object) From {id}
-        AppEnvironment.MainController.dlg(query, parameters, 0, False)
+        AppEnvironment.MainController.LookupItem(query, parameters, 0, False)
 
     End Sub
 

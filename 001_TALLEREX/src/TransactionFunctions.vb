@@ -64,4 +64,12 @@ Public Module TransactionFunctions
         Return outstanding
     End Function
 
+    ''' <summary>How a transaction posts to a nominal account.</summary>
+    Public NotInheritable Class TransactionTypeRules
+        ''' <summary>A split posted to the debit side of the nominal account.</summary>
+        Friend Shared Function isCoaTransaction(ByVal split As SplitData, ByVal nominal As NominalFunctions.NominalCode) As Boolean
+            Return split.netAmountDebit <> 0
+        End Function
+    End Class
+
 End Module

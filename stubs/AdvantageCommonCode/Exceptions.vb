@@ -20,4 +20,15 @@ Namespace AdvantageCommonCode
         End Sub
     End Class
 
+    ''' <summary>The accounts data is open in exclusive mode elsewhere, so no session can be opened.</summary>
+    Public Class SageAccountsExclusiveModeException
+        Inherits Exception
+        Public Sub New()
+            MyBase.New()
+        End Sub
+        Public Sub New(message As String)
+            MyBase.New(message)
+        End Sub
+    End Class
+
 End Namespace

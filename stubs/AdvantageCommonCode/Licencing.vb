@@ -36,6 +36,7 @@ Namespace AdvantageCommonCode
             Consolidated_Billing = 73
             Consolidated_Billing_Detailed = 74
             JOURNAL_ENTRY = 108
+            ProjectCostReport = 114
             AddQuote = 116
             RefreshMaterial = 117
             ProcessInvoicesForBonus = 129
@@ -81,6 +82,14 @@ Namespace AdvantageCommonCode
             WorkflowServiceStatus
             ServiceStatusViewer
             AccountsUpdate
+            ProjectReports
+            ProjectEditor
+            CommissionStatements
+            Payslips
+            PayrollExporter
+            PurchaseOrderTotals
+            CustomerAnalysis
+            CostingTimesheetSync
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>

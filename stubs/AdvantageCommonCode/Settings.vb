@@ -87,7 +87,35 @@ Namespace AdvantageCommonCode
             Public Handler As EventHandler
             Public Choices As List(Of String)
             Public Operations As New List(Of Integer)
+            ''' <summary>The value a server parameter holds (getServerParameters).</summary>
+            Public value As String
         End Class
+
+        ''' <summary>A parameter asked of the maker's server by name.</summary>
+        Public NotInheritable Class ServerParameter
+            Public ReadOnly name As String
+            Public ReadOnly serverSide As Boolean
+            Public Sub New(name As String, serverSide As Boolean)
+                Me.name = name
+                Me.serverSide = serverSide
+            End Sub
+        End Class
+
+        ''' <summary>The named parameters with the values the server stand-in keeps for them (the settings' values).</summary>
+        Public Shared Function getServerParameters(names As List(Of ServerParameter)) As Dictionary(Of String, Parameter)
+            Dim result As New Dictionary(Of String, Parameter)
+            For Each p In names
+                result(p.name) = New Parameter With {.Key = p.name, .value = getValue(p.name)}
+            Next
+            Return result
+        End Function
+
+        ''' <summary>Keys of the commission statement settings.</summary>
+        Public Const STARTING_MONTH_OF_FINANCIAL_YEAR As String = "STARTING_MONTH_OF_FINANCIAL_YEAR"
+        Public Const OUTPUT_FOLDER_CREDIT_STATEMENTS As String = "OUTPUT_FOLDER_CREDIT_STATEMENTS"
+        Public Const COMMISSION_STATEMENTS_COMBINED_FILE_NAME As String = "COMMISSION_STATEMENTS_COMBINED_FILE_NAME"
+        Public Const COMMISSION_STATEMENT_FILENAME As String = "COMMISSION_STATEMENT_FILENAME"
+        Public Const DESTINATION_FOLDER_IS_CO_OP As String = "DESTINATION_FOLDER_IS_CO_OP"
 
         Public Shared ReadOnly Parameters As New Dictionary(Of String, Parameter)(StringComparer.OrdinalIgnoreCase)
         Public Shared ReadOnly ServerParameters As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
