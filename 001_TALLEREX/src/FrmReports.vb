@@ -30,6 +30,10 @@ Public Class FrmReports
         layout.Controls.AddRange(New Control() {NominalFrom, NominalTo, StartDatePicker, EndDatePicker, DueFromPicker, DueToPicker, ProjectList, DepartmentList, CategoryButton, NominalButton, SummaryButton, AllButton})
         Controls.Add(layout)
         Controls.Add(ProgressPanel)
+    End Sub
+
+    ''' <summary>The form is shown once the report data is loaded: the projects and departments to filter by.</summary>
+    Private Sub FrmReports_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         For Each project In ProjectFunctions.Project.getProjects(Constants.AccountFilter.UserConnection, False, True, False, Nothing, Nothing)
             ProjectList.Items.Add(project)
         Next
