@@ -50,6 +50,94 @@ Public Class Issue15Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ProjectReportsStopAtTheAccountsSession()
+        Dim opened = DialogsOpenedBy(Sub() RunOperation(OperationId.ProjectReports))
+        Assert.Contains(opened, Function(d) d.StartsWith("MessageBoxForm:"))
+        Assert.Empty(Application.OpenForms.OfType(Of FrmReports)())
+    End Sub
+
+    <Fact>
+    Public Sub ProjectReportSheetShowsTheSessionErrorInPlaceOfData()
+        ProjectFunctions.Project.setProjects(New List(Of ProjectFunctions.Project) From {New ProjectFunctions.Project With {.ProjectID = 1, .Reference = "P1", .NAME = "Roof"}})
+        Dim target = Path.Combine(DataFolder, "categories.xlsx")
+        SaveAs(target, Sub() ProjectReportModule.ExportCategoryReport(New ReportCriteria With {.RecordReference = "4000"}))
+        Using package As New OfficeOpenXml.ExcelPackage(New FileInfo(target))
+            Dim sheet = package.Workbook.Worksheets(1)
+            Assert.Equal("Roof", sheet.Cells(5, 1).Text)
+            Assert.Equal("4000", sheet.Cells(8, 2).Text)
+            Assert.StartsWith(StringTable.Lookup(-1251827344), sheet.Cells(12, 1).Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ProjectEditorStopsLoadingProjectsWithoutASession()
+        Assert.Throws(Of ExportException)(Sub() RunOperation(OperationId.ProjectEditor))
+    End Sub
+
+    <Fact>
+    Public Sub PayslipsStopAtThePayrollDatabase()
+        Assert.Throws(Of Data.SqlClient.SqlException)(Sub() RunOperation(OperationId.Payslips))
+    End Sub
+
+    <Fact>
+    Public Sub PayrollExporterFieldAuditStopsAtTheDatabaseWithAMessage()
+        Dim opened As New List(Of String)
+        DialogsOpenedBy(Sub() RunOperation(OperationId.PayrollExporter)).ForEach(AddressOf opened.Add)
+        Assert.Contains(opened, Function(d) d.StartsWith("FrmPayrollExporter:"))
+        Using form As New FrmPayrollExporter
+            form.Show()
+            opened = DialogsOpenedBy(Sub() form.btnIntegration.PerformClick())
+        End Using
+        Assert.Equal({"MessageBoxForm::FieldAudits"}, opened)
+    End Sub
+
+    <Fact>
+    Public Sub PurchaseOrderTotalsStopAtTheAccountsSession()
+        Assert.Contains("MessageBoxForm::PurchaseOrderTotals", DialogsOpenedBy(Sub() RunOperation(OperationId.PurchaseOrderTotals)))
+    End Sub
+
+    <Fact>
+    Public Sub PurchaseOrderTotalsRowsAreAsWideAsTheHeadings()
+        Dim rowType = GetType(OperationMenu).Assembly.GetType("TALLEREX.RangeExporter+ExportRow")
+        Dim separator = StringTable.Lookup(-1251773339)
+        Dim headings = CStr(rowType.GetMethod("getHeadings", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing))
+        Dim text = CStr(rowType.GetMethod("getText").Invoke(Activator.CreateInstance(rowType, True), Nothing))
+        Assert.Equal(Split(headings, separator).Length, Split(text, separator).Length)
+    End Sub
+
+    <Fact>
+    Public Sub CustomerAnalysisStopsAtTheDatabase()
+        Assert.Throws(Of Data.SqlClient.SqlException)(Sub() RunOperation(OperationId.CustomerAnalysis))
+    End Sub
+
+    <Fact>
+    Public Sub TimesheetSyncStopsWithNoQueuedTable()
+        ' the queue is read through the main controller, which hands back no table here
+        Assert.Throws(Of NullReferenceException)(Sub() RunOperation(OperationId.CostingTimesheetSync))
+    End Sub
+
+    <Fact>
+    Public Sub TimesheetHoursSplitIntoBaseDayAndOvertime()
+        TimesheetRateSummary.SetRateTable(New Dictionary(Of Integer, CreateTimesheetRate) From {
+            {1, New CreateTimesheetRate With {.reference = "BASE", .rate = 10, .useDayRate = True, .dayRateThreshold = 8, .dayRateReference = "DAY", .dayRate = 70, .useOvertimeRate = True, .overtimeRateReference = "OT", .overtimeRate = 15}},
+            {2, New CreateTimesheetRate With {.reference = "BASE", .rate = 10, .dayRateThreshold = 8, .useOvertimeRate = True, .overtimeRateReference = "OT", .overtimeRate = 15}}})
+        Dim summary As New TimesheetRateSummary
+        summary.SetEntryHours(New Dictionary(Of Integer, ArrayList) From {{1, New ArrayList From {10D, 6D, 0D, 0D, 0D, 0D, 0D}}, {2, New ArrayList From {9D, 0D, 0D, 0D, 0D, 0D, 0D}}})
+        summary.BuildRateTotals()
+        Dim units = summary.GetSummaries().ToDictionary(Function(s) s.GetAccountRef(), Function(s) s.GetBalance())
+        ' rate 1: 10 hours = a day and 2 overtime, 6 hours base; rate 2: 9 hours = 8 base and 1 overtime
+        Assert.Equal(14D, units("BASE"))
+        Assert.Equal(1D, units("DAY"))
+        Assert.Equal(3D, units("OT"))
+    End Sub
+
+    <Fact>
+    Public Sub TimesheetsAreProcessedOnTheNamedWeekdayAfterTheirWeek()
+        Assert.Equal(#1/14/2026#, TimesheetProcessor.AddProcessDays(#1/1/2026#, "Saturday"))
+        Assert.Equal(#1/8/2026#, TimesheetProcessor.AddProcessDays(#1/1/2026#, Nothing))
+    End Sub
+
 End Class
 
 Friend Module Issue15Support
