@@ -4,6 +4,10 @@ Partial Module ConsolidatedBilling
     Friend Enum SelectionMode2
         processAllInvoicesToShow
         processSelectedInvoices
+        ALL = processAllInvoicesToShow
+        SELECTED = processSelectedInvoices
+        LeaverAnnualLeaveReport = ALL
+        LeavingReportReason = SELECTED
     End Enum
 
 End Module

@@ -293,4 +293,12 @@ Public NotInheritable Class Constants
         Public Const ShortDate As String = "dd/MM/yyyy"
     End Class
 
+    ''' <summary>The profit and loss categories of a chart of accounts, in the order the reports list them.</summary>
+    Public Enum NominalCategory
+        Sales
+        Purchases
+        DirectExpenses
+        Overheads
+    End Enum
+
 End Class

@@ -21,6 +21,29 @@ Public Module ProjectFunctions
         Public Reference As String = String.Empty
         Public NAME As String = String.Empty
         Public StatusPostings As Boolean
+        Public Property ProjectID As Integer
+            Get
+                Return PROJECT_ID
+            End Get
+            Set(value As Integer)
+                PROJECT_ID = value
+            End Set
+        End Property
+        Public StartDate As Date
+        Public Description As String = String.Empty
+        Public CustomerReference As String = String.Empty
+        Public OrderNumber As String = String.Empty
+        Public StatusReference As String = String.Empty
+        Public Memo As String = String.Empty
+
+        Friend Function getMemo() As String
+            Return Memo
+        End Function
+
+        ''' <summary>Writes the project's fields back to its accounts record.</summary>
+        Friend Sub update()
+            UpdateRecord(StringTable.Lookup(-1251480727))
+        End Sub
 
         Private Shared projectRecords As New List(Of Project)
 
@@ -86,6 +109,12 @@ Public Module ProjectFunctions
         Inherits SageDataObject
 
         Public reference As String = String.Empty
+        Public id As Integer
+
+        ''' <summary>The status held with that reference, or Nothing.</summary>
+        Friend Shared Function getProjectStatusByReference(ByVal reference As String) As ProjectStatus
+            Return projectStatusRecords.FirstOrDefault(Function(r) r.Reference = reference)
+        End Function
 
         Private Shared projectStatusRecords As New List(Of ProjectStatus)
 
@@ -118,6 +147,11 @@ Public Module ProjectFunctions
         ''' <summary>Actual and committed costs, with the unapproved ones when asked, less the budget when asked.</summary>
         Friend Function getTotalCosts(includeUnapproved As Boolean, deductBudget As Boolean) As Decimal
             Return actualCosts + committedCosts + If(includeUnapproved, unapprovedCosts, 0D) - If(deductBudget, budget, 0D)
+        End Function
+        ''' <summary>The actual and committed costs raised by the uplift percentage (the pair's value);
+        ''' the pair's key names the uplift and is not needed for the sum.</summary>
+        Friend Function getUpliftedCost(ByVal uplift As KeyValuePair(Of String, Decimal)) As Decimal
+            Return (actualCosts + committedCosts) * (1 + uplift.Value / 100)
         End Function
     End Class
 

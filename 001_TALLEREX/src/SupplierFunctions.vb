@@ -14,6 +14,12 @@ Public Module SupplierFunctions
         Public E_MAIL As String = String.Empty
         Public E_MAIL2 As String = String.Empty
         Public E_MAIL3 As String = String.Empty
+        Public ADDRESS_1 As String = String.Empty
+        Public ADDRESS_2 As String = String.Empty
+        Public ADDRESS_3 As String = String.Empty
+        Public ADDRESS_4 As String = String.Empty
+        Public ADDRESS_5 As String = String.Empty
+        Public ANALYSIS_1 As String = String.Empty
 
         Private Shared supplierCodeRecords As New List(Of SupplierCode)
 
@@ -124,6 +130,10 @@ Public Module SupplierFunctions
                 Return NAME
             End Get
         End Property
+
+        Public Overrides Function ToString() As String
+            Return If(ACCOUNT_REF = String.Empty, String.Empty, ACCOUNT_REF & " - " & NAME)
+        End Function
 
     End Class
 

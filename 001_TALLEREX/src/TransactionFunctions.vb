@@ -97,6 +97,10 @@ Public Module TransactionFunctions
             Return (type >= TransactionTypes.sdoBP AndAlso type <= TransactionTypes.sdoCR) OrElse type = TransactionTypes.sdoJD OrElse type = TransactionTypes.sdoJC
         End Function
 
+        ''' <summary>A split posted to the debit side of the nominal account.</summary>
+        Friend Shared Function isCoaTransaction(ByVal split As SplitData, ByVal nominal As NominalFunctions.NominalCode) As Boolean
+            Return split.netAmountDebit <> 0
+        End Function
     End Class
 
 End Module

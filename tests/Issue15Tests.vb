@@ -1,0 +1,170 @@
+Imports System.Windows.Forms
+Imports Newtonsoft.Json.Linq
+
+''' <summary>
+''' Projects, payroll, commission statements and reports: each job from the menu, and the rules the
+''' jobs rest on, on data made here.
+''' </summary>
+Public Class Issue15Tests
+    Implements IClassFixture(Of MainWindowFixture)
+
+    Private ReadOnly window As FrmMain = StartMainWindow()
+
+    Private Sub RunOperation(ByVal id As OperationId)
+        OperationMenu.ShowOperation(Operation.getOperationById(id), window)
+    End Sub
+
+    ''' <summary>Answers for the maker's server stand-in, by command.</summary>
+    Private Sub KeepOnServer(ByVal answers As Dictionary(Of String, Object))
+        Dim data As New JObject
+        For Each answer In answers
+            data(answer.Key) = JObject.FromObject(answer.Value).ToString()
+        Next
+        File.WriteAllText(ServerCommunication.MakerServer.DataFile, data.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub ProjectCostReportWritesOneRowPerAnalysedProjectOfTheChosenStatus()
+        KeepOnServer(New Dictionary(Of String, Object) From {
+            {"LOAD_ALL_PROJECTS", New With {.projectCodes = {New With {.ProjectID = 1, .Reference = "P1", .NAME = "Roof", .StatusReference = "OPEN"}, New With {.ProjectID = 2, .Reference = "P2", .NAME = "Yard", .StatusReference = "DONE"}}}},
+            {"LOAD_PROJECT_STATUSES", New With {.projectStatuses = {New With {.id = 7, .Reference = "OPEN"}, New With {.id = 8, .Reference = "DONE"}}}},
+            {"LOAD_ALL_COST_CODES", New With {.costCodes = New Object() {}}},
+            {"LOAD_ACCOUNT_STAT_DETAILS", New With {.theSetupData = New With {.QTY_DP = 2}}},
+            {"LOAD_ALL_CURRENCIES", New With {.currencies = New Object() {}}}})
+        File.WriteAllText(ServerCommunication.MakerServer.DataFile, JObject.Parse(File.ReadAllText(ServerCommunication.MakerServer.DataFile)).
+            Also(Sub(d) d("projectCostAnalysisList") = "[{""projectId"":1,""actualCosts"":100,""committedCosts"":50,""revenue"":300},{""projectId"":2,""actualCosts"":10,""committedCosts"":0,""revenue"":20}]").ToString())
+        Settings.setValue(StringTable.Lookup(-1251827200), "UPLIFT")
+        Settings.setValue(StringTable.Lookup(-1251827222), "10")
+        Dim opened = DialogsOpenedBy(Sub() RunOperation(OperationId.ProjectCostReport))
+        Dim form = Application.OpenForms.OfType(Of FrmProjectCostingReports)().Single()
+        Dim target = Path.Combine(DataFolder, "costs.xlsx")
+        form.StatusList.Items.Add(7)
+        form.StatusList.SetItemChecked(0, True)
+        SaveAs(target, Sub() form.ExportButton.PerformClick())
+        form.Close()
+        Using package As New OfficeOpenXml.ExcelPackage(New FileInfo(target))
+            Dim sheet = package.Workbook.Worksheets(1)
+            Assert.Equal("P1", sheet.Cells(7, 1).Text)
+            Assert.Equal(165D, CDec(sheet.Cells(7, 9).Value))
+            Assert.Equal(String.Empty, sheet.Cells(8, 1).Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ProjectReportsStopAtTheAccountsSession()
+        Dim opened = DialogsOpenedBy(Sub() RunOperation(OperationId.ProjectReports))
+        Assert.Contains(opened, Function(d) d.StartsWith("MessageBoxForm:"))
+        Assert.Empty(Application.OpenForms.OfType(Of FrmReports)())
+    End Sub
+
+    <Fact>
+    Public Sub ProjectReportSheetShowsTheSessionErrorInPlaceOfData()
+        ProjectFunctions.Project.setProjects(New List(Of ProjectFunctions.Project) From {New ProjectFunctions.Project With {.ProjectID = 1, .Reference = "P1", .NAME = "Roof"}})
+        Dim target = Path.Combine(DataFolder, "categories.xlsx")
+        SaveAs(target, Sub() ProjectReportModule.ExportCategoryReport(New ReportCriteria With {.RecordReference = "4000"}))
+        Using package As New OfficeOpenXml.ExcelPackage(New FileInfo(target))
+            Dim sheet = package.Workbook.Worksheets(1)
+            Assert.Equal("Roof", sheet.Cells(5, 1).Text)
+            Assert.Equal("4000", sheet.Cells(8, 2).Text)
+            Assert.StartsWith(StringTable.Lookup(-1251827344), sheet.Cells(12, 1).Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ProjectEditorStopsLoadingProjectsWithoutASession()
+        Assert.Throws(Of ExportException)(Sub() RunOperation(OperationId.ProjectEditor))
+    End Sub
+
+    <Fact>
+    Public Sub PayslipsStopAtThePayrollDatabase()
+        Assert.Throws(Of Data.SqlClient.SqlException)(Sub() RunOperation(OperationId.Payslips))
+    End Sub
+
+    <Fact>
+    Public Sub PayrollExporterFieldAuditStopsAtTheDatabaseWithAMessage()
+        Dim opened As New List(Of String)
+        DialogsOpenedBy(Sub() RunOperation(OperationId.PayrollExporter)).ForEach(AddressOf opened.Add)
+        Assert.Contains(opened, Function(d) d.StartsWith("FrmPayrollExporter:"))
+        Using form As New FrmPayrollExporter
+            form.Show()
+            opened = DialogsOpenedBy(Sub() form.btnIntegration.PerformClick())
+        End Using
+        Assert.Equal({"MessageBoxForm::FieldAudits"}, opened)
+    End Sub
+
+    <Fact>
+    Public Sub PurchaseOrderTotalsStopAtTheAccountsSession()
+        Assert.Contains("MessageBoxForm::PurchaseOrderTotals", DialogsOpenedBy(Sub() RunOperation(OperationId.PurchaseOrderTotals)))
+    End Sub
+
+    <Fact>
+    Public Sub PurchaseOrderTotalsRowsAreAsWideAsTheHeadings()
+        Dim rowType = GetType(OperationMenu).Assembly.GetType("TALLEREX.RangeExporter+ExportRow")
+        Dim separator = StringTable.Lookup(-1251773339)
+        Dim headings = CStr(rowType.GetMethod("getHeadings", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing))
+        Dim text = CStr(rowType.GetMethod("getText").Invoke(Activator.CreateInstance(rowType, True), Nothing))
+        Assert.Equal(Split(headings, separator).Length, Split(text, separator).Length)
+    End Sub
+
+    <Fact>
+    Public Sub CustomerAnalysisStopsAtTheDatabase()
+        Assert.Throws(Of Data.SqlClient.SqlException)(Sub() RunOperation(OperationId.CustomerAnalysis))
+    End Sub
+
+    <Fact>
+    Public Sub TimesheetSyncStopsWithNoQueuedTable()
+        ' the queue is read through the main controller, which hands back no table here
+        Assert.Throws(Of NullReferenceException)(Sub() RunOperation(OperationId.CostingTimesheetSync))
+    End Sub
+
+    <Fact>
+    Public Sub TimesheetHoursSplitIntoBaseDayAndOvertime()
+        TimesheetRateSummary.SetRateTable(New Dictionary(Of Integer, CreateTimesheetRate) From {
+            {1, New CreateTimesheetRate With {.reference = "BASE", .rate = 10, .useDayRate = True, .dayRateThreshold = 8, .dayRateReference = "DAY", .dayRate = 70, .useOvertimeRate = True, .overtimeRateReference = "OT", .overtimeRate = 15}},
+            {2, New CreateTimesheetRate With {.reference = "BASE", .rate = 10, .dayRateThreshold = 8, .useOvertimeRate = True, .overtimeRateReference = "OT", .overtimeRate = 15}}})
+        Dim summary As New TimesheetRateSummary
+        summary.SetEntryHours(New Dictionary(Of Integer, ArrayList) From {{1, New ArrayList From {10D, 6D, 0D, 0D, 0D, 0D, 0D}}, {2, New ArrayList From {9D, 0D, 0D, 0D, 0D, 0D, 0D}}})
+        summary.BuildRateTotals()
+        Dim units = summary.GetSummaries().ToDictionary(Function(s) s.GetAccountRef(), Function(s) s.GetBalance())
+        ' rate 1: 10 hours = a day and 2 overtime, 6 hours base; rate 2: 9 hours = 8 base and 1 overtime
+        Assert.Equal(14D, units("BASE"))
+        Assert.Equal(1D, units("DAY"))
+        Assert.Equal(3D, units("OT"))
+    End Sub
+
+    <Fact>
+    Public Sub TimesheetsAreProcessedOnTheNamedWeekdayAfterTheirWeek()
+        Assert.Equal(#1/14/2026#, TimesheetProcessor.AddProcessDays(#1/1/2026#, "Saturday"))
+        Assert.Equal(#1/8/2026#, TimesheetProcessor.AddProcessDays(#1/1/2026#, Nothing))
+    End Sub
+
+End Class
+
+Friend Module Issue15Support
+    <Runtime.CompilerServices.Extension>
+    Friend Function Also(Of T)(ByVal value As T, ByVal change As Action(Of T)) As T
+        change(value)
+        Return value
+    End Function
+
+    ''' <summary>Runs the step, answering the save dialog it opens with the file name, as a user would.</summary>
+    Friend Sub SaveAs(ByVal fileName As String, ByVal stepToRun As Action)
+        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Using answer As New Timer With {.Interval = 50}
+            AddHandler answer.Tick, Sub()
+                                        For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) Not known.Contains(f)).ToList()
+                                            known.Add(dialog)
+                                            Dim controls = AllControls(dialog).ToList()
+                                            controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+                                            controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
+                                        Next
+                                    End Sub
+            answer.Start()
+            stepToRun()
+        End Using
+    End Sub
+
+    Friend Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+End Module
