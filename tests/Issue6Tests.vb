@@ -31,6 +31,15 @@ Public Class Issue6Tests
     End Sub
 
     <Fact>
+    Public Sub CustomerMergeNeedsOneCurrencyAndAnotherTarget()
+        Dim sterling = New CustomerFunctions.Customer With {.ACCOUNT_REF = "ANN01", .CURRENCY = 1}, euro = New CustomerFunctions.Customer With {.ACCOUNT_REF = "BOB01", .CURRENCY = 2}
+        Dim target = New CustomerFunctions.Customer With {.ACCOUNT_REF = "CAT01", .CURRENCY = 1}
+        Assert.True(CustomerMerge.AllSameCurrency(New List(Of CustomerFunctions.Customer) From {sterling}, target))
+        Assert.False(CustomerMerge.AllSameCurrency(New List(Of CustomerFunctions.Customer) From {sterling, euro}, target))
+        Assert.False(CustomerMerge.AllSameCurrency(New List(Of CustomerFunctions.Customer) From {sterling, target}, target))
+    End Sub
+
+    <Fact>
     Public Sub StockCodeChangeKeepsADescriptionChangedWithTheCode()
         Dim product = New ProductCode With {.STOCK_CODE = "BOLT", .Description = "Bolt"}
         product.new_STOCK_CODE = "BOLT-10"

@@ -84,6 +84,7 @@ Module CustomerBuilder
         del = AppendAddressPart(del, visionOrContactAlternativeAddress.address3(), False)
         del = AppendAddressPart(del, visionOrContactAlternativeAddress.address4(), False)
         del = AppendAddressPart(del, visionOrContactAlternativeAddress.address5(), False)
+        newCustomerForSageBO.DEL_ADDRESS_2 = TruncateWithWarning(del, 60)
 
         'DEL_ADDRESS_3
         newCustomerForSageBO.DEL_ADDRESS_3 = TruncateWithWarning(visionOrContactAlternativeAddress.city(), 60)
