@@ -8,11 +8,9 @@ Public Module CustomerFunctions
 
     ''' <summary>A customer account.</summary>
     Public Class Customer
-        Inherits SageDataObject
+        Inherits CodedAccount
         Implements IComparable(Of Customer)
 
-        Public ACCOUNT_REF As String = String.Empty
-        Public NAME As String = String.Empty
         Public CONTACT_NAME As String = String.Empty
         Public E_MAIL As String = String.Empty
 
@@ -39,21 +37,9 @@ Public Module CustomerFunctions
             Return ACCOUNT_REF & " - " & NAME
         End Function
 
-        ' The duplicate removal and merge: the account's other fields compared, the code typed
-        ' for it (its own until changed), its addresses.
+        ' The duplicate removal and merge: the account's other fields compared, its addresses.
         Public ADDRESS_1, ADDRESS_2, ADDRESS_3, ADDRESS_4, E_MAIL2, E_MAIL3, TELEPHONE, TELEPHONE_2 As String
         Public CURRENCY As Integer
-        Private newRef As String
-
-        Friend Property new_ACCOUNT_REF As String
-            Get
-                Return If(newRef, ACCOUNT_REF)
-            End Get
-            Set(ByVal value As String)
-                newRef = value
-            End Set
-        End Property
-
         ''' <summary>Customers sort by their account code, as the duplicate groups are keyed.</summary>
         Public Function CompareTo(ByVal other As Customer) As Integer Implements IComparable(Of Customer).CompareTo
             Return String.Compare(ACCOUNT_REF, other.ACCOUNT_REF, StringComparison.OrdinalIgnoreCase)

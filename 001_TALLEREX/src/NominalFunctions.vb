@@ -7,10 +7,7 @@ Public Module NominalFunctions
 
     ''' <summary>A nominal account.</summary>
     Public Class NominalCode
-        Inherits SageDataObject
-
-        Public ACCOUNT_REF As String = String.Empty
-        Public NAME As String = String.Empty
+        Inherits CodedAccount
 
         Private Shared nominalCodeRecords As New List(Of NominalCode)
 
@@ -47,42 +44,9 @@ Public Module NominalFunctions
             Return ACCOUNT_REF & " - " & NAME
         End Function
 
-        ' The code edit and merge: the account's type, balance and inactive flag, the values typed
-        ' for it (its own until changed), its grid row, and its bank record.
+        ' The code edit and merge: the account's type, balance and bank record.
         Public ACCOUNT_TYPE As NominalAccountType
         Public BALANCE As Decimal
-        Public INACTIVE_FLAG As Integer
-        Private newRef, newName As String
-        Private newInactive As Integer?
-        Friend codeGridRowNumber As Integer = -1
-
-        Friend Property new_ACCOUNT_REF As String
-            Get
-                Return If(newRef, ACCOUNT_REF)
-            End Get
-            Set(ByVal value As String)
-                newRef = value
-            End Set
-        End Property
-
-        Friend Property new_NAME As String
-            Get
-                Return If(newName, NAME)
-            End Get
-            Set(ByVal value As String)
-                newName = value
-            End Set
-        End Property
-
-        Friend Property new_INACTIVE_FLAG As Integer
-            Get
-                Return If(newInactive, INACTIVE_FLAG)
-            End Get
-            Set(ByVal value As Integer)
-                newInactive = value
-            End Set
-        End Property
-
         Friend ReadOnly Property bankRecord As BankFunctions.BankCode
             Get
                 Return BankFunctions.BankCode.getBankCodes(AccountFilter.All, False).FirstOrDefault(Function(b) b.ACCOUNT_REF = ACCOUNT_REF)

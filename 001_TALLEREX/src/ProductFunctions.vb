@@ -7,7 +7,7 @@ Public Module ProductFunctions
 
     ''' <summary>A product.</summary>
     Public Class ProductCode
-        Inherits SageDataObject
+        Inherits EditableRecord
 
         Public STOCK_CODE As String = String.Empty
 
@@ -34,13 +34,10 @@ Public Module ProductFunctions
             productCodeRecords = If(list, New List(Of ProductCode))
         End Sub
 
-        ' The stock code edit and product merge: stock levels, the inactive flag, the values typed
-        ' for the product (its own until changed) and its grid row.
+        ' The stock code edit and product merge: stock levels and the code and description typed
+        ' for the product (its own until changed).
         Public QTY_IN_STOCK, QTY_ALLOCATED As Decimal
-        Public INACTIVE_FLAG As Integer
         Private newCode, newDescription As String
-        Private newInactive As Integer?
-        Friend codeGridRowNumber As Integer = -1
 
         Friend Property new_STOCK_CODE As String
             Get
@@ -57,15 +54,6 @@ Public Module ProductFunctions
             End Get
             Set(ByVal value As String)
                 newDescription = value
-            End Set
-        End Property
-
-        Friend Property new_INACTIVE_FLAG As Integer
-            Get
-                Return If(newInactive, INACTIVE_FLAG)
-            End Get
-            Set(ByVal value As Integer)
-                newInactive = value
             End Set
         End Property
 
