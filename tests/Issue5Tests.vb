@@ -13,10 +13,10 @@ Public Class Issue5Tests
     Private ReadOnly window As FrmMain = StartMainWindow()
 
     ''' <summary>
-    ''' Runs a private step of a workflow; each wizard dialog it opens is worked by act (after the
+    ''' Runs a private step of a workflow; each window of type T it opens is worked by act (after the
     ''' timer's tick, so that a message it raises is closed in turn), any other window closed.
     ''' </summary>
-    Friend Shared Function Drive(ByVal workflow As Type, ByVal stepName As String, ByVal act As Action(Of WizardDialog)) As List(Of String)
+    Friend Shared Function Drive(Of T As Form)(ByVal workflow As Type, ByVal stepName As String, ByVal act As Action(Of T)) As List(Of String)
         Dim runStep = workflow.GetMethod(stepName, BindingFlags.NonPublic Or BindingFlags.Static)
         Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Dim opened As New List(Of String)
@@ -25,7 +25,7 @@ Public Class Issue5Tests
                                        For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(w) Not known.Contains(w)).ToList()
                                            known.Add(f)
                                            opened.Add(f.GetType().Name)
-                                           If TypeOf f Is WizardDialog Then f.BeginInvoke(Sub() act(CType(f, WizardDialog))) Else f.Close()
+                                           If TypeOf f Is T Then f.BeginInvoke(Sub() act(CType(f, T))) Else f.Close()
                                        Next
                                    End Sub
             timer.Start()
@@ -46,7 +46,7 @@ Public Class Issue5Tests
     <Fact>
     Public Sub NominalCodeGridRefusesAShortCodeAndKeepsATypedName()
         NominalCode.setNominalCodes(New List(Of NominalCode) From {New NominalCode With {.ACCOUNT_REF = "4000", .NAME = "Sales"}, New NominalCode With {.ACCOUNT_REF = "4001", .NAME = "Other"}})
-        Dim opened = Drive(GetType(NominalCodeUpdater), "ShowCodeList", Sub(d)
+        Dim opened = Drive(Of WizardDialog)(GetType(NominalCodeUpdater), "ShowCodeList", Sub(d)
                                                                               Dim grid = CType(d, FrmCodeList).DataGridView1
                                                                               grid.Rows(0).Cells(0).Value = "12"
                                                                               grid.Rows(1).Cells(1).Value = "Other sales"
@@ -75,7 +75,7 @@ Public Class Issue5Tests
     <Fact>
     Public Sub DepartmentMergeIntoOneOfItsSourcesIsRefusedAndCancelled()
         DepartmentCode.setDepartmentCodes(New List(Of DepartmentCode) From {New DepartmentCode With {.DEPT_REF = 1, .NAME = "North"}, New DepartmentCode With {.DEPT_REF = 2, .NAME = "South"}})
-        Dim opened = Drive(GetType(DepartmentMerge), "SelectCodesForMerging", Sub(d)
+        Dim opened = Drive(Of WizardDialog)(GetType(DepartmentMerge), "SelectCodesForMerging", Sub(d)
                                                                                       Dim merge = CType(d, FrmMergeCodeList)
                                                                                       merge.lvCodeToMerge.Items(0).Selected = True
                                                                                       merge.lvCodeToMerge.Items(1).Selected = True

@@ -31,6 +31,17 @@ Public Class Issue6Tests
     End Sub
 
     <Fact>
+    Public Sub DuplicateReviewConfirmedGoesOnToConfirmation()
+        CustomerFunctions.Customer.setCustomers(New List(Of CustomerFunctions.Customer) From {
+            New CustomerFunctions.Customer With {.ACCOUNT_REF = "ANN01", .NAME = "Ann"}, New CustomerFunctions.Customer With {.ACCOUNT_REF = "ANN02", .NAME = "Ann"}}, True, True)
+        Dim opened = Issue5Tests.Drive(Of CustomerHierarchyForm)(GetType(CustomerDeduplicator), "selectCustomerGrid", Sub(f) f.ConfirmButton.PerformClick())
+        ' with no match field chosen every customer is a duplicate of the first; the review's
+        ' Confirm goes on to the confirmation step with the groups as reviewed
+        Assert.Equal({"CustomerHierarchyForm"}, opened)
+        Assert.Equal(AppEnvironment.MergeStep.Confirm, AppEnvironment.ModuleState)
+    End Sub
+
+    <Fact>
     Public Sub CustomerMergeNeedsOneCurrencyAndAnotherTarget()
         Dim sterling = New CustomerFunctions.Customer With {.ACCOUNT_REF = "ANN01", .CURRENCY = 1}, euro = New CustomerFunctions.Customer With {.ACCOUNT_REF = "BOB01", .CURRENCY = 2}
         Dim target = New CustomerFunctions.Customer With {.ACCOUNT_REF = "CAT01", .CURRENCY = 1}
@@ -46,7 +57,7 @@ Public Class Issue6Tests
         product.new_DESCRIPTION = "Bolt 10mm"
         ProductCode.setProductCodes(New List(Of ProductCode) From {product, New ProductCode With {.STOCK_CODE = "NUT", .Description = "Nut"}}, True)
         Dim lines As New List(Of String)
-        Dim opened = Issue5Tests.Drive(GetType(StockCodeUpdate), "processCodeChanges_2_confirmation", Sub(d)
+        Dim opened = Issue5Tests.Drive(Of WizardDialog)(GetType(StockCodeUpdate), "processCodeChanges_2_confirmation", Sub(d)
                                                                                                           lines.AddRange(CType(d, FrmConfirmation).List.Items.Cast(Of String)())
                                                                                                           d.Finish(AppEnvironment.MergeStep.NextPressed)
                                                                                                       End Sub)
@@ -58,7 +69,7 @@ Public Class Issue6Tests
     <Fact>
     Public Sub ProductMergeIntoOneOfItsSourcesIsRefusedAndCancelled()
         ProductCode.setProductCodes(New List(Of ProductCode) From {New ProductCode With {.STOCK_CODE = "BOLT"}, New ProductCode With {.STOCK_CODE = "NUT"}}, True)
-        Dim opened = Issue5Tests.Drive(GetType(ProductMergeWorkflow), "SelectSourceAndTarget", Sub(d)
+        Dim opened = Issue5Tests.Drive(Of WizardDialog)(GetType(ProductMergeWorkflow), "SelectSourceAndTarget", Sub(d)
                                                                                                    Dim merge = CType(d, FrmMergeCodeList)
                                                                                                    merge.ListViewS.Items(0).Selected = True
                                                                                                    merge.ListViewS.Items(1).Selected = True
@@ -73,7 +84,7 @@ Public Class Issue6Tests
     Public Sub SupplierMergeOfAnotherCurrencyIsRefusedAndCancelled()
         SupplierFunctions.SupplierCode.setSupplierCodes(New List(Of SupplierFunctions.SupplierCode) From {
             New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "ACME", .CURRENCY = 1}, New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "BOLTCO", .CURRENCY = 2}}, True)
-        Dim opened = Issue5Tests.Drive(GetType(SupplierMergeHelper), "ShowCodeListDialog", Sub(d)
+        Dim opened = Issue5Tests.Drive(Of WizardDialog)(GetType(SupplierMergeHelper), "ShowCodeListDialog", Sub(d)
                                                                                                Dim merge = CType(d, FrmMergeCodeList)
                                                                                                merge.lvSupplierCodeList.Items(0).Selected = True
                                                                                                merge.new_lvSupplierCodeList.Items(1).Selected = True
