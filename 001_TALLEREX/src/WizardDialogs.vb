@@ -113,3 +113,22 @@ Public Class FrmConfirmation
     End Function
 
 End Class
+
+''' <summary>Accounts to tick for a sync: a tick, the code, the name and the date created.</summary>
+Public Class FrmSelectAccounts
+    Inherits WizardDialog
+
+    Friend ReadOnly lvAccounts As ListView = NewList()
+
+    Public Sub New()
+        lvAccounts.Name = "lvAccounts"
+        lvAccounts.CheckBoxes = True
+        lvAccounts.Columns.Add("", 30)
+        lvAccounts.Columns.Add("Code", 100)
+        lvAccounts.Columns.Add("Name", 400)
+        lvAccounts.Columns.Add("Created", 120)
+        Controls.Add(lvAccounts)
+        lvAccounts.BringToFront()
+    End Sub
+
+End Class
