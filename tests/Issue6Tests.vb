@@ -81,6 +81,23 @@ Public Class Issue6Tests
     End Sub
 
     <Fact>
+    Public Sub SupplierCodeGridRefusesAnotherSuppliersCode()
+        SupplierFunctions.SupplierCode.setSupplierCodes(New List(Of SupplierFunctions.SupplierCode) From {
+            New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "ACME", .NAME = "Acme"}, New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "BOLTCO", .NAME = "Bolt Co"}}, True)
+        Dim opened = Issue5Tests.Drive(Of WizardDialog)(GetType(SupplierCodeUpdater), "editCodes", Sub(d)
+                                                                                                       Dim grid = CType(d, FrmCodeList).dgvCodes
+                                                                                                       grid.Rows(1).Cells(0).Value = "ACME"
+                                                                                                       grid.Rows(1).Cells(1).Value = "Bolt Company"
+                                                                                                       d.Finish(AppEnvironment.MergeStep.NextPressed)
+                                                                                                   End Sub)
+        Dim suppliers = SupplierFunctions.SupplierCode.getSupplierCodes(TALLEREX.Constants.AccountFilter.All, False, False, True, False, Nothing, Nothing)
+        Assert.Equal({"FrmCodeList", "MessageBoxForm"}, opened)
+        Assert.Equal({"ACME", "BOLTCO"}, suppliers.Select(Function(s) s.new_ACCOUNT_REF))
+        Assert.Equal("Bolt Company", suppliers(1).new_NAME)
+        Assert.Equal(AppEnvironment.MergeStep.completedOK, AppEnvironment.ModuleState)
+    End Sub
+
+    <Fact>
     Public Sub SupplierMergeOfAnotherCurrencyIsRefusedAndCancelled()
         SupplierFunctions.SupplierCode.setSupplierCodes(New List(Of SupplierFunctions.SupplierCode) From {
             New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "ACME", .CURRENCY = 1}, New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "BOLTCO", .CURRENCY = 2}}, True)
