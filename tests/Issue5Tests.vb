@@ -61,6 +61,22 @@ Public Class Issue5Tests
     End Sub
 
     <Fact>
+    Public Sub CodeListRefusesACodeAnotherRowHas()
+        CodeData.Codes = New List(Of CodeData.CodeItem) From {New CodeData.CodeItem With {.OriginalCode = "A1", .NewCode = "A1", .Description = "First", .Position = 0},
+                                                            New CodeData.CodeItem With {.OriginalCode = "B2", .NewCode = "B2", .Description = "Second", .Position = 1}}
+        CodeData.CodeIndex = New Dictionary(Of Integer, CodeData.CodeItem)
+        Dim opened = Drive(Of WizardDialog)(GetType(CodeListController), "ShowCodeListForm", Sub(d)
+                                                                                                Dim grid = CType(d, FrmCodeList).Grid
+                                                                                                grid.Rows(1).Cells(0).Value = "A1"
+                                                                                                grid.Rows(0).Cells(0).Value = "C3"
+                                                                                                d.Finish(AppEnvironment.MergeStep.NextPressed)
+                                                                                            End Sub)
+        Assert.Equal({"FrmCodeList", "MessageBoxForm"}, opened)
+        Assert.Equal({"C3", "B2"}, CodeData.Codes.Select(Function(c) c.NewCode))
+        Assert.True(CodeListController.HasPendingChanges())
+    End Sub
+
+    <Fact>
     Public Sub NominalMergeRules()
         Dim a = New NominalCode With {.ACCOUNT_REF = "4000"}, b = New NominalCode With {.ACCOUNT_REF = "4001"}
         Dim control1 = New NominalCode With {.ACCOUNT_REF = "1100", .ACCOUNT_TYPE = NominalAccountType.sdoTypeControl}
