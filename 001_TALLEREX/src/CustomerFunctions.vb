@@ -8,7 +8,7 @@ Public Module CustomerFunctions
 
     ''' <summary>A customer account.</summary>
     Public Class Customer
-        Inherits SageDataObject
+        Inherits CodedAccount
         Implements IComparable(Of Customer)
 
         ' Whether reading a customer leaves out its full data (while a document is open in the editor).
@@ -19,8 +19,6 @@ Public Module CustomerFunctions
         End Sub
 
 
-        Public ACCOUNT_REF As String = String.Empty
-        Public NAME As String = String.Empty
         Public CONTACT_NAME As String = String.Empty
         Public E_MAIL As String = String.Empty
         ' ---- Invoice addresses and defaults (invoicing) ----

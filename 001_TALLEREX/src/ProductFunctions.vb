@@ -7,7 +7,7 @@ Public Module ProductFunctions
 
     ''' <summary>A product.</summary>
     Public Class ProductCode
-        Inherits SageDataObject
+        Inherits EditableRecord
 
         Public SUPPLIER_PART_NUMBER As String = String.Empty
         Public STOCK_CAT As Integer
@@ -178,10 +178,7 @@ Public Module ProductFunctions
 
         ' The stock code edit and product merge: stock levels, the inactive flag, the values typed
         ' for the product (its own until changed) and its grid row.
-        Public INACTIVE_FLAG As Integer
         Private newCode, newDescription As String
-        Private newInactive As Integer?
-        Friend codeGridRowNumber As Integer = -1
 
         Friend Property new_STOCK_CODE As String
             Get
@@ -198,15 +195,6 @@ Public Module ProductFunctions
             End Get
             Set(ByVal value As String)
                 newDescription = value
-            End Set
-        End Property
-
-        Friend Property new_INACTIVE_FLAG As Integer
-            Get
-                Return If(newInactive, INACTIVE_FLAG)
-            End Get
-            Set(ByVal value As Integer)
-                newInactive = value
             End Set
         End Property
 
