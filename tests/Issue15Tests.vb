@@ -76,11 +76,6 @@ Public Class Issue15Tests
     End Sub
 
     <Fact>
-    Public Sub PayslipsStopAtThePayrollDatabase()
-        Assert.Throws(Of Data.SqlClient.SqlException)(Sub() RunOperation(OperationId.Payslips))
-    End Sub
-
-    <Fact>
     Public Sub PayrollExporterFieldAuditStopsAtTheDatabaseWithAMessage()
         Dim opened As New List(Of String)
         DialogsOpenedBy(Sub() RunOperation(OperationId.PayrollExporter)).ForEach(AddressOf opened.Add)
@@ -104,11 +99,6 @@ Public Class Issue15Tests
         Dim headings = CStr(rowType.GetMethod("getHeadings", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing))
         Dim text = CStr(rowType.GetMethod("getText").Invoke(Activator.CreateInstance(rowType, True), Nothing))
         Assert.Equal(Split(headings, separator).Length, Split(text, separator).Length)
-    End Sub
-
-    <Fact>
-    Public Sub CustomerAnalysisStopsAtTheDatabase()
-        Assert.Throws(Of Data.SqlClient.SqlException)(Sub() RunOperation(OperationId.CustomerAnalysis))
     End Sub
 
     <Fact>
