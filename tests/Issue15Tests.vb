@@ -128,6 +128,59 @@ Public Class Issue15Tests
         Assert.Equal(#1/8/2026#, TimesheetProcessor.AddProcessDays(#1/1/2026#, Nothing))
     End Sub
 
+    Private Shared Sub HoldLedgerHeaders(ByVal headers As List(Of HeaderData))
+        GetType(HeaderData).GetField("headers", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, headers)
+    End Sub
+
+    <Fact>
+    Public Sub CommissionStatementsOpenOnAPeriodStartingThisFinancialYear()
+        SupplierFunctions.SupplierCode.setSupplierCodes(New List(Of SupplierFunctions.SupplierCode) From {New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "FARM1", .NAME = "Farm", .ANALYSIS_1 = "dp"}}, True)
+        Settings.setValue(Settings.STARTING_MONTH_OF_FINANCIAL_YEAR, CStr(Today.Month))
+        Dim start As Date
+        WhenOpened(Sub() RunOperation(OperationId.CommissionStatements), Sub(form)
+                                                                         start = CType(form, FrmProduceCommissionStatements).StartDatePicker.Value
+                                                                         form.Close()
+                                                                     End Sub)
+        ' a start month of this month steps back to the quarter before, never into next year
+        Assert.Equal(New Date(Today.AddMonths(-3).Year, Today.AddMonths(-3).Month, 1), start.Date)
+    End Sub
+
+    <Fact>
+    Public Sub CommissionStatementsAreOnePdfPerSupplierAndACombinedOne()
+        Dim folder = Path.Combine(DataFolder, "statements")
+        Settings.setValue(Settings.OUTPUT_FOLDER_CREDIT_STATEMENTS, folder)
+        Settings.setValue(Settings.COMMISSION_STATEMENTS_COMBINED_FILE_NAME, "all")
+        Dim farm As New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "FARM1", .NAME = "Farm", .ANALYSIS_1 = "dp"}
+        Dim shop As New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "SHOP1", .NAME = "Shop", .ANALYSIS_1 = "r"}
+        SupplierFunctions.SupplierCode.setSupplierCodes(New List(Of SupplierFunctions.SupplierCode) From {farm, shop}, True)
+        HoldLedgerHeaders(New List(Of HeaderData) From {
+            New HeaderData With {.typeAsSdoInteger = 6, .ACCOUNT_REF = "FARM1", .[DATE] = #3/5/2026#, .DETAILS = "12 trays", .NET_AMOUNT = 30, .INV_REF = "05/03 A"},
+            New HeaderData With {.typeAsSdoInteger = 6, .ACCOUNT_REF = "SHOP1", .[DATE] = #3/9/2026#, .DETAILS = "40.00 sales", .NET_AMOUNT = 40, .INV_REF = "09/03 B"},
+            New HeaderData With {.typeAsSdoInteger = 6, .ACCOUNT_REF = "SHOP1", .[DATE] = #4/9/2026#, .DETAILS = "9.00 sales", .NET_AMOUNT = 9, .INV_REF = "09/04 C"}})
+        Dim opened = DialogsOpenedBy(Sub()
+                                         Try
+                                             CommissionStatementBuilder.GenerateStatements(CommissionStatementBuilder.StatementPeriod.publish_to_internet, 2026, 3, #3/31/2026#, Nothing)
+                                         Catch ex As System.ComponentModel.Win32Exception
+                                             ' no program here opens the output folder
+                                         End Try
+                                     End Sub)
+        Assert.Equal({"all.pdf", "farm1.pdf", "shop1.pdf"}, Directory.GetFiles(Path.Combine(folder, "2026", "03")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(n) n))
+        Assert.StartsWith("%PDF", File.ReadAllText(Path.Combine(folder, "2026", "03", "all.pdf")))
+    End Sub
+
+    <Fact>
+    Public Sub RetailBoxEntriesAreCountedOnceInTheStatementTotals()
+        Dim fill = GetType(CommissionStatementBuilder).GetMethod("addSummaryOfHeaderDetails", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim entries As New List(Of HeaderData) From {
+            New HeaderData With {.typeAsSdoInteger = 6, .DETAILS = "3 boxes", .NET_AMOUNT = 30, .INV_REF = "01/03 A"},
+            New HeaderData With {.typeAsSdoInteger = 6, .DETAILS = "12.50 sales", .NET_AMOUNT = 12.5D, .INV_REF = "02/03 B"}}
+        Dim text = CStr(fill.Invoke(Nothing, {"r", "{$creditTable}|{$debitTable}|{$totalsForAccount}", New SupplierFunctions.SupplierCode, entries, Today}))
+        Dim parts = text.Split("|"c)
+        Assert.DoesNotContain("boxes", parts(0))
+        Assert.Contains("3 boxes", parts(1))
+        Assert.Contains("Total Due</td><td class='totalCol number'><div class='total'><span class='value'>£42.50", parts(2))
+    End Sub
+
 End Class
 
 Friend Module Issue15Support
@@ -150,6 +203,21 @@ Friend Module Issue15Support
                                         Next
                                     End Sub
             answer.Start()
+            stepToRun()
+        End Using
+    End Sub
+
+    ''' <summary>Runs the step, handing each window it opens to answer, as a user would.</summary>
+    Friend Sub WhenOpened(ByVal stepToRun As Action, ByVal answerWindow As Action(Of Form))
+        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Using closer As New Timer With {.Interval = 50}
+            AddHandler closer.Tick, Sub()
+                                        For Each w In Application.OpenForms.Cast(Of Form)().Where(Function(f) Not known.Contains(f)).ToList()
+                                            known.Add(w)
+                                            answerWindow(w)
+                                        Next
+                                    End Sub
+            closer.Start()
             stepToRun()
         End Using
     End Sub
