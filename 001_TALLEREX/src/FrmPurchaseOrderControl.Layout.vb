@@ -178,7 +178,7 @@ Partial Public Class FrmPurchaseOrderControl
                 NewColumn(GridColumn40, "Tax"), NewColumn(GridColumn41, "Gross"), NewColumn(buttonColumn3, String.Empty), NewColumn(buttonColumn4, String.Empty))
         buttonColumn3.Text = "Print" : buttonColumn3.UseColumnTextForButtonValue = True
         buttonColumn4.Text = "Copy" : buttonColumn4.UseColumnTextForButtonValue = True
-        ItemsTab.Controls.AddRange(New Control() {LinesGrid, ItemsGrid, Strip(MakeButton(SaveButton, "Refresh"), MakeButton(NewButton, "New order"))})
+        ItemsTab.Controls.AddRange(New Control() {LinesGrid, ItemsGrid, Strip(MakeButton(SaveButton, "Refresh"), MakeButton(NewButton, "New order"), MakeButton(ActionButton9, "Budgets"), MakeButton(EditButton, "Help"))})
 
         ' The order browser.
         NewTab(SummaryTab, "SummaryTab", "Orders")
@@ -211,7 +211,7 @@ Partial Public Class FrmPurchaseOrderControl
         SearchPanel = New Panel With {.Dock = DockStyle.Top, .Height = 48}
         SearchPanel.Controls.AddRange(New Control() {DeliveryGroupBox, PaymentGroupBox})
         SummaryTab.Controls.AddRange(New Control() {ApprovalGrid, SearchPanel,
-                                     Strip(VendorList, MakeButton(PrintButton, "Refresh"), MakeButton(ApproveButton, "< Previous"), NoteLabel, MakeButton(button21, "Next >"))})
+                                     Strip(VendorList, MakeButton(PrintButton, "Refresh"), MakeButton(ApproveButton, "< Previous"), NoteLabel, MakeButton(button21, "Next >"), MakeButton(RemoveButton, "Help"))})
 
         ' Deliveries.
         NewTab(AttachmentsTab, "AttachmentsTab", "Deliveries")
@@ -248,7 +248,7 @@ Partial Public Class FrmPurchaseOrderControl
         GeneralTab.Controls.AddRange(New Control() {tableLayoutPanel7,
                                      Strip(MakeButton(button23, "Refresh lists"), MakeButton(button25, "Add team"), MakeButton(button24, "Add group policy"), MakeButton(button26, "?"),
                                            MakeButton(button27, "Supplier thresholds"), MakeButton(SystemSettingsButton, "System settings"), MakeButton(button28, "Templates"),
-                                           MakeButton(ResetButton, "Refresh data"), MakeButton(button29, "Service status"))})
+                                           MakeButton(ResetButton, "Refresh data"), MakeButton(button29, "Service status"), MakeButton(ClearButton, "Help"))})
 
         ' Analysis: orders last updated and project costs.
         NewTab(tabPage9, "tabPage9", "Analysis")

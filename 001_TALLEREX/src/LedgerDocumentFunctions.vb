@@ -58,8 +58,8 @@ Public Module LedgerDocumentFunctions
         ''' <summary>Works out the gross total, and the base-currency totals at the currency's present rate.</summary>
         Friend Sub checkExchangeRateAndGrossTotal()
             grossTotal = ITEMS_NET + ITEMS_TAX + CARR_NET + CARR_TAX
-            Dim currency = CurrencyFunctions.Currency.getCurrencies(AccountFilter.ALL, False).FirstOrDefault(Function(c) c.NUMBER = CURRENCYID)
-            If currency IsNot Nothing AndAlso currency.EXCHANGE_RATE <> 0 Then FOREIGN_RATE = currency.EXCHANGE_RATE
+            Dim currency = CurrencyFunctions.Currency.getCurrencyById(CURRENCYID)
+            If currency.EXCHANGE_RATE <> 0 Then FOREIGN_RATE = currency.EXCHANGE_RATE
             Dim rate = If(FOREIGN_RATE = 0, 1D, FOREIGN_RATE)
             baseGrossTotal = Math.Round(grossTotal / rate, 2)
             BASE_TOT_NET = Math.Round((ITEMS_NET + CARR_NET) / rate, 2)
