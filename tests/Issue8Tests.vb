@@ -22,6 +22,9 @@ Public Class Issue8Tests
             data(command) = "{}"
         Next
         data("users") = "{""users"":[{""name"":""Me"",""emailAddress"":""buyer@example.com""},{""name"":""Boss"",""emailAddress"":""boss@example.com""}]}"
+        data("LOAD_ALL_NOMINAL_CODES") = "{""nominalCodes"":[{""ACCOUNT_REF"":""5000"",""NAME"":""Purchases""}]}"
+        data("LOAD_ALL_PRODUCT_CODES") = "{""products"":[{""STOCK_CODE"":""BOLT""}]}"
+        data("LOAD_PROJECT_STATUSES") = "{""projectStatuses"":[{""reference"":""ACTIVE""}]}"
         data("LOAD_ALL_DEPARTMENT_CODES") = "{""departmentCodes"":[]}"
         data("LOAD_ALL_SUPPLIER_CODES") = "{""supplierCodes"":[{""ACCOUNT_REF"":""SUP01"",""NAME"":""First Supplies"",""E_MAIL"":""sales@first.example""},{""ACCOUNT_REF"":""SUP02"",""NAME"":""Second Supplies""}]}"
         data("LOAD_ALL_PROJECTS") = "{""projectCodes"":[{""PROJECT_ID"":1,""Reference"":""P1"",""NAME"":""Depot""},{""PROJECT_ID"":2,""Reference"":""P2"",""NAME"":""Yard""}]}"
@@ -92,6 +95,193 @@ Public Class Issue8Tests
         Assert.Equal(1, awaiting)
         Assert.Equal(2, browsed)
         Assert.Contains("GeneralTab", tabs)
+    End Sub
+
+
+    Private Shared Function AllOrders() As List(Of PurchaseOrder)
+        Return PurchaseOrderModule.SearchPurchaseOrders(Constants.AllowedUsers.everyUser, String.Empty, Constants.AllowedUsers.everyUser, 0, 0, String.Empty, String.Empty, String.Empty, String.Empty).poList
+    End Function
+
+    Private Shared Sub SignIn(email As String, limit As Decimal)
+        Licence.getUser().emailAddress = email
+        PurchaseOrderModule.SetUserRights(New PurchaseOrderUserRights With {.emailAddress = email, .name = email, .userRightsSet = True, .maxUnauthorisedPurchaseOrderValue = limit})
+    End Sub
+
+    <Fact>
+    Public Sub BlockedUserIsStoppedAtStart()
+        Licence.getUser().emailAddress = Me1
+        Seed(rights:="[" & Rights(Me1, 100, blocked:=True) & "]", groups:=Teams)
+        Dim opened As New List(Of String)
+        OpenFromMenu(Sub(f)
+                     End Sub, opened)
+        Assert.DoesNotContain(opened, Function(d) d.StartsWith("FrmPurchaseOrderControl:"))
+        Assert.Equal(StringTable.Lookup(-1251819571), PurchaseOrderModule.PurchaseOrderForm.TitleLabel.Text)
+        PurchaseOrderModule.PurchaseOrderForm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub UserWithoutRightsOpensOnOwnOrdersWithoutTheAdministrationTab()
+        Licence.getUser().emailAddress = "newcomer@example.com"
+        Seed(orders:="[" & Order(1, "Open", Me1, 80) & "]", groups:=Teams)
+        Dim tabs As New List(Of String), browsed = -1
+        OpenFromMenu(Sub(f)
+                         tabs.AddRange(f.ContentTabs.TabPages.Cast(Of TabPage).Select(Function(t) t.Name))
+                         browsed = f.ApprovalGrid.Rows.Count
+                     End Sub)
+        Assert.DoesNotContain("GeneralTab", tabs)
+        Assert.Contains("SummaryTab", tabs)
+        Assert.Equal(0, browsed)
+    End Sub
+
+    <Fact>
+    Public Sub ApprovalAboveMyLimitGoesToTheParentTeamAndTheDirectorAuthorisesIt()
+        Seed(orders:="[" & Order(1, "Awaiting Authorisation", Boss, 500) & "," & Order(2, "Awaiting Authorisation", Boss, 60) & "]", groups:=Teams)
+        SignIn(Me1, 100)
+        Assert.Contains("Directors", PurchaseOrderModule.ProcessPurchaseOrderAction(PurchaseOrderModule.GetOpenPurchaseOrders().poList, 1, "Approve button"))
+        PurchaseOrderModule.ProcessPurchaseOrderAction(PurchaseOrderModule.GetOpenPurchaseOrders().poList, 2, "Approve button")
+        ' I no longer approve order 1; the director does
+        Dim opened = DialogsOpenedBy(Sub() Assert.Throws(Of RecoverableException)(Sub() PurchaseOrderModule.ProcessPurchaseOrderAction(AllOrders(), 1, "Approve button")))
+        Assert.Single(opened)
+        SignIn(Boss, 10000)
+        PurchaseOrderModule.ProcessPurchaseOrderAction(PurchaseOrderModule.GetOpenPurchaseOrders().poList, 1, "Approve button")
+        Dim orders = AllOrders().OrderBy(Function(o) o.id).ToList()
+        Assert.Equal({"Open", "Open"}, orders.Select(Function(o) o.poStatus))
+        Assert.Equal({2, 1}, orders.Select(Function(o) o.ORDER_NUMBER))
+        Assert.Equal(Boss, orders(0).getFinalApproverOrRejecter())
+    End Sub
+
+    <Fact>
+    Public Sub RejectionKeepsTheNoteEnteredInTheMessageDialog()
+        Using f As New FrmGetApprovalOrRejectionMessage
+            f.ApplyMode(PurchaseOrderApprovalAction.REJECTION, "too dear")
+            f.Show()
+            f.OkButton.PerformClick()
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+            Assert.Equal("too dear", f.GetEnteredMessage())
+        End Using
+        Seed(orders:="[" & Order(1, "Awaiting Authorisation", Boss, 500) & "]", groups:=Teams)
+        SignIn(Me1, 100)
+        Dim po = PurchaseOrderModule.GetOpenPurchaseOrders().poList
+        po(0).rejectionMessage = "too dear"
+        PurchaseOrderModule.ProcessPurchaseOrderAction(po, 1, "Reject button")
+        Assert.Equal("Rejected", AllOrders()(0).poStatus)
+        Assert.Equal("too dear", AllOrders()(0).authorisations.Last().message)
+    End Sub
+
+    <Fact>
+    Public Sub NewOrderAboveMyLimitAwaitsApprovalUnlessSupplierActualsAlreadyCoverIt()
+        Seed(groups:=Teams)
+        SignIn(Me1, 100)
+        PurchaseOrderModule.SetAccountLimits(New Dictionary(Of String, Double) From {{"SUP02", 1000}})
+        For Each po In {New PurchaseOrder With {.ACCOUNT_REF = "SUP01", .ITEMS_NET = 500, .poVersion = 1},
+                        New PurchaseOrder With {.ACCOUNT_REF = "SUP01", .ITEMS_NET = 50, .poVersion = 1},
+                        New PurchaseOrder With {.ACCOUNT_REF = "SUP02", .ITEMS_NET = 500, .poVersion = 1}}
+            po.checkExchangeRateAndGrossTotal()
+            PurchaseOrderModule.UpdatePurchaseOrder(po, 1, False, True, Nothing)
+        Next
+        Dim orders = AllOrders().OrderBy(Function(o) o.id).ToList()
+        Assert.Equal({"Awaiting Authorisation", "Open", "Open"}, orders.Select(Function(o) o.poStatus))
+        Assert.Equal(1, orders(0).originalAuthorisationInGroup)
+        Assert.Equal({0, 1, 2}, orders.Select(Function(o) o.ORDER_NUMBER))
+    End Sub
+
+    <Fact>
+    Public Sub MemorisingANameTwiceUpdatesTheMemorisedOrder()
+        Seed()
+        PurchaseOrderModule._currentEditor = New LedgerDocumentForm(New PurchaseOrder With {.ACCOUNT_REF = "SUP01", .ITEMS_NET = 12})
+        Dim opened As New List(Of String)
+        For Each amount In {12D, 30D}
+            CType(PurchaseOrderModule._currentEditor._currentDocument, PurchaseOrder).ITEMS_NET = amount
+            opened.AddRange(DialogsOpenedBy(Sub()
+                                                Using f As New FrmMemorisePO
+                                                    f.Show()
+                                                    f.NameTextBox.Text = "Weekly bolts"
+                                                    f.btnSave.PerformClick()
+                                                End Using
+                                            End Sub))
+        Next
+        PurchaseOrderModule._currentEditor = Nothing
+        ' the second save asks to overwrite; neither save fails
+        Assert.Equal(1, opened.Where(Function(d) d.EndsWith(":Overwrite Memorised PO")).Count())
+        Assert.DoesNotContain(opened, Function(d) d.EndsWith(":List failure"))
+        Dim memorised = PurchaseOrderModule.GetPurchaseOrderList().poList
+        Assert.Equal("Weekly bolts", memorised.Single().memorisedName)
+        Assert.Equal(30D, memorised.Single().ITEMS_NET)
+    End Sub
+
+    <Fact>
+    Public Sub TeamInUseCannotBeDeletedAndANewTeamGetsAnId()
+        Seed(rights:="[" & Rights(Me1, 100) & "]", groups:=Teams)
+        Licence.getUser().emailAddress = Me1
+        PurchaseOrderModule.LoadAuthorisationGroups()
+        Dim created = PurchaseOrderModule.CreateAuthorisationGroup(New PurchaseOrderAuthorisationGroup(-1, "Site", 2, New List(Of PurchaseOrderAuthoriser)))
+        Assert.Equal(3, created.id)
+        Dim opened = DialogsOpenedBy(Sub() Assert.Throws(Of RecoverableException)(Sub() PurchaseOrderModule.DeleteAuthorisationGroup(PurchaseOrderModule._authorisationGroups(0))))
+        Assert.Single(opened)
+        DialogsOpenedBy(Sub() PurchaseOrderModule.DeleteAuthorisationGroup(created))
+        PurchaseOrderModule.LoadAuthorisationGroups()
+        Assert.Equal({"Buyers", "Directors"}, PurchaseOrderModule._authorisationGroups.Select(Function(g) g.name))
+    End Sub
+
+    <Fact>
+    Public Sub SavedUserRightsAreWhatTheServerGivesBackAndAPolicyAppliesToItsUsers()
+        Seed(groups:=Teams)
+        Licence.getUser().emailAddress = Me1
+        Assert.False(PurchaseOrderModule.GetUserRightsForUser(New User With {.emailAddress = Me1}).userRightsSet)
+        PurchaseOrderModule.SaveUserRights(New PurchaseOrderUserRights With {.emailAddress = Me1, .name = "Me", .authorisationGroup = 1, .maxUnauthorisedPurchaseOrderValue = 250, .groupPolicyId = 1}, True)
+        PurchaseOrderModule.SaveUserRightsChange(New PurchaseOrderUserRights With {.name = "Buyers policy", .maxUnauthorisedPurchaseOrderValue = 400, .canEditBudgets = True}, False, True)
+        Dim rights = PurchaseOrderModule.GetUserRightsForUser(New User With {.emailAddress = Me1})
+        Assert.True(rights.userRightsSet)
+        Assert.Equal("Buyers", rights.authorisationGroupName)
+        Assert.Equal(400D, rights.maxUnauthorisedPurchaseOrderValue)
+        Assert.True(rights.canEditBudgets)
+        Assert.Equal("Buyers policy", PurchaseOrderUserRights.getGroupPolicies(False).Single().name)
+    End Sub
+
+    <Fact>
+    Public Sub SystemSettingsDialogSavesWhatItShows()
+        Seed(groups:=Teams)
+        Licence.getUser().emailAddress = Me1
+        PurchaseOrderModule.LoadReferenceData()
+        Using f As New FrmSystemSettings
+            f.LoadSettings(New PocSystemSettings With {.pdfFilename = "PO-[SUBJECT]", .showDetailsInLists = False})
+            f.Show()
+            f.CheckBox01.Checked = True
+            f.GetPdfFilename.Text = "Order-[SUBJECT]"
+            f.FirstButton.PerformClick()
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+            Assert.True(f.GetSettings().showDetailsInLists)
+            Assert.Equal("Order-[SUBJECT]", f.GetSettings().pdfFilename)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ProjectCostsSplitIntoUnapprovedCommittedAndReceived()
+        Seed(orders:="[" & Order(1, "Awaiting Authorisation", Boss, 500, project:=1) & "," & Order(2, "Open", Me1, 80, project:=2) & "]", groups:=Teams)
+        Licence.getUser().emailAddress = Me1
+        DataLoader.LoadProjects(Nothing)
+        Dim received = AllOrders().Single(Function(o) o.id = 2)
+        PurchaseOrderModule.SavePurchaseOrderDelivery(received, New PoDelivery With {.deliveryDate = Date.Today, .lines = New List(Of PoDeliveryLine) From {New PoDeliveryLine With {.line = 0, .qty = 4}}})
+        Dim costs = PurchaseOrderModule.GetProjectCostAnalysis(False).OrderBy(Function(c) c.projectId).ToList()
+        Assert.Equal(500D, costs(0).unapprovedCosts)
+        Assert.Equal({48D, 32D}, {costs(1).committedCosts, costs(1).actualCosts})
+        Using detail As New FrmProjectCostDetail
+            detail.GetCompleteProject(2)
+            detail.SetHeading("committed")
+            detail.PopulateFutureCostGrid(costs(1).committed)
+            Assert.Equal(1, detail.dgvHistory.Rows.Count)
+            Assert.StartsWith("P2 - ", detail.lblHead.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OrderIsEmailedToTheSupplierFromTheOutbox()
+        Seed(orders:="[" & Order(1, "Open", Me1, 80) & "]", groups:=Teams)
+        SignIn(Me1, 100)
+        Dim opened = DialogsOpenedBy(Sub() PurchaseOrderModule.EmailPurchaseOrder(AllOrders()(0), CreditControllerFunctions.EmailTarget.SUPPLIER, PurchaseOrderDocumentType.NEW_PO))
+        Assert.Single(opened)
+        Dim mail = Directory.GetFiles(Path.Combine(Settings.DataFolder, "outbox"), "PO1-*.eml").Last()
+        Assert.Contains("To: SUP01", File.ReadAllText(mail))
     End Sub
 
 End Class

@@ -61,6 +61,11 @@ Namespace AdvantageCommonCode.ServerCommunication
             Return String.Equals(If(CStr(a), String.Empty), If(b, String.Empty), StringComparison.OrdinalIgnoreCase)
         End Function
 
+        ''' <summary>The token's number; 0 for none.</summary>
+        Private Shared Function Number(token As JToken) As Decimal
+            Return If(token Is Nothing OrElse token.Type = JTokenType.Null, 0D, CDec(token))
+        End Function
+
         Private Shared Function Amount(po As JObject) As Decimal
             Return CDec(If(po("ITEMS_NET"), 0)) + CDec(If(po("ITEMS_TAX"), 0))
         End Function
@@ -122,7 +127,7 @@ Namespace AdvantageCommonCode.ServerCommunication
                     End If
                     ' A policy's values apply to every user that follows it.
                     For Each userRights As JObject In rights.OfType(Of JObject).Where(Function(r) CInt(If(r("groupPolicyId"), 0)) = CInt(policy("id"))).ToList()
-                        For Each p In policy.Properties().Where(Function(x) x.Name <> "id" AndAlso x.Name <> "name" AndAlso x.Name <> "emailAddress" AndAlso x.Name <> "authorisationGroup" AndAlso x.Name <> "authorisationGroupName" AndAlso x.Name <> "groupPolicyId")
+                        For Each p In policy.Properties().Where(Function(x) Not {"id", "name", "emailAddress", "authorisationGroup", "authorisationGroupName", "authorisationGroupParentId", "groupPolicyId", "userRightsSet", "accessBlocked", "timestamp"}.Contains(x.Name))
                             userRights(p.Name) = p.Value
                         Next
                     Next
@@ -142,8 +147,9 @@ Namespace AdvantageCommonCode.ServerCommunication
                     Dim mine = orders.OfType(Of JObject).Where(Function(o) Same(o("poStatus"), AWAITING) AndAlso Approves(groups, CInt(If(o("awaitingAuthorisationInGroup"), 0)), email))
                     reply = Ok() : reply("purchaseOrders") = New JObject From {{"poList", New JArray(mine)}, {"moreDataAvailable", False}}
                 Case "getOverduePurchaseOrders"
-                    Dim overdue = orders.OfType(Of JObject).Where(Function(o) Same(o("poStatus"), AUTHORISED) AndAlso If(TryCast(o("lineItems"), JArray), New JArray()).Any(Function(l) l("DUE_DATE") IsNot Nothing AndAlso l("DUE_DATE").Type = JTokenType.Date AndAlso CDate(l("DUE_DATE")) > Date.MinValue AndAlso CDate(l("DUE_DATE")) < Date.Today AndAlso CDec(If(l("QTY_DELIVERED"), 0)) < CDec(If(l("QTY_ORDER"), 0))))
-                    reply = Ok() : reply("purchaseOrders") = New JObject From {{"poList", New JArray(overdue)}, {"moreDataAvailable", False}}
+                    ' The program lists its memorised orders with this command.
+                    Dim memorisedOrders = orders.OfType(Of JObject).Where(Function(o) Same(o("poStatus"), MEMORISED))
+                    reply = Ok() : reply("purchaseOrders") = New JObject From {{"poList", New JArray(memorisedOrders)}, {"moreDataAvailable", False}}
                 Case "Approve button", "Reject button"
                     Dim kept = FindById(orders, CInt(po("id")))
                     If kept Is Nothing OrElse Not Same(kept("poStatus"), AWAITING) Then Return Fail("The purchase order is not awaiting approval.")
@@ -218,6 +224,7 @@ Namespace AdvantageCommonCode.ServerCommunication
         End Function
 
         Private Shared Function WriteOrder(po As JObject, orders As JArray, isAdmin As Boolean, email As String) As String
+            po = CType(po.DeepClone(), JObject)
             Dim kept = FindById(orders, CInt(If(po("id"), 0)))
             If kept Is Nothing Then
                 po("id") = NextId(orders)
@@ -340,11 +347,11 @@ Namespace AdvantageCommonCode.ServerCommunication
                                                                 {"actuals", New JArray()}, {"committed", New JArray()}, {"unapproved", New JArray()}, {"revenueItems", New JArray()}}
                     End If
                     Dim p = projects(projectId)
-                    Dim ordered = CDec(If(line("QTY_ORDER"), 0)), delivered = CDec(If(line("QTY_DELIVERED"), 0)), price = CDec(If(line("UNIT_PRICE"), 0))
-                    Dim net = CDec(If(line("NET_AMOUNT"), 0))
-                    Dim future = New JObject From {{"orderNumber", o("id")}, {"productCode", line("STOCK_CODE")}, {"ACCOUNT_REF", o("ACCOUNT_REF")}, {"orderDate", o("ORDER_DATE")}, {"orderRef", o("ORDER_NUMBER")},
-                                                   {"DEPT_NUMBER", line("DEPT_NUMBER")}, {"QTY_ORDER", ordered}, {"QTY_INVOICED", delivered}, {"UNIT_PRICE", price}, {"DISCOUNT_AMOUNT", 0},
-                                                   {"DESCRIPTION", line("DESCRIPTION")}, {"costCodeId", line("COST_CODE_ID")}}
+                    Dim ordered = Number(line("QTY_ORDER")), delivered = Number(line("QTY_DELIVERED")), price = Number(line("UNIT_PRICE"))
+                    Dim net = Number(line("NET_AMOUNT"))
+                    Dim future = New JObject From {{"orderNumber", CInt(Number(o("id")))}, {"productCode", line("STOCK_CODE")}, {"ACCOUNT_REF", o("ACCOUNT_REF")}, {"orderDate", o("ORDER_DATE")}, {"orderRef", CStr(o("ORDER_NUMBER"))},
+                                                   {"DEPT_NUMBER", CInt(Number(line("DEPT_NUMBER")))}, {"QTY_ORDER", ordered}, {"QTY_INVOICED", delivered}, {"UNIT_PRICE", price}, {"DISCOUNT_AMOUNT", 0},
+                                                   {"DESCRIPTION", line("DESCRIPTION")}, {"costCodeId", CInt(Number(line("COST_CODE_ID")))}}
                     If status = AWAITING Then
                         p("unapprovedCosts") = CDec(p("unapprovedCosts")) + net
                         CType(p("unapproved"), JArray).Add(future)
@@ -356,8 +363,8 @@ Namespace AdvantageCommonCode.ServerCommunication
                         End If
                         If deliveredNet > 0 Then
                             p("actualCosts") = CDec(p("actualCosts")) + deliveredNet
-                            CType(p("actuals"), JArray).Add(New JObject From {{"projTranNumber", o("id")}, {"tranNumber", o("ORDER_NUMBER")}, {"tranType", "PO"}, {"accountRef", o("ACCOUNT_REF")},
-                                                                               {"tranDate", o("ORDER_DATE")}, {"reference", o("ORDER_NUMBER")}, {"departmentNumber", line("DEPT_NUMBER")},
+                            CType(p("actuals"), JArray).Add(New JObject From {{"projTranNumber", CInt(Number(o("id")))}, {"tranNumber", CInt(Number(o("ORDER_NUMBER")))}, {"tranType", "PO"}, {"accountRef", o("ACCOUNT_REF")},
+                                                                               {"tranDate", o("ORDER_DATE")}, {"reference", CStr(o("ORDER_NUMBER"))}, {"departmentNumber", CInt(Number(line("DEPT_NUMBER")))},
                                                                                {"quantity", delivered}, {"details", line("DESCRIPTION")}, {"netAmount", deliveredNet}})
                         End If
                     End If
