@@ -284,4 +284,23 @@ Public Class Issue8Tests
         Assert.Contains("To: SUP01", File.ReadAllText(mail))
     End Sub
 
+    <Fact>
+    Public Sub AdministrationButtonsOpenTheirDialogs()
+        Licence.getUser().emailAddress = Me1
+        Seed(rights:="[" & Rights(Me1, 100) & "]", groups:=Teams)
+        PurchaseOrderModule.LoadReferenceData()
+        PurchaseOrderModule.LoadAuthorisationGroups()
+        Dim opened As New List(Of String)
+        Using f As New FrmPurchaseOrderControl
+            PurchaseOrderModule.PurchaseOrderForm = f
+            For Each handler In {"EditSupplierThresholdsClick", "EditSystemSettingsClick", "AddUserRightsClick", "CloseAndExit"}
+                opened.AddRange(DialogsOpenedBy(Sub() GetType(FrmPurchaseOrderControl).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})))
+            Next
+        End Using
+        opened.AddRange(DialogsOpenedBy(Sub() PurchaseOrderModule.AddAuthorisationGroup()))
+        For Each dialog In {"FrmEditSupplierThresholds:", "FrmSystemSettings:", "FrmEditUserRights:", "FrmServiceStatus:", "FrmEditPocTeam:"}
+            Assert.Contains(opened, Function(d) d.StartsWith(dialog))
+        Next
+    End Sub
+
 End Class
