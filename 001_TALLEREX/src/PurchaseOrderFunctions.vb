@@ -347,8 +347,7 @@ Public Module PurchaseOrderFunctions
         Public showProjectsInEmails, showSagePoNumberInEmails, showSupplierAccountStatusOnChange, showUnitsInEmails, splitLineItemHoldQuantityOne, supplierContactVisible, supplierOrderNumberVisible As Boolean
         Public supplierTelephoneNumberVisible, suppressWarningsWhenBudgetsAreExceeded, unitsAsDropDown, useHighValueApprovalTeam, useNetAmountForApprovalThresholds, usePocIdAsSageOrderNumber As Boolean
         Public useSagePONumberInPdfFilenameAndEmailSubject As Boolean
-        Public sendSupplierEmailsToAddress1 As Boolean = True
-        Public sendSupplierEmailsToAddress2, sendSupplierEmailsToAddress3 As Boolean
+        Public sendSupplierEmailsToAddress1, sendSupplierEmailsToAddress2, sendSupplierEmailsToAddress3 As Boolean
         Public bccAllEmailsTo, changeDeliveryAddressButtonLabel, comment1Label, comment2Label, defaultCarriageNominalCode, defaultProduct, deliverAllButtonLabel, deliverAndInvoiceSelectedLabel As String
         Public deliverSelectedLabel, dueDateLabel, notes1Placeholder, notes2Placeholder, notes3Placeholder, notesSectionHeading, orderTakenByLabel, poEmailSubject As String
         Public restrictSuppliersByFieldName, restrictSuppliersByFieldValue, supplierContactLabel, supplierOrderNumberLabel, supplierTelephoneNumberLabel As String
