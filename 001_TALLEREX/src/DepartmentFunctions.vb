@@ -9,6 +9,11 @@ Public Module DepartmentFunctions
     Public Class DepartmentCode
         Inherits SageDataObject
 
+        ''' <summary>Drops the held departments, so the next request reads them again.</summary>
+        Friend Shared Sub resetList()
+            departmentCodeRecords = New List(Of DepartmentCode)
+        End Sub
+
         Public DEPT_REF As Integer
         Public NAME As String = String.Empty
 

@@ -17,6 +17,9 @@ Public Module LineItemFunctions
     Public Class LineItem
         Inherits SageDataObject
 
+        ''' <summary>The number of the order the line belongs to, in the accounts.</summary>
+        Public ORDER_NUMBER As Integer
+
         ' The line of a purchase order, as the purchase-order server keeps it.
         Public ITEM_NUMBER As Integer
         Public STOCK_CODE As String = String.Empty

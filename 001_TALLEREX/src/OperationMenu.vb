@@ -123,6 +123,8 @@ Friend Module OperationMenu
                     UpdateRunner.RunUpdateWithConfirmation()
                 Case OperationId._PURCHASE_ORDERS
                     PurchaseOrderModule.OpenPurchaseOrderControl()
+                Case OperationId.StockOrderExport
+                    OrderExporter.RunExport()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -1,12 +1,11 @@
 Imports AdvantageCommonCode
-Imports TALLEREX.Constants
 Imports TALLEREX.DepartmentFunctions
 Imports TALLEREX.LineItemFunctions
 Imports TALLEREX.ProductFunctions
 Imports TALLEREX.PurchaseOrderFunctions
 Imports TALLEREX.SupplierFunctions
 
-Module OrderExporter
+Partial Module OrderExporter
 
     Friend Sub RunExport()
 

@@ -9,6 +9,11 @@ Public Module ProductFunctions
     Public Class ProductCode
         Inherits SageDataObject
 
+        ''' <summary>Drops the held products, so the next request reads them again.</summary>
+        Friend Shared Sub resetList()
+            productCodeRecords = New List(Of ProductCode)
+        End Sub
+
         Public SUPPLIER_PART_NUMBER As String = String.Empty
         Public STOCK_CAT As Integer
 
@@ -49,6 +54,13 @@ Public Module ProductFunctions
     ''' <summary>A stock category.</summary>
     Public Class StockCategory
         Inherits SageDataObject
+
+        Public categoryDescription As String = String.Empty
+
+        ''' <summary>The stock category of that number (1 for the first); an unknown number throws IndexOutOfRangeException.</summary>
+        Friend Shared Function getStockCategory(ByVal number As Integer) As StockCategory
+            Return getStockCategories(AccountFilter.All, False).ToArray()(number - 1)
+        End Function
 
         Private Shared stockCategoryRecords As New List(Of StockCategory)
 

@@ -16,6 +16,17 @@ Public Module PurchaseOrderFunctions
     Public Class PurchaseOrder
         Inherits LedgerDocumentFunctions.LedgerDocument
 
+        ''' <summary>The accounts' purchase orders numbered after the one given, each with its lines.</summary>
+        Friend Shared Function loadPurchaseOrders(ByVal afterOrderNumber As Integer) As List(Of PurchaseOrder)
+            Dim orders = getPurchaseOrders(AccountFilter.All, True, OpenStatus.All).Where(Function(o) o.ORDER_NUMBER > afterOrderNumber).ToList()
+            Dim lines = LineItemFunctions.LineItem.getLineItems(LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER, AccountFilter.All, True)
+            For Each order In orders
+                order.lineItems = lines.Where(Function(l) l.ORDER_NUMBER = order.ORDER_NUMBER).ToList()
+            Next
+            Return orders
+        End Function
+
+
         ' The order as the purchase-order server keeps it.
         Public poStatus As String = String.Empty
         Public previousPoStatus As String = String.Empty

@@ -9,6 +9,15 @@ Public Module SupplierFunctions
     Public Class SupplierCode
         Inherits SageDataObject
 
+        Public DEPT_NUMBER As Integer
+
+        ''' <summary>The supplier of that account, read from the accounts when none is held; an unknown account throws AppException.</summary>
+        Friend Shared Function findByAccountRef(ByVal accountRef As String) As SupplierCode
+            Dim supplier = getSupplierCodes(AccountFilter.All, False, True, True, True, Nothing, Nothing).FirstOrDefault(Function(r) r.ACCOUNT_REF = accountRef)
+            If supplier Is Nothing Then Throw New CustomErrors.AppException("There is no supplier " & accountRef & ".")
+            Return supplier
+        End Function
+
         Public ACCOUNT_REF As String = String.Empty
         Public NAME As String = String.Empty
         Public E_MAIL As String = String.Empty

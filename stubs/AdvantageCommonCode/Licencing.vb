@@ -81,6 +81,7 @@ Namespace AdvantageCommonCode
             WorkflowServiceStatus
             ServiceStatusViewer
             AccountsUpdate
+            StockOrderExport
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
