@@ -35,6 +35,10 @@ Public Class Issue8Tests
         File.WriteAllText(MakerServer.DataFile, data.ToString())
     End Sub
 
+    Friend Shared Sub SeedServer()
+        Seed(groups:=Teams)
+    End Sub
+
     Private Shared Function Order(id As Integer, status As String, raisedBy As String, net As Decimal, Optional group As Integer = 1, Optional project As Integer = 1) As String
         Return "{""id"":" & id & ",""poStatus"":""" & status & """,""raisedByEmailAddress"":""" & raisedBy & """,""raisedByName"":""" & raisedBy & """,""ACCOUNT_REF"":""SUP01""," &
                """ITEMS_NET"":" & net & ",""awaitingAuthorisationInGroup"":" & group & ",""ORDER_DATE"":""2026-01-0" & id & """," &

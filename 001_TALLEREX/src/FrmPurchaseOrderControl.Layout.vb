@@ -109,6 +109,47 @@ Partial Public Class FrmPurchaseOrderControl
     End Property
 #End Region
 
+#Region "The import tab's controls, as the spreadsheet import names them"
+    Friend Function GetReceiptsGrid() As DataGridView
+        Return dataGridView8
+    End Function
+    Friend Sub SetReceiptsGrid(grid As DataGridView)
+        dataGridView8 = grid
+    End Sub
+    Friend Function GetReceiptsLabel() As Label
+        Return label18
+    End Function
+    Friend Function GetMatchGrid() As DataGridView
+        Return dataGridView9
+    End Function
+    Friend Sub SetMatchGrid(grid As DataGridView)
+        dataGridView9 = grid
+    End Sub
+    Friend Function GetMatchPanel() As Panel
+        Return panel10
+    End Function
+    Friend Function GetDatePicker() As DateTimePicker
+        Return dateTimePicker1
+    End Function
+    Friend Function GetProgressPanel() As Panel
+        Return panel11
+    End Function
+    Friend Function GetProgressBar() As ProgressBar
+        Return progressBar2
+    End Function
+    Friend Function GetProgressLabel() As Label
+        Return label20
+    End Function
+    ''' <summary>The post-selected-orders button.</summary>
+    Friend Function GetApproveButton() As Button
+        Return button31
+    End Function
+    ''' <summary>The clear-import button.</summary>
+    Friend Function GetRejectButton() As Button
+        Return button32
+    End Function
+#End Region
+
     ''' <summary>The sort column field initialiser runs before the controls exist, so there is none yet.</summary>
     Private Function GetDefaultSortColumn() As DataGridViewColumn
         Return Nothing
@@ -228,7 +269,28 @@ Partial Public Class FrmPurchaseOrderControl
         tabPage7.Controls.AddRange(New Control() {label21, Strip(MakeButton(button18, "Link supplier invoices"))})
 
         NewTab(tabPage8, "tabPage8", "Details")
+        ' Purchase orders imported from a spreadsheet: the orders read, their date, the rows refused.
         NewTab(tabPage6, "tabPage6", "Import")
+        NewGrid(dataGridView9, DockStyle.Fill, NewColumn(checkColumn1, "Post"), NewColumn(textColumn5, "Account"), NewColumn(textColumn6, "Description"),
+                NewColumn(textColumn7, "Net"), NewColumn(textColumn8, "Tax"), NewColumn(textColumn9, "Gross"))
+        dataGridView9.ReadOnly = False
+        For Each column As DataGridViewColumn In dataGridView9.Columns
+            column.ReadOnly = column IsNot checkColumn1
+        Next
+        NewGrid(dataGridView8, DockStyle.Bottom, NewColumn(textColumn4, "Rows not imported"))
+        dataGridView8.Height = 120
+        label18 = New Label With {.Text = "Orders read (tick those to post):", .Dock = DockStyle.Top, .Height = 20}
+        label19 = New Label With {.Text = "Order date", .AutoSize = True, .Dock = DockStyle.Left}
+        dateTimePicker1 = New DateTimePicker With {.Dock = DockStyle.Left}
+        panel10 = Strip(label19, dateTimePicker1)
+        progressBar2 = New ProgressBar With {.Dock = DockStyle.Left, .Width = 240}
+        label20 = New Label With {.Dock = DockStyle.Fill}
+        panel11 = Strip(progressBar2, label20)
+        tabPage6.Controls.AddRange(New Control() {dataGridView9, label18, panel10, panel11, dataGridView8,
+                                   Strip(MakeButton(button30, "Import spreadsheet"), MakeButton(button31, "Post selected"), MakeButton(button32, "Clear"))})
+        For Each hidden As Control In {dataGridView9, label18, panel10, panel11, dataGridView8, button31, button32}
+            hidden.Visible = False
+        Next
         NewTab(tabPage10, "tabPage10", "Documents")
         NewTab(ReceivingTab, "ReceivingTab", "Receiving")
 
@@ -304,6 +366,11 @@ Partial Public Class FrmPurchaseOrderControl
         AddHandler button29.Click, AddressOf CloseAndExit
         AddHandler ItemsGrid2.CellClick, AddressOf OnCostGridCellClick
         AddHandler comboBox3.SelectedIndexChanged, AddressOf ShowAnalysisSelection
+        AddHandler button30.Click, Sub() PurchaseOrderImport.RunImport()
+        AddHandler button31.Click, Sub() PurchaseOrderImport.RunPostSelectedOrders()
+        AddHandler button32.Click, Sub() PurchaseOrderImport.ResetImport()
+        AddHandler dataGridView9.CellDoubleClick, Sub(sender As Object, e As DataGridViewCellEventArgs) If e.RowIndex >= 0 Then PurchaseOrderImport.ViewPurchaseOrder(e.RowIndex)
+        AddHandler dateTimePicker1.ValueChanged, Sub() If PurchaseOrderImport.ImportLoaded Then PurchaseOrderImport.SetOrderDates(dateTimePicker1.Value)
     End Sub
 
     ''' <summary>The analysis tab's choice: the project costs (3), else the orders last updated.</summary>

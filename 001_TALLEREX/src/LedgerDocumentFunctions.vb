@@ -27,11 +27,14 @@ Public Module LedgerDocumentFunctions
         Inherits SageDataObject
 
         Public id As Integer
+        Public documentType As SageDocumentType
         Public ACCOUNT_REF As String = String.Empty
         Public ORDER_NUMBER As Integer
         Public ORDER_DATE As Date
         Public INVOICE_DATE As Date
         Public SUPP_ORDER_REF As String = String.Empty
+        Public SUPP_ORDER_NUMBER As String = String.Empty
+        Public CUST_ORDER_NUMBER As String = String.Empty
         Public CONTACT_NAME As String = String.Empty
         Public ADDRESS_1 As String = String.Empty
         Public ADDRESS_2 As String = String.Empty
@@ -69,6 +72,8 @@ Public Module LedgerDocumentFunctions
             If lineItems Is Nothing Then lineItems = New List(Of LineItemFunctions.LineItem)
             item.parentDocument = Me
             lineItems.Add(item)
+            ITEMS_NET += item.NET_AMOUNT
+            ITEMS_TAX += item.TAX_AMOUNT
         End Sub
 
         ''' <summary>The description the lists show: the first line's text, with every line's when details are asked for.</summary>
@@ -132,6 +137,24 @@ Public Module LedgerDocumentFunctions
         Friend Function getLoadFullSupplierDetails() As Boolean
             Return loadFullSupplierDetails
         End Function
+        Public editable As Boolean = True
+        Public canSave As Boolean = True
+        Public canPost As Boolean = True
+        Friend Sub SetDocumentType(value As SageDocumentType)
+            documentType = value
+        End Sub
+        Friend Sub SetMode(value As DocumentMode)
+            mode = value
+        End Sub
+        Friend Sub SetEditable(value As Boolean)
+            editable = value
+        End Sub
+        Friend Sub SetCanSave(value As Boolean)
+            canSave = value
+        End Sub
+        Friend Sub SetCanPost(value As Boolean)
+            canPost = value
+        End Sub
     End Class
 
     ''' <summary>Editor options of a document opened to print, e-mail or show its detail.</summary>

@@ -496,6 +496,8 @@ Public Module PurchaseOrderFunctions
         Public pdfContent As Byte()
         Public templateType As PurchaseOrderTemplateTypes
         Public theEmailTemplate As PocEmailTemplate
+        ''' <summary>The server's yes or no (whether the order sent is held).</summary>
+        Public responseFlag As Boolean
     End Class
 
     ' ---- Names the purchase-order control uses unqualified ----

@@ -337,6 +337,12 @@ Module PurchaseOrderImport
         Dim lineDescription10Column As Integer = GetSettingColumnIndex(worksheet, settingsPrefix & StringTable.Lookup(-1251786627), StringTable.Lookup(-1251786645), columnCount, False)
         Dim lineQuantity1Column As Integer = GetSettingColumnIndex(worksheet, settingsPrefix & StringTable.Lookup(-1251786662), StringTable.Lookup(-1251786704), columnCount, False)
         Dim deliveryAddress1Column As Integer = GetSettingColumnIndex(worksheet, settingsPrefix & StringTable.Lookup(-1251786717), StringTable.Lookup(-1251786727), columnCount, False)
+        ' The order number, grouping, delivery-name and second quantity/price columns, at the positions their settings give (the settings GetImportColumns names).
+        Dim purchaseOrderNumberColumn As Integer = GetSettingColumnIndex(worksheet, settingsPrefix & StringTable.Lookup(-1251785601), StringTable.Lookup(-1251584311), columnCount, False)
+        Dim heading12Column As Integer = GetSettingColumnIndex(worksheet, settingsPrefix & StringTable.Lookup(-1251780141), StringTable.Lookup(-1251618922), columnCount, False)
+        Dim heading13Column As Integer = GetSettingColumnIndex(worksheet, settingsPrefix & StringTable.Lookup(-1251780179), StringTable.Lookup(-1251780170), columnCount, False)
+        Dim boundedQuantity2Column As Integer = GetSettingColumnIndex(worksheet, settingsPrefix & StringTable.Lookup(-1251785313), StringTable.Lookup(-1251785299), columnCount, False)
+        Dim boundedUnitPrice2Column As Integer = GetSettingColumnIndex(worksheet, settingsPrefix & StringTable.Lookup(-1251785360), StringTable.Lookup(-1251572442), columnCount, False)
 
 
         'Create a new SpreadsheetColumn collection.
@@ -600,6 +606,12 @@ Module PurchaseOrderImport
                 If .columnType = SpreadsheetImportFields.DeliveryAddress1 Then
                     .columnIndex = deliveryAddress1Column
                 End If
+
+                If .columnType = SpreadsheetImportFields.PurchaseOrderNumber Then .columnIndex = purchaseOrderNumberColumn
+                If .columnType = SpreadsheetImportFields.headingDescription12 Then .columnIndex = heading12Column
+                If .columnType = SpreadsheetImportFields.headingDescription13 Then .columnIndex = heading13Column
+                If .columnType = SpreadsheetImportFields.BoundedQuantity2 Then .columnIndex = boundedQuantity2Column
+                If .columnType = SpreadsheetImportFields.BoundedUnitPrice2 Then .columnIndex = boundedUnitPrice2Column
 
                 ' Only columns given a real position are marked matched; -1 means the optional
                 ' setting was blank.
@@ -1422,7 +1434,7 @@ Module PurchaseOrderImport
 
                     standalone = Not PurchaseOrderModule.GetSystemSettings().integratePOImporterWithPOC
 
-                    PurchaseOrderModule.UpdatePurchaseOrder(order, PurchaseOrderModule.GetUserRights().authorisationGroup, standalone, True, Nothing)
+                    If Not PurchaseOrderModule.UpdatePurchaseOrder(order, PurchaseOrderModule.GetUserRights().authorisationGroup, standalone, True, Nothing) Then hadErrors = True
 
                 Catch recoverable As AdvantageCommonCode.RecoverableException
 

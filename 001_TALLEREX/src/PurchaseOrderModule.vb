@@ -948,7 +948,7 @@ Module PurchaseOrderModule
     ''' when the server rejects the write. Admin edits use the admin command; everything else uses
     ''' the write command.
     ''' </summary>
-    Friend Sub UpdatePurchaseOrder(po As PurchaseOrderFunctions.PurchaseOrder, newAwaitingAuthorisationInGroup As Integer, isAdmin As Boolean, suppressWarnings As Boolean, originalPo As PurchaseOrderFunctions.PurchaseOrder)
+    Friend Function UpdatePurchaseOrder(po As PurchaseOrderFunctions.PurchaseOrder, newAwaitingAuthorisationInGroup As Integer, isAdmin As Boolean, suppressWarnings As Boolean, originalPo As PurchaseOrderFunctions.PurchaseOrder) As Boolean
         Dim successMessage As String = Nothing
         Dim successCaption As String = Nothing
         ' This is always overwritten first; the admin reapproval branch below may replace it with
@@ -1040,12 +1040,15 @@ Module PurchaseOrderModule
                 End If
                 errorMessage &= "  Please contact your system administrator."
                 MessageBox.Show(errorMessage, "Data writing failure.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Return False
             End If
         Catch ex As ServerCommunicationException
             Cursor.Current = Cursors.Arrow
             MessageBox.Show(ex.Message, NameOf(ServerCommunicationException), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Return False
         End Try
-    End Sub
+        Return True
+    End Function
 
     ''' <summary>
     ''' Sends the delete command for po. Errors raised by sendWithErrorHandler are not caught here.

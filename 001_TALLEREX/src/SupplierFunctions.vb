@@ -9,6 +9,11 @@ Public Module SupplierFunctions
     Public Class SupplierCode
         Inherits SageDataObject
 
+        ''' <summary>The suppliers held, without reading the accounts.</summary>
+        Friend Shared Function getHeldSupplierCodes() As List(Of SupplierCode)
+            Return supplierCodeRecords
+        End Function
+
         Public DEPT_NUMBER As Integer
 
         ''' <summary>The supplier of that account, read from the accounts when none is held; an unknown account throws AppException.</summary>

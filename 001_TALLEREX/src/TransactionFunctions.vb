@@ -64,4 +64,10 @@ Public Module TransactionFunctions
         Return outstanding
     End Function
 
+    ''' <summary>The number of a tax code written as "T1" or "1"; other text throws FormatException.</summary>
+    Friend Function ParseTaxCode(ByVal text As String) As Integer
+        Dim digits = If(text, String.Empty).Trim().TrimStart("T"c, "t"c)
+        Return Integer.Parse(digits)
+    End Function
+
 End Module

@@ -135,6 +135,7 @@ Namespace AdvantageCommonCode.ServerCommunication
                 Case "handleSettingsObject"
                     reply = Ok() : reply("poaObject") = If(CStr(Table(data, "poc.objects")(CStr(request("poaObjectName")))), "{}")
                 Case "writePurchaseOrder", "adminPurchaseOrder"
+                    If Not IsSupplier(data, CStr(po("ACCOUNT_REF"))) Then Return Fail("There is no supplier " & CStr(po("ACCOUNT_REF")) & ".")
                     reply = Ok(WriteOrder(po, orders, command = "adminPurchaseOrder", email))
                 Case "deletePurchaseOrder"
                     Dim kept = FindById(orders, CInt(po("id")))
@@ -200,13 +201,20 @@ Namespace AdvantageCommonCode.ServerCommunication
                     If request("poaObject") IsNot Nothing AndAlso request("poaObject").Type <> JTokenType.Null Then
                         Table(data, "poc.objects")(CStr(request("poaObjectName"))) = request("poaObject").ToString(Newtonsoft.Json.Formatting.None)
                     ElseIf po IsNot Nothing Then
-                        Dim kept = FindById(orders, CInt(If(po("id"), 0)))
-                        If kept IsNot Nothing Then kept.Replace(po)
                         Table(data, "poc.commands")(command) = po
                     End If
                     reply = Ok(command)
+                    ' Whether the server holds the order the request names.
+                    reply("responseFlag") = po IsNot Nothing AndAlso FindById(orders, CInt(Number(po("id")))) IsNot Nothing
             End Select
             Return reply
+        End Function
+
+        ''' <summary>Whether the account is one of the suppliers the server holds (any account when it holds none).</summary>
+        Private Shared Function IsSupplier(data As JObject, accountRef As String) As Boolean
+            If data("LOAD_ALL_SUPPLIER_CODES") Is Nothing Then Return True
+            Dim suppliers = TryCast(JObject.Parse(CStr(data("LOAD_ALL_SUPPLIER_CODES")))("supplierCodes"), JArray)
+            Return suppliers Is Nothing OrElse suppliers.Count = 0 OrElse suppliers.Any(Function(s) Same(s("ACCOUNT_REF"), accountRef))
         End Function
 
         ''' <summary>A user's rights as kept, or unset rights for a user the server does not hold.</summary>
@@ -227,7 +235,7 @@ Namespace AdvantageCommonCode.ServerCommunication
             po = CType(po.DeepClone(), JObject)
             Dim kept = FindById(orders, CInt(If(po("id"), 0)))
             If kept Is Nothing Then
-                po("id") = NextId(orders)
+                If CInt(Number(po("id"))) = 0 Then po("id") = NextId(orders)
                 orders.Add(po)
             Else
                 po("poVersion") = CInt(If(kept("poVersion"), 0)) + 1
