@@ -1402,7 +1402,8 @@ Module PurchaseOrderImport
 
     ''' <summary>
     ''' Posts every selected order in list order. A RecoverableException on one order is logged and
-    ''' the loop goes on; after the loop, a single RecoverableException reports that some failed.
+    ''' the loop goes on, as does an order the server refuses; after the loop, a single
+    ''' RecoverableException reports that some failed.
     ''' Other exceptions stop the loop and leave later orders unposted.
     ''' </summary>
     Friend Sub PostOrdersToLedger()

@@ -946,7 +946,7 @@ Module PurchaseOrderModule
     ''' <summary>
     ''' Sets the status, approval group and raiser on po before sending it, so po has changed even
     ''' when the server rejects the write. Admin edits use the admin command; everything else uses
-    ''' the write command.
+    ''' the write command. Returns whether the server took the order.
     ''' </summary>
     Friend Function UpdatePurchaseOrder(po As PurchaseOrderFunctions.PurchaseOrder, newAwaitingAuthorisationInGroup As Integer, isAdmin As Boolean, suppressWarnings As Boolean, originalPo As PurchaseOrderFunctions.PurchaseOrder) As Boolean
         Dim successMessage As String = Nothing
