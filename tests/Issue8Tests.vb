@@ -307,4 +307,19 @@ Public Class Issue8Tests
         Next
     End Sub
 
+    <Fact>
+    Public Sub TemplatesOpenInTheHtmlEditorAndTheLandscapeChoiceIsSaved()
+        Seed(groups:=Teams)
+        Licence.getUser().emailAddress = Me1
+        Using f As New FrmPurchaseOrderControl
+            PurchaseOrderModule.PurchaseOrderForm = f
+            Dim opened = DialogsOpenedBy(Sub() PurchaseOrderModule.EditEmailTemplate(PurchaseOrderTemplateTypes.COVERING_EMAIL))
+            Assert.Contains(opened, Function(d) d.StartsWith("AdvantageHtmlEditor:"))
+            GetType(FrmPurchaseOrderControl).GetMethod("BuildTemplateMenu", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)
+            f.GetLineContextMenu.Items.OfType(Of ToolStripMenuItem).Last().Checked = True
+        End Using
+        Dim saved = GetType(PurchaseOrderModule).GetMethod("getSettingObject", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {PurchaseOrderConstants._OBJECT_NAME_SYSTEM_SETTINGS, String.Empty})
+        Assert.True(CType(saved, PocSystemSettings).pdfLandscape)
+    End Sub
+
 End Class

@@ -57,6 +57,8 @@ Public Class Issue9Tests
 
     ''' <summary>Reads the sheet into orders on the import tab, as the import's own steps do after the file is chosen.</summary>
     Private Shared Function ImportSheet(worksheet As ExcelWorksheet) As FrmPurchaseOrderControl
+        ' the import runs on the control screen, which has loaded the user's rights
+        PurchaseOrderModule.SetUserRights(New PurchaseOrderFunctions.PurchaseOrderUserRights With {.emailAddress = "buyer@example.com", .name = "Buyer", .userRightsSet = True})
         Settings.setValue(StringTable.Lookup(-1251778875), "True")
         Settings.setValue(StringTable.Lookup(-1251778844), "1")
         Dim form As New FrmPurchaseOrderControl
