@@ -211,6 +211,9 @@ Public Class Issue8Tests
         Dim memorised = PurchaseOrderModule.GetPurchaseOrderList().poList
         Assert.Equal("Weekly bolts", memorised.Single().memorisedName)
         Assert.Equal(30D, memorised.Single().ITEMS_NET)
+        ' the recall screen's delete ends it
+        PurchaseOrderModule.CancelPurchaseOrder(memorised.Single())
+        Assert.Empty(PurchaseOrderModule.GetPurchaseOrderList().poList)
     End Sub
 
     <Fact>

@@ -176,7 +176,8 @@ Namespace AdvantageCommonCode.ServerCommunication
                 Case "updateRecurrence"
                     Dim kept = FindById(orders, CInt(po("id")))
                     If kept Is Nothing Then Return Fail("There is no purchase order " & CStr(po("id")) & ".")
-                    kept.Replace(po)
+                    ' A memorised order's recurrence ends with it (the recall screen deletes with this command); any other order is kept as sent.
+                    If Same(kept("poStatus"), MEMORISED) Then kept.Remove() Else kept.Replace(po)
                     reply = Ok()
                 Case "getProjectCostAnalysis"
                     reply = Ok() : reply("projectCostAnalysisList") = CostAnalysis(orders, CBool(If(request("includeClosedProjects"), False)))
