@@ -219,6 +219,8 @@ Friend Module OperationMenu
                     csvExporter.ExportCsv()
                 Case OperationId.CostingTimesheetSync
                     TimesheetProcessor.SendCostingTimesheets()
+                Case OperationId.StockOrderExport
+                    OrderExporter.RunExport()
             End Select
         Catch ex As RecoverableException
             If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, op.name, MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -9,6 +9,11 @@ Public Module ProductFunctions
     Public Class ProductCode
         Inherits EditableRecord
 
+        ''' <summary>Drops the held products, so the next request reads them again.</summary>
+        Friend Shared Sub resetList()
+            productCodeRecords = New List(Of ProductCode)
+        End Sub
+
         Public SUPPLIER_PART_NUMBER As String = String.Empty
         Public STOCK_CAT As Integer
 
@@ -199,10 +204,6 @@ Public Module ProductFunctions
         End Property
 
         ''' <summary>Drops the held products, so the next call reads them afresh with nothing typed.</summary>
-        Friend Shared Sub resetList()
-            productCodeRecords = New List(Of ProductCode)
-        End Sub
-
         Friend Shared Function getProductFromLookup(ByVal stockCode As String) As ProductCode
             Return productCodeRecords.FirstOrDefault(Function(p) p.STOCK_CODE = stockCode)
         End Function
@@ -235,6 +236,13 @@ Public Module ProductFunctions
     ''' <summary>A stock category.</summary>
     Public Class StockCategory
         Inherits SageDataObject
+
+        Public categoryDescription As String = String.Empty
+
+        ''' <summary>The stock category of that number (1 for the first); an unknown number throws IndexOutOfRangeException.</summary>
+        Friend Shared Function getStockCategory(ByVal number As Integer) As StockCategory
+            Return getStockCategories(AccountFilter.All, False).ToArray()(number - 1)
+        End Function
 
         Private Shared stockCategoryRecords As New List(Of StockCategory)
 

@@ -16,6 +16,17 @@ Public Module PurchaseOrderFunctions
     Public Class PurchaseOrder
         Inherits LedgerDocumentFunctions.LedgerDocument
 
+        ''' <summary>The accounts' purchase orders numbered after the one given, each with its lines.</summary>
+        Friend Shared Function loadPurchaseOrders(ByVal afterOrderNumber As Integer) As List(Of PurchaseOrder)
+            Dim orders = getPurchaseOrders(AccountFilter.All, True, OpenStatus.All).Where(Function(o) o.ORDER_NUMBER > afterOrderNumber).ToList()
+            Dim lines = LineItemFunctions.LineItem.getLineItems(LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER, AccountFilter.All, True)
+            For Each order In orders
+                order.lineItems = lines.Where(Function(l) l.ORDER_NUMBER = order.ORDER_NUMBER).ToList()
+            Next
+            Return orders
+        End Function
+
+
         ' The order as the purchase-order server keeps it.
         Public poStatus As String = String.Empty
         Public previousPoStatus As String = String.Empty
@@ -85,15 +96,6 @@ Public Module PurchaseOrderFunctions
         Public DELIVERY_DATE As Date
         Public DUE_DATE As Date
 
-        ''' <summary>The purchase orders from record number start on, each with its line items.</summary>
-        Friend Shared Function loadPurchaseOrders(ByVal start As Integer) As List(Of PurchaseOrder)
-            Dim orders = getPurchaseOrders(AccountFilter.None, True, OpenStatus.All).Where(Function(o) o.recordNumber >= start).ToList()
-            Dim items = LineItemFunctions.LineItem.getLineItems(LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER, AccountFilter.None, True)
-            For Each order In orders
-                order.lineItems = items.Where(Function(i) i.ORDER_NUMBER = order.ORDER_NUMBER).ToList()
-            Next
-            Return orders
-        End Function
 
         Friend Shared Function getPurchaseOrderByOrderNumber(ByVal orderNumber As Integer) As PurchaseOrder
             Return getPurchaseOrders(AccountFilter.None, False, OpenStatus.All).FirstOrDefault(Function(o) o.ORDER_NUMBER = orderNumber)
@@ -383,8 +385,7 @@ Public Module PurchaseOrderFunctions
         Public showProjectsInEmails, showSagePoNumberInEmails, showSupplierAccountStatusOnChange, showUnitsInEmails, splitLineItemHoldQuantityOne, supplierContactVisible, supplierOrderNumberVisible As Boolean
         Public supplierTelephoneNumberVisible, suppressWarningsWhenBudgetsAreExceeded, unitsAsDropDown, useHighValueApprovalTeam, useNetAmountForApprovalThresholds, usePocIdAsSageOrderNumber As Boolean
         Public useSagePONumberInPdfFilenameAndEmailSubject As Boolean
-        Public sendSupplierEmailsToAddress1 As Boolean = True
-        Public sendSupplierEmailsToAddress2, sendSupplierEmailsToAddress3 As Boolean
+        Public sendSupplierEmailsToAddress1, sendSupplierEmailsToAddress2, sendSupplierEmailsToAddress3 As Boolean
         Public bccAllEmailsTo, changeDeliveryAddressButtonLabel, comment1Label, comment2Label, defaultCarriageNominalCode, defaultProduct, deliverAllButtonLabel, deliverAndInvoiceSelectedLabel As String
         Public deliverSelectedLabel, dueDateLabel, notes1Placeholder, notes2Placeholder, notes3Placeholder, notesSectionHeading, orderTakenByLabel, poEmailSubject As String
         Public restrictSuppliersByFieldName, restrictSuppliersByFieldValue, supplierContactLabel, supplierOrderNumberLabel, supplierTelephoneNumberLabel As String
@@ -522,6 +523,8 @@ Public Module PurchaseOrderFunctions
         Public pdfContent As Byte()
         Public templateType As PurchaseOrderTemplateTypes
         Public theEmailTemplate As PocEmailTemplate
+        ''' <summary>The server's yes or no (whether the order sent is held).</summary>
+        Public responseFlag As Boolean
     End Class
 
     ' ---- Names the purchase-order control uses unqualified ----

@@ -19,7 +19,6 @@ Public Module SalesInvoiceFunctions
         Public DEL_ADDRESS_3 As String = String.Empty
         Public DEL_ADDRESS_4 As String = String.Empty
         Public DEL_ADDRESS_5 As String = String.Empty
-        Public CUST_ORDER_NUMBER As String = String.Empty
 
         ''' <summary>The invoice's number, as its invoices' numbering gives it.</summary>
         Friend Property INVOICE_NUMBER_FOR_INVOICES As Integer

@@ -9,6 +9,19 @@ Public Module SupplierFunctions
     Public Class SupplierCode
         Inherits CodedAccount
 
+        ''' <summary>The suppliers held, without reading the accounts.</summary>
+        Friend Shared Function getHeldSupplierCodes() As List(Of SupplierCode)
+            Return supplierCodeRecords
+        End Function
+
+
+        ''' <summary>The supplier of that account, read from the accounts when none is held; an unknown account throws AppException.</summary>
+        Friend Shared Function findByAccountRef(ByVal accountRef As String) As SupplierCode
+            Dim supplier = getSupplierCodes(AccountFilter.All, False, True, True, True, Nothing, Nothing).FirstOrDefault(Function(r) r.ACCOUNT_REF = accountRef)
+            If supplier Is Nothing Then Throw New CustomErrors.AppException("There is no supplier " & accountRef & ".")
+            Return supplier
+        End Function
+
         Public E_MAIL As String = String.Empty
         Public E_MAIL2 As String = String.Empty
         Public E_MAIL3 As String = String.Empty
@@ -24,10 +37,6 @@ Public Module SupplierFunctions
         ' ---- delivery-address import ----
         Public COUNTRY_CODE As String = String.Empty
 
-        ''' <summary>The supplier held with this account reference; an unknown one is an error.</summary>
-        Friend Shared Function findByAccountRef(ByVal accountRef As String) As SupplierCode
-            Return AddressFunctions.findAccount(supplierCodeRecords, accountRef, Function(s) s.ACCOUNT_REF)
-        End Function
         ' ---- end ----
         ' The supplier code change and merge: the account, its currency, balance and inactive
         ' flag, the values typed for it (its own until changed) and its grid row.

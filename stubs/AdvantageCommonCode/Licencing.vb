@@ -122,6 +122,7 @@ Namespace AdvantageCommonCode
             PurchaseOrderTotals
             CustomerAnalysis
             CostingTimesheetSync
+            StockOrderExport
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
