@@ -4,6 +4,11 @@
 Public NotInheritable Class Constants
 
     ''' <summary>Which accounts data a session or a list works on.</summary>
+    ''' <summary>The status of a customer account; OK lets documents be raised without a warning.</summary>
+    Public Enum CustomerAccountStatusEnum
+        OK
+    End Enum
+
     Public Enum AccountFilter
         None
         All

@@ -8,7 +8,27 @@ Public Module CustomerFunctions
 
     ''' <summary>A customer account.</summary>
     Public Class Customer
-        Inherits SageDataObject
+        Inherits LedgerDocumentFunctions.LedgerAccount
+        Public DEL_ADDRESS_1 As String = String.Empty
+        Public DEL_ADDRESS_2 As String = String.Empty
+        Public DEL_ADDRESS_3 As String = String.Empty
+        Public DEL_ADDRESS_4 As String = String.Empty
+        Public DEL_ADDRESS_5 As String = String.Empty
+        Public ACCOUNT_STATUS As Integer
+        Public fullyLoaded As Boolean
+        ''' <summary>The account status names by number, as the accounts keep them.</summary>
+        Public AccountStatusByIndex As New Dictionary(Of Integer, String)
+        Friend Function creditLimitExceeded() As Boolean
+            Return CREDIT_LIMIT > 0 AndAlso BALANCE > CREDIT_LIMIT
+        End Function
+        ''' <summary>Marks the account as read whole: the records of the list carry every field.</summary>
+        Friend Sub loadFullData(filter As AccountFilter)
+            fullyLoaded = True
+        End Sub
+        ''' <summary>The day payment falls due: the invoice date plus the account's payment days.</summary>
+        Friend Function getPaymentDueDate(invoiceDate As Date) As Date
+            Return invoiceDate.AddDays(PAYMENT_DUE_DAYS)
+        End Function
 
         ' Whether reading a customer leaves out its full data (while a document is open in the editor).
         Private Shared suppressLoadFullData As Boolean

@@ -7,38 +7,23 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
     Friend WithEvents _labelHeaderOne As Label
     Friend WithEvents _labelHeaderTwo As Label
-    Friend WithEvents _supplierTextBox As TextBox
     Friend WithEvents _labelHeaderThree As Label
-    Friend WithEvents _dateLabel As Label
     Friend WithEvents _labelHeaderFive As Label
     Friend WithEvents _comboBoxPaymentMethod As ComboBox
     Friend WithEvents _comboBoxPeriod As ComboBox
-    Friend WithEvents _categoryComboBox As ComboBox
-    Friend WithEvents _categoryLabel As Label
     Friend WithEvents _panelGrid As Panel
-    Friend WithEvents _actionButton As Button
     Friend WithEvents _columnLineType As DataGridViewComboBoxColumn
     Friend WithEvents _columnLineDescription As DataGridViewTextBoxColumn
     Friend WithEvents _columnLineQuantity As DataGridViewTextBoxColumn
     Friend WithEvents _columnLineUnitPrice As DataGridViewTextBoxColumn
     Friend WithEvents _columnLineAmount As DataGridViewTextBoxColumn
     Friend WithEvents _columnLineTax As DataGridViewTextBoxColumn
-    Friend WithEvents _accountCodeColumn As DataGridViewTextBoxColumn
     Friend WithEvents _columnLineAccount As DataGridViewComboBoxColumn
     Friend WithEvents _contextMenuLines As ContextMenuStrip
-    Friend WithEvents _commentTextBox As TextBox
-    Friend WithEvents _commentLabel As Label
     Friend WithEvents _panelStatus As Panel
-    Friend WithEvents _approvalTextBox As TextBox
-    Friend WithEvents _approvalLabel As Label
-    Friend WithEvents _dueDateTextBox As TextBox
-    Friend WithEvents _dueDateLabel As Label
     Friend WithEvents _textBoxStatusThree As TextBox
     Friend WithEvents _labelStatusThree As Label
-    Friend WithEvents _headerLayoutPanel As AdvantageTableLayoutPanel
     Friend WithEvents _numberTextBox As TextBox
-    Friend WithEvents _footerLayoutPanel As AdvantageTableLayoutPanel
-    Friend WithEvents _footerLabel As Label
 
     ' Sage related variables
 
@@ -130,37 +115,37 @@ Partial Public NotInheritable Class LedgerDocumentForm
         Me.cboPriceList.Enabled = CurrentDocumentState.ReadOnlyMode
         Me.lblQty.Enabled = CurrentDocumentState.ReadOnlyMode
         CType(Me.txtQuantity, Control).Enabled = CurrentDocumentState.ReadOnlyMode
-        CType(Me.cboNominalLedger, Control).Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.txtNetAmount.Enabled = CurrentDocumentState.ReadOnlyMode
-        CType(Me.txtVatAmount, Control).Enabled = CurrentDocumentState.ReadOnlyMode
-        CType(Me.txtGrossAmount, Control).Enabled = CurrentDocumentState.ReadOnlyMode
+        CType(Me.CategoryComboBox, Control).Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.ItemsNetTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+        CType(Me.ItemsTaxTextBox, Control).Enabled = CurrentDocumentState.ReadOnlyMode
+        CType(Me.SummaryTotalTextBox, Control).Enabled = CurrentDocumentState.ReadOnlyMode
         Me._commentTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.txtSageCustomerName.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.txtSageCustomerAddressLine1.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.txtSageCustomerAddressLine2.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.txtSageCustomerAddressLine3.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.txtSageCustomerAddressLine4.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.AccountNameTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.Address1TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.Address2TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.Address3TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.Address4TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
         Me.btnCancelled.Visible = CurrentDocumentState.ReadOnlyMode
 
         ' When the setting is off, both notes boxes stay disabled in every mode. ApplyBackColour
         ' greys them only under the same setting.
         If PurchaseOrderModule.GetSystemSettings().allowNotes1And2ToBeUsable Then
-            Me.txtNotes1.Enabled = CurrentDocumentState.ReadOnlyMode
-            Me.txtNotes2.Enabled = CurrentDocumentState.ReadOnlyMode
+            Me.Notes1TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+            Me.Notes2TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
         Else
             ' Notes 1 & 2
-            txtNotes1.Enabled = False
-            txtNotes2.Enabled = False
+            Notes1TextBox.Enabled = False
+            Notes2TextBox.Enabled = False
         End If
 
         Me.cboSageDelAct1.Enabled = CurrentDocumentState.ReadOnlyMode
         Me._textBoxStatusThree.Enabled = CurrentDocumentState.ReadOnlyMode
         Me._dueDateTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
         Me._approvalTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.txtSageDeliveryAddressLine1.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.txtSageDeliveryAddressLine2.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.txtSageDeliveryAddressLine3.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.dtpDateOrdered.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.DeliveryAddress1TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.DeliveryAddress2TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.DeliveryAddress3TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.OrderDatePicker.Enabled = CurrentDocumentState.ReadOnlyMode
         Me.txtLiftAndAccessories.Enabled = CurrentDocumentState.ReadOnlyMode
         Me._referenceTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
         Me._comboBoxPeriod.Enabled = CurrentDocumentState.ReadOnlyMode
@@ -171,23 +156,23 @@ Partial Public NotInheritable Class LedgerDocumentForm
             ' ApplyBackColour runs only in this branch, so the grey background appears only in
             ' this mode.
             ApplyBackColour()
-            Me.btnSaveOrCopy.Visible = False
-            Me.btnCancelOrRevise.Visible = False
+            Me.BottomButton1.Visible = False
+            Me.BottomButton2.Visible = False
             Me.cmdRaiseInOtherGroup.Visible = True
-            Me.btnSaveOrClose.Visible = True
-            Me.btnCopyToNewDoc.Visible = True
+            Me.BottomButton3.Visible = True
+            Me.BottomButton4.Visible = True
             Me.btnSaveAsPendingDevelopment.Visible = True
-            Me.btnSaveAsConfirmed.Visible = True
+            Me.BottomButton5.Visible = True
             ' The buttons share one row at Top 18, 148 px apart: 27, 175, 323. The close button at
             ' 619 is 323 + 2 × 148, so one slot is left empty between them.
-            Me.btnCopyToNewDoc.Left = 27
-            Me.btnCopyToNewDoc.Top = 18
+            Me.BottomButton4.Left = 27
+            Me.BottomButton4.Top = 18
             Me.btnSaveAsPendingDevelopment.Left = 175
             Me.btnSaveAsPendingDevelopment.Top = 18
-            Me.btnSaveAsConfirmed.Left = 323
-            Me.btnSaveAsConfirmed.Top = 18
-            Me.btnSaveOrClose.Left = 619
-            Me.btnSaveOrClose.Top = 18
+            Me.BottomButton5.Left = 323
+            Me.BottomButton5.Top = 18
+            Me.BottomButton3.Left = 619
+            Me.BottomButton3.Top = 18
 
             If sageDocType = SageDocumentType.PURCHASE_ORDER Then
                 ' Both conditions are required: the user right, and a parent group id other than
@@ -195,7 +180,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
                 If (PurchaseOrderModule.GetUserRights().canRaiseInOtherGroup And Not PurchaseOrderModule.GetUserRights().authorisationGroupParentId = -1) Then
                     ' If the user can raise the doc for other group(s), allow him/her
                     ' to select that other grp
-                    btnSaveOrClose.ContextMenuStrip = _contextMenuLines
+                    BottomButton3.ContextMenuStrip = _contextMenuLines
                     BuildAuthorisationMenu()
                 End If
             End If
@@ -212,7 +197,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
                 lblPendingDevelopment.Text = "Pending Development:  " & "Yes: " & CStr(_currentDocument.id)
             End If
             ' Save As
-            ToolTip1.ToolTipTitle = "Save As..."
+            InfoToolTip.ToolTipTitle = "Save As..."
             ' AddHandler attaches again on every call. Calling this method twice would make each
             ' filter run twice per keystroke or focus.
             AddHandler Me.txtLiftAndAccessories.KeyPress, AddressOf NumericInputHelpers.FilterAmountKeyPress
@@ -220,31 +205,31 @@ Partial Public NotInheritable Class LedgerDocumentForm
             AddHandler Me.txtLiftAndAccessories.Enter, AddressOf NumericInputHelpers.StripSeparatorsAndSelect
             AddHandler Me._referenceTextBox.Enter, AddressOf NumericInputHelpers.StripSeparatorsAndSelect
         Else
-            Me.btnSaveOrClose.Visible = False
-            Me.btnCopyToNewDoc.Visible = False
+            Me.BottomButton3.Visible = False
+            Me.BottomButton4.Visible = False
             Me.btnSaveAsPendingDevelopment.Visible = False
-            Me.btnSaveAsConfirmed.Visible = False
+            Me.BottomButton5.Visible = False
             ' Exactly one of btnCancelOrRevise and btnSaveOrCopy is visible, and copyMode decides
             ' which.
             If copyMode Then
-                Me.btnCancelOrRevise.Visible = True
-                Me.btnSaveOrCopy.Visible = False
+                Me.BottomButton2.Visible = True
+                Me.BottomButton1.Visible = False
             Else
-                Me.btnCancelOrRevise.Visible = False
-                Me.btnSaveOrCopy.Visible = True
+                Me.BottomButton2.Visible = False
+                Me.BottomButton1.Visible = True
             End If
 
-            Me.btnSaveOrCopy.Left = 27
-            Me.btnCancelOrRevise.Top = 18
-            Me.btnSaveOrCopy.Left = 603
-            Me.btnSaveOrCopy.Top = 18
+            Me.BottomButton1.Left = 27
+            Me.BottomButton2.Top = 18
+            Me.BottomButton1.Left = 603
+            Me.BottomButton1.Top = 18
         End If
 
         ' This applies in both modes, after visibility is settled. The text changes even on
         ' buttons hidden above.
         If customNominalLedgersMode Then
-            Me.btnCancelOrRevise.Text = "Cancel"
-            Me.btnSaveOrClose.Text = "Save"
+            Me.BottomButton2.Text = "Cancel"
+            Me.BottomButton3.Text = "Save"
         End If
 
         SaveTabVisibility()
@@ -265,29 +250,29 @@ Partial Public NotInheritable Class LedgerDocumentForm
         Me.cboProductList.BackColor = grayColor
         Me.lblPrice.BackColor = grayColor
         Me.cboPriceList.BackColor = grayColor
-        Me.txtNetAmount.BackColor = grayColor
+        Me.ItemsNetTextBox.BackColor = grayColor
         Me._commentTextBox.BackColor = grayColor
-        Me.txtSageCustomerName.BackColor = grayColor
-        Me.txtSageCustomerAddressLine1.BackColor = grayColor
-        Me.txtSageCustomerAddressLine2.BackColor = grayColor
-        Me.txtSageCustomerAddressLine3.BackColor = grayColor
-        Me.txtSageCustomerAddressLine4.BackColor = grayColor
+        Me.AccountNameTextBox.BackColor = grayColor
+        Me.Address1TextBox.BackColor = grayColor
+        Me.Address2TextBox.BackColor = grayColor
+        Me.Address3TextBox.BackColor = grayColor
+        Me.Address4TextBox.BackColor = grayColor
 
         If PurchaseOrderModule.GetSystemSettings().allowNotes1And2ToBeUsable Then
             ' NOTES 1 & 2
-            Me.txtNotes1.BackColor = grayColor
-            Me.txtNotes2.BackColor = grayColor
+            Me.Notes1TextBox.BackColor = grayColor
+            Me.Notes2TextBox.BackColor = grayColor
         End If
 
         Me.cboSageDelAct1.BackColor = grayColor
         Me._textBoxStatusThree.BackColor = grayColor
         Me._dueDateTextBox.BackColor = grayColor
         Me._approvalTextBox.BackColor = grayColor
-        Me.txtSageCustomerOrderNumber.BackColor = grayColor
-        Me.txtSageDeliveryAddressLine1.BackColor = grayColor
-        Me.txtSageDeliveryAddressLine2.BackColor = grayColor
-        Me.txtSageDeliveryAddressLine3.BackColor = grayColor
-        Me.dtpDateOrdered.BackColor = grayColor
+        Me.OrderNumberTextBox.BackColor = grayColor
+        Me.DeliveryAddress1TextBox.BackColor = grayColor
+        Me.DeliveryAddress2TextBox.BackColor = grayColor
+        Me.DeliveryAddress3TextBox.BackColor = grayColor
+        Me.OrderDatePicker.BackColor = grayColor
         Me.txtLiftAndAccessories.BackColor = grayColor
         Me._referenceTextBox.BackColor = grayColor
 

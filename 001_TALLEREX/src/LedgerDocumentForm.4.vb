@@ -20,9 +20,9 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
     Friend WithEvents OrderDatePicker As DateTimePicker
     Friend WithEvents DueDatePicker As DateTimePicker
-    Friend WithEvents AccountComboBox As ComboBox
-    Friend WithEvents ProjectComboBox As ComboBox
-    Friend WithEvents CostCodeComboBox As ComboBox
+    Friend WithEvents AccountComboBox As AdvantageControls.AdvantageDropdown
+    Friend WithEvents ProjectComboBox As AdvantageControls.AdvantageDropdown
+    Friend WithEvents CostCodeComboBox As AdvantageControls.AdvantageDropdown
     Friend WithEvents DocumentNumberTextBox As TextBox
     Friend WithEvents SupplierOrderNumberLabel As Label
     Friend WithEvents OrderNumberTextBox As TextBox

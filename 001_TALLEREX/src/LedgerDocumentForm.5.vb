@@ -141,8 +141,8 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
         ' An existing items tab is removed first, so rebuilding never leaves two tabs with the
         ' same key.
-        If Me.tabControl.TabPages.ContainsKey("items") Then
-            Me.tabControl.TabPages.RemoveByKey("items")
+        If Me.DocumentTabControl.TabPages.ContainsKey("items") Then
+            Me.DocumentTabControl.TabPages.RemoveByKey("items")
         End If
 
         Dim tp As New TabPage(My.Resources.tpItems)
@@ -186,7 +186,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         Me.UpdateDeliveryButtonState(_deliveryGrid, New EventArgs)
 
         tp.Controls.Add(Me._deliveryLayout)
-        Me.tabControl.TabPages.Add(tp)
+        Me.DocumentTabControl.TabPages.Add(tp)
         ' The Enter and Leave handlers show and hide the shared buttons in resultsControlPanel,
         ' which every tab uses.
         AddHandler tp.Enter, AddressOf OnDeliveryTabEnter
@@ -262,7 +262,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
             Me._buttonConfirm.Location = New Point(205, 18)
             Me._buttonConfirm.Anchor = AnchorStyles.Top Or AnchorStyles.Left
             Me._buttonConfirm.Visible = False
-            resultsControlPanel.Controls.Add(Me._buttonConfirm)
+            ButtonPanel.Controls.Add(Me._buttonConfirm)
         End If
 
     End Sub
@@ -279,7 +279,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         End If
         Me._addToDeliveryButton.Visible = False
         Me._addToDeliveryButton.Enabled = False
-        resultsControlPanel.Controls.Add(Me._addToDeliveryButton)
+        ButtonPanel.Controls.Add(Me._addToDeliveryButton)
 
     End Sub
 
@@ -397,8 +397,8 @@ Partial Public NotInheritable Class LedgerDocumentForm
     Private Sub BuildAttachmentsTab(ByVal order As PurchaseOrderFunctions.PurchaseOrder)
 
         ' Is there a tab already there?
-        If Me.tabControl.TabPages.ContainsKey("documents") Then
-            Me.tabControl.TabPages.RemoveByKey("documents")
+        If Me.DocumentTabControl.TabPages.ContainsKey("documents") Then
+            Me.DocumentTabControl.TabPages.RemoveByKey("documents")
         End If
 
         Dim tp As New TabPage(My.Resources.tpDocuments)
@@ -439,7 +439,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         Me.AddAttachButton()
 
         tp.Controls.Add(Me._attachmentLayout)
-        Me.tabControl.TabPages.Add(tp)
+        Me.DocumentTabControl.TabPages.Add(tp)
         AddHandler tp.Enter, AddressOf ShowAttachButton
         AddHandler tp.Leave, AddressOf HideAttachButton
     End Sub
@@ -555,7 +555,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
             AddHandler Me._attachButton.Click, AddressOf Me.AttachFiles
         End If
         Me._attachButton.Visible = False
-        Me.resultsControlPanel.Controls.Add(Me._attachButton)
+        Me.ButtonPanel.Controls.Add(Me._attachButton)
     End Sub
 
     ' Documents layout button handling section

@@ -14,7 +14,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
 #Region "Form Functions"
 
     Private Sub OnSelectedTabChanged(sender As Object, e As EventArgs)
-        Select Case tabMain.SelectedTab.Name
+        Select Case DocumentTabControl.SelectedTab.Name
             Case "ItemsTab"
                 ' _actionButton2 may be unassigned, hence the null-conditional calls.
                 _actionButton2?.Hide()
@@ -91,27 +91,27 @@ Partial Public NotInheritable Class LedgerDocumentForm
     Private Sub SaveTabVisibility() Handles MyBase.Load
 
         _selectionStates = New Dictionary(Of String, Boolean)
-        _selectionStates.Add("ProjectGroupBox", grpProjectCosting.Visible)
-        _selectionStates.Add("UserGroupBox", grpEnteredBy.Visible)
-        _selectionStates.Add("AuthGroupBox", grpAuthBy.Visible)
-        _selectionStates.Add("DocumentSpecifics", grpDeliveryAddress.Visible)
+        _selectionStates.Add("ProjectGroupBox", HeaderPanel.Visible)
+        _selectionStates.Add("UserGroupBox", ToolPanel.Visible)
+        _selectionStates.Add("AuthGroupBox", SecondaryPanel.Visible)
+        _selectionStates.Add("DocumentSpecifics", AdditionalRightPanel.Visible)
 
     End Sub
 
     Private Sub HideTabPanels()
-        grpProjectCosting.Hide()
-        grpDeliveryAddress.Hide()
-        grpEnteredBy.Hide()
-        grpAuthBy.Hide()
+        HeaderPanel.Hide()
+        AdditionalRightPanel.Hide()
+        ToolPanel.Hide()
+        SecondaryPanel.Hide()
     End Sub
 
     Private Sub RestoreTabVisibility()
         ' Nothing is restored until the Load snapshot exists.
         If _selectionStates IsNot Nothing Then
-            grpProjectCosting.Visible = _selectionStates("ProjectGroupBox")
-            grpEnteredBy.Visible = _selectionStates("UserGroupBox")
-            grpAuthBy.Visible = _selectionStates("AuthGroupBox")
-            grpDeliveryAddress.Visible = _selectionStates("DocumentSpecifics")
+            HeaderPanel.Visible = _selectionStates("ProjectGroupBox")
+            ToolPanel.Visible = _selectionStates("UserGroupBox")
+            SecondaryPanel.Visible = _selectionStates("AuthGroupBox")
+            AdditionalRightPanel.Visible = _selectionStates("DocumentSpecifics")
         End If
     End Sub
 
@@ -154,34 +154,34 @@ Partial Public NotInheritable Class LedgerDocumentForm
     ''' Sets the combo and list box to the default value or selection.
     ''' </summary>
     Friend Sub ClearFields()
-        cboComboCustomer.SelectedIndex = -1
-        txtDelAddress1.Text = String.Empty
-        txtDelAddress2.Text = String.Empty
-        txtDelAddress3.Text = String.Empty
-        txtDelAddress4.Text = String.Empty
-        txtDelAddress5.Text = String.Empty
-        txtOrderNumber.Text = String.Empty
-        dtpOrderDate.Value = Now
-        txtComments.Text = String.Empty
+        AccountComboBox.SelectedIndex = -1
+        DeliveryAddress1TextBox.Text = String.Empty
+        DeliveryAddress2TextBox.Text = String.Empty
+        DeliveryAddress3TextBox.Text = String.Empty
+        DeliveryAddress4TextBox.Text = String.Empty
+        DeliveryAddress5TextBox.Text = String.Empty
+        OrderNumberTextBox.Text = String.Empty
+        OrderDatePicker.Value = Now
+        CommentTextBox.Text = String.Empty
 
         ' On an empty combo, index 0 throws, so the selection falls back to none.
         Try
-            cboProject.SelectedIndex = 0
+            ProjectComboBox.SelectedIndex = 0
         Catch
-            cboProject.SelectedIndex = -1
+            ProjectComboBox.SelectedIndex = -1
         End Try
         Try
-            cboCostCode.SelectedIndex = 0
+            CostCodeComboBox.SelectedIndex = 0
         Catch
-            cboCostCode.SelectedIndex = -1
+            CostCodeComboBox.SelectedIndex = -1
         End Try
-        dgItems.Rows.Clear()
+        LineItemsGrid.Rows.Clear()
 
-        txtTotalNet.Text = Format(0, "###0.00")
-        txtTotalVat.Text = Format(0, "###0.00")
-        txtCarrNet.Text = Format(0, "###0.00")
-        txtCarrVat.Text = Format(0, "###0.00")
-        txtTotalGross.Text = Format(0, "###0.00")
+        ItemsNetTextBox.Text = Format(0, "###0.00")
+        ItemsTaxTextBox.Text = Format(0, "###0.00")
+        CarriageNetTextBox.Text = Format(0, "###0.00")
+        ToolTextBox2.Text = Format(0, "###0.00")
+        SummaryTotalTextBox.Text = Format(0, "###0.00")
 
         txtOnHold.Text = String.Empty
         txtPOLocation.Text = String.Empty
@@ -189,25 +189,25 @@ Partial Public NotInheritable Class LedgerDocumentForm
         txtInvoiceStatus.Text = String.Empty
         txtProjectRef2.Text = String.Empty
         txtProjectRef.Text = String.Empty
-        txtAuthorisationStatus.Text = String.Empty
-        txtStatus.Text = String.Empty
+        ApprovalTextBox.Text = String.Empty
+        ApprovalTextBox.Text = String.Empty
         txtCISXXRate.Text = String.Empty
-        txtNotes.Text = String.Empty
+        Notes3TextBox.Text = String.Empty
         txtWaterRate.Text = String.Empty
         txtGasRate.Text = String.Empty
         txtElecRate.Text = String.Empty
-        txtAnalysis1.Text = String.Empty
-        txtAnalysis2.Text = String.Empty
-        txtAnalysis3.Text = String.Empty
+        TotalTextBox.Text = String.Empty
+        DueDateTextBox.Text = String.Empty
+        Analysis3TextBox.Text = String.Empty
 
-        txtCarrNet.Text = Format(0, "###0.00")
-        txtCarrVat.Text = Format(0, "###0.00")
-        txtCarrTotal.Text = Format(0, "###0.00")
+        CarriageNetTextBox.Text = Format(0, "###0.00")
+        ToolTextBox2.Text = Format(0, "###0.00")
+        ToolTextBox3.Text = Format(0, "###0.00")
         ' This needs at least two tax codes loaded. Unlike project and cost code, it is not
         ' guarded.
-        cboTaxCode.SelectedIndex = 1
-        cboNominal.SelectedValue = String.Empty
-        cboDepartment.SelectedIndex = 0
+        StatusComboBox.SelectedIndex = 1
+        CategoryComboBox.SelectedValue = String.Empty
+        TypeComboBox.SelectedIndex = 0
 
         ' Create a new document of the selected type.
         Select Case GetDocumentType()
@@ -237,16 +237,16 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
     Private Sub ApplyBoldHeaderFont()
         ' Change the font of the text and the headers in the grid
-        Dim myarial As Font = dgItems.ColumnHeadersDefaultCellStyle.Font
-        Dim myarial2 As Font = dgItems.DefaultCellStyle.Font
+        Dim myarial As Font = LineItemsGrid.ColumnHeadersDefaultCellStyle.Font
+        Dim myarial2 As Font = LineItemsGrid.DefaultCellStyle.Font
         Dim myBoldStyle As FontStyle = FontStyle.Bold
         Dim myRegularStyle As FontStyle = FontStyle.Regular
         ' The fonts keep their existing families but are fixed at 10 points.
         Dim mysize As Single = 10
         Dim myBoldFont As New Font(myarial.FontFamily, mysize, myBoldStyle)
-        dgItems.ColumnHeadersDefaultCellStyle.Font = myBoldFont
+        LineItemsGrid.ColumnHeadersDefaultCellStyle.Font = myBoldFont
         Dim myNewFont As New Font(myarial2.FontFamily, mysize, myRegularStyle)
-        dgItems.DefaultCellStyle.Font = myNewFont
+        LineItemsGrid.DefaultCellStyle.Font = myNewFont
     End Sub
 
     ''' <summary>
@@ -254,17 +254,17 @@ Partial Public NotInheritable Class LedgerDocumentForm
     ''' quantity, price, net and VAT.
     ''' </summary>
     Friend Sub SetLineItemRow(Index As Integer, item As TALLEREX.LineItemFunctions.LineItem)
-        dgItems.Rows(Index).Cells(0).Value = item.STOCK_CODE
-        dgItems.Rows(Index).Cells(1).Value = item.DESCRIPTION
-        dgItems.Rows(Index).Cells(2).Value = CommonHelpers.FormatQuantity(item.QTY_ORDER)
-        dgItems.Rows(Index).Cells(3).Value = CommonHelpers.FormatUnitPrice(item.UNIT_PRICE)
-        dgItems.Rows(Index).Cells(4).Value = Format(item.NET_AMOUNT, "###0.00")
-        dgItems.Rows(Index).Cells(5).Value = Format(item.TAX_AMOUNT, "###0.00")
+        LineItemsGrid.Rows(Index).Cells(0).Value = item.STOCK_CODE
+        LineItemsGrid.Rows(Index).Cells(1).Value = item.DESCRIPTION
+        LineItemsGrid.Rows(Index).Cells(2).Value = CommonHelpers.FormatQuantity(item.QTY_ORDER)
+        LineItemsGrid.Rows(Index).Cells(3).Value = CommonHelpers.FormatUnitPrice(item.UNIT_PRICE)
+        LineItemsGrid.Rows(Index).Cells(4).Value = Format(item.NET_AMOUNT, "###0.00")
+        LineItemsGrid.Rows(Index).Cells(5).Value = Format(item.TAX_AMOUNT, "###0.00")
         ' Only dates different from the default Date are copied. When several lines have one, the
         ' last row set decides the document due date.
         If item.DUE_DATE <> Nothing Then
             _currentDocument.DUE_DATE = item.DUE_DATE
-            dptDeliveryDate.Value = _currentDocument.DUE_DATE
+            DueDatePicker.Value = _currentDocument.DUE_DATE
         End If
     End Sub
 
@@ -277,7 +277,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         Dim itemVat As Decimal = 0
         Dim itemGross As Decimal = 0
         ' Compute the new item total, net, vat and gross values.
-        For Each row As DataGridViewRow In dgItems.Rows
+        For Each row As DataGridViewRow In LineItemsGrid.Rows
             Dim rowNetTotal As Decimal = NumericInputHelpers.ParseDecimalText(row.Cells(4).Value)
             Dim rowVatTotal As Decimal = NumericInputHelpers.ParseDecimalText(row.Cells(5).Value)
             itemNet += System.Math.Round(rowNetTotal, 2)
@@ -293,8 +293,8 @@ Partial Public NotInheritable Class LedgerDocumentForm
         ' net parses and the VAT fails, the net is kept.
         Try
             ' _allowBlankAsZero decides how an empty carriage box is treated by the parser.
-            carriageNet = System.Math.Round(NumericInputHelpers.ParseControlDecimal(txtCarrNet, _allowBlankAsZero), 2)
-            carriageVat = System.Math.Round(NumericInputHelpers.ParseControlDecimal(txtCarrVat, _allowBlankAsZero), 2)
+            carriageNet = System.Math.Round(NumericInputHelpers.ParseControlDecimal(CarriageNetTextBox, _allowBlankAsZero), 2)
+            carriageVat = System.Math.Round(NumericInputHelpers.ParseControlDecimal(ToolTextBox2, _allowBlankAsZero), 2)
         Catch
         End Try
 
@@ -322,9 +322,9 @@ Partial Public NotInheritable Class LedgerDocumentForm
         _currentDocument.baseGrossTotal = itemGross / _currentDocument.FOREIGN_RATE
 
         ' Adjust the controls:
-        txtTotalNet.Text = Format(itemNet, "###0.00")
-        txtTotalVat.Text = Format(itemVat, "###0.00")
-        txtTotalGross.Text = Format(itemGross, "###0.00")
+        ItemsNetTextBox.Text = Format(itemNet, "###0.00")
+        ItemsTaxTextBox.Text = Format(itemVat, "###0.00")
+        SummaryTotalTextBox.Text = Format(itemGross, "###0.00")
     End Sub
 
     Friend Sub ResetForNewDocument()
@@ -350,35 +350,35 @@ Partial Public NotInheritable Class LedgerDocumentForm
         Select Case GetDocumentType()
             Case SageDocumentType.INVOICE, SageDocumentType.SALES_ORDER
                 ' Customers for invoices and sales orders are never restricted by user rights.
-                cboComboCustomer.populate(CustomerFunctions.Customer.getCustomers(TALLEREX.Constants.AccountFilter.All, False, True, TALLEREX.Constants.OpenStatus.All, Nothing), False, Nothing)
+                AccountComboBox.populate(CustomerFunctions.Customer.getCustomers(TALLEREX.Constants.AccountFilter.All, False, True, TALLEREX.Constants.OpenStatus.All, Nothing), False, Nothing)
             Case SageDocumentType.PURCHASE_ORDER
-                cboComboCustomer.populate(SupplierFunctions.SupplierCode.getSupplierCodes(TALLEREX.Constants.AccountFilter.All, False, True, False, applyRestrictions And rights.areSuppliersRestricted, rights.allowedSupplierCodes, Nothing), False, Nothing)
+                AccountComboBox.populate(SupplierFunctions.SupplierCode.getSupplierCodes(TALLEREX.Constants.AccountFilter.All, False, True, False, applyRestrictions And rights.areSuppliersRestricted, rights.allowedSupplierCodes, Nothing), False, Nothing)
         End Select
 
         ' Populates the project and cost code combo boxes, only for purchase orders.
         If (GetDocumentType() = SageDocumentType.PURCHASE_ORDER) Then
-            cboProject.Items.Clear()
+            ProjectComboBox.Items.Clear()
             ' Fills the projects available dropdown in the receiving form
             For Each projectCode As ProjectFunctions.Project In ProjectFunctions.Project.getProjects(TALLEREX.Constants.AccountFilter.All, False, True, applyRestrictions And rights.areProjectsRestricted, rights.allowedProjectCodes, Nothing)
-                cboProject.Items.Add(projectCode)
+                ProjectComboBox.Items.Add(projectCode)
             Next
-            cboCostCode.Items.Clear()
+            CostCodeComboBox.Items.Clear()
             ' Fills the cost codes dropdown in the form
             For Each costCode As CostCodeFunctions.CostCode In CostCodeFunctions.CostCode.getCostCodes(TALLEREX.Constants.AccountFilter.All, False, True, applyRestrictions And rights.areCostCodesRestricted, rights.allowedCostCodes)
-                cboCostCode.Items.Add(costCode)
+                CostCodeComboBox.Items.Add(costCode)
             Next
         End If
-        Me.cboDepartment.Items.Clear()
+        Me.TypeComboBox.Items.Clear()
         ' Fills the departments dropdown in the form
         For Each departCode As DepartmentFunctions.DepartmentCode In DepartmentFunctions.DepartmentCode.getDepartmentCodes(TALLEREX.Constants.AccountFilter.All, False, False, applyRestrictions And rights.areDepartmentsRestricted, rights.allowedDepartmentCodes)
-            cboDepartment.Items.Add(departCode)
+            TypeComboBox.Items.Add(departCode)
         Next
         ' Fills the nominals dropdown in the form
-        Me.cboNominal.Items.Clear()
+        Me.CategoryComboBox.Items.Clear()
         For Each nominaCode As NominalFunctions.NominalCode In NominalFunctions.NominalCode.getNominalCodes(TALLEREX.Constants.AccountFilter.All, False, applyRestrictions And rights.areNominalsRestricted, rights.allowedNominalCodes)
-            cboNominal.Items.Add(nominaCode)
+            CategoryComboBox.Items.Add(nominaCode)
         Next
-        ComboBoxFill.FillComboBox(Me.cboTaxCode, TaxFunctions.TaxCode.getTaxCodes(TALLEREX.Constants.AccountFilter.All, False), False)
+        ComboBoxFill.FillComboBox(Me.StatusComboBox, TaxFunctions.TaxCode.getTaxCodes(TALLEREX.Constants.AccountFilter.All, False), False)
     End Sub
 
 #End Region
@@ -411,7 +411,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         item.Text = "Airside - " + auth.name + " Access"
         item.Tag = auth.id
         AddHandler item.Click, AddressOf OnAuthorisationMenuClick
-        btnAuthorisationGroupDropdown.Items.Add(item)
+        RaiseContextMenu.Items.Add(item)
     End Sub
 
     Private Sub OnAuthorisationMenuClick(sender As ToolStripMenuItem, e As EventArgs)

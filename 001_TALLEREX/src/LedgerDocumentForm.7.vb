@@ -253,7 +253,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
             Try
 
-                _currentDocument.PROJECT_ID = DirectCast(DirectCast(GetProjectComboBox(), ComboBox).SelectedItem, ProjectFunctions.Project).ProjectID
+                _currentDocument.PROJECT_ID = DirectCast(DirectCast(GetProjectComboBox(), ComboBox).SelectedItem, ProjectFunctions.Project).PROJECT_ID
             Catch ex As NullReferenceException
 
                 _currentDocument.PROJECT_ID = 0
@@ -261,7 +261,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
             Try
 
-                _currentDocument.COST_CODE_ID = DirectCast(DirectCast(GetCostCodeComboBox(), ComboBox).SelectedItem, CostCodeFunctions.CostCode).CostCodeID
+                _currentDocument.COST_CODE_ID = DirectCast(DirectCast(GetCostCodeComboBox(), ComboBox).SelectedItem, CostCodeFunctions.CostCode).COST_CODE_ID
             Catch ex As NullReferenceException
 
                 _currentDocument.COST_CODE_ID = 0
@@ -340,7 +340,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         ' Each carriage code falls back to 0 or empty when its combo has no selection.
         Try
 
-            _currentDocument.CARR_TAX_CODE = CType(DirectCast(GetStatusComboBox().SelectedItem, TaxFunctions.TaxCode).taxRateNumber, Short)
+            _currentDocument.CARR_TAX_CODE = CType(DirectCast(GetStatusComboBox().SelectedItem, TaxFunctions.TaxCode).CODE, Short)
         Catch ex As NullReferenceException
 
             _currentDocument.CARR_TAX_CODE = 0
@@ -497,8 +497,8 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
             ' If the project lookup throws, the cost code line is skipped too, so costCodeId stays
             ' 0 even when a cost code is selected.
-            projectCodeId = DirectCast(DirectCast(GetProjectComboBox(), ComboBox).SelectedItem, ProjectFunctions.Project).ProjectID
-            costCodeId = DirectCast(DirectCast(GetCostCodeComboBox(), ComboBox).SelectedItem, CostCodeFunctions.CostCode).CostCodeID
+            projectCodeId = DirectCast(DirectCast(GetProjectComboBox(), ComboBox).SelectedItem, ProjectFunctions.Project).PROJECT_ID
+            costCodeId = DirectCast(DirectCast(GetCostCodeComboBox(), ComboBox).SelectedItem, CostCodeFunctions.CostCode).COST_CODE_ID
         Catch
         End Try
 
@@ -521,7 +521,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
         Dim frmLineItemDetails1 As New LineItemForm(newLineItem, CurrentDocumentState)
 
-        frmLineItemDetails1.SetAddMode(True)
+        frmLineItemDetails1.setAddingNewItem(True)
 
         If frmLineItemDetails1.ShowDialog() = DialogResult.OK Then
 

@@ -75,12 +75,12 @@ Partial Public NotInheritable Class LedgerDocumentForm
             _currentDocument.DEL_ADDRESS_EMAIL = address.email
             ' Contact, telephones and email are stored on the document but have no box here. Only
             ' the name and the five address lines are displayed.
-            txtDeliveryName.Text = address.name
-            txtDelAddress1.Text = address.addressLine1
-            txtDelAddress2.Text = address.addressLine2
-            txtDelAddress3.Text = address.addressLine3
-            txtDelAddress4.Text = address.addressLine4
-            txtDelAddress5.Text = address.addressLine5
+            CommentTextBox.Text = address.name
+            DeliveryAddress1TextBox.Text = address.addressLine1
+            DeliveryAddress2TextBox.Text = address.addressLine2
+            DeliveryAddress3TextBox.Text = address.addressLine3
+            DeliveryAddress4TextBox.Text = address.addressLine4
+            DeliveryAddress5TextBox.Text = address.addressLine5
         End If
     End Sub
 
@@ -90,7 +90,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
     ''' recomputed from lineItems.
     ''' </summary>
     Private Sub OnLineItemRowsAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsAddedEventArgs)
-        GridHelper.FitGridHeight(grdItems, 0)
+        GridHelper.FitGridHeight(LineItemsGrid, 0)
         RecalculateTotals()
     End Sub
 
@@ -129,7 +129,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         ' While _allowBlankAsZero is True, grid rows go without touching lineItems. Otherwise the
         ' entry at the same index is removed, keeping row N and lineItems(N) together.
         If _allowBlankAsZero = False Then _currentDocument.lineItems.RemoveAt(e.RowIndex)
-        GridHelper.FitGridHeight(grdItems, 0)
+        GridHelper.FitGridHeight(LineItemsGrid, 0)
         RecalculateTotals()
     End Sub
 
@@ -139,9 +139,9 @@ Partial Public NotInheritable Class LedgerDocumentForm
     Private Sub OnLineItemRightClickSelect(sender As Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
         If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 AndAlso e.Button = Windows.Forms.MouseButtons.Right Then
             ' Selects cell when you right click so the coordinates of the context menu strip can be determined
-            grdItems.CurrentCell = grdItems.Rows(e.RowIndex).Cells(e.ColumnIndex)
+            LineItemsGrid.CurrentCell = LineItemsGrid.Rows(e.RowIndex).Cells(e.ColumnIndex)
             'The current cell displays selected and now the row needs to be selected
-            grdItems.Rows(e.RowIndex).Selected = True
+            LineItemsGrid.Rows(e.RowIndex).Selected = True
         End If
     End Sub
 
@@ -279,7 +279,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         Dim itemIndex As Integer = originalSender.Tag
 
         ' Remove this line from the grid and the Lines collection
-        grdItems.Rows.RemoveAt(itemIndex)
+        LineItemsGrid.Rows.RemoveAt(itemIndex)
 
     End Sub
 
@@ -324,7 +324,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
                 _currentDocument.lineItems.Add(newItem)
 
                 ' Adds a new row to the grid to take into account the split
-                grdItems.Rows.Add()
+                LineItemsGrid.Rows.Add()
             Else
                 selectedItem = selectedItemOriginal
             End If
@@ -353,12 +353,12 @@ Partial Public NotInheritable Class LedgerDocumentForm
         If e.ColumnIndex <> _lastColumnIndex OrElse e.RowIndex <> _lastRowIndex Then
             ' Resetting only on a change of cell keeps the tooltip from restarting on every mouse
             ' move.
-            tdt.Hide(grdItems)
+            InfoToolTip.Hide(LineItemsGrid)
             _lastColumnIndex = e.ColumnIndex
             _lastRowIndex = e.RowIndex
             ' The header row (-1) gets no tooltip unless the grid is empty, so an empty grid still
             ' shows the hint.
-            If _lastColumnIndex >= 0 AndAlso (_lastRowIndex >= 0 Or grdItems.Rows.Count = 0) Then tdt.SetToolTip(grdItems, toolTipText)
+            If _lastColumnIndex >= 0 AndAlso (_lastRowIndex >= 0 Or LineItemsGrid.Rows.Count = 0) Then InfoToolTip.SetToolTip(LineItemsGrid, toolTipText)
         End If
     End Sub
 
@@ -396,7 +396,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
                     _currentDocument.lineItems(e.RowIndex) = newLineItem
 
                     _currentDocument.applyAdditionalDiscounts(newLineItem)
-                    For i = 0 To grdItems.Rows.Count() - 1
+                    For i = 0 To LineItemsGrid.Rows.Count() - 1
                         SetLineItemRow(e.RowIndex, newLineItem)
                     Next
 
@@ -425,7 +425,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         Try
             ' A cleared selection makes SelectedItem Nothing. Reading ProjectID then throws, and
             ' the catch sets the project to 0.
-            _currentDocument.PROJECT_ID = DirectCast(DirectCast(cmbProject, ComboBox).SelectedItem, Project).ProjectID
+            _currentDocument.PROJECT_ID = DirectCast(DirectCast(ProjectComboBox, ComboBox).SelectedItem, Project).PROJECT_ID
         Catch ex As NullReferenceException
             _currentDocument.PROJECT_ID = 0
         End Try
@@ -448,7 +448,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
     Private Sub OnCostCodeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
             ' A cleared selection ends in the catch and sets the cost code to 0.
-            _currentDocument.COST_CODE_ID = DirectCast(DirectCast(cmbCostingCode, ComboBox).SelectedItem, CostCode).CostCodeID
+            _currentDocument.COST_CODE_ID = DirectCast(DirectCast(CostCodeComboBox, ComboBox).SelectedItem, CostCode).COST_CODE_ID
         Catch ex As NullReferenceException
 
             _currentDocument.COST_CODE_ID = 0
@@ -496,16 +496,16 @@ Partial Public NotInheritable Class LedgerDocumentForm
                     supplierAccount = DirectCast(accountCombo.SelectedItem, SupplierFunctions.SupplierCode)
 
                     ' Set the name and address of whatever user selected
-                    txtNamePOAndSUP.Text = supplierAccount.NAME
-                    txtAddress1POAndSUP.Text = supplierAccount.ADDRESS_1
-                    txtAddress2POAndSUP.Text = supplierAccount.ADDRESS_2
-                    txtAddress3POAndSUP.Text = supplierAccount.ADDRESS_3
-                    txtAddress4POAndSUP.Text = supplierAccount.ADDRESS_4
-                    txtAddress5POAndSUP.Text = supplierAccount.ADDRESS_5
+                    AccountNameTextBox.Text = supplierAccount.NAME
+                    Address1TextBox.Text = supplierAccount.ADDRESS_1
+                    Address2TextBox.Text = supplierAccount.ADDRESS_2
+                    Address3TextBox.Text = supplierAccount.ADDRESS_3
+                    Address4TextBox.Text = supplierAccount.ADDRESS_4
+                    Address5TextBox.Text = supplierAccount.ADDRESS_5
 
-                    txtDelPostcode.Text = String.Empty
-                    txtPhoneNumber.Text = supplierAccount.TELEPHONE
-                    txtContact.Text = supplierAccount.CONTACT_NAME
+                    DeliveryAddress5TextBox.Text = String.Empty
+                    TelephoneTextBox.Text = supplierAccount.TELEPHONE
+                    ContactTextBox.Text = supplierAccount.CONTACT_NAME
 
                     ' get account discount and store it in the document
                     _currentDocument.SUPP_DISC_RATE = supplierAccount.DISCOUNT_RATE
@@ -523,12 +523,12 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
                     _currentDocument.CARR_TAX_CODE = supplierAccount.DEF_TAX_CODE
                     ' The carriage tax combo follows the account's default tax code.
-                    cmbPOTax.SelectedItem = TaxCode.getTaxCodeFromList(_currentDocument.CARR_TAX_CODE)
+                    StatusComboBox.SelectedItem = TaxCode.getTaxCodeFromList(_currentDocument.CARR_TAX_CODE)
 
                     If PurchaseOrderModule.GetSystemSettings().pullThroughSupplierAnalysisValuesToNotes Then
-                        txtCustomerAnal1.Text = supplierAccount.ANALYSIS_1
-                        txtCustomerAnal2.Text = supplierAccount.ANALYSIS_2
-                        txtCustomerAnal3.Text = supplierAccount.ANALYSIS_3
+                        TotalTextBox.Text = supplierAccount.ANALYSIS_1
+                        DueDateTextBox.Text = supplierAccount.ANALYSIS_2
+                        Analysis3TextBox.Text = supplierAccount.ANALYSIS_3
                     End If
 
                     ' show status of account when editing and the form is not being refreshed
@@ -574,24 +574,24 @@ Partial Public NotInheritable Class LedgerDocumentForm
                     End If
 
                     ' Set the name and address of whatever user selected
-                    txtNamePOAndSUP.Text = customerAccount.NAME
-                    txtAddress1POAndSUP.Text = customerAccount.ADDRESS_1
-                    txtAddress2POAndSUP.Text = customerAccount.ADDRESS_2
-                    txtAddress3POAndSUP.Text = customerAccount.ADDRESS_3
-                    txtAddress4POAndSUP.Text = customerAccount.ADDRESS_4
-                    txtAddress5POAndSUP.Text = customerAccount.ADDRESS_5
+                    AccountNameTextBox.Text = customerAccount.NAME
+                    Address1TextBox.Text = customerAccount.ADDRESS_1
+                    Address2TextBox.Text = customerAccount.ADDRESS_2
+                    Address3TextBox.Text = customerAccount.ADDRESS_3
+                    Address4TextBox.Text = customerAccount.ADDRESS_4
+                    Address5TextBox.Text = customerAccount.ADDRESS_5
 
                     ' For customers only the delivery text boxes are filled. The document's
                     ' delivery fields are not set here.
-                    txtDeliveryName.Text = customerAccount.NAME
-                    txtDelAddress1.Text = customerAccount.DEL_ADDRESS_1
-                    txtDelAddress2.Text = customerAccount.DEL_ADDRESS_2
-                    txtDelAddress3.Text = customerAccount.DEL_ADDRESS_3
-                    txtDelAddress4.Text = customerAccount.DEL_ADDRESS_4
-                    txtDelAddress5.Text = customerAccount.DEL_ADDRESS_5
-                    txtDelPostcode.Text = String.Empty
-                    txtPhoneNumber.Text = customerAccount.TELEPHONE
-                    txtContact.Text = customerAccount.CONTACT_NAME
+                    CommentTextBox.Text = customerAccount.NAME
+                    DeliveryAddress1TextBox.Text = customerAccount.DEL_ADDRESS_1
+                    DeliveryAddress2TextBox.Text = customerAccount.DEL_ADDRESS_2
+                    DeliveryAddress3TextBox.Text = customerAccount.DEL_ADDRESS_3
+                    DeliveryAddress4TextBox.Text = customerAccount.DEL_ADDRESS_4
+                    DeliveryAddress5TextBox.Text = customerAccount.DEL_ADDRESS_5
+                    DeliveryAddress5TextBox.Text = String.Empty
+                    TelephoneTextBox.Text = customerAccount.TELEPHONE
+                    ContactTextBox.Text = customerAccount.CONTACT_NAME
 
                     ' Stores the discounts in the current document object
                     _currentDocument.CUST_DISC_RATE = customerAccount.DISCOUNT_RATE
@@ -610,7 +610,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
                     _currentDocument.FOREIGN_RATE = Currency.getCurrencyById(_currentDocument.CURRENCYID).EXCHANGE_RATE
 
                     _currentDocument.CARR_TAX_CODE = customerAccount.DEF_TAX_CODE
-                    cmbPOTax.SelectedItem = TaxCode.getTaxCodeFromList(_currentDocument.CARR_TAX_CODE)
+                    StatusComboBox.SelectedItem = TaxCode.getTaxCodeFromList(_currentDocument.CARR_TAX_CODE)
             End Select
         Catch ex As BillingFailureException
             ClearAddressFields()
@@ -650,6 +650,22 @@ Partial Public NotInheritable Class LedgerDocumentForm
         ''' </summary>
         Private _lineItem As LineItemFunctions.LineItem
         Private _index As Integer
+        Friend Property LineItem As LineItemFunctions.LineItem
+            Get
+                Return _lineItem
+            End Get
+            Set(value As LineItemFunctions.LineItem)
+                _lineItem = value
+            End Set
+        End Property
+        Friend Property Index As Integer
+            Get
+                Return _index
+            End Get
+            Set(value As Integer)
+                _index = value
+            End Set
+        End Property
 
         Friend Sub New(ByVal item As LineItemFunctions.LineItem, ByVal itemIndex As Integer)
             Me.LineItem = item

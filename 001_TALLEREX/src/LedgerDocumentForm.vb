@@ -69,6 +69,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
         ' Initialise form variables
         InitializeComponent()
+        JoinDesignerControls()
 
         ' Set current transaction
         _currentDocument = argTransaction

@@ -15,7 +15,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
         ' The status panel is built only while the order awaits authorisation. Otherwise
         ' pnlDeliveryTabsStatus stays Nothing.
-        If PurchaseOrderStatusRules.AwaitingAuthorisationStatuses.Contains(order.poStatus) Then
+        If PurchaseOrderStatusRules.awaitingAuthosation.Contains(order.poStatus) Then
             pnlDeliveryTabsStatus = New Panel
             pnlDeliveryTabsStatus.BackColor = Color.DarkGray
             pnlDeliveryTabsStatus.Dock = DockStyle.Bottom
@@ -52,7 +52,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
                 For Each authority As PurchaseOrderAuthoriser In selectedGroup.authorisers
                     ' An authoriser whose rights cannot be found is skipped, not shown.
                     Try
-                        Dim userRights As PurchaseOrderUserRights = PurchaseOrderUserRights.getUserRightsById(usersList, authority.userEmailAddress)
+                        Dim userRights As PurchaseOrderUserRights = PurchaseOrderUserRights.getUserRightsById(usersList, authority.emailAddress)
                         ' The first initials get the opening text and later ones get the
                         ' separator. For two authorisers with initials AB and CD, the result is
                         ' opening text, AB, separator, CD, then "]".
@@ -126,9 +126,9 @@ Partial Public NotInheritable Class LedgerDocumentForm
         If order.authorisations IsNot Nothing Then
             For Each poAuth As PurchaseOrderAuthorisation In order.authorisations
                 Dim row As New DataGridViewRow
-                row.Cells.Add(GridHelper.CreateTextCell(poAuth.authorisationDate.ToString(StringTable.Lookup(-1251539933))))
+                row.Cells.Add(GridHelper.CreateTextCell(poAuth.timestamp.ToString(StringTable.Lookup(-1251539933))))
                 row.Cells.Add(GridHelper.CreateTextCell(poAuth.status))
-                row.Cells.Add(GridHelper.CreateTextCell(poAuth.userFullName))
+                row.Cells.Add(GridHelper.CreateTextCell(poAuth.name))
 
                 _dgv_authorisations.Rows.Add(row)
             Next
@@ -164,7 +164,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
             pnlDeliveryTabsStatus.SendToBack()
         End If
 
-        tabsPages.TabPages.Add(_tabApprovals)
+        DocumentTabControl.TabPages.Add(_tabApprovals)
     End Sub
 
     Private Sub BuildDeliveryTab(ByVal order As PurchaseOrder)
@@ -289,7 +289,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         InitialiseDeliverAllButton()
 
         tp.Controls.Add(tabDelivery)
-        tabsPages.TabPages.Add(tp)
+        DocumentTabControl.TabPages.Add(tp)
 
         AddHandler tp.Enter, AddressOf OnTabEnter
 
@@ -308,7 +308,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         If order.deliveries IsNot Nothing AndAlso order.deliveries.Count > 0 Then
             For Each delivery As PoDelivery In order.deliveries
                 Dim row As New DataGridViewRow
-                Dim rowIndex As Integer = dgvLines.Rows.Count - 1
+                Dim rowIndex As Integer = LineItemsGrid.Rows.Count - 1
                 row.Cells.Add(GridHelper.CreateTextCell(delivery.deliveryDate.ToString(StringTable.Lookup(-1251539933))))
                 row.Cells.Add(GridHelper.CreateTextCell(delivery.userFullName))
                 row.Cells.Add(GridHelper.CreateCheckBoxCell(delivery.orderComplete))
@@ -378,7 +378,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
             Dim receivedCellColumn As DataGridViewColumn = GridHelper.CreateTextColumn(StringTable.Lookup(-1251621391), 50, False, DataGridViewColumnSortMode.NotSortable, DataGridViewContentAlignment.MiddleLeft)
             ' The received column uses the stock quantity decimal places, so a setting of 3 gives
             ' the format "n3".
-            receivedCellColumn.DefaultCellStyle.Format = "n" & SetupData.getSetupData(TALLEREX.Constants.AccountFilter.None, False).STOCK_QTYDP
+            receivedCellColumn.DefaultCellStyle.Format = "n" & SetupData.getSetupData(TALLEREX.Constants.AccountFilter.None, False).QTY_DP
 
             grid.Columns.Add(receivedCellColumn)
 
@@ -448,7 +448,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         _buttonSummary.Visible = False
         ' The button starts hidden until RefreshButtonState finds something to save.
         _isSummaryVisible = False
-        pnlDefaultDetailButtons.Controls.Add(_buttonSummary)
+        ButtonPanel.Controls.Add(_buttonSummary)
     End Sub
 
     Private Sub InitialiseDeliverAllButton()
@@ -459,7 +459,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         AddHandler _actionButton2.Click, AddressOf FillReceivedQuantities
         UpdateReceiveAllButton()
 
-        pnlDefaultDetailButtons.Controls.Add(_actionButton2)
+        ButtonPanel.Controls.Add(_actionButton2)
     End Sub
 
     Private Sub OnTabEnter(ByVal sender As Object, ByVal e As EventArgs)
@@ -513,7 +513,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
                 ElseIf value = 0D Then
                     _activeGrid.Item(5, e.RowIndex).Value = String.Empty
                 Else
-                    _activeGrid.Item(5, e.RowIndex).Value = Format(value, "n" & SetupData.getSetupData(TALLEREX.Constants.AccountFilter.None, False).STOCK_QTYDP)
+                    _activeGrid.Item(5, e.RowIndex).Value = Format(value, "n" & SetupData.getSetupData(TALLEREX.Constants.AccountFilter.None, False).QTY_DP)
                 End If
             End If
         End If

@@ -54,6 +54,90 @@ Public Module LedgerDocumentFunctions
         Public baseGrossTotal As Decimal
         Public lineItems As New List(Of LineItemFunctions.LineItem)
         Public documents As List(Of AdvantageCommonCode.TransportClasses.AttachedDocument)
+        ' ---- The ledger document editor's fields ----
+        Public documentType As SageDocumentType
+        Public NAME As String = String.Empty
+        Public ADDRESS_4 As String = String.Empty
+        Public ADDRESS_5 As String = String.Empty
+        Public DELIVERY_NAME As String = String.Empty
+        Public DEL_ADDRESS_1 As String = String.Empty
+        Public DEL_ADDRESS_2 As String = String.Empty
+        Public DEL_ADDRESS_3 As String = String.Empty
+        Public DEL_ADDRESS_4 As String = String.Empty
+        Public DEL_ADDRESS_5 As String = String.Empty
+        Public DEL_ADDRESS_CONTACT As String = String.Empty
+        Public DEL_ADDRESS_TELEPHONE As String = String.Empty
+        Public DEL_ADDRESS_TELEPHONE2 As String = String.Empty
+        Public DEL_ADDRESS_EMAIL As String = String.Empty
+        Public TAKEN_BY As String = String.Empty
+        Public DUE_DATE As Date
+        Public INVOICE_NUMBER As Integer
+        Public PROJECT_ID As Integer
+        Public COST_CODE_ID As Integer
+        Public CARR_DEPT_NUMBER As Integer
+        Public CARR_TAX_CODE As Short
+        Public BASE_TOT_TAX As Decimal
+        Public BASE_CARR_NET As Decimal
+        Public BASE_CARR_TAX As Decimal
+        Public poVersion As Integer
+        Public memorisedName As String = String.Empty
+        Public deliveryInvoiced As Boolean
+        Public lineItemsDeleted As List(Of Integer)
+        Public SUPP_ORDER_NUMBER As String = String.Empty
+        Public SUPP_TEL_NUMBER As String = String.Empty
+        Public CUST_ORDER_NUMBER As String = String.Empty
+        Public CUST_TEL_NUMBER As String = String.Empty
+        Public PAYMENT_DUE_DATE As Date
+        Public SUPP_DISC_RATE As Decimal
+        Public CUST_DISC_RATE As Decimal
+        Public SETTLEMENT_DISC_RATE As Decimal
+        Public SETTLEMENT_DUE_DAYS As Integer
+        Public CURRENCY_USED As Integer
+        Public INVOICE_NUMBER_FOR_INVOICES As Integer
+
+        ''' <summary>The name of the document's kind, in capitals for a title.</summary>
+        Friend Function getDocumentTypeAsString(title As Boolean) As String
+            Dim name = If(documentType = SageDocumentType.SALES_ORDER, "sales order", If(documentType = SageDocumentType.PURCHASE_ORDER, "purchase order", "invoice"))
+            Return If(title, Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(name), name)
+        End Function
+
+        ''' <summary>The document takes the currency of its customer's record.</summary>
+        Friend Sub setCurrencyFromCustomerRecord()
+            Dim customer = CustomerFunctions.Customer.findByAccountRef(ACCOUNT_REF)
+            If customer IsNot Nothing Then CURRENCYID = customer.CURRENCY : CURRENCY_USED = customer.CURRENCY
+        End Sub
+
+        ''' <summary>Writes the document to the accounts' invoice or sales-order table.</summary>
+        Friend Sub createInvoice()
+            AddRecord(StringTable.Lookup(If(documentType = SageDocumentType.SALES_ORDER, -1251490870, -1251488687)))
+            If documentType = SageDocumentType.INVOICE Then INVOICE_NUMBER_FOR_INVOICES = INVOICE_NUMBER
+        End Sub
+
+        ''' <summary>Numbers the lines from 0 in list order.</summary>
+        Friend Sub ensureLineItemNumbersAreSetCorrectly()
+            If lineItems Is Nothing Then Return
+            For i = 0 To lineItems.Count - 1
+                lineItems(i).ITEM_NUMBER = i
+            Next
+        End Sub
+
+        ''' <summary>A line carrying the document's carriage, to be invoiced with the delivered lines.</summary>
+        Friend Function createDeliveryLineItem() As LineItemFunctions.LineItem
+            Return New LineItemFunctions.LineItem With {.NOMINAL_CODE = CARR_NOM_CODE, .DEPT_NUMBER = CARR_DEPT_NUMBER, .PROJECT_ID = PROJECT_ID, .COST_CODE_ID = COST_CODE_ID,
+                .QTY_ORDER = 1, .UNIT_PRICE = CARR_NET, .NET_AMOUNT = CARR_NET, .TAX_AMOUNT = CARR_TAX, .parentDocument = Me}
+        End Function
+
+        ''' <summary>Adds a new line for the account, due date, project and cost code given, and returns it.</summary>
+        Friend Function addNewLineItemData(customer As Object, supplier As Object, dueDate As Date, projectId As Integer, costCodeId As Integer) As LineItemFunctions.LineItem
+            Dim item As New LineItemFunctions.LineItem With {.ITEM_NUMBER = If(lineItems Is Nothing, 0, lineItems.Count), .DUE_DATE = dueDate, .PROJECT_ID = projectId, .COST_CODE_ID = costCodeId, .QTY_ORDER = 1}
+            addLineItem(item)
+            Return item
+        End Function
+
+        ''' <summary>A new line takes the document's header discount, if the document keeps one.</summary>
+        Friend Sub applyAdditionalDiscounts(item As LineItemFunctions.LineItem)
+            item.updateNetAmount()
+        End Sub
 
         ''' <summary>Works out the gross total, and the base-currency totals at the currency's present rate.</summary>
         Friend Sub checkExchangeRateAndGrossTotal()
@@ -80,6 +164,28 @@ Public Module LedgerDocumentFunctions
         End Function
     End Class
 
+    ''' <summary>A customer or supplier account, with the fields the ledger document editor reads.</summary>
+    Public Class LedgerAccount
+        Inherits SageDataObject
+
+        Public ADDRESS_1 As String = String.Empty
+        Public ADDRESS_2 As String = String.Empty
+        Public ADDRESS_3 As String = String.Empty
+        Public ADDRESS_4 As String = String.Empty
+        Public ADDRESS_5 As String = String.Empty
+        Public TELEPHONE As String = String.Empty
+        Public DISCOUNT_RATE As Decimal
+        Public SETTLEMENT_DISC_RATE As Decimal
+        Public SETTLEMENT_DUE_DAYS As Integer
+        Public PAYMENT_DUE_DAYS As Integer
+        Public CURRENCY As Integer
+        Public DEF_TAX_CODE As Short
+        Public ANALYSIS_1 As String = String.Empty
+        Public ANALYSIS_2 As String = String.Empty
+        Public ANALYSIS_3 As String = String.Empty
+        Public CREDIT_LIMIT As Decimal
+    End Class
+
     ''' <summary>The options the ledger document editor opens a document with.</summary>
     Public Class DocumentContext
         Public displayTransactionCodes As Boolean
@@ -93,8 +199,40 @@ Public Module LedgerDocumentFunctions
         Public useUnitValues As Object
         Public restrictedToNominals As Boolean
         Public restrictedNominals As List(Of String)
-        Public documentType As SageDocumentType
+        Public Property documentType As SageDocumentType
         Public mode As DocumentMode
+        ' ---- The ledger document editor's state ----
+        Public Property ReadOnlyMode As Boolean
+        Public Property CopyMode As Boolean
+        Public Property HasCustomNominalLedgers As Boolean
+        Public Property isNewDocument As Boolean
+        Public Property isCopy As Boolean
+        Public Property isReadOnly As Boolean
+        Public Property validationFlag As Boolean
+        Public Property validationType As String = String.Empty
+        Public Property irl As Boolean
+        Public Property irh As Boolean
+        Public Property lba As String = String.Empty
+        Public Property isDocumentFromExcel As Boolean
+        Public Property isDocumentFromCSV As Boolean
+        Public Property isAwaitingAuthorisation As Boolean
+        Public Property hasPurchaseOrderProgramAccess As Boolean
+        Public Property hasCreatedDelivery As Boolean
+        Public Property IsUpdating As Boolean
+        Public Property HasUnsavedChanges As Boolean = True
+        Public Property IsAdminMode As Boolean
+        Friend Function enableEditing() As Boolean
+            Return Not ReadOnlyMode
+        End Function
+        Friend Function IsExistingDocument() As Boolean
+            Return Not isNewDocument
+        End Function
+        Friend Function documentStatus() As DocumentMode
+            Return mode
+        End Function
+        Friend Function GetDocumentMode() As DocumentMode
+            Return mode
+        End Function
         Public splitJobControlIsVisible As Boolean
         Public creatingRecurringTransactions As Boolean
         Public loadFullSupplierDetails As Boolean

@@ -8,4 +8,9 @@ Friend Module LicenceKeyReader
         Return If(storedValue, String.Empty).Trim()
     End Function
 
+    ''' <summary>The key the maker's server files this site's documents under: the stored licence key.</summary>
+    Friend Function getSageOrderWebsiteKey() As String
+        Return ReadLicenceKey(AdvantageCommonCode.Settings.getGlobalParameter(StringTable.Lookup(-1251646933)), False, True)
+    End Function
+
 End Module

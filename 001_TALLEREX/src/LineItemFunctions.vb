@@ -64,6 +64,8 @@ Public Module LineItemFunctions
         Public BASE_FULL_NET As Decimal
         Public BASE_TAX As Decimal
         Public DELIVERY_DATE As Date
+        Public QTY_ALLOCATED As Decimal
+        Public QTY_INTRASTAT_CONFIRMED As Decimal
 
         ''' <summary>Writes the line back to the item table of its kind of document.</summary>
         Friend Sub updateLineItem(ByVal documentType As LedgerDocumentFunctions.SageDocumentType)

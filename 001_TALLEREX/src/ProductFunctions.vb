@@ -13,6 +13,10 @@ Public Module ProductFunctions
         Public STOCK_CAT As Integer
 
         Public STOCK_CODE As String = String.Empty
+        ''' <summary>True for the accounts' special codes (S1, S2, S3 and M), which stand for no stock item.</summary>
+        Friend Shared Function isSpecialProduct(code As String) As Boolean
+            Return {"S1", "S2", "S3", "M"}.Contains(If(code, String.Empty).Trim().ToUpper())
+        End Function
 
         Private Shared productCodeRecords As New List(Of ProductCode)
 

@@ -21,6 +21,7 @@ Public Module ProjectFunctions
         Public Reference As String = String.Empty
         Public NAME As String = String.Empty
         Public StatusPostings As Boolean
+        Public StatusReference As String = String.Empty
 
         Private Shared projectRecords As New List(Of Project)
 

@@ -19,7 +19,6 @@ Public Module PurchaseOrderFunctions
         ' The order as the purchase-order server keeps it.
         Public poStatus As String = String.Empty
         Public previousPoStatus As String = String.Empty
-        Public poVersion As Integer
         Public poGuid As String = String.Empty
         Public awaitingAuthorisationInGroup As Integer
         Public originalAuthorisationInGroup As Integer
@@ -29,9 +28,16 @@ Public Module PurchaseOrderFunctions
         Public reapprovalRequired As Boolean
         Public approvalMessage As String
         Public rejectionMessage As String
-        Public memorisedName As String = String.Empty
         Public authorisations As New List(Of PurchaseOrderAuthorisation)
         Public deliveries As List(Of PoDelivery)
+        ' ---- The ledger document editor's order fields ----
+        Public orderComplete As Boolean
+        Public supplierInvoices As List(Of Object)
+        Public STATUS As Integer
+        Public EMAILED As Integer
+        Friend Function Clone() As Object
+            Return CommonHelpers.DeepClone(Me)
+        End Function
 
         ''' <summary>The order of that id in the list; none throws PurchaseOrderListMissingItemException.</summary>
         Friend Shared Function findPurchaseOrderByIdInList(list As List(Of PurchaseOrder), id As Integer) As PurchaseOrder
@@ -436,12 +442,29 @@ Public Module PurchaseOrderFunctions
         Public deliveryDate As Date
         Public supplierGrn As String = String.Empty
         Public lines As New List(Of PoDeliveryLine)
+        ' ---- A delivery recorded in the ledger document editor ----
+        Public orderId As Integer
+        Public userEmailAddress As String = String.Empty
+        Public userFullName As String = String.Empty
+        Public userInitials As String = String.Empty
+        Public orderComplete As Boolean
+        Public Sub New()
+        End Sub
+        Friend Sub New(orderId As Integer, emailAddress As String, fullName As String, initials As String, deliveryDate As Date, deliveryTime As Date)
+            Me.orderId = orderId : userEmailAddress = emailAddress : userFullName = fullName : userInitials = initials
+            Me.deliveryDate = deliveryDate.Date + deliveryTime.TimeOfDay
+        End Sub
     End Class
 
     Public Class PoDeliveryLine
         ''' <summary>The index of the order line.</summary>
         Public line As Integer
         Public qty As Decimal
+        Public Sub New()
+        End Sub
+        Friend Sub New(line As Integer, qty As Decimal)
+            Me.line = line : Me.qty = qty
+        End Sub
     End Class
 
     ''' <summary>An attached document and the order it belongs to, as a grid row's tag.</summary>

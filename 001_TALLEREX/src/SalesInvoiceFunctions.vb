@@ -7,7 +7,7 @@ Public Module SalesInvoiceFunctions
 
     ''' <summary>A sales invoice.</summary>
     Public Class Invoice
-        Inherits SageDataObject
+        Inherits LedgerDocumentFunctions.LedgerDocument
 
         Private Shared invoiceRecords As New List(Of Invoice)
 
@@ -28,8 +28,6 @@ Public Module SalesInvoiceFunctions
         End Sub
 
 
-        Public INVOICE_NUMBER As Integer
-        Public INVOICE_DATE As Date
 
         ''' <summary>The invoice of that number; none gives InvoiceLookupException.</summary>
         Friend Shared Function getInvoiceByInvRef(ByVal invoiceNumber As Integer) As Invoice

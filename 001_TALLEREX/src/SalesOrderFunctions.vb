@@ -7,7 +7,7 @@ Public Module SalesOrderFunctions
 
     ''' <summary>A sales order.</summary>
     Public Class SalesOrder
-        Inherits SageDataObject
+        Inherits LedgerDocumentFunctions.LedgerDocument
 
         Private Shared salesOrderRecords As New List(Of SalesOrder)
 
@@ -28,12 +28,7 @@ Public Module SalesOrderFunctions
         End Sub
 
         ' ---- Sales order list of the BOM explorer ----
-        Public ORDER_NUMBER As Integer
-        Public ACCOUNT_REF As String = String.Empty
-        Public NAME As String = String.Empty
         Public ORDER_TYPE As Integer
-        Public ITEMS_NET As Double
-        Public ITEMS_TAX As Double
 
         Friend ReadOnly Property grossTotal As Double
             Get
@@ -70,10 +65,8 @@ Public Module SalesOrderFunctions
         End Function
         ' ---- end sales order list ----
 
-        Public ORDER_DATE As Date
         Public DESPATCH_DATE As Date
         Public DELIVERY_DATE As Date
-        Public DUE_DATE As Date
 
         Friend Shared Function getSalesOrderByOrderNumber(ByVal orderNumber As Integer) As SalesOrder
             Return getSalesOrders(AccountFilter.None, False, OpenStatus.All).FirstOrDefault(Function(o) o.ORDER_NUMBER = orderNumber)

@@ -12,6 +12,16 @@ Public Module SetupDataFunctions
         Public CHARITY_ENABLED As Integer
         Public QTY_DP As Integer = 2
         Public UNIT_DP As Integer = 2
+        ' ---- The ledger document editor's analysis headings and the accounts' version ----
+        Public ANALYSIS_LABEL_1 As String = String.Empty
+        Public ANALYSIS_LABEL_2 As String = String.Empty
+        Public ANALYSIS_LABEL_3 As String = String.Empty
+        Public MAJOR_VERSION As Integer
+        ''' <summary>The heading of analysis field n (1 to 3) in the accounts' setup.</summary>
+        Friend Shared Function getAnalysisLabel(documentType As LedgerDocumentFunctions.SageDocumentType, n As Integer) As String
+            Dim setup = getSetupData(AccountFilter.None, False)
+            Return If(n = 1, setup.ANALYSIS_LABEL_1, If(n = 2, setup.ANALYSIS_LABEL_2, setup.ANALYSIS_LABEL_3))
+        End Function
 
         ''' <summary>The decimal places of quantities; the accounts' 2 until the setup record is read.</summary>
         Friend Shared Function getQuantityDecimalPlaces() As Integer

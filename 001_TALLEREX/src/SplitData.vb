@@ -22,6 +22,10 @@ Public Class SplitData
     Public projectOnlyTransactionType As String = String.Empty
     Public type As String = String.Empty
     Public typeAsSdoInteger As Integer
+    ' ---- The purchase-order line a split is invoiced against ----
+    Public poId As Integer
+    Public poItemId As Integer
+    Public qtyInvoiced As Decimal
 
     Private Shared splitDataRecords As New List(Of SplitData)
 

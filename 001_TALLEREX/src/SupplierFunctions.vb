@@ -7,10 +7,11 @@ Public Module SupplierFunctions
 
     ''' <summary>A supplier account.</summary>
     Public Class SupplierCode
-        Inherits SageDataObject
+        Inherits LedgerDocumentFunctions.LedgerAccount
 
         Public ACCOUNT_REF As String = String.Empty
         Public NAME As String = String.Empty
+        Public CONTACT_NAME As String = String.Empty
         Public E_MAIL As String = String.Empty
         Public E_MAIL2 As String = String.Empty
         Public E_MAIL3 As String = String.Empty

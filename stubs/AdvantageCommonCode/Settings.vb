@@ -4,6 +4,11 @@ Imports System.IO
 
 Namespace AdvantageCommonCode
 
+    ''' <summary>Names of the program's own settings that are read by name.</summary>
+    Public NotInheritable Class ApplicationSetting
+        Public Const tempDirectory As String = "tempDirectory"
+    End Class
+
     Public NotInheritable Class Settings
 
         Public Enum ParameterType

@@ -258,6 +258,150 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property information() As String
+            Get
+                Return ResourceManager.GetString("information")
+            End Get
+        End Property
+
+        Friend ReadOnly Property markCompleteInformation() As String
+            Get
+                Return ResourceManager.GetString("markCompleteInformation")
+            End Get
+        End Property
+
+        Friend ReadOnly Property StockTakeSaved() As String
+            Get
+                Return ResourceManager.GetString("StockTakeSaved")
+            End Get
+        End Property
+
+        Friend ReadOnly Property tpItems() As String
+            Get
+                Return ResourceManager.GetString("tpItems")
+            End Get
+        End Property
+
+        Friend ReadOnly Property icStockCode() As String
+            Get
+                Return ResourceManager.GetString("icStockCode")
+            End Get
+        End Property
+
+        Friend ReadOnly Property stockDescription() As String
+            Get
+                Return ResourceManager.GetString("stockDescription")
+            End Get
+        End Property
+
+        Friend ReadOnly Property quantityOrdered() As String
+            Get
+                Return ResourceManager.GetString("quantityOrdered")
+            End Get
+        End Property
+
+        Friend ReadOnly Property quantityDelivered() As String
+            Get
+                Return ResourceManager.GetString("quantityDelivered")
+            End Get
+        End Property
+
+        Friend ReadOnly Property quantity() As String
+            Get
+                Return ResourceManager.GetString("quantity")
+            End Get
+        End Property
+
+        Friend ReadOnly Property noOfUnits() As String
+            Get
+                Return ResourceManager.GetString("noOfUnits")
+            End Get
+        End Property
+
+        Friend ReadOnly Property btLineItemSelection() As String
+            Get
+                Return ResourceManager.GetString("btLineItemSelection")
+            End Get
+        End Property
+
+        Friend ReadOnly Property removeStockItem() As String
+            Get
+                Return ResourceManager.GetString("removeStockItem")
+            End Get
+        End Property
+
+        Friend ReadOnly Property [error]() As String
+            Get
+                Return ResourceManager.GetString("error")
+            End Get
+        End Property
+
+        Friend ReadOnly Property itemCannotDelete() As String
+            Get
+                Return ResourceManager.GetString("itemCannotDelete")
+            End Get
+        End Property
+
+        Friend ReadOnly Property tpDocuments() As String
+            Get
+                Return ResourceManager.GetString("tpDocuments")
+            End Get
+        End Property
+
+        Friend ReadOnly Property attachedDate() As String
+            Get
+                Return ResourceManager.GetString("attachedDate")
+            End Get
+        End Property
+
+        Friend ReadOnly Property user() As String
+            Get
+                Return ResourceManager.GetString("user")
+            End Get
+        End Property
+
+        Friend ReadOnly Property category() As String
+            Get
+                Return ResourceManager.GetString("category")
+            End Get
+        End Property
+
+        Friend ReadOnly Property documentName() As String
+            Get
+                Return ResourceManager.GetString("documentName")
+            End Get
+        End Property
+
+        Friend ReadOnly Property DateFormat() As String
+            Get
+                Return ResourceManager.GetString("DateFormat")
+            End Get
+        End Property
+
+        Friend ReadOnly Property deleteActionName() As String
+            Get
+                Return ResourceManager.GetString("deleteActionName")
+            End Get
+        End Property
+
+        Friend ReadOnly Property uploadFile() As String
+            Get
+                Return ResourceManager.GetString("uploadFile")
+            End Get
+        End Property
+
+        Friend ReadOnly Property markCompleteWarning() As String
+            Get
+                Return ResourceManager.GetString("markCompleteWarning")
+            End Get
+        End Property
+
+        Friend ReadOnly Property warningTitle() As String
+            Get
+                Return ResourceManager.GetString("warningTitle")
+            End Get
+        End Property
+
     End Module
 
 End Namespace

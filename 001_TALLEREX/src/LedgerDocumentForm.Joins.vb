@@ -1,0 +1,123 @@
+Imports System.ComponentModel
+''' <summary>
+''' Joins the names the editor's parts give one control. Each name points at the control the designer
+''' part (.2) creates, or at the field .4 declares, which JoinDesignerControls sets to the designer's control.
+''' </summary>
+Partial Public NotInheritable Class LedgerDocumentForm
+
+    ' The .7 accessors
+    Private _netCurrencyLabel, _taxCurrencyLabel, _totalCurrencyLabel As Label
+    Private ReadOnly GetAccountComboBox As Func(Of Object) = Function() AccountComboBox
+    Private ReadOnly GetActionButton As Func(Of Object) = Function() ActionButton
+    Private ReadOnly GetAddress1TextBox As Func(Of Object) = Function() Address1TextBox
+    Private ReadOnly GetAddress2TextBox As Func(Of Object) = Function() Address2TextBox
+    Private ReadOnly GetAddress3TextBox As Func(Of Object) = Function() Address3TextBox
+    Private ReadOnly GetAddress4TextBox As Func(Of Object) = Function() Address4TextBox
+    Private ReadOnly GetAddress5TextBox As Func(Of Object) = Function() Address5TextBox
+    Private ReadOnly GetAnalysis3TextBox As Func(Of Object) = Function() Analysis3TextBox
+    Private ReadOnly GetCarriageNetSummaryTextBox As Func(Of Object) = Function() CarriageNetTotalTextBox
+    Private ReadOnly GetCarriageNetTextBox As Func(Of Object) = Function() CarriageNetTextBox
+    Private ReadOnly GetCarriageTaxSummaryTextBox As Func(Of Object) = Function() CarriageTaxTotalTextBox
+    Private ReadOnly GetCarriageTaxTextBox As Func(Of Object) = Function() ToolTextBox2
+    Private ReadOnly GetCategoryComboBox As Func(Of Object) = Function() CategoryComboBox
+    Private ReadOnly GetCommentTextBox As Func(Of Object) = Function() CommentTextBox
+    Private ReadOnly GetContactNameTextBox As Func(Of Object) = Function() ContactTextBox
+    Private ReadOnly GetCostCodeComboBox As Func(Of Object) = Function() CostCodeComboBox
+    Private ReadOnly GetDeliveryAddress1TextBox As Func(Of Object) = Function() DeliveryAddress1TextBox
+    Private ReadOnly GetDeliveryAddress2TextBox As Func(Of Object) = Function() DeliveryAddress2TextBox
+    Private ReadOnly GetDeliveryAddress3TextBox As Func(Of Object) = Function() DeliveryAddress3TextBox
+    Private ReadOnly GetDeliveryAddress4TextBox As Func(Of Object) = Function() DeliveryAddress4TextBox
+    Private ReadOnly GetDeliveryAddress5TextBox As Func(Of Object) = Function() DeliveryAddress5TextBox
+    Private ReadOnly GetDocumentTabControl As Func(Of Object) = Function() DocumentTabControl
+    Private ReadOnly GetDueDatePicker As Func(Of Object) = Function() DueDatePicker
+    Private ReadOnly GetDueDateTextBox As Func(Of Object) = Function() DueDateTextBox
+    Private ReadOnly GetGrossTotalTextBox As Func(Of Object) = Function() SummaryTotalTextBox
+    Private ReadOnly GetItemsNetTextBox As Func(Of Object) = Function() ItemsNetTextBox
+    Private ReadOnly GetItemsTaxTextBox As Func(Of Object) = Function() ItemsTaxTextBox
+    Private ReadOnly GetLineItemsGrid As Func(Of Object) = Function() LineItemsGrid
+    Private ReadOnly GetNameTextBox As Func(Of Object) = Function() AccountNameTextBox
+    Private ReadOnly GetNetCurrencyLabel As Func(Of Object) = Function() _netCurrencyLabel
+    Private ReadOnly GetNotes1TextBox As Func(Of Object) = Function() Notes1TextBox
+    Private ReadOnly GetNotes2TextBox As Func(Of Object) = Function() Notes2TextBox
+    Private ReadOnly GetNotes3TextBox As Func(Of Object) = Function() Notes3TextBox
+    Private ReadOnly GetOrderDatePicker As Func(Of Object) = Function() OrderDatePicker
+    Private ReadOnly GetOrderNumberTextBox As Func(Of Object) = Function() OrderNumberTextBox
+    Private ReadOnly GetProjectComboBox As Func(Of Object) = Function() ProjectComboBox
+    Private ReadOnly GetReferenceNumberTextBox As Func(Of Object) = Function() ReferenceTextBox
+    Private ReadOnly GetStatusComboBox As Func(Of Object) = Function() StatusComboBox
+    Private ReadOnly GetSupplierTextBox As Func(Of Object) = Function() SupplierTextBox
+    Private ReadOnly GetTakenByTextBox As Func(Of Object) = Function() TakenByTextBox
+    Private ReadOnly GetTaxCurrencyLabel As Func(Of Object) = Function() _taxCurrencyLabel
+    Private ReadOnly GetTelephoneTextBox As Func(Of Object) = Function() TelephoneTextBox
+    Private ReadOnly GetTotalCurrencyLabel As Func(Of Object) = Function() _totalCurrencyLabel
+    Private ReadOnly GetTotalTextBox As Func(Of Object) = Function() TotalTextBox
+    Private ReadOnly GetTypeComboBox As Func(Of Object) = Function() TypeComboBox
+    Private ReadOnly SetActionButton As Action(Of Object) = Sub(value) ActionButton = value
+    Private ReadOnly SetCarriageNetTextBox As Action(Of Object) = Sub(value) CarriageNetTextBox = value
+    Private ReadOnly SetNetCurrencyLabel As Action(Of Object) = Sub(value) _netCurrencyLabel = value
+    Private ReadOnly SetReferenceTextBox As Action(Of Object) = Sub(value) ReferenceTextBox = value
+    Private ReadOnly SetTaxCurrencyLabel As Action(Of Object) = Sub(value) _taxCurrencyLabel = value
+    Private ReadOnly SetTotalCurrencyLabel As Action(Of Object) = Sub(value) _totalCurrencyLabel = value
+
+    ' Names no part creates: plain controls, not shown on the form
+    Private btnCancelled As New Button
+    Private btnSaveAsPendingDevelopment As New Button
+    Private cboPriceList As New ComboBox
+    Private cboPrintTemplate As New ComboBox
+    Private cboProductList As New ComboBox
+    Private cboSageDelAct1 As New ComboBox
+    Private cmdRaiseInOtherGroup As New Button
+    Private lblPendingDevelopment As New Label
+    Private lblPrice As New Label
+    Private lblProduct As New Label
+    Private lblQty As New Label
+    Private txtCISXXRate As New TextBox
+    Private txtElecRate As New TextBox
+    Private txtGasRate As New TextBox
+    Private txtHeaderDiscount As New TextBox
+    Private txtInvoiceStatus As New TextBox
+    Private txtLiftAndAccessories As New TextBox
+    Private txtOnHold As New TextBox
+    Private txtPOLocation As New TextBox
+    Private txtProjectRef As New TextBox
+    Private txtProjectRef2 As New TextBox
+    Private txtQuantity As New TextBox
+    Private txtTransactionsPosted As New TextBox
+    Private txtWaterRate As New TextBox
+
+    ' ---- The members the memorise and recall dialogs call ----
+    ''' <summary>The order as it would be written, set by queryPoToWrite.</summary>
+    Friend aPO As PurchaseOrderFunctions.PurchaseOrder = Nothing
+
+    ''' <summary>Copies the form into the document and takes it as the order to write.</summary>
+    Friend Sub queryPoToWrite()
+        CopyFormToDocument()
+        aPO = CType(_currentDocument, PurchaseOrderFunctions.PurchaseOrder)
+    End Sub
+
+    ''' <summary>Puts the document in place of the one being edited.</summary>
+    Friend Sub CancelDocument(document As LedgerDocumentFunctions.LedgerDocument, skipLineItems As Boolean)
+        PopulateFromDocument(document, skipLineItems)
+    End Sub
+
+    ''' <summary>
+    ''' Points the fields .4 declares at the controls InitializeComponent creates; a field with no such
+    ''' control gets a plain control of its type that is not shown.
+    ''' </summary>
+    Private Sub JoinDesignerControls()
+        DocumentTabControl = MainTabControl : OrderDatePicker = DocumentDatePicker : DueDatePicker = OptionalDatePicker
+        AccountComboBox = HeaderDropdown1 : ProjectComboBox = HeaderDropdown2 : CostCodeComboBox = HeaderDropdown3
+        DocumentNumberTextBox = HeaderCodeTextBox : AccountNameTextBox = AdditionalLeftTextBox1
+        Address1TextBox = AdditionalLeftTextBox2 : Address2TextBox = AdditionalLeftTextBox3 : Address3TextBox = AdditionalLeftTextBox4 : Address4TextBox = AdditionalLeftTextBox5
+        DeliveryAddress1TextBox = AdditionalRightTextBox1 : DeliveryAddress2TextBox = AdditionalRightTextBox2 : DeliveryAddress3TextBox = AdditionalRightTextBox3 : DeliveryAddress4TextBox = AdditionalCodeTextBox
+        Notes1TextBox = FooterLine1TextBox : Notes2TextBox = FooterLine2TextBox : Notes3TextBox = FooterLine3TextBox
+        ContactTextBox = FooterLine4TextBox : TelephoneTextBox = FooterLine5TextBox : TakenByTextBox = FooterLine6TextBox
+        OrderNumberTextBox = OptionsTextBox1 : CarriageNetTextBox = ToolTextBox1 : Analysis3TextBox = ToolTextBox4
+        ItemsNetTextBox = SummaryTextBox1 : ItemsTaxTextBox = SummaryTextBox2 : CarriageNetTotalTextBox = SummaryTextBox3 : CarriageTaxTotalTextBox = SummaryTextBox4
+        SaveButton = BottomButton1 : ChangeDeliveryAddressButton = AdditionalButton
+        For Each p In GetType(LedgerDocumentForm).GetProperties(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.DeclaredOnly)
+            If p.CanWrite AndAlso p.GetIndexParameters().Length = 0 AndAlso GetType(Component).IsAssignableFrom(p.PropertyType) AndAlso Not p.PropertyType.IsAbstract AndAlso p.GetValue(Me) Is Nothing Then p.SetValue(Me, Activator.CreateInstance(p.PropertyType))
+        Next
+    End Sub
+
+End Class
