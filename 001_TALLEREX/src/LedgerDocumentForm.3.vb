@@ -219,7 +219,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
                 Me.BottomButton1.Visible = True
             End If
 
-            Me.BottomButton1.Left = 27
+            Me.BottomButton2.Left = 27
             Me.BottomButton2.Top = 18
             Me.BottomButton1.Left = 603
             Me.BottomButton1.Top = 18

@@ -56,7 +56,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
             If row.Cells.Count > 5 Then
 
                 If IsNumeric(row.Cells(5).Value) Then
-                    If row.Cells(4).Value > row.Cells(5).Value Then
+                    If CDec(row.Cells(4).Value) > CDec(row.Cells(5).Value) Then
                         ret = True
                         Exit For
                     End If
@@ -167,7 +167,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         _deliveryGrid.MultiSelect = True
         Me._deliveryLayout.Controls.Add(Me._deliveryGrid, 0, 1)
 
-        If Me._deliveryGrid.Rows.Count > 0 Then
+        If Me._deliveryGrid.Rows.Count = 0 Then
             Me._deliveryLayout.RowStyles.Item(0).Height = 0
             documentsLabel.Visible = False
             documentsLabel.Padding = New Padding(0)

@@ -15,12 +15,12 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
     Private Sub OnSelectedTabChanged(sender As Object, e As EventArgs)
         Select Case DocumentTabControl.SelectedTab.Name
-            Case "ItemsTab"
+            Case "items"
                 ' _actionButton2 may be unassigned, hence the null-conditional calls.
                 _actionButton2?.Hide()
             Case "SupplierTab"
                 _actionButton2?.Hide()
-            Case "AttachmentsTab"
+            Case "documents"
                 HideTabPanels()
             Case "DeliveryTab"
                 HideTabPanels()
@@ -65,7 +65,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         Dim changingWithNonEditableDocument As Boolean = False
         ' Documents from Excel may not open the Attachments tab, and documents from CSV may not
         ' open the Settings tab. Every other tab stays reachable.
-        If CurrentDocumentState.isDocumentFromExcel() AndAlso e.TabPage.Name = "AttachmentsTab" Then
+        If CurrentDocumentState.isDocumentFromExcel() AndAlso e.TabPage.Name = "documents" Then
             changingWithNonEditableDocument = True
         End If
         If CurrentDocumentState.isDocumentFromCSV() AndAlso e.TabPage.Name = "SettingsTab" Then
@@ -231,7 +231,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
     Friend Sub LoadDocument(qpx As DocumentContext)
         AttachLineItems()
         CurrentDocumentState = qpx
-        ApplyDocumentState(qpx.isNewDocument(), qpx.isCopy(), qpx.isReadOnly(), qpx.documentType(), qpx.documentStatus())
+        ApplyDocumentState(qpx.isReadOnly(), qpx.HasCustomNominalLedgers(), qpx.isCopy(), qpx.documentType(), qpx.documentStatus())
         ApplyBoldHeaderFont()
     End Sub
 

@@ -514,10 +514,10 @@ Partial Public NotInheritable Class LedgerDocumentForm
                     _currentDocument.SETTLEMENT_DUE_DAYS = supplierAccount.SETTLEMENT_DUE_DAYS
 
                     RefreshCurrencyLabels(supplierAccount.CURRENCY)
-                    itemCurrency = Currency.getCurrencyById(_currentDocument.CURRENCYID)
 
                     ' Stores the currency ID in the current document
                     _currentDocument.CURRENCYID = supplierAccount.CURRENCY
+                    itemCurrency = Currency.getCurrencyById(_currentDocument.CURRENCYID)
                     _currentDocument.CURRENCY_USED = supplierAccount.CURRENCY
                     _currentDocument.FOREIGN_RATE = itemCurrency.EXCHANGE_RATE
 

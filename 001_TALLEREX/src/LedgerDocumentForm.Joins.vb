@@ -6,7 +6,6 @@ Imports System.ComponentModel
 Partial Public NotInheritable Class LedgerDocumentForm
 
     ' The .7 accessors
-    Private _netCurrencyLabel, _taxCurrencyLabel, _totalCurrencyLabel As Label
     Private ReadOnly GetAccountComboBox As Func(Of Object) = Function() AccountComboBox
     Private ReadOnly GetActionButton As Func(Of Object) = Function() ActionButton
     Private ReadOnly GetAddress1TextBox As Func(Of Object) = Function() Address1TextBox
@@ -36,7 +35,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
     Private ReadOnly GetItemsTaxTextBox As Func(Of Object) = Function() ItemsTaxTextBox
     Private ReadOnly GetLineItemsGrid As Func(Of Object) = Function() LineItemsGrid
     Private ReadOnly GetNameTextBox As Func(Of Object) = Function() AccountNameTextBox
-    Private ReadOnly GetNetCurrencyLabel As Func(Of Object) = Function() _netCurrencyLabel
+    Private ReadOnly GetNetCurrencyLabel As Func(Of Object) = Function() SummaryLabel1
     Private ReadOnly GetNotes1TextBox As Func(Of Object) = Function() Notes1TextBox
     Private ReadOnly GetNotes2TextBox As Func(Of Object) = Function() Notes2TextBox
     Private ReadOnly GetNotes3TextBox As Func(Of Object) = Function() Notes3TextBox
@@ -47,17 +46,17 @@ Partial Public NotInheritable Class LedgerDocumentForm
     Private ReadOnly GetStatusComboBox As Func(Of Object) = Function() StatusComboBox
     Private ReadOnly GetSupplierTextBox As Func(Of Object) = Function() SupplierTextBox
     Private ReadOnly GetTakenByTextBox As Func(Of Object) = Function() TakenByTextBox
-    Private ReadOnly GetTaxCurrencyLabel As Func(Of Object) = Function() _taxCurrencyLabel
+    Private ReadOnly GetTaxCurrencyLabel As Func(Of Object) = Function() SummaryLabel2
     Private ReadOnly GetTelephoneTextBox As Func(Of Object) = Function() TelephoneTextBox
-    Private ReadOnly GetTotalCurrencyLabel As Func(Of Object) = Function() _totalCurrencyLabel
+    Private ReadOnly GetTotalCurrencyLabel As Func(Of Object) = Function() SummaryTotalLabel
     Private ReadOnly GetTotalTextBox As Func(Of Object) = Function() TotalTextBox
     Private ReadOnly GetTypeComboBox As Func(Of Object) = Function() TypeComboBox
     Private ReadOnly SetActionButton As Action(Of Object) = Sub(value) ActionButton = value
     Private ReadOnly SetCarriageNetTextBox As Action(Of Object) = Sub(value) CarriageNetTextBox = value
-    Private ReadOnly SetNetCurrencyLabel As Action(Of Object) = Sub(value) _netCurrencyLabel = value
+    Private ReadOnly SetNetCurrencyLabel As Action(Of Object) = Sub(value) SummaryLabel1 = value
     Private ReadOnly SetReferenceTextBox As Action(Of Object) = Sub(value) ReferenceTextBox = value
-    Private ReadOnly SetTaxCurrencyLabel As Action(Of Object) = Sub(value) _taxCurrencyLabel = value
-    Private ReadOnly SetTotalCurrencyLabel As Action(Of Object) = Sub(value) _totalCurrencyLabel = value
+    Private ReadOnly SetTaxCurrencyLabel As Action(Of Object) = Sub(value) SummaryLabel2 = value
+    Private ReadOnly SetTotalCurrencyLabel As Action(Of Object) = Sub(value) SummaryTotalLabel = value
 
     ' Names no part creates: plain controls, not shown on the form
     Private btnCancelled As New Button
@@ -118,6 +117,31 @@ Partial Public NotInheritable Class LedgerDocumentForm
         For Each p In GetType(LedgerDocumentForm).GetProperties(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.DeclaredOnly)
             If p.CanWrite AndAlso p.GetIndexParameters().Length = 0 AndAlso GetType(Component).IsAssignableFrom(p.PropertyType) AndAlso Not p.PropertyType.IsAbstract AndAlso p.GetValue(Me) Is Nothing Then p.SetValue(Me, Activator.CreateInstance(p.PropertyType))
         Next
+        ' The handlers nothing attaches: the buttons, the account, project and cost code boxes, the
+        ' carriage fields and the line grid.
+        AddHandler SaveButton.Click, AddressOf RefreshAuthorisedGroup
+        AddHandler BottomButton2.Click, AddressOf AskChangeDeliveryAddress
+        AddHandler BottomButton3.Click, AddressOf OnMemoriseOrderClick
+        AddHandler BottomButton4.Click, AddressOf CreateDocumentCopy
+        AddHandler BottomButton5.Click, AddressOf OnRecallMemorisedOrderClick
+        AddHandler ActionButton.MouseClick, AddressOf AddLineItem
+        AddHandler ChangeDeliveryAddressButton.Click, AddressOf SelectDeliveryAddress
+        AddHandler AccountComboBox.SelectedIndexChanged, AddressOf OnAccountSelectionChanged
+        AddHandler ProjectComboBox.SelectedIndexChanged, AddressOf OnProjectChanged
+        AddHandler CostCodeComboBox.SelectedIndexChanged, AddressOf OnCostCodeChanged
+        AddHandler StatusComboBox.SelectedIndexChanged, AddressOf RefreshTotals
+        AddHandler CarriageNetTextBox.Leave, AddressOf OnAmountFieldLeave
+        AddHandler ToolTextBox2.Leave, AddressOf OnAmountFieldLeave
+        AddHandler LineItemsGrid.CellValueNeeded, AddressOf OnLineItemCellValueNeeded
+        AddHandler LineItemsGrid.CellValuePushed, AddressOf OnLineItemCellValuePushed
+        AddHandler LineItemsGrid.RowsAdded, AddressOf OnLineItemRowsAdded
+        AddHandler LineItemsGrid.RowsRemoved, AddressOf OnLineItemRowsRemoved
+        AddHandler LineItemsGrid.UserDeletingRow, AddressOf OnLineItemRowDeleting
+        AddHandler LineItemsGrid.CellMouseDown, AddressOf OnLineItemRightClickSelect
+        AddHandler LineItemsGrid.CellContextMenuStripNeeded, AddressOf OnLineItemContextMenuNeeded
+        AddHandler LineItemsGrid.KeyDown, AddressOf OnGridKeyDown
+        AddHandler LineItemsGrid.CellMouseMove, AddressOf OnLineItemCellMouseMove
+        AddHandler LineItemsGrid.CellMouseDoubleClick, AddressOf OnLineItemCellCommitEdit
     End Sub
 
 End Class

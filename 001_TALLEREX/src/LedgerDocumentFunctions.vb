@@ -23,6 +23,7 @@ Public Module LedgerDocumentFunctions
     End Enum
 
     ''' <summary>An invoice or order header with its line items and attached documents.</summary>
+    <Serializable>
     Public Class LedgerDocument
         Inherits SageDataObject
 
@@ -165,6 +166,7 @@ Public Module LedgerDocumentFunctions
     End Class
 
     ''' <summary>A customer or supplier account, with the fields the ledger document editor reads.</summary>
+    <Serializable>
     Public Class LedgerAccount
         Inherits SageDataObject
 
@@ -219,7 +221,7 @@ Public Module LedgerDocumentFunctions
         Public Property hasPurchaseOrderProgramAccess As Boolean
         Public Property hasCreatedDelivery As Boolean
         Public Property IsUpdating As Boolean
-        Public Property HasUnsavedChanges As Boolean = True
+        Public Property HasUnsavedChanges As Boolean
         Public Property IsAdminMode As Boolean
         Friend Function enableEditing() As Boolean
             Return Not ReadOnlyMode

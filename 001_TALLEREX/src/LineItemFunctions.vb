@@ -14,6 +14,7 @@ Public Module LineItemFunctions
     End Enum
 
     ''' <summary>A line item of a ledger document.</summary>
+    <Serializable>
     Public Class LineItem
         Inherits SageDataObject
 

@@ -13,6 +13,7 @@ Public Module PurchaseOrderFunctions
     End Enum
 
     ''' <summary>A purchase order.</summary>
+    <Serializable>
     Public Class PurchaseOrder
         Inherits LedgerDocumentFunctions.LedgerDocument
 
@@ -31,6 +32,9 @@ Public Module PurchaseOrderFunctions
         Public authorisations As New List(Of PurchaseOrderAuthorisation)
         Public deliveries As List(Of PoDelivery)
         ' ---- The ledger document editor's order fields ----
+        Public Sub New()
+            documentType = LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER
+        End Sub
         Public orderComplete As Boolean
         Public supplierInvoices As List(Of Object)
         Public STATUS As Integer
@@ -236,6 +240,7 @@ Public Module PurchaseOrderFunctions
     End Enum
 
     ''' <summary>One approval, rejection or change of an order.</summary>
+    <Serializable>
     Public Class PurchaseOrderAuthorisation
         Public Enum ApproverScope
             allApprovers
@@ -438,6 +443,7 @@ Public Module PurchaseOrderFunctions
     End Class
 
     ''' <summary>A delivery against an order: the quantities received of its lines.</summary>
+    <Serializable>
     Public Class PoDelivery
         Public deliveryDate As Date
         Public supplierGrn As String = String.Empty
@@ -456,6 +462,7 @@ Public Module PurchaseOrderFunctions
         End Sub
     End Class
 
+    <Serializable>
     Public Class PoDeliveryLine
         ''' <summary>The index of the order line.</summary>
         Public line As Integer

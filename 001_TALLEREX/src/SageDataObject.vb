@@ -5,6 +5,7 @@ Imports System.Reflection
 ''' public fields carry the accounts fields of the same name, read through the open session's data
 ''' objects. Records offered for selection carry a code, a description and whether they are chosen.
 ''' </summary>
+<Serializable>
 Public Class SageDataObject
 
     Friend Property Code As String = String.Empty

@@ -6,6 +6,7 @@ Imports TALLEREX.Constants
 Public Module SalesInvoiceFunctions
 
     ''' <summary>A sales invoice.</summary>
+    <Serializable>
     Public Class Invoice
         Inherits LedgerDocumentFunctions.LedgerDocument
 

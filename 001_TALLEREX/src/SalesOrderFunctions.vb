@@ -6,8 +6,13 @@ Imports TALLEREX.Constants
 Public Module SalesOrderFunctions
 
     ''' <summary>A sales order.</summary>
+    <Serializable>
     Public Class SalesOrder
         Inherits LedgerDocumentFunctions.LedgerDocument
+
+        Public Sub New()
+            documentType = LedgerDocumentFunctions.SageDocumentType.SALES_ORDER
+        End Sub
 
         Private Shared salesOrderRecords As New List(Of SalesOrder)
 

@@ -12,6 +12,7 @@ Namespace AdvantageCommonCode.TransportClasses
     End Class
 
     ''' <summary>A file attached to a purchase order, as the server keeps it.</summary>
+    <Serializable>
     Public Class AttachedDocument
         Public userEmailAddress As String
         Public userFullName As String

@@ -1,0 +1,77 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports TALLEREX.LineItemFunctions
+
+''' <summary>
+''' The ledger document editor: purchase orders created and opened from the purchase-order control,
+''' sales invoices and orders, goods received, attachments, split lines.
+''' </summary>
+Public Class Issue10Tests
+    Implements IClassFixture(Of MainWindowFixture)
+
+    Private ReadOnly window As FrmMain = StartMainWindow()
+
+    ''' <summary>The accounts' lists as the purchase-order control holds them once loaded: two suppliers and the codes.</summary>
+    Private Shared Sub LoadAccountsLists()
+        SupplierFunctions.SupplierCode.setSupplierCodes(New List(Of SupplierFunctions.SupplierCode) From {
+            New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "SUP1", .NAME = "Fasteners Ltd", .ADDRESS_1 = "1 Mill Lane"},
+            New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "SUP2", .NAME = "Plates Ltd", .CURRENCY = 1}}, True)
+        ProjectFunctions.Project.setProjects(New List(Of ProjectFunctions.Project) From {New ProjectFunctions.Project With {.PROJECT_ID = 1, .Reference = "P1", .NAME = "Depot"}})
+        CostCodeFunctions.CostCode.setCostCodes(New List(Of CostCodeFunctions.CostCode) From {New CostCodeFunctions.CostCode With {.COST_CODE_ID = 1, .Reference = "C1", .NAME = "Parts"}})
+        DepartmentFunctions.DepartmentCode.setDepartmentCodes(New List(Of DepartmentFunctions.DepartmentCode) From {New DepartmentFunctions.DepartmentCode With {.DEPT_REF = 0, .NAME = "General"}})
+        NominalFunctions.NominalCode.setNominalCodes(New List(Of NominalFunctions.NominalCode) From {New NominalFunctions.NominalCode With {.ACCOUNT_REF = "5000", .NAME = "Purchases"}})
+        TaxFunctions.TaxCode.setTaxCodes(New List(Of TaxFunctions.TaxCode) From {New TaxFunctions.TaxCode With {.CODE = 0, .RATE = 0}, New TaxFunctions.TaxCode With {.CODE = 1, .RATE = 20}})
+        SetupDataFunctions.SetupData.setSetupData(New SetupDataFunctions.SetupData With {.ANALYSIS_LABEL_1 = "Job", .MAJOR_VERSION = 27})
+        CurrencyFunctions.Currency.setCurrencies(New List(Of CurrencyFunctions.Currency) From {New CurrencyFunctions.Currency With {.NUMBER = 0, .EXCHANGE_RATE = 1}, New CurrencyFunctions.Currency With {.NUMBER = 1, .EXCHANGE_RATE = 1.25D}})
+    End Sub
+
+    Private Shared Sub Invoke(target As Object, name As String, ParamArray args As Object())
+        target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
+    End Sub
+
+    <Fact>
+    Public Sub NewOrderFromThePurchaseOrderScreenOpensTheEditor()
+        LoadAccountsLists()
+        PurchaseOrderModule.PurchaseOrderForm = New FrmPurchaseOrderControl
+        Dim opened = DialogsOpenedBy(Sub() Invoke(PurchaseOrderModule.PurchaseOrderForm, "ClearSessionClick", Nothing, EventArgs.Empty))
+        Assert.Contains(opened, Function(w) w.StartsWith("LedgerDocumentForm"))
+    End Sub
+
+    <Fact>
+    Public Sub AReadOnlyDocumentOpensReadOnlyNotAsACopy()
+        LoadAccountsLists()
+        Dim context As New LedgerDocumentFunctions.DocumentContext With {.isReadOnly = True}
+        context.setDocumentBeingCreated(LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER)
+        Dim editor As New LedgerDocumentForm(New PurchaseOrderFunctions.PurchaseOrder)
+        editor.LoadDocument(context)
+        Assert.True(context.ReadOnlyMode)
+        Assert.False(context.CopyMode)
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingASupplierTakesTheRateOfItsOwnCurrency()
+        LoadAccountsLists()
+        Dim po As New PurchaseOrderFunctions.PurchaseOrder
+        Dim editor As New LedgerDocumentForm(po)
+        editor.LoadDocument(New LedgerDocumentFunctions.DocumentContext With {.documentType = LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER})
+        editor.PopulateFromDocument(po, False)
+        editor.AccountComboBox.SelectedIndex = 1
+        Assert.Equal(1, po.CURRENCYID)
+        Assert.Equal(1.25D, po.FOREIGN_RATE)
+    End Sub
+
+    <Fact>
+    Public Sub ASplitMovesPartOfTheQuantityAndAmountsToANewLine()
+        Dim item As New LineItem With {.STOCK_CODE = "PART-A", .QTY_ORDER = 10, .UNIT_PRICE = 2, .NET_AMOUNT = 20, .TAX_AMOUNT = 4}
+        Using splitter As New FrmSplitLineItem
+            splitter.configureMe(item)
+            Assert.False(splitter.splitLine(10))
+            Assert.True(splitter.splitLine(4))
+            Assert.Equal(6D, splitter.ModifiedLine.QTY_ORDER)
+            Assert.Equal(12D, splitter.ModifiedLine.NET_AMOUNT)
+            Assert.Equal(4D, splitter.newLine.QTY_ORDER)
+            Assert.Equal(1.6D, splitter.newLine.TAX_AMOUNT)
+        End Using
+    End Sub
+
+End Class
