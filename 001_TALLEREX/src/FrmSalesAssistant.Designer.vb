@@ -1987,4 +1987,29 @@ Partial Class FrmSalesAssistant
 
     End Sub
 
+
+    ' The designer part has no constructor, Dispose or components field: InitializeComponent runs here.
+    Private components As System.ComponentModel.IContainer
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then components.Dispose()
+        MyBase.Dispose(disposing)
+    End Sub
+
+    ' The controls InitializeComponent creates that no part declares
+    Friend WithEvents btnSearchReset As System.Windows.Forms.Button
+    Friend WithEvents CustomerNameDataGridViewTextBoxColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DateModifiedDataGridViewTextBoxColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GetTextColumn67 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents GetTextColumn322 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents StageLabel As System.Windows.Forms.Label
+    Friend WithEvents GetTextColumn42 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents HeaderButtonsPanel As System.Windows.Forms.Panel
+    Friend WithEvents cmsAppointments As System.Windows.Forms.ContextMenuStrip
 End Class

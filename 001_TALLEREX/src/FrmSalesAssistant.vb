@@ -6,21 +6,21 @@ Imports System.ComponentModel
 Partial Public Class FrmSalesAssistant
     Inherits FrmAdvantageBaseForm
 
-    Friend WithEvents TextColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents TextColumn5 As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents TextColumn6 As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents TextColumn7 As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents TextColumn8 As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents TextColumn9 As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents TextColumn10 As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents LinkColumn1 As System.Windows.Forms.DataGridViewLinkColumn
-    Friend WithEvents LinkColumn2 As System.Windows.Forms.DataGridViewLinkColumn
-    Friend WithEvents TextColumn11 As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents TextColumn12 As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents CheckColumn1 As System.Windows.Forms.DataGridViewCheckBoxColumn
-    Friend WithEvents CheckColumn2 As System.Windows.Forms.DataGridViewCheckBoxColumn
-    Friend WithEvents CheckColumn3 As System.Windows.Forms.DataGridViewCheckBoxColumn
-    Friend WithEvents CheckColumn4 As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents GetTextColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GetTextColumn5 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GetTextColumn6 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GetTextColumn7 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GetTextColumn8 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GetTextColumn9 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GetTextColumn10 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GetLinkColumn1 As System.Windows.Forms.DataGridViewLinkColumn
+    Friend WithEvents SetLinkColumn2 As System.Windows.Forms.DataGridViewLinkColumn
+    Friend WithEvents GetTextColumn11 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GetTextColumn12 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GetCheckColumn1 As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents GetCheckColumn2 As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents GetCheckColumn3 As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents GetCheckColumn4 As System.Windows.Forms.DataGridViewCheckBoxColumn
 
     Private DefaultSortApplied As Boolean
     Private SecondTabLoaded As Boolean
