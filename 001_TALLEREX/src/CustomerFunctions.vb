@@ -9,6 +9,9 @@ Public Module CustomerFunctions
     ''' <summary>A customer account.</summary>
     Public Class Customer
         Inherits LedgerDocumentFunctions.LedgerAccount
+        Public E_MAIL2 As String = String.Empty
+        Public E_MAIL3 As String = String.Empty
+        Public INACTIVE_FLAG As Integer
         Public DEL_ADDRESS_1 As String = String.Empty
         Public DEL_ADDRESS_2 As String = String.Empty
         Public DEL_ADDRESS_3 As String = String.Empty

@@ -17,6 +17,11 @@ Public Module DepartmentFunctions
         Private Shared departmentCodeRecords As New List(Of DepartmentCode)
 
         ''' <summary>The departments, read from the accounts when none are held or a reload is asked for.</summary>
+        ''' <summary>Every department code held.</summary>
+        Friend Shared Function getDepartmentCodes() As List(Of DepartmentCode)
+            Return getDepartmentCodes(AccountFilter.None, False, True, True, Nothing)
+        End Function
+
         Friend Shared Function getDepartmentCodes(ByVal filter As AccountFilter, ByVal reload As Boolean, ByVal includeInactive As Boolean, ByVal includeRestricted As Boolean, ByVal excluded As List(Of String)) As List(Of DepartmentCode)
             If reload OrElse departmentCodeRecords.Count = 0 Then departmentCodeRecords = ReadTable(Of DepartmentCode)(StringTable.Lookup(-1251480667))
             Return departmentCodeRecords

@@ -151,18 +151,18 @@ Partial Public Class FrmSalesAssistant
     End Sub
 
     Private Function GetSortColumnKey(c As DataGridViewColumn) As String
-        ' This is the fallback for no column and for INVOICE_NUMBER, which leaves it unchanged. An
+        ' This is the fallback for no column and for the invoice-number column, which leaves it unchanged. An
         ' unrecognised column name stops in the debugger and then also sorts by this key.
         Dim d As String = "SALES_ORDER_NUMBER"
 
         If c IsNot Nothing Then
             Select Case c.Name
-                Case "INVOICE_NUMBER"
+                Case "CreatedDataGridViewTextBoxColumn"
 
-                Case "ACCOUNT_REF"
+                Case "DateDataGridViewTextBoxColumn"
                     d = "ACCOUNT_REF"
 
-                Case "ORDER_DATE"
+                Case "NoteDataGridViewTextBoxColumn"
                     d = "ORDER_DATE"
 
                 Case "COMPANY"
@@ -174,7 +174,7 @@ Partial Public Class FrmSalesAssistant
                 Case "EMAIL_ADDRESS"
                     d = "EMAIL_ADDRESS"
 
-                Case "NETT"
+                Case "NoteIDDataGridViewTextBoxColumn"
                     d = "NETT"
 
                 Case Else
@@ -187,10 +187,10 @@ Partial Public Class FrmSalesAssistant
 
     Friend Sub ResetSorting()
         Me._pageIndex = 0
-        LoadInvoicePage(0, "SALES_ORDER_NUMBER", "ASC")
-        _invoiceSortColumn = Me.InvoiceNumberColumn
+        LoadInvoicePage(0, "SALES_ORDER_NUMBER", "DESC")
+        _invoiceSortColumn = Me.QuantityColumn
         _invoiceSortOrder = SortOrder.Descending
-        Me.InvoiceNumberColumn.HeaderCell.SortGlyphDirection = SortOrder.Descending
+        Me.QuantityColumn.HeaderCell.SortGlyphDirection = SortOrder.Descending
 
         ' This is only set after the invoice list has loaded with its default sort.
         Me.SecondTabLoaded = True
@@ -449,14 +449,12 @@ Partial Public Class FrmSalesAssistant
     End Sub
 
     ''' <summary>
-    ''' The mapping is reversed: Ascending gives "DESC", while Descending and None give "ASC".
-    ''' ResetSorting depends on this, pairing a Descending glyph with an "ASC" query, so changing
-    ''' one side means changing both.
+    ''' Descending gives "DESC"; Ascending and None give "ASC".
     ''' </summary>
     Private Function GetSortOrderText(c As SortOrder) As String
         Dim b As String = "ASC"
 
-        If c = SortOrder.Ascending Then
+        If c = SortOrder.Descending Then
             b = "DESC"
         End If
 

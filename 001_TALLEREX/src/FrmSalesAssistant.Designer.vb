@@ -1993,6 +1993,7 @@ Partial Class FrmSalesAssistant
 
     Public Sub New()
         InitializeComponent()
+        AttachHandlers()
     End Sub
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

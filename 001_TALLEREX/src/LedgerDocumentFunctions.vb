@@ -95,6 +95,16 @@ Public Module LedgerDocumentFunctions
         Public SETTLEMENT_DUE_DAYS As Integer
         Public CURRENCY_USED As Integer
         Public INVOICE_NUMBER_FOR_INVOICES As Integer
+        ''' <summary>Which of the customer's e-mail addresses (1 to 3) a document is sent to.</summary>
+        Public targetCustomerEmailIds As List(Of Integer)
+
+        ''' <summary>The items' net and tax from the lines, then the gross and base totals.</summary>
+        Friend Sub calculateInvoiceTotals()
+            Dim lines = If(lineItems, New List(Of LineItemFunctions.LineItem))
+            ITEMS_NET = lines.Sum(Function(l) l.NET_AMOUNT)
+            ITEMS_TAX = lines.Sum(Function(l) l.TAX_AMOUNT)
+            checkExchangeRateAndGrossTotal()
+        End Sub
 
         ''' <summary>The name of the document's kind, in capitals for a title.</summary>
         Friend Function getDocumentTypeAsString(title As Boolean) As String
@@ -213,7 +223,41 @@ Public Module LedgerDocumentFunctions
         Public Property validationFlag As Boolean
         Public Property validationType As String = String.Empty
         Public Property irl As Boolean
-        Public Property irh As Boolean
+        ' The three flags the sales assistant sets (irh/iri/irj, also named SetFirstFlag/Second/Third).
+        Private firstFlag, secondFlag, thirdFlag As Boolean
+        Friend Function irh() As Boolean
+            Return firstFlag
+        End Function
+        Friend Sub irh(value As Boolean)
+            firstFlag = value
+        End Sub
+        Friend Sub irh(value As SageDocumentType)
+            documentType = value
+        End Sub
+        Friend Sub irh(value As DocumentMode)
+            mode = value
+        End Sub
+        Friend Sub iri(value As Boolean)
+            secondFlag = value
+        End Sub
+        Friend Sub irj(value As Boolean)
+            thirdFlag = value
+        End Sub
+        Friend Sub SetDocumentType(value As SageDocumentType)
+            irh(value)
+        End Sub
+        Friend Sub SetDocumentMode(value As DocumentMode)
+            irh(value)
+        End Sub
+        Friend Sub SetFirstFlag(value As Boolean)
+            irh(value)
+        End Sub
+        Friend Sub SetSecondFlag(value As Boolean)
+            iri(value)
+        End Sub
+        Friend Sub SetThirdFlag(value As Boolean)
+            irj(value)
+        End Sub
         Public Property lba As String = String.Empty
         Public Property isDocumentFromExcel As Boolean
         Public Property isDocumentFromCSV As Boolean
@@ -271,6 +315,29 @@ Public Module LedgerDocumentFunctions
         End Sub
         Friend Function getLoadFullSupplierDetails() As Boolean
             Return loadFullSupplierDetails
+        End Function
+    End Class
+
+    ''' <summary>A document to e-mail and the customer's addresses (1 to 3) to send it to.</summary>
+    Public Class DocumentEmailRequest(Of T)
+        Private ReadOnly document As T
+        Private ReadOnly emailIds As List(Of Integer)
+        Friend Sub New(document As T, emailIds As List(Of Integer))
+            Me.document = document : Me.emailIds = emailIds
+        End Sub
+        ''' <summary>The document (lht for orders, lhs for invoices).</summary>
+        Friend Function lht() As T
+            Return document
+        End Function
+        Friend Function lhs() As T
+            Return document
+        End Function
+        ''' <summary>The address numbers (jnd for orders, jmn for invoices).</summary>
+        Friend Function jnd() As List(Of Integer)
+            Return emailIds
+        End Function
+        Friend Function jmn() As List(Of Integer)
+            Return emailIds
         End Function
     End Class
 

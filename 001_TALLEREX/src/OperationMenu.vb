@@ -165,6 +165,10 @@ Friend Module OperationMenu
                     RunInSession(AddressOf YearEndFundDeptData.RunYearEndFix)
                 Case OperationId.LedgerTools
                     ToolsLauncher.ShowToolsDialog()
+                Case OperationId.SALES_ASSISTANT_INVOICES, OperationId.SALES_ASSISTANT_SALES_ORDERS
+                    DataService.ShowSalesAssistantForm(op.id = OperationId.SALES_ASSISTANT_INVOICES)
+                Case OperationId.CreditLimitNotifications
+                    SalesAssistantModule.ShowSalesAssistant()
                 Case OperationId._PURCHASE_ORDERS
                     PurchaseOrderModule.OpenPurchaseOrderControl()
             End Select

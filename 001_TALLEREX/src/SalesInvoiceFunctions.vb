@@ -45,6 +45,14 @@ Public Module SalesInvoiceFunctions
     End Class
 
     ''' <summary>A page of invoices, and whether more follow.</summary>
+    ''' <summary>An invoice to e-mail and the customer's addresses (1 to 3) to send it to.</summary>
+    Public Class InvoiceEmailRequest
+        Inherits LedgerDocumentFunctions.DocumentEmailRequest(Of Invoice)
+        Friend Sub New(invoice As Invoice, emailIds As List(Of Integer))
+            MyBase.New(invoice, emailIds)
+        End Sub
+    End Class
+
     Public Class InvoiceList
         Public invoiceList As List(Of Invoice)
         Public moreDataAvailable As Boolean

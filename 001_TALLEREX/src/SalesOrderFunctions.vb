@@ -7,7 +7,7 @@ Public Module SalesOrderFunctions
 
     ''' <summary>A sales order.</summary>
     <Serializable>
-    Public Class SalesOrder
+    Partial Public Class SalesOrder
         Inherits LedgerDocumentFunctions.LedgerDocument
 
         Public Sub New()
@@ -32,6 +32,17 @@ Public Module SalesOrderFunctions
             salesOrderRecords = If(list, New List(Of SalesOrder))
         End Sub
 
+    End Class
+
+    ''' <summary>A sales order to e-mail and the customer's addresses (1 to 3) to send it to.</summary>
+    Public Class OrderEmailRequest
+        Inherits LedgerDocumentFunctions.DocumentEmailRequest(Of SalesOrder)
+        Friend Sub New(order As SalesOrder, emailIds As List(Of Integer))
+            MyBase.New(order, emailIds)
+        End Sub
+    End Class
+
+    Partial Public Class SalesOrder
         ' ---- Sales order list of the BOM explorer ----
         Public ORDER_TYPE As Integer
 

@@ -26,6 +26,8 @@ Public Class SplitData
     Public poId As Integer
     Public poItemId As Integer
     Public qtyInvoiced As Decimal
+    ''' <summary>The customer transaction types that reduce what the customer owes.</summary>
+    Friend Shared ReadOnly creditTransactionTypes As New List(Of TransactionFunctions.TransactionTypes) From {TransactionFunctions.TransactionTypes.sdoSC, TransactionFunctions.TransactionTypes.sdoSR, TransactionFunctions.TransactionTypes.sdoSA}
 
     Private Shared splitDataRecords As New List(Of SplitData)
 

@@ -99,6 +99,7 @@ Namespace AdvantageCommonCode
             PriorYearForecast
             YearEndFundDeptFix
             LedgerTools
+            CreditLimitNotifications
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>

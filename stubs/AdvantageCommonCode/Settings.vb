@@ -92,7 +92,28 @@ Namespace AdvantageCommonCode
             Public Handler As EventHandler
             Public Choices As List(Of String)
             Public Operations As New List(Of Integer)
+            ''' <summary>The value the maker's server holds for a server parameter.</summary>
+            Public value As String = String.Empty
         End Class
+
+        ''' <summary>A parameter kept by the maker's server, asked for by name.</summary>
+        Public NotInheritable Class ServerParameter
+            Public ReadOnly name As String
+            Public ReadOnly required As Boolean
+            Public Sub New(name As String, required As Boolean)
+                Me.name = name : Me.required = required
+            End Sub
+        End Class
+
+        ''' <summary>The server parameters asked for, by name, with the values the server holds (empty when none).</summary>
+        Public Shared Function getServerParameters(names As List(Of ServerParameter)) As Dictionary(Of String, Parameter)
+            Dim result As New Dictionary(Of String, Parameter)
+            For Each p In names
+                Dim reply = ServerCommunication.MakerServer.Answer(New Newtonsoft.Json.Linq.JObject From {{"objectName", "serverParameter_" & p.name}})
+                result(p.name) = New Parameter With {.Key = p.name, .value = If(CStr(reply("objectValue")), String.Empty)}
+            Next
+            Return result
+        End Function
 
         Public Shared ReadOnly Parameters As New Dictionary(Of String, Parameter)(StringComparer.OrdinalIgnoreCase)
         Public Shared ReadOnly ServerParameters As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)

@@ -11,6 +11,19 @@ Namespace AdvantageCommonCode.TransportClasses
     Public Class TransportStockCategoryDiscounts
     End Class
 
+    ''' <summary>One quantity break of a stock category's discount schedule, as the server keeps it.</summary>
+    Public Class TransportCategoryDiscountLevel
+        Public levelId As Integer
+        Public quantity As Decimal
+        Public discountPerc As Decimal
+    End Class
+
+    ''' <summary>A stock category's discount schedule, as the server keeps it.</summary>
+    Public Class TransportCategoryDiscountSchedule
+        Public productCategoryId As Integer
+        Public levels As New List(Of TransportCategoryDiscountLevel)
+    End Class
+
     ''' <summary>A file attached to a purchase order, as the server keeps it.</summary>
     <Serializable>
     Public Class AttachedDocument

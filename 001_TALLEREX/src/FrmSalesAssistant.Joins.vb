@@ -1,0 +1,74 @@
+''' <summary>
+''' Joins the names the sales assistant's parts use to the controls its designer part creates, and
+''' holds the due-list members the credit-control part calls.
+''' </summary>
+Partial Public Class FrmSalesAssistant
+
+    ''' <summary>The due list: each customer with an outstanding invoice, account and name.</summary>
+    Friend ReadOnly Property DueListGrid As DataGridView
+        Get
+            Return LinesGrid
+        End Get
+    End Property
+
+    Private ReadOnly Property ParametersTab As TabPage
+        Get
+            Return SalesTab
+        End Get
+    End Property
+
+    ''' <summary>No part creates the view-enquiries button: a plain button, not shown.</summary>
+    Private ViewEnquiriesButton As New Button
+
+    ''' <summary>
+    ''' Attaches the handlers nothing attaches: the window's start and tab change, the order and
+    ''' invoice grids and their page buttons, the credit-control grids, switches and links.
+    ''' </summary>
+    Private Sub AttachHandlers()
+        AddHandler Load, Sub() ShowSelectedTab()
+        AddHandler MainTabControl.Selecting, Sub(s, a) ValidateTabSelection(MainTabControl, a)
+        AddHandler PaymentsGrid.CellDoubleClick, AddressOf OpenOrderDocument
+        AddHandler PaymentsGrid.ColumnHeaderMouseClick, AddressOf SortByColumn
+        AddHandler PaymentsGrid.CellMouseDown, AddressOf SelectRowOnRightClick
+        AddHandler PaymentsGrid.CellMouseUp, AddressOf ShowOrderContextMenu
+        AddHandler PrintButton.Click, AddressOf ShowPreviousPage
+        AddHandler RefreshButton.Click, AddressOf ShowNextPage
+        AddHandler HistoryGrid.CellDoubleClick, AddressOf OpenInvoiceDocument
+        AddHandler HistoryGrid.ColumnHeaderMouseClick, AddressOf SortByColumnHeader
+        AddHandler HistoryGrid.CellMouseDown, AddressOf SelectRowOnRightClick2
+        AddHandler HistoryGrid.CellMouseUp, AddressOf ShowInvoiceContextMenu
+        AddHandler EditButton.Click, AddressOf GoToPreviousPage
+        AddHandler ConfirmButton.Click, AddressOf GoToNextPage
+        AddHandler OrdersGrid.CellMouseDown, AddressOf SelectRowOnRightClick3
+        AddHandler OrdersGrid.CellMouseUp, AddressOf ShowTransactionMenuOnClick
+        AddHandler ItemsGrid.CellMouseDoubleClick, AddressOf OpenEmailDetails
+        AddHandler DueListGrid.CellMouseDoubleClick, AddressOf OpenCustomerFromGrid
+        AddHandler DueListGrid.RowsAdded, AddressOf OnGridRowsAdded
+        AddHandler DueListGrid.RowsRemoved, AddressOf OnGridRowsRemoved
+        AddHandler ApprovedCheckBox.CheckedChanged, AddressOf SendRemindersChanged
+        AddHandler ActiveCheckBox.CheckedChanged, AddressOf SendStatementsChanged
+        AddHandler HelpLink.LinkClicked, AddressOf OpenReminderPatternLink
+        AddHandler ReportLink.LinkClicked, AddressOf OpenAllInvoicesLink
+        AddHandler FilterDropdown.SelectedIndexChanged, Sub() If FilterDropdown.SelectedItem IsNot Nothing Then GetSelectedCustomer()
+    End Sub
+
+    ''' <summary>Rebuilds the due list from the accounts' outstanding invoices.</summary>
+    Friend Sub RefreshDueList()
+        DataService.runRefresh()
+        DueListGrid.Rows.Clear()
+        For Each entry In DataService.getDueInvoiceAccountRefsAndAccountNames()
+            DueListGrid.Rows.Add(entry.Key, entry.Value)
+        Next
+    End Sub
+
+    ''' <summary>A customer whose reminders are switched off leaves the due list; switched on, they come back.</summary>
+    Private Sub UpdateDueListEntry(customer As CreditControllerFunctions.CcCustomer)
+        Dim row = DueListGrid.Rows.Cast(Of DataGridViewRow)().FirstOrDefault(Function(r) CStr(r.Cells(0).Value) = customer.accountRef)
+        If Not customer.sendReminders AndAlso row IsNot Nothing Then
+            DueListGrid.Rows.Remove(row)
+        ElseIf customer.sendReminders AndAlso row Is Nothing Then
+            DueListGrid.Rows.Add(customer.accountRef, If(CustomerFunctions.Customer.findByAccountRef(customer.accountRef)?.NAME, String.Empty))
+        End If
+    End Sub
+
+End Class
