@@ -32,4 +32,29 @@ Public Class Issue11Tests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub CreditLimitNotificationSetupShowsTheServersConsultants()
+        Dim consultants As New JArray From {New JObject From {{"name", "Ann"}, {"creditLimitThresholdPercent", 80}}, New JObject From {{"name", "Bob"}, {"creditLimitThresholdPercent", 90}}}
+        AdvantageCommonCode.ServerCommunication.MakerServer.Answer(New JObject From {{"command", "*set_getSalesConsultantData*"}, {"salesConsultants", consultants}})
+        Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.CreditLimitNotifications), window))
+        Assert.Contains(opened, Function(w) w.StartsWith("FrmConfigureCreditLimitThresholdNotifications"))
+    End Sub
+
+    <Fact>
+    Public Sub AThresholdOutsideNoughtToAHundredIsRefused()
+        Dim dialog As New FrmConfigureCreditLimitThresholdNotifications
+        dialog.setList(New List(Of SalesConsultant) From {New SalesConsultant With {.name = "Ann", .creditLimitThresholdPercent = 80}, New SalesConsultant With {.name = "Bob", .creditLimitThresholdPercent = 120}})
+        Assert.Throws(Of FormatException)(Sub() dialog.getList())
+    End Sub
+
+    <Fact>
+    Public Sub TheInvoiceListSortsInTheOrderItsArrowShows()
+        Dim assistant As New FrmSalesAssistant
+        Dim sortText = GetType(FrmSalesAssistant).GetMethod("GetSortOrderText", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Assert.Equal("DESC", sortText.Invoke(assistant, New Object() {SortOrder.Descending}))
+        Assert.Equal("ASC", sortText.Invoke(assistant, New Object() {SortOrder.Ascending}))
+        Dim sortKey = GetType(FrmSalesAssistant).GetMethod("GetSortColumnKey", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Assert.Equal("ACCOUNT_REF", sortKey.Invoke(assistant, New Object() {assistant.HistoryGrid.Columns(2)}))
+    End Sub
+
 End Class
