@@ -38,6 +38,17 @@ Public Class Issue10Tests
     End Sub
 
     <Fact>
+    Public Sub AnInvoiceOpensInTheEditorFromTheSalesAssistant()
+        LoadAccountsLists()
+        CustomerFunctions.Customer.setCustomers(New List(Of CustomerFunctions.Customer) From {New CustomerFunctions.Customer With {.ACCOUNT_REF = "CUST1", .NAME = "Corner Shop"}, New CustomerFunctions.Customer With {.ACCOUNT_REF = "CUST2", .NAME = "Mill Cafe"}}, True, False)
+        Dim assistant As New FrmSalesAssistant
+        assistant.HistoryGrid.Rows.Add(1)
+        assistant.HistoryGrid.Rows(0).Tag = New SalesInvoiceFunctions.Invoice With {.ACCOUNT_REF = "CUST2", .INVOICE_NUMBER = 7}
+        Dim opened = DialogsOpenedBy(Sub() Invoke(assistant, "OpenInvoiceDocument", assistant.HistoryGrid, New DataGridViewCellEventArgs(0, 0)))
+        Assert.Contains(opened, Function(w) w.StartsWith("LedgerDocumentForm"))
+    End Sub
+
+    <Fact>
     Public Sub AReadOnlyDocumentOpensReadOnlyNotAsACopy()
         LoadAccountsLists()
         Dim context As New LedgerDocumentFunctions.DocumentContext With {.isReadOnly = True}
@@ -58,6 +69,18 @@ Public Class Issue10Tests
         editor.AccountComboBox.SelectedIndex = 1
         Assert.Equal(1, po.CURRENCYID)
         Assert.Equal(1.25D, po.FOREIGN_RATE)
+    End Sub
+
+    <Fact>
+    Public Sub OutstandingQuantitiesAreComparedAsNumbers()
+        Dim editor As New LedgerDocumentForm(New PurchaseOrderFunctions.PurchaseOrder)
+        Dim grid As New DataGridView
+        For i = 0 To 5
+            grid.Columns.Add("c" & i, "c" & i)
+        Next
+        grid.Rows.Add("", "", "", "", "10.00", "2.00")
+        GetType(LedgerDocumentForm).GetField("_activeGrid", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(editor, grid)
+        Assert.True(CBool(GetType(LedgerDocumentForm).GetMethod("HasOutstandingQuantities", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(editor, Nothing)))
     End Sub
 
     <Fact>
