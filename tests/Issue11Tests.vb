@@ -33,6 +33,20 @@ Public Class Issue11Tests
     End Sub
 
     <Fact>
+    Public Sub TheSalesOrdersOperationOpensOnTheOrders()
+        Dim orders As New JArray From {New JObject From {{"ORDER_NUMBER", 5}, {"ACCOUNT_REF", "CUST1"}}, New JObject From {{"ORDER_NUMBER", 6}, {"ACCOUNT_REF", "CUST2"}}}
+        AdvantageCommonCode.ServerCommunication.MakerServer.Answer(New JObject From {{"command", "*set_LOAD_SALES_ORDERS_FOR_YOUR_REPS*"}, {"salesOrders", orders}, {"moreDataAvailable", False}})
+        CurrencyFunctions.Currency.setCurrencies(New List(Of CurrencyFunctions.Currency) From {New CurrencyFunctions.Currency With {.NUMBER = 0, .EXCHANGE_RATE = 1, .CODE = "GBP"}})
+        OperationMenu.ShowOperation(Operation.getOperationById(OperationId.SALES_ASSISTANT_SALES_ORDERS), window)
+        Dim assistant = DataService.salesAssistantForm
+        Try
+            Assert.Equal(2, assistant.PaymentsGrid.Rows.Count)
+        Finally
+            assistant.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CreditLimitNotificationSetupShowsTheServersConsultants()
         Dim consultants As New JArray From {New JObject From {{"name", "Ann"}, {"creditLimitThresholdPercent", 80}}, New JObject From {{"name", "Bob"}, {"creditLimitThresholdPercent", 90}}}
         AdvantageCommonCode.ServerCommunication.MakerServer.Answer(New JObject From {{"command", "*set_getSalesConsultantData*"}, {"salesConsultants", consultants}})
