@@ -72,6 +72,22 @@ Public Class Issue10Tests
     End Sub
 
     <Fact>
+    Public Sub MemorisingTakesTheOrderAsTheFormShowsIt()
+        LoadAccountsLists()
+        Dim po As New PurchaseOrderFunctions.PurchaseOrder
+        Dim editor As New LedgerDocumentForm(po)
+        editor.LoadDocument(New LedgerDocumentFunctions.DocumentContext With {.documentType = LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER})
+        editor.PopulateFromDocument(po, False)
+        DialogsOpenedBy(Sub()
+                            editor.AccountComboBox.SelectedIndex = 0
+                            editor.queryPoToWrite()
+                        End Sub)
+        Assert.Same(po, editor.aPO)
+        Assert.Equal("Fasteners Ltd", po.NAME)
+        Assert.Equal("1 Mill Lane", po.ADDRESS_1)
+    End Sub
+
+    <Fact>
     Public Sub OutstandingQuantitiesAreComparedAsNumbers()
         Dim editor As New LedgerDocumentForm(New PurchaseOrderFunctions.PurchaseOrder)
         Dim grid As New DataGridView

@@ -180,7 +180,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         ItemsNetTextBox.Text = Format(0, "###0.00")
         ItemsTaxTextBox.Text = Format(0, "###0.00")
         CarriageNetTextBox.Text = Format(0, "###0.00")
-        ToolTextBox2.Text = Format(0, "###0.00")
+        ReferenceTextBox.Text = Format(0, "###0.00")
         SummaryTotalTextBox.Text = Format(0, "###0.00")
 
         txtOnHold.Text = String.Empty
@@ -201,8 +201,8 @@ Partial Public NotInheritable Class LedgerDocumentForm
         Analysis3TextBox.Text = String.Empty
 
         CarriageNetTextBox.Text = Format(0, "###0.00")
-        ToolTextBox2.Text = Format(0, "###0.00")
-        ToolTextBox3.Text = Format(0, "###0.00")
+        ReferenceTextBox.Text = Format(0, "###0.00")
+        SupplierTextBox.Text = Format(0, "###0.00")
         ' This needs at least two tax codes loaded. Unlike project and cost code, it is not
         ' guarded.
         StatusComboBox.SelectedIndex = 1
@@ -294,7 +294,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         Try
             ' _allowBlankAsZero decides how an empty carriage box is treated by the parser.
             carriageNet = System.Math.Round(NumericInputHelpers.ParseControlDecimal(CarriageNetTextBox, _allowBlankAsZero), 2)
-            carriageVat = System.Math.Round(NumericInputHelpers.ParseControlDecimal(ToolTextBox2, _allowBlankAsZero), 2)
+            carriageVat = System.Math.Round(NumericInputHelpers.ParseControlDecimal(ReferenceTextBox, _allowBlankAsZero), 2)
         Catch
         End Try
 

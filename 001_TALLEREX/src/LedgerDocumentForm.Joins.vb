@@ -17,7 +17,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
     Private ReadOnly GetCarriageNetSummaryTextBox As Func(Of Object) = Function() CarriageNetTotalTextBox
     Private ReadOnly GetCarriageNetTextBox As Func(Of Object) = Function() CarriageNetTextBox
     Private ReadOnly GetCarriageTaxSummaryTextBox As Func(Of Object) = Function() CarriageTaxTotalTextBox
-    Private ReadOnly GetCarriageTaxTextBox As Func(Of Object) = Function() ToolTextBox2
+    Private ReadOnly GetCarriageTaxTextBox As Func(Of Object) = Function() ReferenceTextBox
     Private ReadOnly GetCategoryComboBox As Func(Of Object) = Function() CategoryComboBox
     Private ReadOnly GetCommentTextBox As Func(Of Object) = Function() CommentTextBox
     Private ReadOnly GetContactNameTextBox As Func(Of Object) = Function() ContactTextBox
@@ -110,8 +110,9 @@ Partial Public NotInheritable Class LedgerDocumentForm
         Address1TextBox = AdditionalLeftTextBox2 : Address2TextBox = AdditionalLeftTextBox3 : Address3TextBox = AdditionalLeftTextBox4 : Address4TextBox = AdditionalLeftTextBox5
         DeliveryAddress1TextBox = AdditionalRightTextBox1 : DeliveryAddress2TextBox = AdditionalRightTextBox2 : DeliveryAddress3TextBox = AdditionalRightTextBox3 : DeliveryAddress4TextBox = AdditionalCodeTextBox
         Notes1TextBox = FooterLine1TextBox : Notes2TextBox = FooterLine2TextBox : Notes3TextBox = FooterLine3TextBox
-        ContactTextBox = FooterLine4TextBox : TelephoneTextBox = FooterLine5TextBox : TakenByTextBox = FooterLine6TextBox
-        OrderNumberTextBox = OptionsTextBox1 : CarriageNetTextBox = ToolTextBox1 : Analysis3TextBox = ToolTextBox4
+        OrderNumberTextBox = ToolTextBox1 : TelephoneTextBox = ToolTextBox2 : ContactTextBox = ToolTextBox3 : TakenByTextBox = ToolTextBox4
+        SupplierOrderNumberLabel = ToolLabel1 : TelephoneLabel = ToolLabel2 : ContactLabel = ToolLabel3 : TakenByLabel = ToolLabel4
+        CarriageNetTextBox = OptionsTextBox1 : Analysis3TextBox = FooterLine4TextBox
         ItemsNetTextBox = SummaryTextBox1 : ItemsTaxTextBox = SummaryTextBox2 : CarriageNetTotalTextBox = SummaryTextBox3 : CarriageTaxTotalTextBox = SummaryTextBox4
         SaveButton = BottomButton1 : ChangeDeliveryAddressButton = AdditionalButton
         For Each p In GetType(LedgerDocumentForm).GetProperties(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.DeclaredOnly)
@@ -131,7 +132,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         AddHandler CostCodeComboBox.SelectedIndexChanged, AddressOf OnCostCodeChanged
         AddHandler StatusComboBox.SelectedIndexChanged, AddressOf RefreshTotals
         AddHandler CarriageNetTextBox.Leave, AddressOf OnAmountFieldLeave
-        AddHandler ToolTextBox2.Leave, AddressOf OnAmountFieldLeave
+        AddHandler ReferenceTextBox.Leave, AddressOf OnAmountFieldLeave
         AddHandler LineItemsGrid.CellValueNeeded, AddressOf OnLineItemCellValueNeeded
         AddHandler LineItemsGrid.CellValuePushed, AddressOf OnLineItemCellValuePushed
         AddHandler LineItemsGrid.RowsAdded, AddressOf OnLineItemRowsAdded
