@@ -25,6 +25,15 @@ Public Class Issue10Tests
         CurrencyFunctions.Currency.setCurrencies(New List(Of CurrencyFunctions.Currency) From {New CurrencyFunctions.Currency With {.NUMBER = 0, .EXCHANGE_RATE = 1}, New CurrencyFunctions.Currency With {.NUMBER = 1, .EXCHANGE_RATE = 1.25D}})
     End Sub
 
+    ''' <summary>An editor showing a new order, with the accounts' lists held.</summary>
+    Private Shared Function EditorOn(po As PurchaseOrderFunctions.PurchaseOrder) As LedgerDocumentForm
+        LoadAccountsLists()
+        Dim editor As New LedgerDocumentForm(po)
+        editor.LoadDocument(New LedgerDocumentFunctions.DocumentContext With {.documentType = LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER})
+        editor.PopulateFromDocument(po, False)
+        Return editor
+    End Function
+
     Private Shared Sub Invoke(target As Object, name As String, ParamArray args As Object())
         target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
     End Sub
@@ -61,11 +70,8 @@ Public Class Issue10Tests
 
     <Fact>
     Public Sub ChoosingASupplierTakesTheRateOfItsOwnCurrency()
-        LoadAccountsLists()
         Dim po As New PurchaseOrderFunctions.PurchaseOrder
-        Dim editor As New LedgerDocumentForm(po)
-        editor.LoadDocument(New LedgerDocumentFunctions.DocumentContext With {.documentType = LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER})
-        editor.PopulateFromDocument(po, False)
+        Dim editor = EditorOn(po)
         editor.AccountComboBox.SelectedIndex = 1
         Assert.Equal(1, po.CURRENCYID)
         Assert.Equal(1.25D, po.FOREIGN_RATE)
@@ -73,11 +79,8 @@ Public Class Issue10Tests
 
     <Fact>
     Public Sub MemorisingTakesTheOrderAsTheFormShowsIt()
-        LoadAccountsLists()
         Dim po As New PurchaseOrderFunctions.PurchaseOrder
-        Dim editor As New LedgerDocumentForm(po)
-        editor.LoadDocument(New LedgerDocumentFunctions.DocumentContext With {.documentType = LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER})
-        editor.PopulateFromDocument(po, False)
+        Dim editor = EditorOn(po)
         DialogsOpenedBy(Sub()
                             editor.AccountComboBox.SelectedIndex = 0
                             editor.queryPoToWrite()
