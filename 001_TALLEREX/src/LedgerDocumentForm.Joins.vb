@@ -1,7 +1,8 @@
 Imports System.ComponentModel
 ''' <summary>
-''' Joins the names the editor's parts give one control. Each name points at the control the designer
-''' part (.2) creates, or at the field .4 declares, which JoinDesignerControls sets to the designer's control.
+''' Joins the names the editor's parts give one control: the .7 accessors point at the control the
+''' designer part (.2) creates or at the field .4 declares, which JoinDesignerControls sets to the
+''' designer's control; it also attaches the handlers nothing attaches.
 ''' </summary>
 Partial Public NotInheritable Class LedgerDocumentForm
 
