@@ -91,6 +91,22 @@ Public Class Issue10Tests
     End Sub
 
     <Fact>
+    Public Sub DeliveredLinesGoToTheSupplierInvoiceDialog()
+        Dim po As New PurchaseOrderFunctions.PurchaseOrder With {.ACCOUNT_REF = "SUP1"}
+        Dim editor = EditorOn(po)
+        Dim grid As New DataGridView
+        grid.Columns.Add("c0", "c0")
+        grid.Rows.Add(2)
+        grid.Rows(0).Tag = New LineItem With {.STOCK_CODE = "PART-A", .QTY_ORDER = 10, .QTY_DELIVERED = 10, .QTY_INVOICED = 4, .NET_AMOUNT = 20}
+        grid.Rows(1).Tag = New LineItem With {.STOCK_CODE = "PART-B", .QTY_ORDER = 5, .QTY_DELIVERED = 5, .QTY_INVOICED = 5, .NET_AMOUNT = 10}
+        grid.Rows(0).Selected = True
+        grid.Rows(1).Selected = True
+        GetType(LedgerDocumentForm).GetField("_deliveryGrid", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(editor, grid)
+        Dim opened = DialogsOpenedBy(Sub() Invoke(editor, "ReceiveSelectedLines", Nothing, EventArgs.Empty))
+        Assert.Contains(opened, Function(w) w.StartsWith("FrmBatchSupplierInvoices"))
+    End Sub
+
+    <Fact>
     Public Sub OutstandingQuantitiesAreComparedAsNumbers()
         Dim editor As New LedgerDocumentForm(New PurchaseOrderFunctions.PurchaseOrder)
         Dim grid As New DataGridView
