@@ -107,6 +107,25 @@ Public Class Issue10Tests
     End Sub
 
     <Fact>
+    Public Sub GoodsReceivedForAnOrderTheServerLacksAreRefused()
+        Dim po As New PurchaseOrderFunctions.PurchaseOrder With {.id = 987654}
+        Dim editor = EditorOn(po)
+        Dim grid As New DataGridView
+        For i = 0 To 5
+            grid.Columns.Add("c" & i, "c" & i)
+        Next
+        grid.Rows.Add("", "", "", "", "10", "4")
+        grid.Rows.Add("", "", "", "", "5", "")
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
+        GetType(LedgerDocumentForm).GetField("_activeGrid", flags).SetValue(editor, grid)
+        GetType(LedgerDocumentForm).GetField("_orderCompleteCheckBox", flags).SetValue(editor, New CheckBox)
+        GetType(LedgerDocumentForm).GetField("_noteTextBox", flags).SetValue(editor, New TextBox With {.Text = "GRN-1"})
+        Dim opened = DialogsOpenedBy(Sub() Invoke(editor, "SaveDelivery", Nothing, EventArgs.Empty))
+        Assert.Contains(opened, Function(w) w.Contains("Create object failure"))
+        Assert.False(editor.IsDisposed)
+    End Sub
+
+    <Fact>
     Public Sub OutstandingQuantitiesAreComparedAsNumbers()
         Dim editor As New LedgerDocumentForm(New PurchaseOrderFunctions.PurchaseOrder)
         Dim grid As New DataGridView
