@@ -38,6 +38,8 @@ Partial Public Class FrmSalesAssistant
         AddHandler HistoryGrid.CellMouseDown, AddressOf SelectRowOnRightClick2
         AddHandler HistoryGrid.CellMouseUp, AddressOf ShowInvoiceContextMenu
         AddHandler EditButton.Click, AddressOf GoToPreviousPage
+        AddHandler CloseButton.Click, AddressOf ResetSalesOrderList
+        AddHandler NewButton.Click, AddressOf ResetInvoiceList
         AddHandler ConfirmButton.Click, AddressOf GoToNextPage
         AddHandler OrdersGrid.CellMouseDown, AddressOf SelectRowOnRightClick3
         AddHandler OrdersGrid.CellMouseUp, AddressOf ShowTransactionMenuOnClick
