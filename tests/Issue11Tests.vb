@@ -20,6 +20,7 @@ Public Class Issue11Tests
     <Fact>
     Public Sub TheInvoicesOperationOpensTheSalesAssistantOnTheUnpaidInvoices()
         ServerHoldsTwoInvoices()
+        AdvantageCommonCode.ServerCommunication.MakerServer.Answer(New JObject From {{"command", "*set_DC_LIST_REMINDER_PATTERNS*"}, {"dcReminderPatterns", New JArray From {New JObject From {{"id", 1}, {"name", "Standard"}}, New JObject From {{"id", 2}, {"name", "Strict"}}}}})
         CurrencyFunctions.Currency.setCurrencies(New List(Of CurrencyFunctions.Currency) From {New CurrencyFunctions.Currency With {.NUMBER = 0, .EXCHANGE_RATE = 1, .CODE = "GBP"}})
         OperationMenu.ShowOperation(Operation.getOperationById(OperationId.SALES_ASSISTANT_INVOICES), window)
         Dim assistant = DataService.salesAssistantForm
@@ -27,6 +28,7 @@ Public Class Issue11Tests
             Assert.True(assistant.Visible)
             Assert.Same(assistant.HistoryTab, assistant.MainTabControl.SelectedTab)
             Assert.Equal(2, assistant.HistoryGrid.Rows.Count)
+            Assert.Equal("Strict", CreditControllerFunctions.ReminderPattern.getReminderPatternById(2, True).name)
         Finally
             assistant.Close()
         End Try

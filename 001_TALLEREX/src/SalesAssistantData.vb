@@ -70,6 +70,13 @@ Friend Module DataService
 
     ''' <summary>Opens the sales assistant on its invoices or its sales orders.</summary>
     Friend Sub ShowSalesAssistantForm(invoices As Boolean)
+        ' The credit-control panel reads the debt chaser's reminder patterns and e-mail templates;
+        ' a server that holds none leaves the lists as they are.
+        Try
+            DebtChaserService.LoadReminderPatterns()
+            DebtChaserService.LoadEmailTemplates()
+        Catch ex As RecoverableException
+        End Try
         salesAssistantForm = New FrmSalesAssistant
         salesAssistantForm.MainTabControl.SelectedTab = If(invoices, salesAssistantForm.HistoryTab, salesAssistantForm.DetailTab)
         salesAssistantForm.Show()
