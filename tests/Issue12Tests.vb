@@ -177,7 +177,7 @@ Public Class Issue12Tests
         ProductFunctions.ProductCode.setProductCodes(New List(Of ProductFunctions.ProductCode) From {New ProductFunctions.ProductCode With {.STOCK_CODE = "SKP"}}, True)
         Dim invoice = CType(InvoicePage(InvoiceItem("SKP", 2, 6, "90.00"), InvoiceItem("SKP", 1, 3, "45.00")).BuildInvoice(), SalesInvoiceFunctions.Invoice)
         Assert.Equal("ACME", invoice.ACCOUNT_REF)
-        Assert.Equal(1042, invoice.INVOICE_NUMBER)
+        Assert.Equal(1042, invoice.INVOICE_NUMBER_FOR_INVOICES)
         Assert.Equal(New Date(2026, 11, 30), invoice.INVOICE_DATE)
         Assert.Equal({45.0, 45.0}, invoice.lineItems.Select(Function(l) l.UNIT_PRICE).ToArray())
         Assert.Equal(135D, invoice.ITEMS_NET)

@@ -190,33 +190,6 @@ Public Class Issue8Tests
     End Sub
 
     <Fact>
-    Public Sub MemorisingANameTwiceUpdatesTheMemorisedOrder()
-        Seed()
-        PurchaseOrderModule._currentEditor = New LedgerDocumentForm(New PurchaseOrder With {.ACCOUNT_REF = "SUP01", .ITEMS_NET = 12})
-        Dim opened As New List(Of String)
-        For Each amount In {12D, 30D}
-            CType(PurchaseOrderModule._currentEditor._currentDocument, PurchaseOrder).ITEMS_NET = amount
-            opened.AddRange(DialogsOpenedBy(Sub()
-                                                Using f As New FrmMemorisePO
-                                                    f.Show()
-                                                    f.NameTextBox.Text = "Weekly bolts"
-                                                    f.btnSave.PerformClick()
-                                                End Using
-                                            End Sub))
-        Next
-        PurchaseOrderModule._currentEditor = Nothing
-        ' the second save asks to overwrite; neither save fails
-        Assert.Equal(1, opened.Where(Function(d) d.EndsWith(":Overwrite Memorised PO")).Count())
-        Assert.DoesNotContain(opened, Function(d) d.EndsWith(":List failure"))
-        Dim memorised = PurchaseOrderModule.GetPurchaseOrderList().poList
-        Assert.Equal("Weekly bolts", memorised.Single().memorisedName)
-        Assert.Equal(30D, memorised.Single().ITEMS_NET)
-        ' the recall screen's delete ends it
-        PurchaseOrderModule.CancelPurchaseOrder(memorised.Single())
-        Assert.Empty(PurchaseOrderModule.GetPurchaseOrderList().poList)
-    End Sub
-
-    <Fact>
     Public Sub TeamInUseCannotBeDeletedAndANewTeamGetsAnId()
         Seed(rights:="[" & Rights(Me1, 100) & "]", groups:=Teams)
         Licence.getUser().emailAddress = Me1

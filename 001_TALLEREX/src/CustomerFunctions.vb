@@ -8,8 +8,30 @@ Public Module CustomerFunctions
 
     ''' <summary>A customer account.</summary>
     Public Class Customer
-        Inherits CodedAccount
+        Inherits LedgerDocumentFunctions.LedgerAccount
         Implements IComparable(Of Customer)
+        Public E_MAIL2 As String = String.Empty
+        Public E_MAIL3 As String = String.Empty
+        Public DEL_ADDRESS_1 As String = String.Empty
+        Public DEL_ADDRESS_2 As String = String.Empty
+        Public DEL_ADDRESS_3 As String = String.Empty
+        Public DEL_ADDRESS_4 As String = String.Empty
+        Public DEL_ADDRESS_5 As String = String.Empty
+        Public ACCOUNT_STATUS As Integer
+        Public fullyLoaded As Boolean
+        ''' <summary>The account status names by number, as the accounts keep them.</summary>
+        Public AccountStatusByIndex As New Dictionary(Of Integer, String)
+        Friend Function creditLimitExceeded() As Boolean
+            Return CREDIT_LIMIT > 0 AndAlso BALANCE > CREDIT_LIMIT
+        End Function
+        ''' <summary>Marks the account as read whole: the records of the list carry every field.</summary>
+        Friend Sub loadFullData(filter As AccountFilter)
+            fullyLoaded = True
+        End Sub
+        ''' <summary>The day payment falls due: the invoice date plus the account's payment days.</summary>
+        Friend Function getPaymentDueDate(invoiceDate As Date) As Date
+            Return invoiceDate.AddDays(PAYMENT_DUE_DAYS)
+        End Function
 
         ' Whether reading a customer leaves out its full data (while a document is open in the editor).
         Private Shared suppressLoadFullData As Boolean
@@ -22,18 +44,9 @@ Public Module CustomerFunctions
         Public CONTACT_NAME As String = String.Empty
         Public E_MAIL As String = String.Empty
         ' ---- Invoice addresses and defaults (invoicing) ----
-        Public ADDRESS_1 As String = String.Empty
-        Public ADDRESS_2 As String = String.Empty
-        Public ADDRESS_3 As String = String.Empty
-        Public ADDRESS_4 As String = String.Empty
-        Public ADDRESS_5 As String = String.Empty
         Public DEF_NOM_CODE As String = String.Empty
         Public DEF_TAX_CODE As Integer
-        Public ANALYSIS_1 As String = String.Empty
-        Public ANALYSIS_2 As String = String.Empty
-        Public TELEPHONE As String = String.Empty
         Public VAT_REG_NUMBER As String = String.Empty
-        Public CURRENCY As Integer
         Public COUNTRY_CODE As String = String.Empty
         ' ---- end ----
 
@@ -136,7 +149,7 @@ Public Module CustomerFunctions
 
         ' The duplicate removal and merge: the account's other fields compared, the code typed
         ' for it (its own until changed), its addresses.
-        Public E_MAIL2, E_MAIL3, TELEPHONE_2 As String
+        Public TELEPHONE_2 As String
         Private newRef As String
 
         Friend Property new_ACCOUNT_REF As String

@@ -24,7 +24,6 @@ Public Module ProductFunctions
         Public DEPT_NUMBER As Integer
         Public ITEM_TYPE As Integer
         ' ---- end ----
-
         Private Shared productCodeRecords As New List(Of ProductCode)
 
         ''' <summary>The products, read from the accounts when none are held or a reload is asked for.</summary>

@@ -13,6 +13,7 @@ Public Module PurchaseOrderFunctions
     End Enum
 
     ''' <summary>A purchase order.</summary>
+    <Serializable>
     Public Class PurchaseOrder
         Inherits LedgerDocumentFunctions.LedgerDocument
 
@@ -30,7 +31,6 @@ Public Module PurchaseOrderFunctions
         ' The order as the purchase-order server keeps it.
         Public poStatus As String = String.Empty
         Public previousPoStatus As String = String.Empty
-        Public poVersion As Integer
         Public poGuid As String = String.Empty
         Public awaitingAuthorisationInGroup As Integer
         Public originalAuthorisationInGroup As Integer
@@ -40,9 +40,19 @@ Public Module PurchaseOrderFunctions
         Public reapprovalRequired As Boolean
         Public approvalMessage As String
         Public rejectionMessage As String
-        Public memorisedName As String = String.Empty
         Public authorisations As New List(Of PurchaseOrderAuthorisation)
         Public deliveries As List(Of PoDelivery)
+        ' ---- The ledger document editor's order fields ----
+        Public Sub New()
+            documentType = LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER
+        End Sub
+        Public orderComplete As Boolean
+        Public supplierInvoices As List(Of Object)
+        Public STATUS As Integer
+        Public EMAILED As Integer
+        Friend Function Clone() As Object
+            Return CommonHelpers.DeepClone(Me)
+        End Function
 
         ''' <summary>The order of that id in the list; none throws PurchaseOrderListMissingItemException.</summary>
         Friend Shared Function findPurchaseOrderByIdInList(list As List(Of PurchaseOrder), id As Integer) As PurchaseOrder
@@ -94,7 +104,6 @@ Public Module PurchaseOrderFunctions
 
         Public POSTED_CODE As Integer
         Public DELIVERY_DATE As Date
-        Public DUE_DATE As Date
 
 
         Friend Shared Function getPurchaseOrderByOrderNumber(ByVal orderNumber As Integer) As PurchaseOrder
@@ -227,6 +236,7 @@ Public Module PurchaseOrderFunctions
     End Enum
 
     ''' <summary>One approval, rejection or change of an order.</summary>
+    <Serializable>
     Public Class PurchaseOrderAuthorisation
         Public Enum ApproverScope
             allApprovers
@@ -428,16 +438,35 @@ Public Module PurchaseOrderFunctions
     End Class
 
     ''' <summary>A delivery against an order: the quantities received of its lines.</summary>
+    <Serializable>
     Public Class PoDelivery
         Public deliveryDate As Date
         Public supplierGrn As String = String.Empty
         Public lines As New List(Of PoDeliveryLine)
+        ' ---- A delivery recorded in the ledger document editor ----
+        Public orderId As Integer
+        Public userEmailAddress As String = String.Empty
+        Public userFullName As String = String.Empty
+        Public userInitials As String = String.Empty
+        Public orderComplete As Boolean
+        Public Sub New()
+        End Sub
+        Friend Sub New(orderId As Integer, emailAddress As String, fullName As String, initials As String, deliveryDate As Date, deliveryTime As Date)
+            Me.orderId = orderId : userEmailAddress = emailAddress : userFullName = fullName : userInitials = initials
+            Me.deliveryDate = deliveryDate.Date + deliveryTime.TimeOfDay
+        End Sub
     End Class
 
+    <Serializable>
     Public Class PoDeliveryLine
         ''' <summary>The index of the order line.</summary>
         Public line As Integer
         Public qty As Decimal
+        Public Sub New()
+        End Sub
+        Friend Sub New(line As Integer, qty As Decimal)
+            Me.line = line : Me.qty = qty
+        End Sub
     End Class
 
     ''' <summary>An attached document and the order it belongs to, as a grid row's tag.</summary>

@@ -6,32 +6,14 @@ Imports TALLEREX.Constants
 Public Module SalesInvoiceFunctions
 
     ''' <summary>A sales invoice.</summary>
+    <Serializable>
     Public Class Invoice
         Inherits LedgerDocumentFunctions.LedgerDocument
 
         ' ---- Invoice header and lines (invoicing) ----
-        Public NAME As String = String.Empty
-        Public ADDRESS_4 As String = String.Empty
-        Public ADDRESS_5 As String = String.Empty
-        Public DELIVERY_NAME As String = String.Empty
-        Public DEL_ADDRESS_1 As String = String.Empty
-        Public DEL_ADDRESS_2 As String = String.Empty
-        Public DEL_ADDRESS_3 As String = String.Empty
-        Public DEL_ADDRESS_4 As String = String.Empty
-        Public DEL_ADDRESS_5 As String = String.Empty
 
-        ''' <summary>The invoice's number, as its invoices' numbering gives it.</summary>
-        Friend Property INVOICE_NUMBER_FOR_INVOICES As Integer
-            Get
-                Return INVOICE_NUMBER
-            End Get
-            Set(value As Integer)
-                INVOICE_NUMBER = value
-            End Set
-        End Property
 
         ' ---- Imported invoices: telephone, carriage and e-mail flag ----
-        Public CUST_TEL_NUMBER As String = String.Empty
         Public CARR_TAX_CODE As Integer
         Public EMAILED As Integer
         ' ---- end ----
@@ -125,6 +107,14 @@ Public Module SalesInvoiceFunctions
     End Class
 
     ''' <summary>A page of invoices, and whether more follow.</summary>
+    ''' <summary>An invoice to e-mail and the customer's addresses (1 to 3) to send it to.</summary>
+    Public Class InvoiceEmailRequest
+        Inherits LedgerDocumentFunctions.DocumentEmailRequest(Of Invoice)
+        Friend Sub New(invoice As Invoice, emailIds As List(Of Integer))
+            MyBase.New(invoice, emailIds)
+        End Sub
+    End Class
+
     Public Class InvoiceList
         Public invoiceList As List(Of Invoice)
         Public moreDataAvailable As Boolean

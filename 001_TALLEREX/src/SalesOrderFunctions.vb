@@ -6,13 +6,15 @@ Imports TALLEREX.Constants
 Public Module SalesOrderFunctions
 
     ''' <summary>A sales order.</summary>
-    Public Class SalesOrder
-        Inherits SageDataObject
+    <Serializable>
+    Partial Public Class SalesOrder
+        Inherits LedgerDocumentFunctions.LedgerDocument
+
+        Public Sub New()
+            documentType = LedgerDocumentFunctions.SageDocumentType.SALES_ORDER
+        End Sub
 
         ' ---- Orders looked up by number (consolidated billing) ----
-        Public ORDER_NUMBER As Integer
-        Public ORDER_DATE As Date
-        Public CUST_ORDER_NUMBER As String = String.Empty
         ''' <summary>Whether the order's full record has been read.</summary>
         Friend fullyLoaded As Boolean
 
@@ -52,12 +54,19 @@ Public Module SalesOrderFunctions
             salesOrderRecords = If(list, New List(Of SalesOrder))
         End Sub
 
+    End Class
+
+    ''' <summary>A sales order to e-mail and the customer's addresses (1 to 3) to send it to.</summary>
+    Public Class OrderEmailRequest
+        Inherits LedgerDocumentFunctions.DocumentEmailRequest(Of SalesOrder)
+        Friend Sub New(order As SalesOrder, emailIds As List(Of Integer))
+            MyBase.New(order, emailIds)
+        End Sub
+    End Class
+
+    Partial Public Class SalesOrder
         ' ---- Sales order list of the BOM explorer ----
-        Public ACCOUNT_REF As String = String.Empty
-        Public NAME As String = String.Empty
         Public ORDER_TYPE As Integer
-        Public ITEMS_NET As Double
-        Public ITEMS_TAX As Double
 
         Friend ReadOnly Property grossTotal As Double
             Get
@@ -96,7 +105,6 @@ Public Module SalesOrderFunctions
 
         Public DESPATCH_DATE As Date
         Public DELIVERY_DATE As Date
-        Public DUE_DATE As Date
 
         Friend Shared Function getSalesOrderByOrderNumber(ByVal orderNumber As Integer) As SalesOrder
             Return getSalesOrders(AccountFilter.None, False, OpenStatus.All).FirstOrDefault(Function(o) o.ORDER_NUMBER = orderNumber)

@@ -43,6 +43,12 @@ Public Class SplitData
             (departmentRef = -1 OrElse s.departmentCode = departmentRef) AndAlso projectIds.Contains(s.projectId) AndAlso
             s.transactionDate >= criteria.StartDate AndAlso s.transactionDate <= criteria.EndDate).ToList()
     End Function
+    ' ---- The purchase-order line a split is invoiced against ----
+    Public poId As Integer
+    Public poItemId As Integer
+    Public qtyInvoiced As Decimal
+    ''' <summary>The customer transaction types that reduce what the customer owes.</summary>
+    Friend Shared ReadOnly creditTransactionTypes As New List(Of TransactionFunctions.TransactionTypes) From {TransactionFunctions.TransactionTypes.sdoSC, TransactionFunctions.TransactionTypes.sdoSR, TransactionFunctions.TransactionTypes.sdoSA}
 
     Private Shared splitDataRecords As New List(Of SplitData)
 

@@ -7,7 +7,7 @@ Public Module SupplierFunctions
 
     ''' <summary>A supplier account.</summary>
     Public Class SupplierCode
-        Inherits CodedAccount
+        Inherits LedgerDocumentFunctions.LedgerAccount
 
         ''' <summary>The suppliers held, without reading the accounts.</summary>
         Friend Shared Function getHeldSupplierCodes() As List(Of SupplierCode)
@@ -22,15 +22,11 @@ Public Module SupplierFunctions
             Return supplier
         End Function
 
+
+        Public CONTACT_NAME As String = String.Empty
         Public E_MAIL As String = String.Empty
         Public E_MAIL2 As String = String.Empty
         Public E_MAIL3 As String = String.Empty
-        Public ADDRESS_1 As String = String.Empty
-        Public ADDRESS_2 As String = String.Empty
-        Public ADDRESS_3 As String = String.Empty
-        Public ADDRESS_4 As String = String.Empty
-        Public ADDRESS_5 As String = String.Empty
-        Public ANALYSIS_1 As String = String.Empty
 
         Private Shared supplierCodeRecords As New List(Of SupplierCode)
 
@@ -40,7 +36,6 @@ Public Module SupplierFunctions
         ' ---- end ----
         ' The supplier code change and merge: the account, its currency, balance and inactive
         ' flag, the values typed for it (its own until changed) and its grid row.
-        Public CURRENCY As Integer
         Public BALANCE As Decimal
 
         ''' <summary>The supplier accounts, read from the accounts when none are held or a reload is asked for.</summary>

@@ -123,6 +123,7 @@ Namespace AdvantageCommonCode
             CustomerAnalysis
             CostingTimesheetSync
             StockOrderExport
+            CreditLimitNotifications
         End Enum
 
         ''' <summary>The product packages the licence holds; the default licence holds none.</summary>
