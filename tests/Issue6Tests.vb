@@ -111,4 +111,12 @@ Public Class Issue6Tests
         Assert.Equal(AppEnvironment.MergeStep.Cancelled, AppEnvironment.ModuleState)
     End Sub
 
+    <Fact>
+    Public Sub CustomerSyncStopsBeforeChangingAnythingWhenTheBackupFails()
+        For Each id In {OperationId.CrmCustomerExport, OperationId.CrmCustomerImport}
+            Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(id), window))
+            Assert.Contains(opened, Function(d) d.EndsWith(":Backup Failed."))
+        Next
+    End Sub
+
 End Class

@@ -150,16 +150,16 @@ Public Module CustomerFunctions
         ' The duplicate removal and merge: the account's other fields compared, the code typed
         ' for it (its own until changed), its addresses.
         Public TELEPHONE_2 As String
-        Private newRef As String
 
-        Friend Property new_ACCOUNT_REF As String
-            Get
-                Return If(newRef, ACCOUNT_REF)
-            End Get
-            Set(ByVal value As String)
-                newRef = value
-            End Set
-        End Property
+        ' ---- The CRM / sales-ledger customer sync ----
+        Public WWW As String = String.Empty
+        Public RECORD_CREATE_DATE As Date
+
+        ''' <summary>Whether a held customer has the account reference.</summary>
+        Friend Shared Function customerCodeListContainsAccountRef(ByVal accountRef As String) As Boolean
+            Return customers.Any(Function(c) String.Equals(c.ACCOUNT_REF, accountRef, StringComparison.OrdinalIgnoreCase))
+        End Function
+        ' ---- end ----
 
         ''' <summary>Customers sort by their account code, as the duplicate groups are keyed.</summary>
         Public Function CompareTo(ByVal other As Customer) As Integer Implements IComparable(Of Customer).CompareTo
@@ -177,6 +177,15 @@ Public Module CustomerFunctions
             Return If(matchField.Contains("salu"), CONTACT_NAME, Nothing)
         End Function
 
+    End Class
+
+    ''' <summary>Orders customers by name, as the sync lists them.</summary>
+    Public NotInheritable Class CustomerNameComparer
+        Implements IComparer(Of Customer)
+
+        Public Function Compare(ByVal x As Customer, ByVal y As Customer) As Integer Implements IComparer(Of Customer).Compare
+            Return String.Compare(x.NAME, y.NAME, StringComparison.OrdinalIgnoreCase)
+        End Function
     End Class
 
 End Module

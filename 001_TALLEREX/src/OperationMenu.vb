@@ -141,6 +141,10 @@ Friend Module OperationMenu
                     FrmReplaceProductCode.ShowReplacementPicker()
                 Case OperationId.CrmBulkCodeChange
                     BulkChangeTool.RunBulkChange()
+                Case OperationId.CrmCustomerExport
+                    CustomerSyncWorkflow.RunCustomerSync(CustomerSyncWorkflow.SyncMode.SalesToCrm)
+                Case OperationId.CrmCustomerImport
+                    CustomerSyncWorkflow.RunCustomerSync(CustomerSyncWorkflow.SyncMode.CrmToSales)
                 Case OperationId.DataEditor
                     LedgerMaintenance.OpenEditorWithProgress()
                 Case OperationId.TransactionEditor

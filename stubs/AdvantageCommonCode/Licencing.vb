@@ -88,6 +88,8 @@ Namespace AdvantageCommonCode
             RestrictProducts
             ReplaceProductCode
             CrmBulkCodeChange
+            CrmCustomerExport
+            CrmCustomerImport
             DataEditor
             TransactionEditor
             TransactionDeleter
