@@ -29,6 +29,20 @@ Public MustInherit Class CodedAccount
 
     Public ACCOUNT_REF As String = String.Empty
     Public NAME As String = String.Empty
+
+    ''' <summary>The account's code and name under the names the account lists look for.</summary>
+    Public ReadOnly Property Account_Number As String
+        Get
+            Return ACCOUNT_REF
+        End Get
+    End Property
+
+    Public ReadOnly Property Account_Name As String
+        Get
+            Return NAME
+        End Get
+    End Property
+
     Private newRef, newName As String
 
     Friend Property new_ACCOUNT_REF As String

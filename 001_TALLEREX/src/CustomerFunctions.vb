@@ -102,19 +102,6 @@ Public Module CustomerFunctions
         End Sub
 
 
-        ''' <summary>The account's code and name under the names the account lists look for.</summary>
-        Public ReadOnly Property Account_Number As String
-            Get
-                Return ACCOUNT_REF
-            End Get
-        End Property
-
-        Public ReadOnly Property Account_Name As String
-            Get
-                Return NAME
-            End Get
-        End Property
-
         ''' <summary>The customer held with that account reference; a reference not held raises a BillingFailureException.</summary>
         Friend Shared Function findByAccountRef(ByVal accountRef As String) As Customer
             Dim found = customers.FirstOrDefault(Function(c) c.ACCOUNT_REF = accountRef)

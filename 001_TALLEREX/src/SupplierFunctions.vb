@@ -90,19 +90,6 @@ Public Module SupplierFunctions
         End Sub
 
 
-        ''' <summary>The account's code and name under the names the account lists look for.</summary>
-        Public ReadOnly Property Account_Number As String
-            Get
-                Return ACCOUNT_REF
-            End Get
-        End Property
-
-        Public ReadOnly Property Account_Name As String
-            Get
-                Return NAME
-            End Get
-        End Property
-
         Public Overrides Function ToString() As String
             Return If(ACCOUNT_REF = String.Empty, String.Empty, ACCOUNT_REF & " - " & NAME)
         End Function
