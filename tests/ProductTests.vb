@@ -6,7 +6,7 @@ Imports TALLEREX.ProductFunctions
 ''' Products: the bill of materials explorer, assembly, delivery-address import, product restrictions,
 ''' the replacement product picker.
 ''' </summary>
-Public Class Issue7Tests
+Public Class ProductTests
     Implements IClassFixture(Of MainWindowFixture)
 
     Private ReadOnly window As FrmMain = StartMainWindow()

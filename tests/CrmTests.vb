@@ -4,7 +4,7 @@ Imports Act.Framework
 ''' The CRM link: export to the CRM database, opportunity import, the migration wizard, setup
 ''' scripts, the spreadsheet import, shipping notes and mailing labels.
 ''' </summary>
-Public Class Issue14Tests
+Public Class CrmTests
     Implements IClassFixture(Of MainWindowFixture)
 
     Private ReadOnly window As FrmMain = StartMainWindow()

@@ -4,7 +4,7 @@ Imports AdvantageCommonCode.Licencing
 Imports Newtonsoft.Json.Linq
 
 ''' <summary>The sales assistant, its credit-control panel and the credit-limit notification setup.</summary>
-Public Class Issue11Tests
+Public Class SalesAssistantTests
     Implements IClassFixture(Of MainWindowFixture)
 
     Private ReadOnly window As FrmMain = StartMainWindow()

@@ -7,7 +7,7 @@ Imports TALLEREX.PurchaseOrderFunctions
 ''' The purchase-order control: opened from its operation on reference data and orders kept on the
 ''' maker's server stand-in, and the approval, order, team, rights and settings rules it rests on.
 ''' </summary>
-Public Class Issue8Tests
+Public Class PurchaseOrderControlTests
     Implements IClassFixture(Of MainWindowFixture)
 
     Private ReadOnly window As FrmMain = StartMainWindow()

@@ -4,7 +4,7 @@ Imports TALLEREX.ProductFunctions
 ''' <summary>
 ''' Code maintenance: customers, suppliers, products and stock codes.
 ''' </summary>
-Public Class Issue6Tests
+Public Class CustomerSupplierAndStockCodeTests
     Implements IClassFixture(Of MainWindowFixture)
 
     Private ReadOnly window As FrmMain = StartMainWindow()
@@ -34,7 +34,7 @@ Public Class Issue6Tests
     Public Sub DuplicateReviewConfirmedGoesOnToConfirmation()
         CustomerFunctions.Customer.setCustomers(New List(Of CustomerFunctions.Customer) From {
             New CustomerFunctions.Customer With {.ACCOUNT_REF = "ANN01", .NAME = "Ann"}, New CustomerFunctions.Customer With {.ACCOUNT_REF = "ANN02", .NAME = "Ann"}}, True, True)
-        Dim opened = Issue5Tests.Drive(Of CustomerHierarchyForm)(GetType(CustomerDeduplicator), "selectCustomerGrid", Sub(f) f.ConfirmButton.PerformClick())
+        Dim opened = NominalAndDepartmentCodeTests.Drive(Of CustomerHierarchyForm)(GetType(CustomerDeduplicator), "selectCustomerGrid", Sub(f) f.ConfirmButton.PerformClick())
         ' with no match field chosen every customer is a duplicate of the first; the review's
         ' Confirm goes on to the confirmation step with the groups as reviewed
         Assert.Equal({"CustomerHierarchyForm"}, opened)
@@ -57,7 +57,7 @@ Public Class Issue6Tests
         product.new_DESCRIPTION = "Bolt 10mm"
         ProductCode.setProductCodes(New List(Of ProductCode) From {product, New ProductCode With {.STOCK_CODE = "NUT", .Description = "Nut"}}, True)
         Dim lines As New List(Of String)
-        Dim opened = Issue5Tests.Drive(Of WizardDialog)(GetType(StockCodeUpdate), "processCodeChanges_2_confirmation", Sub(d)
+        Dim opened = NominalAndDepartmentCodeTests.Drive(Of WizardDialog)(GetType(StockCodeUpdate), "processCodeChanges_2_confirmation", Sub(d)
                                                                                                           lines.AddRange(CType(d, FrmConfirmation).List.Items.Cast(Of String)())
                                                                                                           d.Finish(AppEnvironment.MergeStep.NextPressed)
                                                                                                       End Sub)
@@ -69,7 +69,7 @@ Public Class Issue6Tests
     <Fact>
     Public Sub ProductMergeIntoOneOfItsSourcesIsRefusedAndCancelled()
         ProductCode.setProductCodes(New List(Of ProductCode) From {New ProductCode With {.STOCK_CODE = "BOLT"}, New ProductCode With {.STOCK_CODE = "NUT"}}, True)
-        Dim opened = Issue5Tests.Drive(Of WizardDialog)(GetType(ProductMergeWorkflow), "SelectSourceAndTarget", Sub(d)
+        Dim opened = NominalAndDepartmentCodeTests.Drive(Of WizardDialog)(GetType(ProductMergeWorkflow), "SelectSourceAndTarget", Sub(d)
                                                                                                    Dim merge = CType(d, FrmMergeCodeList)
                                                                                                    merge.ListViewS.Items(0).Selected = True
                                                                                                    merge.ListViewS.Items(1).Selected = True
@@ -84,7 +84,7 @@ Public Class Issue6Tests
     Public Sub SupplierCodeGridRefusesAnotherSuppliersCode()
         SupplierFunctions.SupplierCode.setSupplierCodes(New List(Of SupplierFunctions.SupplierCode) From {
             New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "ACME", .NAME = "Acme"}, New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "BOLTCO", .NAME = "Bolt Co"}}, True)
-        Dim opened = Issue5Tests.Drive(Of WizardDialog)(GetType(SupplierCodeUpdater), "editCodes", Sub(d)
+        Dim opened = NominalAndDepartmentCodeTests.Drive(Of WizardDialog)(GetType(SupplierCodeUpdater), "editCodes", Sub(d)
                                                                                                        Dim grid = CType(d, FrmCodeList).dgvCodes
                                                                                                        grid.Rows(1).Cells(0).Value = "ACME"
                                                                                                        grid.Rows(1).Cells(1).Value = "Bolt Company"
@@ -101,7 +101,7 @@ Public Class Issue6Tests
     Public Sub SupplierMergeOfAnotherCurrencyIsRefusedAndCancelled()
         SupplierFunctions.SupplierCode.setSupplierCodes(New List(Of SupplierFunctions.SupplierCode) From {
             New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "ACME", .CURRENCY = 1}, New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "BOLTCO", .CURRENCY = 2}}, True)
-        Dim opened = Issue5Tests.Drive(Of WizardDialog)(GetType(SupplierMergeHelper), "ShowCodeListDialog", Sub(d)
+        Dim opened = NominalAndDepartmentCodeTests.Drive(Of WizardDialog)(GetType(SupplierMergeHelper), "ShowCodeListDialog", Sub(d)
                                                                                                Dim merge = CType(d, FrmMergeCodeList)
                                                                                                merge.lvSupplierCodeList.Items(0).Selected = True
                                                                                                merge.new_lvSupplierCodeList.Items(1).Selected = True

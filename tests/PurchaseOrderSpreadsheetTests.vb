@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 ''' The stock-order Excel export: joined to its operation, it stops at the accounts session (there is
 ''' no accounts package here); the order files it writes.
 ''' </summary>
-Public Class Issue9Tests
+Public Class PurchaseOrderSpreadsheetTests
     Implements IClassFixture(Of MainWindowFixture)
 
     Private ReadOnly window As FrmMain = StartMainWindow()
@@ -76,7 +76,7 @@ Public Class Issue9Tests
 
     <Fact>
     Public Sub ImportedRowsAreGroupedIntoOrdersAndPostedToTheServer()
-        Issue8Tests.SeedServer()
+        PurchaseOrderControlTests.SeedServer()
         Licence.getUser().emailAddress = "buyer@example.com"
         Dim form = ImportSheet(Sheet(New Object() {"SUP01", 100, 2}, New Object() {"SUP01", 50, 1}, New Object() {"SUP02", 30, 3}, New Object() {"SUP02", 5, "many"}))
         Assert.Equal(2, form.GetMatchGrid().Rows.Count)
@@ -96,7 +96,7 @@ Public Class Issue9Tests
 
     <Fact>
     Public Sub RefusedPostIsReportedAndTheOrdersStay()
-        Issue8Tests.SeedServer()
+        PurchaseOrderControlTests.SeedServer()
         Licence.getUser().emailAddress = "buyer@example.com"
         SupplierFunctions.SupplierCode.setSupplierCodes(Nothing, True)
         Dim form = ImportSheet(Sheet(New Object() {"NOSUCH", 100, 2}))

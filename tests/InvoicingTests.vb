@@ -6,7 +6,7 @@ Imports TALLEREX.BulkInvoicingFunctions
 ''' Invoicing: bulk bin-collection invoicing over the maker's server stand-in, consolidated billing,
 ''' invoice file import, the sales-invoice CSV export and the online-invoicing integration.
 ''' </summary>
-Public Class Issue12Tests
+Public Class InvoicingTests
     Implements IClassFixture(Of MainWindowFixture)
 
     Private ReadOnly window As FrmMain = StartMainWindow()
@@ -123,7 +123,7 @@ Public Class Issue12Tests
 
     <Fact>
     Public Sub AnExportedInvoiceHasItsLinesAndATotalPerTaxRate()
-        Dim folder = Path.Combine(DataFolder, "invoice-export")
+        Dim folder = Path.Combine(DataFolder, "invoice-export-lines")
         Directory.CreateDirectory(folder)
         Settings.setValue(StringTable.Lookup(-1251776207), folder)
         Dim invoice As New SalesInvoiceExport.ExportInvoice(42, New Date(2026, 11, 30))

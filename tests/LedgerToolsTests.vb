@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 ''' lists, the check-data report, the fixed-asset register, the prior-year periods and the record
 ''' deletes.
 ''' </summary>
-Public Class Issue4Tests
+Public Class LedgerToolsTests
     Implements IClassFixture(Of MainWindowFixture)
 
     Private ReadOnly window As FrmMain = StartMainWindow()

@@ -6,7 +6,7 @@ Imports TALLEREX.LineItemFunctions
 ''' The ledger document editor: purchase orders created and opened from the purchase-order control,
 ''' sales invoices and orders, goods received, attachments, split lines.
 ''' </summary>
-Public Class Issue10Tests
+Public Class LedgerDocumentEditorTests
     Implements IClassFixture(Of MainWindowFixture)
 
     Private ReadOnly window As FrmMain = StartMainWindow()

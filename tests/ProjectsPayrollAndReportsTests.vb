@@ -5,7 +5,7 @@ Imports Newtonsoft.Json.Linq
 ''' Projects, payroll, commission statements and reports: each job from the menu, and the rules the
 ''' jobs rest on, on data made here.
 ''' </summary>
-Public Class Issue15Tests
+Public Class ProjectsPayrollAndReportsTests
     Implements IClassFixture(Of MainWindowFixture)
 
     Private ReadOnly window As FrmMain = StartMainWindow()
@@ -162,7 +162,7 @@ Public Class Issue15Tests
 
 End Class
 
-Friend Module Issue15Support
+Friend Module ReportTestSupport
     <Runtime.CompilerServices.Extension>
     Friend Function Also(Of T)(ByVal value As T, ByVal change As Action(Of T)) As T
         change(value)

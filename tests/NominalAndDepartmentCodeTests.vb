@@ -7,7 +7,7 @@ Imports TALLEREX.NominalFunctions
 ''' Code maintenance: nominal and department code edit and merge, the code-list edit, and the
 ''' wizard dialogs they share.
 ''' </summary>
-Public Class Issue5Tests
+Public Class NominalAndDepartmentCodeTests
     Implements IClassFixture(Of MainWindowFixture)
 
     Private ReadOnly window As FrmMain = StartMainWindow()
