@@ -13,7 +13,7 @@ Public Class CustomerSupplierAndStockCodeTests
     Public Sub CodeJobsStopAtTheAccountsSession()
         For Each id In {OperationId.MergeProductCodes, OperationId.ChangeStockCodes, OperationId.ChangeSupplierCodes, OperationId.MergeSupplierCodes, OperationId.RemoveDuplicateCustomers, OperationId.MergeCustomers}
             Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(id), window))
-            Assert.Equal({"MessageBoxForm::", "MessageBoxForm::" & id.ToString()}, opened)
+            Assert.Equal({"MessageBoxForm::"}, opened)
         Next
     End Sub
 

@@ -38,8 +38,8 @@ Public Class NominalAndDepartmentCodeTests
     Public Sub CodeJobsStopAtTheAccountsSession()
         For Each id In {OperationId.NominalCodeEdit, OperationId.NominalCodeMerge, OperationId.DepartmentCodeEdit, OperationId.DepartmentCodeMerge, OperationId.CodeListEdit}
             Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(id), window))
-            ' the exclusive run cannot open the accounts: said, and the job goes no further
-            Assert.Equal({"MessageBoxForm::", "MessageBoxForm::" & id.ToString()}, opened)
+            ' the exclusive run cannot open the accounts: said once, and the job stops quietly
+            Assert.Equal({"MessageBoxForm::"}, opened)
         Next
     End Sub
 

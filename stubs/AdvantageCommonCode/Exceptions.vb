@@ -12,8 +12,9 @@ Namespace AdvantageCommonCode
     ''' <summary>An error the caller recovers from, such as a cancelled dialog.</summary>
     Public Class RecoverableException
         Inherits Exception
+        ''' <summary>A quiet stop: no message to show.</summary>
         Public Sub New()
-            MyBase.New()
+            MyBase.New(String.Empty)
         End Sub
         Public Sub New(message As String)
             MyBase.New(message)
