@@ -53,6 +53,14 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub AnOperationRunLeavesTheDaysLogForTheLogsDialog()
+        DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.RemoveDuplicateCustomers), window))
+        Dim log = Path.Combine(DataFolder, "ProductivitySuite", "Logs", "Productivity_Suite_Log_" & Now.ToString("yyyy_MM_dd") & ".txt")
+        Assert.Contains(File.ReadAllLines(log), Function(line) line.Contains(" - INFO: "))
+        Assert.Contains(Logger.BuildLogFileName(), CommonCodeLoggingUI.logFiles)
+    End Sub
+
+    <Fact>
     Public Sub SavedMonitorTaskIsRestartedAndTheSavedListEmptied()
         BackgroundTaskRegistry.RestoreTaskNames("[""4""]")
         Dim opened = DialogsOpenedBy(Sub() BackgroundTaskRegistry.RunSavedTasks())

@@ -61,6 +61,7 @@ Module Logger
             ' The header is written only when the file is created; later writes append just the
             ' entry line.
             If Not IO.File.Exists(sLogFile) Then
+                IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(sLogFile))
                 logStream = New IO.StreamWriter(IO.File.Create(sLogFile))
                 logStream.WriteLine("Version Opened: " & DateAndTime.Now.ToString("dd-MMM-yyyy HH:mm:ss"))
                 logStream.WriteLine("========================================================================")

@@ -147,6 +147,8 @@ Namespace AdvantageCommonCode
             ServerParameters.Clear()
             values.Clear()
             globals.Clear()
+            ' The maker's own setting for the folder the program's logs go under: the data folder.
+            addParameter("CommentPath", "CommentPath", dataFolder, String.Empty, ParameterType.Text, False, True, SettingsSection.General, False, String.Empty)
         End Sub
 
         Public Shared Sub addParameter(key As String, label As String, defaultValue As String, description As String, type As ParameterType,
