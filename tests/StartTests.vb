@@ -61,8 +61,18 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub SavedMonitorTaskIsRestartedAndTheSavedListEmptied()
-        BackgroundTaskRegistry.RestoreTaskNames("[""4""]")
+    Public Sub RunningTaskIsSavedAsTheWindowClosesAndRestartedAtTheNextStart()
+        Dim worker As New Threading.Thread(Sub() Threading.Thread.Sleep(Threading.Timeout.Infinite)) With {.IsBackground = True}
+        worker.Start()
+        BackgroundTaskRegistry.ActiveTasks.Add(New BackgroundTaskRegistry.BackgroundTask(BackgroundTaskRegistry.BackgroundThreadTaskName.MONITOR_OUTSTANDING_INVOICES, worker))
+        ' closing the window asks whether to end the tasks; closing that box leaves them running
+        Dim closing = GetType(Form).GetMethod("OnFormClosing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Assert.Single(DialogsOpenedBy(Sub() closing.Invoke(window, {New FormClosingEventArgs(CloseReason.UserClosing, False)})))
+        worker.Abort()
+        ' the next start: nothing running, no list in memory
+        BackgroundTaskRegistry.ActiveTasks.Clear()
+        BackgroundTaskRegistry.ActiveTaskNames.Clear()
+        AppInitializer.InitializeApplication()
         Dim opened = DialogsOpenedBy(Sub() BackgroundTaskRegistry.RunSavedTasks())
         ' demo mode stops the monitor with its warning
         Assert.Single(opened)

@@ -64,7 +64,7 @@ Module AppInitializer
 
             Call Logger.WriteToFile(clLogFilePath, Logger.LogLevel.TRACE, "Retrieving location of the company to be called: ", False)
 
-            Call BackgroundTaskRegistry.RestoreTaskNames(AdvantageCommonCode.Settings.getGlobalParameter(StringTable.Lookup(-1251482306)))
+            Call BackgroundTaskRegistry.RestoreTaskNames(AdvantageCommonCode.Settings.getGlobalParameter(AdvantageCommonCode.Settings.AdvantageParameterName.AutomationTasks))
 
             Call Logger.WriteToFile(clLogFilePath, Logger.LogLevel.TRACE, "Setting up data objects...", False)
 

@@ -51,6 +51,11 @@ Public Class FrmMain
 
     End Sub
 
+    ''' <summary>Running background tasks are saved (and, if the user agrees, ended) as the window closes, so the next start restarts them.</summary>
+    Private Sub FrmMain_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        BackgroundTaskRegistry.StopAllTasks(True)
+    End Sub
+
     Private Sub testDbFileConnection()
         SqlScripting.saveCoreScripts()
     End Sub
