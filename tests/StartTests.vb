@@ -60,6 +60,39 @@ Public Class StartTests
         Assert.Contains(Logger.BuildLogFileName(), CommonCodeLoggingUI.logFiles)
     End Sub
 
+    ''' <summary>Opens a settings dialog with the step, types the value into the key's row (when listed) and presses OK.</summary>
+    Private Sub SetInSettingsDialog(ByVal openDialog As Action, ByVal key As String, ByVal value As String)
+        Using timer As New Timer With {.Interval = 50}
+            AddHandler timer.Tick, Sub()
+                                       For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Name = "SettingsForm").ToList()
+                                           timer.Stop()
+                                           Dim row = CType(dialog.Controls("SettingsGrid"), DataGridView).Rows.Cast(Of DataGridViewRow)().FirstOrDefault(Function(r) CStr(r.Cells(0).Value) = key)
+                                           If row IsNot Nothing Then row.Cells(1).Value = value
+                                           dialog.DialogResult = DialogResult.OK
+                                       Next
+                                   End Sub
+            timer.Start()
+            openDialog()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SettingsDialogsSetTheMonitorsServerParametersAndTheCompanysCrmLink()
+        Settings.setValue(Constants.settingInvoiceDayofMonth, String.Empty)
+        window.OperationsByTab(ProgramTab.Accounting) = Operation.getOperationById(OperationId.MonitorOutstandingInvoices)
+        SetInSettingsDialog(Sub() window.AccountingSettingsButton.PerformClick(), Constants.settingInvoiceDayofMonth, "15")
+        Assert.Contains(DialogsOpenedBy(Sub() window.OpenButton.PerformClick()), Function(d) d.StartsWith("FrmMonitorOutstandingInvoices:"))
+        ' the connection check's settings switch the company's CRM link on; the general settings list it
+        Dim crmLink = StringTable.Lookup(-1251480948) & CompanyKeySuffix.ForCompany(AppEnvironment.Company.GetKey())
+        window.OperationsByTab(ProgramTab.Vertical) = Operation.getOperationById(OperationId.CrmTestSetup)
+        window.MainTabs.SelectedTab = window.ProductsLicenceTab
+        SetInSettingsDialog(Sub() window.AboutButton.PerformClick(), Nothing, Nothing)
+        window.MainTabs.SelectedTab = window.ProductsTab
+        Assert.True(Settings.getBooleanValue(crmLink))
+        SetInSettingsDialog(Sub() window.MainTabs.SelectedTab = window.AccountsTab, crmLink, "False")
+        Assert.False(Settings.getBooleanValue(crmLink))
+    End Sub
+
     <Fact>
     Public Sub RunningTaskIsSavedAsTheWindowClosesAndRestartedAtTheNextStart()
         Dim worker As New Threading.Thread(Sub() Threading.Thread.Sleep(Threading.Timeout.Infinite)) With {.IsBackground = True}

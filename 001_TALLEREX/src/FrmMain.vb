@@ -414,7 +414,7 @@ Public Class FrmMain
         ' After the settings form for CrmTestSetup, a setting is set to True and saved straight
         ' away.
         If newOperation.id = Operation.getOperationById(OperationId.CrmTestSetup).id Then
-            Settings.setValue(StringTable.Lookup(-1251480948), CStr(True))
+            Settings.setValue(StringTable.Lookup(-1251480948) + CompanyKeySuffix.ForCompany(AppEnvironment.Company.GetKey()), CStr(True))
             Settings.saveSettings()
         End If
     End Sub

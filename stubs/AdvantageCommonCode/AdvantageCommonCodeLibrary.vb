@@ -30,20 +30,24 @@ Namespace AdvantageCommonCode
         End Sub
 
         ''' <summary>
-        ''' Lists the section's parameters (or, for an operation, the parameters registered for it) in
-        ''' an editable grid. OK stores and saves the changes; a changed accounts (SageApi) setting asks
-        ''' for the accounts session to be disconnected.
+        ''' Lists the section's parameters (or, for an operation, the parameters and server parameters
+        ''' registered for it) in an editable grid, each followed by the per-company keys read for it (the
+        ''' general settings list every per-company key). OK stores and saves the changes; a changed
+        ''' accounts (SageApi) setting asks for the accounts session to be disconnected.
         ''' </summary>
         Public Function showSettingsForm(section As Settings.SettingsSection, tab As Licencing.ProgramTab, operation As Licencing.Operation) As SettingsFormResult
-            Dim shown = Settings.Parameters.Values.Where(Function(p) If(operation IsNot Nothing AndAlso operation.id <> 0, p.Operations.Contains(operation.id), p.Section = section)).ToList()
+            Dim forOperation = operation IsNot Nothing AndAlso operation.id <> 0
+            Dim registered = Settings.Parameters.Values.Where(Function(p) If(forOperation, p.Operations.Contains(operation.id), p.Section = section)).Select(Function(p) p.Key).ToList()
+            If forOperation Then registered.AddRange(Settings.ServerParameters.Where(Function(s) s.Value = operation.id).Select(Function(s) s.Key))
+            Dim shown = registered.Concat(Settings.CompanyKeys.Where(Function(c) operation Is Nothing OrElse registered.Contains(c.Value)).Select(Function(c) c.Key)).ToList()
             Dim result As New SettingsFormResult
             Using form As New Form With {.Text = programName, .Width = 640, .Height = 480, .Name = "SettingsForm"}
                 Dim grid As New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToAddRows = False, .Name = "SettingsGrid"}
                 grid.Columns.Add("Key", "Key")
                 grid.Columns.Add("Value", "Value")
                 grid.Columns(0).ReadOnly = True
-                For Each p In shown
-                    grid.Rows.Add(p.Key, Settings.getValue(p.Key))
+                For Each key In shown
+                    grid.Rows.Add(key, Settings.getValue(key))
                 Next
                 Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Dock = DockStyle.Bottom}
                 form.Controls.Add(grid)
@@ -55,7 +59,8 @@ Namespace AdvantageCommonCode
                         Dim value = If(CStr(row.Cells(1).Value), String.Empty)
                         If value <> Settings.getValue(key) Then
                             Settings.setValue(key, value)
-                            If Settings.Parameters(key).Section = Settings.SettingsSection.SageApi Then result.accountsDisconnectionRequired = True
+                            Dim parameter As Settings.Parameter = Nothing
+                            If Settings.Parameters.TryGetValue(If(Settings.CompanyKeys.ContainsKey(key), Settings.CompanyKeys(key), key), parameter) AndAlso parameter.Section = Settings.SettingsSection.SageApi Then result.accountsDisconnectionRequired = True
                         End If
                     Next
                     Settings.saveSettings()

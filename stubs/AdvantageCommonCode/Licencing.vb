@@ -26,6 +26,7 @@ Namespace AdvantageCommonCode
             SageInventoryRepricing = 23
             SageTaxTableUpdate = 25
             SageACHGBA = 26
+            MonitorOutstandingInvoices = 34
             SageCustomerBatchDellAndCrt = 38
             SALES_ASSISTANT_INVOICES = 39
             SALES_ASSISTANT_SALES_ORDERS = 40
@@ -69,7 +70,6 @@ Namespace AdvantageCommonCode
             sales_assistant_midmarket
             sales_assistant_view_enquiries_only
             viewLog
-            MonitorOutstandingInvoices
             CrmShippingNotes
             FieldNameDump
             TransactionMatching

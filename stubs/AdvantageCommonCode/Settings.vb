@@ -128,6 +128,19 @@ Namespace AdvantageCommonCode
         Private Shared ReadOnly globals As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         Private Shared folder As String = String.Empty
 
+        ''' <summary>
+        ''' The per-company keys the program has read or set (a registered key, "_" and the company,
+        ''' as the program builds them), each with its registered key, so the settings dialog can show them.
+        ''' </summary>
+        Public Shared ReadOnly CompanyKeys As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        Private Shared ReadOnly keysSeen As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+
+        Private Shared Sub NoteCompanyKey(key As String)
+            If Not keysSeen.Add(key) OrElse Parameters.ContainsKey(key) Then Return
+            Dim registered = Parameters.Keys.Where(Function(k) key.StartsWith(k & "_", StringComparison.OrdinalIgnoreCase)).OrderByDescending(Function(k) k.Length).FirstOrDefault()
+            If registered IsNot Nothing Then CompanyKeys(key) = registered
+        End Sub
+
         ''' <summary>The program's data folder, where the settings and the server stand-in's data are kept.</summary>
         Public Shared ReadOnly Property DataFolder As String
             Get
@@ -147,6 +160,8 @@ Namespace AdvantageCommonCode
             ServerParameters.Clear()
             values.Clear()
             globals.Clear()
+            CompanyKeys.Clear()
+            keysSeen.Clear()
             ' The maker's own setting for the folder the program's logs go under: the data folder.
             addParameter("CommentPath", "CommentPath", dataFolder, String.Empty, ParameterType.Text, False, True, SettingsSection.General, False, String.Empty)
         End Sub
@@ -174,6 +189,7 @@ Namespace AdvantageCommonCode
                 If parts.Length < 3 Then Continue For
                 Dim target = If(parts(0) = "G", globals, values)
                 target(Unescape(parts(1))) = Unescape(parts(2))
+                If target Is values Then NoteCompanyKey(Unescape(parts(1)))
             Next
         End Sub
 
@@ -208,6 +224,7 @@ Namespace AdvantageCommonCode
         End Sub
 
         Public Shared Function getValue(key As String) As String
+            NoteCompanyKey(key)
             Dim value As String = Nothing
             If values.TryGetValue(key, value) Then Return value
             If Parameters.ContainsKey(key) AndAlso Parameters(key).DefaultValue IsNot Nothing Then Return Parameters(key).DefaultValue
@@ -232,6 +249,7 @@ Namespace AdvantageCommonCode
         End Function
 
         Public Shared Sub setValue(key As String, value As String)
+            NoteCompanyKey(key)
             values(key) = If(value, String.Empty)
         End Sub
 
