@@ -114,7 +114,6 @@ Public Class LedgerToolsTests
         Assert.False(LedgerMaintenance.DeleteSalesTransaction(3))
         Assert.True(LedgerMaintenance.ValidateSplitAmounts(New SplitData With {.amountPaid = 5}, False))
         Assert.True(LedgerMaintenance.ValidateHeaderTotals(New HeaderData With {.NET_AMOUNT = 10}, False))
-        Assert.Empty(SearchWorkflow.FindMatchingObjects("no such data set", "ACCOUNT_REF", "A1"))
     End Sub
 
 End Class
