@@ -16,7 +16,7 @@ Public Class BackgroundJobTests
         Dim opened = DialogsOpenedBy(Sub()
                                          OperationMenu.ShowOperation(Operation.getOperationById(OperationId.BackupService), window)
                                      End Sub)
-        ' the users are not on the server yet: that is said, and the monitor still opens
+        ' whether or not the server holds the users, the monitor opens
         Assert.Contains(opened, Function(d) d.StartsWith("FrmAutoBackupMonitor:"))
         Assert.Equal("/backups", Settings.getValue(AutoBackupMonitor.REGISTRY_TO_SAVE_AUTO_BACKUP_ACTION_MOVE_TO_FOLDER_KEY))
         Assert.Equal("50", Settings.getValue(AutoBackupMonitor.REGISTRY_TO_SAVE_AUTO_BACKUP_ACTION_MAXIMUM_FOLDER_SIZE_MB))

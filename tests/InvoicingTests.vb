@@ -26,7 +26,7 @@ Public Class InvoicingTests
 
     ''' <summary>A route with two sites billed to one customer, and a month of collections on it.</summary>
     Private Shared Function SetUpRoute(ByVal actualBins As Integer) As Route
-        File.Delete(ServerCommunication.MakerServer.DataFile)
+        File.WriteAllText(ServerCommunication.MakerServer.DataFile, "{}")
         CustomerFunctions.Customer.setCustomers(New List(Of CustomerFunctions.Customer) From {New CustomerFunctions.Customer With {.ACCOUNT_REF = "ACME", .NAME = "Acme Ltd", .DEF_NOM_CODE = "4000"}}, True, False)
         ProductFunctions.ProductCode.setProductCodes(New List(Of ProductFunctions.ProductCode) From {New ProductFunctions.ProductCode With {.STOCK_CODE = "BIN", .DESCRIPTION = "Bin lift"}}, True)
         BulkInvoicingClient.SaveRoute(New Route With {.name = "North", .active = True}, False)

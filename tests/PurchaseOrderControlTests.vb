@@ -101,6 +101,16 @@ Public Class PurchaseOrderControlTests
         Assert.Contains("GeneralTab", tabs)
     End Sub
 
+    <Fact>
+    Public Sub AFreshDataFolderOpensOnTheStartingSuppliersWithTheDemoUserAsAdministrator()
+        Licence.getUser().emailAddress = String.Empty
+        File.Delete(MakerServer.DataFile)
+        Dim tabs As New List(Of String)
+        OpenFromMenu(Sub(f) tabs.AddRange(f.ContentTabs.TabPages.Cast(Of TabPage).Select(Function(t) t.Name)))
+        Assert.Contains("GeneralTab", tabs)
+        Assert.Contains(SupplierFunctions.SupplierCode.getHeldSupplierCodes(), Function(s) s.ACCOUNT_REF = "NORTHFIX")
+    End Sub
+
 
     Private Shared Function AllOrders() As List(Of PurchaseOrder)
         Return PurchaseOrderModule.SearchPurchaseOrders(Constants.AllowedUsers.everyUser, String.Empty, Constants.AllowedUsers.everyUser, 0, 0, String.Empty, String.Empty, String.Empty, String.Empty).poList

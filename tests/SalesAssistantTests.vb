@@ -35,6 +35,19 @@ Public Class SalesAssistantTests
     End Sub
 
     <Fact>
+    Public Sub TheAssistantOpensOnAServerHoldingNoInvoices()
+        File.WriteAllText(AdvantageCommonCode.ServerCommunication.MakerServer.DataFile, "{}")
+        OperationMenu.ShowOperation(Operation.getOperationById(OperationId.SALES_ASSISTANT_INVOICES), window)
+        Dim assistant = DataService.salesAssistantForm
+        Try
+            Assert.True(assistant.Visible)
+            Assert.Equal(0, assistant.HistoryGrid.Rows.Count)
+        Finally
+            assistant.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheSalesOrdersOperationOpensOnTheOrders()
         Dim orders As New JArray From {New JObject From {{"ORDER_NUMBER", 5}, {"ACCOUNT_REF", "CUST1"}}, New JObject From {{"ORDER_NUMBER", 6}, {"ACCOUNT_REF", "CUST2"}}}
         AdvantageCommonCode.ServerCommunication.MakerServer.Answer(New JObject From {{"command", "*set_LOAD_SALES_ORDERS_FOR_YOUR_REPS*"}, {"salesOrders", orders}, {"moreDataAvailable", False}})

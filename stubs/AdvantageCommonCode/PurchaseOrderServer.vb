@@ -214,7 +214,7 @@ Namespace AdvantageCommonCode.ServerCommunication
         ''' <summary>Whether the account is one of the suppliers the server holds (any account when it holds none).</summary>
         Private Shared Function IsSupplier(data As JObject, accountRef As String) As Boolean
             If data("LOAD_ALL_SUPPLIER_CODES") Is Nothing Then Return True
-            Dim suppliers = TryCast(JObject.Parse(CStr(data("LOAD_ALL_SUPPLIER_CODES")))("supplierCodes"), JArray)
+            Dim suppliers = TryCast(MakerServer.Kept(data("LOAD_ALL_SUPPLIER_CODES"))("supplierCodes"), JArray)
             Return suppliers Is Nothing OrElse suppliers.Count = 0 OrElse suppliers.Any(Function(s) Same(s("ACCOUNT_REF"), accountRef))
         End Function
 

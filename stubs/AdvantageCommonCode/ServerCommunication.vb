@@ -1,6 +1,8 @@
 ' Stand-in for the maker's server and its client (AdvantageCommonCode.ServerCommunication, not
 ' served). Requests are JSON documents with a command; the server keeps what is saved in
-' server.json in the program's data folder and answers each command from that data.
+' server.json in the program's data folder and answers each command from that data. A data
+' folder with no server.json yet starts from server-start.json (built in): a few accounts records
+' of each kind and the demo licence's user as administrator.
 Imports System.IO
 Imports Newtonsoft.Json.Linq
 
@@ -62,7 +64,8 @@ Namespace AdvantageCommonCode.ServerCommunication
     ''' The server's data: one JSON document of saved objects and answers, keyed by object name or
     ''' command. A request that carries an objectValue saves it under its objectName; a "*set_X*"
     ''' command saves its other fields as X, which "*retrieve_X*" and "*get_X*" answer with; any
-    ''' other request is answered from what is kept under its objectName, or else its command.
+    ''' other request is answered from what is kept under its objectName, or else its command; a
+    ''' list the server holds nothing for is answered as an empty list.
     ''' </summary>
     Public NotInheritable Class MakerServer
 
@@ -74,8 +77,26 @@ Namespace AdvantageCommonCode.ServerCommunication
             End Get
         End Property
 
+        ''' <summary>The list each list-reading command is answered with.</summary>
+        Private Shared ReadOnly ListFields As New Dictionary(Of String, String) From {
+            {"LOAD_ALL_CUSTOMERS", "customers"}, {"LOAD_CUSTOMERS_BY_FILTER", "ccCustomers"}, {"LOAD_ALL_PRODUCT_CODES", "products"}, {"LOAD_ALL_STOCK_CATEGORIES", "stockCategories"},
+            {"LOAD_ALL_SUPPLIER_CODES", "supplierCodes"}, {"LOAD_ALL_NOMINAL_CODES", "nominalCodes"}, {"LOAD_ALL_DEPARTMENT_CODES", "departmentCodes"}, {"LOAD_ALL_PROJECTS", "projectCodes"},
+            {"LOAD_PROJECT_STATUSES", "projectStatuses"}, {"LOAD_ALL_COST_CODES", "costCodes"}, {"LOAD_ALL_CHARITY_FUNDS", "charityFunds"}, {"LOAD_ALL_PRICE_LISTS", "priceLists"},
+            {"LOAD_ALL_PRICES", "prices"}, {"LOAD_ALL_CURRENCIES", "currencies"}, {"LOAD_ALL_TAX_RATES", "taxCodes"}, {"LOAD_COMPANY_ADDRESSES", "companyAddresses"},
+            {"LOAD_CUSTOMER_ADDRESSES", "customerAddresses"}, {"LOAD_SUPPLIER_ADDRESSES", "supplierAddresses"}, {"LOAD_UNPAID_INVOICES_FOR_YOUR_REPS", "invoices"},
+            {"LOAD_SALES_ORDERS_FOR_YOUR_REPS", "salesOrders"}, {"getSalesConsultantData", "salesConsultants"}, {"DC_LIST_REMINDER_PATTERNS", "dcReminderPatterns"},
+            {"DC_LIST_EMAIL_TEMPLATES", "dcEmailTemplates"}}
+
         Private Shared Function Load() As JObject
-            Return If(File.Exists(DataFile), JObject.Parse(File.ReadAllText(DataFile)), New JObject())
+            If File.Exists(DataFile) Then Return JObject.Parse(File.ReadAllText(DataFile))
+            Using start As New StreamReader(GetType(MakerServer).Assembly.GetManifestResourceStream("server-start.json"))
+                Return JObject.Parse(start.ReadToEnd())
+            End Using
+        End Function
+
+        ''' <summary>The answer kept under a command: as an object, or as the JSON text it was saved as.</summary>
+        Friend Shared Function Kept(stored As JToken) As JObject
+            Return If(stored.Type = JTokenType.Object, CType(stored.DeepClone(), JObject), JObject.Parse(CStr(stored)))
         End Function
 
         Private Shared Sub Save(data As JObject)
@@ -113,11 +134,12 @@ Namespace AdvantageCommonCode.ServerCommunication
                 End If
                 Dim stored = data(key)
                 If stored Is Nothing Then
+                    If ListFields.ContainsKey(key) Then Return New JObject From {{"operationSucceeded", True}, {ListFields(key), New JArray()}}
                     If String.IsNullOrEmpty(objectName) Then Return New JObject From {{"operationSucceeded", False}, {"errorMessage", "The server holds no data for " & key}}
                     Return New JObject From {{"operationSucceeded", True}}
                 End If
                 If Not String.IsNullOrEmpty(objectName) Then Return New JObject From {{"operationSucceeded", True}, {"objectValue", stored}}
-                Dim reply = JObject.Parse(CStr(stored))
+                Dim reply = Kept(stored)
                 reply("operationSucceeded") = True
                 Return reply
             End SyncLock
