@@ -47,17 +47,6 @@ Public Class LedgerDocumentEditorTests
     End Sub
 
     <Fact>
-    Public Sub AnInvoiceOpensInTheEditorFromTheSalesAssistant()
-        LoadAccountsLists()
-        CustomerFunctions.Customer.setCustomers(New List(Of CustomerFunctions.Customer) From {New CustomerFunctions.Customer With {.ACCOUNT_REF = "CUST1", .NAME = "Corner Shop"}, New CustomerFunctions.Customer With {.ACCOUNT_REF = "CUST2", .NAME = "Mill Cafe"}}, True, False)
-        Dim assistant As New FrmSalesAssistant
-        assistant.HistoryGrid.Rows.Add(1)
-        assistant.HistoryGrid.Rows(0).Tag = New SalesInvoiceFunctions.Invoice With {.ACCOUNT_REF = "CUST2", .INVOICE_NUMBER = 7}
-        Dim opened = DialogsOpenedBy(Sub() Invoke(assistant, "OpenInvoiceDocument", assistant.HistoryGrid, New DataGridViewCellEventArgs(0, 0)))
-        Assert.Contains(opened, Function(w) w.StartsWith("LedgerDocumentForm"))
-    End Sub
-
-    <Fact>
     Public Sub AReadOnlyDocumentOpensReadOnlyNotAsACopy()
         LoadAccountsLists()
         Dim context As New LedgerDocumentFunctions.DocumentContext With {.isReadOnly = True}

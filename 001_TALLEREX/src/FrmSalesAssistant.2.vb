@@ -278,7 +278,7 @@ Partial Public Class FrmSalesAssistant
             x.iri(False)
             x.irj(False)
 
-            PurchaseOrderModule.EditLedgerDocument(CType(Me.HistoryGrid.Rows(e.RowIndex).Tag, LedgerDocument), x)
+            OperationMenu.RunInSession(Sub() PurchaseOrderModule.EditLedgerDocument(CType(Me.HistoryGrid.Rows(e.RowIndex).Tag, LedgerDocument), x))
         End If
     End Sub
 

@@ -22,18 +22,21 @@ Partial Public Class FrmSalesAssistant
 
     ''' <summary>
     ''' Attaches the handlers nothing attaches: the window's start and tab change, the order and
-    ''' invoice grids and their page buttons, the credit-control grids, switches and links.
+    ''' invoice grids, their page, settings and template buttons, the credit-control panel's customer
+    ''' list, due list, buttons, grids, switches and links; fills the template menus.
     ''' </summary>
     Private Sub AttachHandlers()
         AddHandler Load, Sub() ShowSelectedTab()
+        AddHandler Load, Sub() FilterDropdown.populate(CustomerFunctions.Customer.getCustomers(), False, Nothing)
+        AddHandler MainTabControl.Selected, Sub() If MainTabControl.SelectedTab Is ParametersTab Then RefreshDueList()
         AddHandler MainTabControl.Selecting, Sub(s, a) ValidateTabSelection(MainTabControl, a)
-        AddHandler PaymentsGrid.CellDoubleClick, AddressOf OpenOrderDocument
+        AddHandler PaymentsGrid.CellDoubleClick, Sub(s, a) RunStep(Sub() OpenOrderDocument(s, a))
         AddHandler PaymentsGrid.ColumnHeaderMouseClick, AddressOf SortByColumn
         AddHandler PaymentsGrid.CellMouseDown, AddressOf SelectRowOnRightClick
         AddHandler PaymentsGrid.CellMouseUp, AddressOf ShowOrderContextMenu
         AddHandler PrintButton.Click, AddressOf ShowPreviousPage
         AddHandler RefreshButton.Click, AddressOf ShowNextPage
-        AddHandler HistoryGrid.CellDoubleClick, AddressOf OpenInvoiceDocument
+        AddHandler HistoryGrid.CellDoubleClick, Sub(s, a) RunStep(Sub() OpenInvoiceDocument(s, a))
         AddHandler HistoryGrid.ColumnHeaderMouseClick, AddressOf SortByColumnHeader
         AddHandler HistoryGrid.CellMouseDown, AddressOf SelectRowOnRightClick2
         AddHandler HistoryGrid.CellMouseUp, AddressOf ShowInvoiceContextMenu
@@ -50,13 +53,37 @@ Partial Public Class FrmSalesAssistant
         AddHandler ApprovedCheckBox.CheckedChanged, AddressOf SendRemindersChanged
         AddHandler ActiveCheckBox.CheckedChanged, AddressOf SendStatementsChanged
         AddHandler HelpLink.LinkClicked, AddressOf OpenReminderPatternLink
-        AddHandler ReportLink.LinkClicked, AddressOf OpenAllInvoicesLink
+        AddHandler GetLinkLabel13.LinkClicked, AddressOf OpenAllInvoicesLink
         AddHandler FilterDropdown.SelectedIndexChanged, Sub() If FilterDropdown.SelectedItem IsNot Nothing Then GetSelectedCustomer()
+        AddHandler BrowseButton.Click, AddressOf ShowSettingsAndReload
+        AddHandler AddButton.Click, AddressOf ShowInvoiceSettingsAndReload
+        AddHandler GetButton7.Click, AddressOf ShowTemplateMenu
+        AddHandler GetButton8.Click, AddressOf ShowInvoiceTemplateMenu
+        BuildSalesOrderMenus()
+        BuildInvoiceMenus()
+        AddHandler ReportLink.LinkClicked, Sub(s, a) RunStep(Sub() RunRefreshLink(s, a))
+        AddHandler SearchButton.Click, AddressOf OnRefreshClicked
+        AddHandler GetButton21.Click, AddressOf OnResetClicked
+        AddHandler GetButton11.Click, AddressOf OpenSettings
+        AddHandler CancelButton.Click, Sub(s, a) RunStep(Sub() SendCreditControlLetter(s, a))
+    End Sub
+
+    ''' <summary>Runs a step of the window; a RecoverableException stops it with its message, as the menu stops a job.</summary>
+    Private Sub RunStep(stepToRun As Action)
+        Try
+            stepToRun()
+        Catch ex As AdvantageCommonCode.RecoverableException
+            If ex.Message <> String.Empty Then MessageBox.Show(ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        End Try
     End Sub
 
     ''' <summary>Rebuilds the due list from the accounts' outstanding invoices.</summary>
     Friend Sub RefreshDueList()
-        DataService.runRefresh()
+        RunStep(AddressOf DataService.runRefresh)
+    End Sub
+
+    ''' <summary>Shows the due list held.</summary>
+    Friend Sub ShowDueList()
         DueListGrid.Rows.Clear()
         For Each entry In DataService.getDueInvoiceAccountRefsAndAccountNames()
             DueListGrid.Rows.Add(entry.Key, entry.Value)

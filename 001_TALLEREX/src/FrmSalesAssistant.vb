@@ -405,7 +405,7 @@ Partial Public Class FrmSalesAssistant
             context.SetSecondFlag(False)
             context.SetThirdFlag(False)
 
-            PurchaseOrderModule.EditLedgerDocument(document, context)
+            OperationMenu.RunInSession(Sub() PurchaseOrderModule.EditLedgerDocument(document, context))
 
         End If
 

@@ -236,7 +236,7 @@ Friend Module OperationMenu
     End Sub
 
     ''' <summary>Runs a job that reads the accounts but opens no session itself inside one.</summary>
-    Private Sub RunInSession(ByVal job As Action)
+    Friend Sub RunInSession(ByVal job As Action)
         SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.ALL, False, 0, 0, False, False)
         Try
             job()

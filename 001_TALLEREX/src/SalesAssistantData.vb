@@ -77,6 +77,8 @@ Friend Module DataService
             DebtChaserService.LoadEmailTemplates()
         Catch ex As RecoverableException
         End Try
+        ' The right-click menus read the customers' addresses, so the customers are loaded first.
+        DataLoader.LoadCustomers()
         salesAssistantForm = New FrmSalesAssistant
         salesAssistantForm.MainTabControl.SelectedTab = If(invoices, salesAssistantForm.HistoryTab, salesAssistantForm.DetailTab)
         salesAssistantForm.Show()
@@ -122,9 +124,11 @@ Friend Module DataService
         Return If(Load(Of List(Of DcEmail))("ccEmails_" & accountRef), New List(Of DcEmail)).Where(Function(m) m.emailDate >= since).OrderByDescending(Function(m) m.emailDate).ToList()
     End Function
 
-    ''' <summary>The account's outstanding invoices and credits from the accounts.</summary>
+    ''' <summary>The account's outstanding invoices and credits, read in an accounts session.</summary>
     Friend Function getTransactionsForAccount(accountRef As String) As List(Of HeaderData)
-        Return HeaderData.getHeaders(Constants.AccountFilter.None, False).Where(Function(h) h.ACCOUNT_REF = accountRef AndAlso h.outstandingAmountForeign <> 0).ToList()
+        Dim headers As List(Of HeaderData) = Nothing
+        OperationMenu.RunInSession(Sub() headers = HeaderData.getHeaders(Constants.AccountFilter.None, False))
+        Return headers.Where(Function(h) h.ACCOUNT_REF = accountRef AndAlso h.outstandingAmountForeign <> 0).ToList()
     End Function
 
     ''' <summary>The date a reminder pattern counts from: the transaction's date, or its due date.</summary>
@@ -150,13 +154,16 @@ Friend Module DataService
         End If
     End Sub
 
-    ''' <summary>Rebuilds the due list: customers with an outstanding invoice, earliest due first.</summary>
+    ''' <summary>Rebuilds the due list, in an accounts session: customers with an outstanding invoice, earliest due first.</summary>
     Friend Sub runRefresh()
-        dueInvoiceAccounts = HeaderData.getHeaders(Constants.AccountFilter.None, False).
+        Dim headers As List(Of HeaderData) = Nothing
+        OperationMenu.RunInSession(Sub() headers = HeaderData.getHeaders(Constants.AccountFilter.None, False))
+        dueInvoiceAccounts = headers.
             Where(Function(h) h.typeAsSdoInteger = TransactionFunctions.TransactionTypes.sdoSI AndAlso h.outstandingAmountForeign > 0).
             OrderBy(Function(h) h.DATE_DUE).Select(Function(h) h.ACCOUNT_REF).Distinct().
             Select(Function(r) New KeyValuePair(Of String, String)(r, If(CustomerFunctions.Customer.findByAccountRef(r)?.NAME, String.Empty))).ToList()
         dueListPosition = 0
+        salesAssistantForm?.ShowDueList()
     End Sub
 
     ''' <summary>Prints the document to the maker's server's PDF service.</summary>

@@ -43,7 +43,7 @@ Friend Module SalesAssistantModule
 		If Not retval.operationSucceeded Then
 			' This runs in the completion step, which ConnectToServer invokes outside any Try, so
 			' the exception reaches its caller.
-			Throw New RecoverableException("Unable to get SalesConsultant data from the server: " + retval.errorMessage)
+			Throw New RecoverableException("Unable to save SalesConsultant data to the server: " + retval.errorMessage)
 		End If
 	End Sub
 	Private Sub configureCreditLimitThresholdNotifications()

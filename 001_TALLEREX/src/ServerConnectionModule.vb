@@ -53,11 +53,14 @@ Friend Module ServerConnectionModule
 		End Try
 
 		ProgressReporter2.ReportProgress(100, "Sending data to the server...", Nothing, Nothing, Nothing)
-		' Exceptions from the completion step propagate and skip the close and status reset below.
-		secondDelegate.Invoke()
-		AppEnvironment.CommonLibrary.closeServerCommunication()
-		' Progress 0 with an empty text clears the status display.
-		ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+		' Exceptions from the completion step propagate after the close and status reset below.
+		Try
+			secondDelegate.Invoke()
+		Finally
+			AppEnvironment.CommonLibrary.closeServerCommunication()
+			' Progress 0 with an empty text clears the status display.
+			ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+		End Try
 
 	End Sub
 	''' <summary>

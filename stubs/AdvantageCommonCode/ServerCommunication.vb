@@ -61,7 +61,8 @@ Namespace AdvantageCommonCode.ServerCommunication
     ''' <summary>
     ''' The server's data: one JSON document of saved objects and answers, keyed by object name or
     ''' command. A request that carries an objectValue saves it under its objectName; a "*set_X*"
-    ''' command saves its other fields as X, which "*retrieve_X*" and "*get_X*" answer with; any
+    ''' command saves its other fields as X, which "*retrieve_X*" and "*get_X*" answer with (a
+    ''' "saveX" command saves them as the answer to "getX"); any
     ''' other request is answered from what is kept under its objectName, or else its command.
     ''' </summary>
     Public NotInheritable Class MakerServer
@@ -92,7 +93,7 @@ Namespace AdvantageCommonCode.ServerCommunication
                     Return purchaseOrderAnswer
                 End If
                 Dim objectName = CStr(request("objectName"))
-                Dim command = If(CStr(request("command")), String.Empty)
+                Dim command = System.Text.RegularExpressions.Regex.Replace(If(CStr(request("command")), String.Empty), "^save(\w+)$", "*set_get$1*")
                 Dim named = System.Text.RegularExpressions.Regex.Match(command, "^\*(set|retrieve|get)_(.+)\*$")
                 If command.StartsWith("bulkInvoicing_") Then
                     Dim answered = BulkInvoicingServer.Answer(data, command, request)
@@ -107,7 +108,7 @@ Namespace AdvantageCommonCode.ServerCommunication
                 End If
                 Dim key = If(named.Success, named.Groups(2).Value, If(String.IsNullOrEmpty(objectName), command, objectName))
                 If request("objectValue") IsNot Nothing AndAlso request("objectValue").Type <> JTokenType.Null Then
-                    data(key) = request("objectValue").ToString(Newtonsoft.Json.Formatting.None)
+                    data(key) = If(request("objectValue").Type = JTokenType.String, CStr(request("objectValue")), request("objectValue").ToString(Newtonsoft.Json.Formatting.None))
                     Save(data)
                     Return New JObject From {{"operationSucceeded", True}}
                 End If
