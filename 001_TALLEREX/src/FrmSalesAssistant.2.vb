@@ -64,9 +64,9 @@ Partial Public Class FrmSalesAssistant
         ' The page size is read before the settings form opens so the list is only reloaded when
         ' it actually changed. The order page counter restarts at 0 because the old offset no
         ' longer lines up with the new size.
-        Dim x As Integer = Settings.getValue("SALES_ASSISTANT_ORDER_LIST_PAGE_SIZE")
+        Dim x As Integer = Settings.getNumericValue("SALES_ASSISTANT_ORDER_LIST_PAGE_SIZE")
         AppEnvironment.CommonLibrary.showSettingsForm(Settings.SettingsSection.SALESORDERS, ProgramTab.OUTSTANDING_REPORTS, Operation.getOperationById(OperationId.SALES_ASSISTANT_SALES_ORDERS))
-        If x <> Settings.getValue("SALES_ASSISTANT_ORDER_LIST_PAGE_SIZE") Then
+        If x <> Settings.getNumericValue("SALES_ASSISTANT_ORDER_LIST_PAGE_SIZE") Then
             Me._pageCounter = 0
             Me.LoadOrdersPage(0, Me.ColumnSortKey(Me.SortedColumn), Me.GetSortOrderText(Me.CurrentSortOrder))
         End If
@@ -424,9 +424,9 @@ Partial Public Class FrmSalesAssistant
         ' The page size is read before the settings form opens so the list is only reloaded when
         ' it changed. The invoice page index restarts at 0 because the old offset no longer lines
         ' up with the new size.
-        Dim x As Integer = Settings.getValue("SALES_ASSISTANT_INVOICE_LIST_PAGE_SIZE")
+        Dim x As Integer = Settings.getNumericValue("SALES_ASSISTANT_INVOICE_LIST_PAGE_SIZE")
         AppEnvironment.CommonLibrary.showSettingsForm(Settings.SettingsSection.SALESORDERS, ProgramTab.OUTSTANDING_REPORTS, Operation.getOperationById(OperationId.SALES_ASSISTANT_INVOICES))
-        If x <> Settings.getValue("SALES_ASSISTANT_INVOICE_LIST_PAGE_SIZE") Then
+        If x <> Settings.getNumericValue("SALES_ASSISTANT_INVOICE_LIST_PAGE_SIZE") Then
             Me._pageIndex = 0
             Me.LoadInvoicePage(0, Me.GetSortColumnKey(Me._invoiceSortColumn), Me.GetSortOrderText(Me._invoiceSortOrder))
         End If

@@ -42,7 +42,9 @@ Partial Public Class FrmSalesAssistant
         AddHandler HistoryGrid.CellMouseUp, AddressOf ShowInvoiceContextMenu
         AddHandler EditButton.Click, AddressOf GoToPreviousPage
         AddHandler CloseButton.Click, AddressOf ResetSalesOrderList
-        AddHandler NewButton.Click, AddressOf ResetInvoiceList
+        AddHandler DeleteButton.Click, AddressOf ResetInvoiceList
+        AddHandler NewButton.Click, AddressOf ReloadCurrentPage
+        AddHandler ExportButton.Click, AddressOf ShowFirstPage
         AddHandler ConfirmButton.Click, AddressOf GoToNextPage
         AddHandler OrdersGrid.CellMouseDown, AddressOf SelectRowOnRightClick3
         AddHandler OrdersGrid.CellMouseUp, AddressOf ShowTransactionMenuOnClick
