@@ -60,7 +60,8 @@ Namespace AdvantageCommonCode.ServerCommunication
 
     ''' <summary>
     ''' The server's data: one JSON document of saved objects and answers, keyed by object name or
-    ''' command. A request that carries an objectValue saves it under its objectName; a "*set_X*"
+    ''' command. A request that carries an objectValue saves it (a text as it is) under its
+    ''' objectName; a "*set_X*"
     ''' command saves its other fields as X, which "*retrieve_X*" and "*get_X*" answer with (a
     ''' "saveX" command saves them as the answer to "getX"); any
     ''' other request is answered from what is kept under its objectName, or else its command.
