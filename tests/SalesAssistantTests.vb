@@ -105,6 +105,7 @@ Public Class SalesAssistantTests
     <Fact>
     Public Sub TheAssistantOpensOnAServerHoldingNoInvoices()
         File.WriteAllText(AdvantageCommonCode.ServerCommunication.MakerServer.DataFile, "{}")
+        AdvantageCommonCode.ServerCommunication.MakerServer.Answer(New JObject From {{"command", "*set_LOAD_ALL_CUSTOMERS*"}, {"customers", New JArray From {New JObject From {{"ACCOUNT_REF", "CUST1"}}}}})
         OperationMenu.ShowOperation(Operation.getOperationById(OperationId.SALES_ASSISTANT_INVOICES), window)
         Dim assistant = DataService.salesAssistantForm
         Try
