@@ -59,10 +59,23 @@ Public Class LedgerToolsTests
         File.WriteAllBytes(Path.Combine(folder, "Errors"), records.ToArray())
         File.Delete(Path.Combine(folder, "Warnings"))
         Dim errors = RecordGroupSet.Load(folder, RecordGroupSet.ExportFormat.Errors).BuildReport()
-        Assert.Contains("2Bad split", errors)
-        Assert.Contains("Bad header", errors)
+        Assert.Contains("2Bad splitBad header", errors)
         Assert.DoesNotContain("Bad split", RecordGroupSet.Load(folder, RecordGroupSet.ExportFormat.Warnings).BuildReport())
         Assert.Equal({"MessageBoxForm::Check data"}, DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.CheckDataReport), window)))
+    End Sub
+
+    <Fact>
+    Public Sub TransactionEditorChecksEachRowsOwnHeaderAfterASort()
+        Using editor As New FrmTransactionEditor
+            editor.Show()
+            editor.displayHeaders(New List(Of HeaderData) From {New HeaderData With {.headerRecordNumber = 1}, New HeaderData With {.headerRecordNumber = 2, .FIRST_SPLIT = 5}})
+            editor.HeadersGrid.Sort(editor.HeadersGrid.Columns("NumberColumn"), System.ComponentModel.ListSortDirection.Descending)
+            editor.HeadersGrid.ClearSelection()
+            editor.CheckButton.PerformClick()
+            ' header 1 has no splits, so it is correct; header 2's splits are read through the accounts session
+            Assert.Equal("Correct", editor.HeadersGrid.Rows(1).Cells("TotalsColumn").Value)
+            Assert.NotEqual("Correct", editor.HeadersGrid.Rows(0).Cells("TotalsColumn").Value)
+        End Using
     End Sub
 
     <Fact>

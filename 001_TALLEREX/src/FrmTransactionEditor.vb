@@ -54,7 +54,7 @@ Public Class FrmTransactionEditor
     Friend Sub displayHeaders(ByVal list As List(Of HeaderData))
         headers = list
         For Each header In list
-            HeadersGrid.Rows.Add(header.headerRecordNumber, header.typeAsSdoInteger, header.ACCOUNT_REF, header.INV_REF, header.[DATE].ToShortDateString(), header.NET_AMOUNT, header.TAX_AMOUNT, header.AMOUNT_PAID, String.Empty)
+            HeadersGrid.Rows(HeadersGrid.Rows.Add(header.headerRecordNumber, header.typeAsSdoInteger, header.ACCOUNT_REF, header.INV_REF, header.[DATE].ToShortDateString(), header.NET_AMOUNT, header.TAX_AMOUNT, header.AMOUNT_PAID, String.Empty)).Tag = header
         Next
     End Sub
 
@@ -72,7 +72,7 @@ Public Class FrmTransactionEditor
         For Each row As DataGridViewRow In HeadersGrid.Rows
             If HeadersGrid.SelectedRows.Count = 0 OrElse row.Selected Then
                 Try
-                    row.Cells("TotalsColumn").Value = If(LedgerMaintenance.ValidateHeaderTotals(headers(row.Index), repair), "Correct", If(repair, "Repaired", "Wrong"))
+                    row.Cells("TotalsColumn").Value = If(LedgerMaintenance.ValidateHeaderTotals(CType(row.Tag, HeaderData), repair), "Correct", If(repair, "Repaired", "Wrong"))
                 Catch ex As Exception
                     row.Cells("TotalsColumn").Value = ex.Message
                 End Try

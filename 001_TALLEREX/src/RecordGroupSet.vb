@@ -55,7 +55,7 @@ Partial Friend NotInheritable Class RecordGroupSet
                 ' Both offsets must match the CHECK_DATA record layout or every record is
                 ' misgrouped.
                 groupId = DtaFileHelper.ReadInt32(record, 260)
-                text = DtaFileHelper.ReadField(record, 0, 259)
+                text = DtaFileHelper.ReadField(record, 0, 259).TrimEnd()
                 ' The first record seen with a code creates that group's list. Repeated texts
                 ' under one code are all kept.
                 If Not result.groups.ContainsKey(groupId) Then
