@@ -50,20 +50,44 @@ Public Class ProjectsPayrollAndReportsTests
     End Sub
 
     <Fact>
-    Public Sub ProjectEditorStopsLoadingProjectsWithoutASession()
-        Assert.Throws(Of ExportException)(Sub() RunOperation(OperationId.ProjectEditor))
+    Public Sub ProjectEditorAndCommissionStatementsStopAtTheAccountsSessionWithTheirMessage()
+        For Each id In {OperationId.ProjectEditor, OperationId.CommissionStatements}
+            Assert.Equal({"MessageBoxForm::" & id.ToString()}, DialogsOpenedBy(Sub() RunOperation(id)))
+        Next
+    End Sub
+
+    ''' <summary>The text of each message box the step shows, closing them.</summary>
+    Private Function MessagesShownBy(ByVal stepToRun As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        WhenOpened(stepToRun, Sub(box)
+                                  texts.Add(box.Text & ":" & CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
+                                  box.Close()
+                              End Sub)
+        Return texts
+    End Function
+
+    <Fact>
+    Public Sub TimesheetSyncAndPayrollExporterStopAtTheCompanyDatabaseConnectionWithAMessage()
+        ' named pipes are not offered here, so connecting to this server fails at once
+        Settings.setValue(StringTable.Lookup(-1251539496) & CompanyKeySuffix.ForCompany(AppEnvironment.Company.GetId()), "np:nowhere")
+        Dim failure = "Access to remote named pipes is not supported on this platform."
+        Assert.Equal({"CostingTimesheetSync:" & failure}, MessagesShownBy(Sub() RunOperation(OperationId.CostingTimesheetSync)))
+        Assert.Contains(DialogsOpenedBy(Sub() RunOperation(OperationId.PayrollExporter)), Function(d) d.StartsWith("FrmPayrollExporter:"))
+        Using form As New FrmPayrollExporter
+            form.Show()
+            Assert.Equal({"FieldAudits:" & failure, "GetPayrollFromAdp:" & failure}, MessagesShownBy(Sub()
+                                                                                                       form.btnIntegration.PerformClick()
+                                                                                                       form.Button1.PerformClick()
+                                                                                                   End Sub))
+        End Using
     End Sub
 
     <Fact>
-    Public Sub PayrollExporterFieldAuditStopsAtTheDatabaseWithAMessage()
-        Dim opened As New List(Of String)
-        DialogsOpenedBy(Sub() RunOperation(OperationId.PayrollExporter)).ForEach(AddressOf opened.Add)
-        Assert.Contains(opened, Function(d) d.StartsWith("FrmPayrollExporter:"))
-        Using form As New FrmPayrollExporter
-            form.Show()
-            opened = DialogsOpenedBy(Sub() form.btnIntegration.PerformClick())
-        End Using
-        Assert.Equal({"MessageBoxForm::FieldAudits"}, opened)
+    Public Sub CustomerAnalysisStopsAtTheDatabaseConnectionWithItsMessage()
+        Dim company = CompanyKeySuffix.GetSuffix(AppEnvironment.Company.GetCompanyName())
+        Settings.setValue(StringTable.Lookup(-1251483735) & company, "np:nowhere")
+        Settings.setValue(StringTable.Lookup(-1251802460) & company, DataFolder & Path.DirectorySeparatorChar)
+        Assert.Equal({StringTable.Lookup(-1251801268) & ":" & StringTable.Lookup(-1251860412)}, MessagesShownBy(Sub() RunOperation(OperationId.CustomerAnalysis)))
     End Sub
 
     <Fact>
@@ -78,12 +102,6 @@ Public Class ProjectsPayrollAndReportsTests
         Dim headings = CStr(rowType.GetMethod("getHeadings", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing))
         Dim text = CStr(rowType.GetMethod("getText").Invoke(Activator.CreateInstance(rowType, True), Nothing))
         Assert.Equal(Split(headings, separator).Length, Split(text, separator).Length)
-    End Sub
-
-    <Fact>
-    Public Sub TimesheetSyncStopsWithNoQueuedTable()
-        ' the queue is read through the main controller, which hands back no table here
-        Assert.Throws(Of NullReferenceException)(Sub() RunOperation(OperationId.CostingTimesheetSync))
     End Sub
 
     <Fact>
@@ -116,7 +134,7 @@ Public Class ProjectsPayrollAndReportsTests
         SupplierFunctions.SupplierCode.setSupplierCodes(New List(Of SupplierFunctions.SupplierCode) From {New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "FARM1", .NAME = "Farm", .ANALYSIS_1 = "dp"}}, True)
         Settings.setValue(Settings.STARTING_MONTH_OF_FINANCIAL_YEAR, CStr(Today.Month))
         Dim start As Date
-        WhenOpened(Sub() RunOperation(OperationId.CommissionStatements), Sub(form)
+        WhenOpened(AddressOf CommissionStatementBuilder.ShowStatementDialog, Sub(form)
                                                                          start = CType(form, FrmProduceCommissionStatements).StartDatePicker.Value
                                                                          form.Close()
                                                                      End Sub)

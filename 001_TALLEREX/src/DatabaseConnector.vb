@@ -34,6 +34,18 @@ Friend Module DatabaseConnector
         connection.Open()
     End Sub
 
+    ''' <summary>Connects to the company's database as its settings name it, as the exclusive runs do; a
+    ''' connection that cannot be made stops the job with the failure's message.</summary>
+    Friend Sub ConnectToCompanyDatabase()
+        Dim suffix As String = CompanyKeySuffix.ForCompany(AppEnvironment.Company.GetId())
+        Try
+            Connect(AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251539496) & suffix), AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251539552) & suffix), AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251539582) & suffix))
+        Catch ex As Exception
+            Disconnect()
+            Throw New AdvantageCommonCode.RecoverableException(ex.Message)
+        End Try
+    End Sub
+
     Friend Sub Disconnect()
         If connection IsNot Nothing Then
             connection.Dispose()
@@ -88,11 +100,21 @@ Friend Module DatabaseConnector
     End Function
 
     Private Function ReadRows(ByVal query As String) As IEnumerable(Of DataRow)
+        Return ReadTable(query, Nothing).Rows.Cast(Of DataRow)()
+    End Function
+
+    ''' <summary>The rows the query gives, its values passed in order as @0, @1, …; the company's database
+    ''' is connected first when no connection is open.</summary>
+    Friend Function ReadTable(ByVal query As String, ByVal values As List(Of Object)) As DataTable
+        If connection Is Nothing Then ConnectToCompanyDatabase()
         Dim table As New DataTable
         Using adapter As New SqlDataAdapter(query, connection)
+            For i As Integer = 0 To If(values Is Nothing, 0, values.Count) - 1
+                adapter.SelectCommand.Parameters.AddWithValue("@" & i, values(i))
+            Next
             adapter.Fill(table)
         End Using
-        Return table.Rows.Cast(Of DataRow)()
+        Return table
     End Function
 
 End Module

@@ -4,7 +4,8 @@ Imports System.IO
 ''' The payroll exporter's runs, each started by creating a runner. Field audits: the employees'
 ''' fields, one line each, written to a CSV file in the data folder. Get payroll: the companies and
 ''' employees read again from the payroll database and held for the program. Both read the payroll
-''' database through DatabaseConnector; a failure is shown and ends the run.
+''' database through DatabaseConnector, connected first with the company's settings; a failure is
+''' shown and ends the run.
 ''' </summary>
 Friend NotInheritable Class ExportRunner
 
@@ -17,6 +18,7 @@ Friend NotInheritable Class ExportRunner
 
     Friend Sub New(ByVal mode As ExportMode)
         Try
+            DatabaseConnector.ConnectToCompanyDatabase()
             Select Case mode
                 Case ExportMode.FieldAudits
                     WriteFieldAudit(DatabaseConnector.GetEmployees(), Path.Combine(AdvantageCommonCode.Settings.DataFolder, "FieldAudit.csv"))
@@ -26,6 +28,8 @@ Friend NotInheritable Class ExportRunner
         Catch ex As Exception
             Logger.WriteLog(Logger.LogLevel.ERROR, ex.ToString(), 0, 0, 0)
             MessageBox.Show(ex.Message, mode.ToString(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        Finally
+            DatabaseConnector.Disconnect()
         End Try
     End Sub
 

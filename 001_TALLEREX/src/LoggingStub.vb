@@ -7,12 +7,15 @@ Friend NotInheritable Class LoggingStub
         Logger.WriteLog(level, area.ToString() & StringTable.Lookup(-1251484354) & message, 0, 0, 0)
     End Sub
 
+    ''' <summary>Runs the query, with its values, on the program's database connection.</summary>
     Friend Function LookupItem(ByVal key As String, ByVal values As List(Of Object), ByVal index As Integer, ByVal exact As Boolean) As Position
+        DatabaseConnector.ReadTable(key, values)
         Return Nothing
     End Function
 
+    ''' <summary>The rows the query, with its values, reads on the program's database connection.</summary>
     Friend Function LoadTable(ByVal query As String, ByVal values As List(Of Object), ByVal index As Integer) As DataTable
-        Return Nothing
+        Return DatabaseConnector.ReadTable(query, values)
     End Function
 
 End Class

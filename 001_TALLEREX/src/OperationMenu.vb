@@ -212,9 +212,9 @@ Friend Module OperationMenu
                 Case OperationId.ProjectCostReport
                     CostReportExport.ShowReportForm()
                 Case OperationId.ProjectEditor
-                    ProjectEditor.OpenProjectEditor()
+                    RunInSession(AddressOf ProjectEditor.OpenProjectEditor)
                 Case OperationId.CommissionStatements
-                    CommissionStatementBuilder.ShowStatementDialog()
+                    RunInSession(AddressOf CommissionStatementBuilder.ShowStatementDialog)
                 Case OperationId.Payslips
                     PayslipExport.ShowPayslips()
                 Case OperationId.PayrollExporter

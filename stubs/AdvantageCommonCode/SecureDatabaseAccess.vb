@@ -1,6 +1,6 @@
 ' Stand-in for the maker's database access (not served): a SQL Server database named by server,
-' database, user and password, read with queries. No such server exists on this machine, so a
-' query stops at the connection.
+' database, user and password, read with queries. getConnection connects to it first; no such server
+' exists on this machine, so it stops there.
 Imports System.Data
 Imports System.Data.SqlClient
 
@@ -14,7 +14,11 @@ Namespace AdvantageCommonCode
         End Sub
 
         Public Shared Function getConnection(server As String, database As String, user As String, password As String) As SecureDatabaseAccess
-            Return New SecureDatabaseAccess(New SqlConnectionStringBuilder With {.DataSource = server, .InitialCatalog = database, .UserID = user, .Password = password}.ConnectionString)
+            Dim access As New SecureDatabaseAccess(New SqlConnectionStringBuilder With {.DataSource = server, .InitialCatalog = database, .UserID = user, .Password = password}.ConnectionString)
+            Using connection As New SqlConnection(access.connectionString)
+                connection.Open()
+            End Using
+            Return access
         End Function
 
         Public Function executeReadQuery(query As String) As DataTable
