@@ -17,7 +17,7 @@ Public NotInheritable Class ProjectEditor
         Dim clLoadedProjects As List(Of ProjectFunctions.Project)
 
         ' Projects load before the Try, so a failure here reaches the caller without the error box
-        ' and before any session is opened.
+        ' and before this method opens its own session; the menu opens one first.
         clLoadedProjects = ProjectFunctions.Project.getProjects(TALLEREX.Constants.AccountFilter.All, True, False, False, Nothing, Nothing)
 
         editForm.LoadProjects(clLoadedProjects)
