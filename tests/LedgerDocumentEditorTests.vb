@@ -16,7 +16,7 @@ Public Class LedgerDocumentEditorTests
         SupplierFunctions.SupplierCode.setSupplierCodes(New List(Of SupplierFunctions.SupplierCode) From {
             New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "SUP1", .NAME = "Fasteners Ltd", .ADDRESS_1 = "1 Mill Lane"},
             New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "SUP2", .NAME = "Plates Ltd", .CURRENCY = 1}}, True)
-        ProjectFunctions.Project.setProjects(New List(Of ProjectFunctions.Project) From {New ProjectFunctions.Project With {.PROJECT_ID = 1, .Reference = "P1", .NAME = "Depot"}})
+        ProjectFunctions.Project.setProjects(New List(Of ProjectFunctions.Project) From {New ProjectFunctions.Project With {.PROJECT_ID = 1, .Reference = "P1", .NAME = "Depot"}, New ProjectFunctions.Project With {.PROJECT_ID = 2, .Reference = "P2", .NAME = "Yard"}})
         CostCodeFunctions.CostCode.setCostCodes(New List(Of CostCodeFunctions.CostCode) From {New CostCodeFunctions.CostCode With {.COST_CODE_ID = 1, .Reference = "C1", .NAME = "Parts"}})
         DepartmentFunctions.DepartmentCode.setDepartmentCodes(New List(Of DepartmentFunctions.DepartmentCode) From {New DepartmentFunctions.DepartmentCode With {.DEPT_REF = 0, .NAME = "General"}})
         NominalFunctions.NominalCode.setNominalCodes(New List(Of NominalFunctions.NominalCode) From {New NominalFunctions.NominalCode With {.ACCOUNT_REF = "5000", .NAME = "Purchases"}})
@@ -58,14 +58,31 @@ Public Class LedgerDocumentEditorTests
     End Sub
 
     <Fact>
-    Public Sub AReadOnlyDocumentOpensReadOnlyNotAsACopy()
-        LoadAccountsLists()
-        Dim context As New LedgerDocumentFunctions.DocumentContext With {.isReadOnly = True}
-        context.setDocumentBeingCreated(LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER)
-        Dim editor As New LedgerDocumentForm(New PurchaseOrderFunctions.PurchaseOrder)
-        editor.LoadDocument(context)
-        Assert.True(context.ReadOnlyMode)
-        Assert.False(context.CopyMode)
+    Public Sub ANewOrderOpensEditableWithMemoriseAndRecall()
+        PurchaseOrderModule.SetSystemSettings(New PurchaseOrderFunctions.PocSystemSettings With {.allowNotes1And2ToBeUsable = True})
+        Dim editor = EditorOn(New PurchaseOrderFunctions.PurchaseOrder)
+        editor.Show()
+        Assert.True(editor.Notes1TextBox.Enabled And editor.OrderDatePicker.Enabled And editor.DeliveryAddress1TextBox.Enabled)
+        Assert.True(editor.BottomButton3.Visible And editor.BottomButton5.Visible)
+        editor.Hide()
+    End Sub
+
+    <Fact>
+    Public Sub SavingWithNoProjectOrCostCodeGoesOnToTheLineCheck()
+        Dim editor = EditorOn(New PurchaseOrderFunctions.PurchaseOrder)
+        editor.AccountComboBox.SelectedIndex = 0
+        Dim opened = DialogsOpenedBy(Sub() Invoke(editor, "SaveDocument", 0))
+        Assert.Equal(0, editor.ProjectComboBox.SelectedIndex)
+        Assert.Contains(opened, Function(w) w.EndsWith(":" & StringTable.Lookup(-1251615537)))
+    End Sub
+
+    <Fact>
+    Public Sub ARestrictedUserSeesOnlyTheProjectsAndCostCodesAllowed()
+        PurchaseOrderModule.SetUserRights(New PurchaseOrderFunctions.PurchaseOrderUserRights With {.userRightsSet = True, .areProjectsRestricted = True, .allowedProjectCodes = New List(Of String) From {"P2"}, .areCostCodesRestricted = True})
+        Dim editor = EditorOn(New PurchaseOrderFunctions.PurchaseOrder)
+        PurchaseOrderModule.SetUserRights(New PurchaseOrderFunctions.PurchaseOrderUserRights)
+        Assert.Equal({"", "P2 - Yard"}, editor.ProjectComboBox.Items.Cast(Of Object).Select(Function(p) p.ToString()))
+        Assert.Equal(1, editor.CostCodeComboBox.Items.Count)
     End Sub
 
     <Fact>

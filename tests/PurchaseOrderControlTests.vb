@@ -101,6 +101,14 @@ Public Class PurchaseOrderControlTests
         Assert.Contains("GeneralTab", tabs)
     End Sub
 
+    <Fact>
+    Public Sub ControlScreenShownAsADialogCanBeUsed()
+        Licence.getUser().emailAddress = Me1
+        SeedServer()
+        Dim enabled As Boolean
+        OpenFromMenu(Sub(f) enabled = f.Enabled AndAlso f.ContentTabs.Enabled)
+        Assert.True(enabled)
+    End Sub
 
     Private Shared Function AllOrders() As List(Of PurchaseOrder)
         Return PurchaseOrderModule.SearchPurchaseOrders(Constants.AllowedUsers.everyUser, String.Empty, Constants.AllowedUsers.everyUser, 0, 0, String.Empty, String.Empty, String.Empty, String.Empty).poList

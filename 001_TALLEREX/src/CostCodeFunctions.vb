@@ -11,9 +11,9 @@ Public Module CostCodeFunctions
 
         Public COST_CODE_ID As Integer
 
-        ''' <summary>The held cost code of that id; an unknown id throws RecoverableException.</summary>
-        Friend Shared Function getCostCodeFromList(ByVal id As Integer, ByVal includeInactive As Boolean) As CostCode
-            Dim costCode = costCodeRecords.FirstOrDefault(Function(r) r.COST_CODE_ID = id)
+        ''' <summary>The held cost code of that id (id 0 the "none" entry, when asked for); an unknown id throws RecoverableException.</summary>
+        Friend Shared Function getCostCodeFromList(ByVal id As Integer, ByVal includeNone As Boolean) As CostCode
+            Dim costCode = If(includeNone AndAlso id = 0, noCostCode, costCodeRecords.FirstOrDefault(Function(r) r.COST_CODE_ID = id))
             If costCode Is Nothing Then Throw New AdvantageCommonCode.RecoverableException("There is no cost code " & id & ".")
             Return costCode
         End Function
@@ -22,11 +22,16 @@ Public Module CostCodeFunctions
         Public NAME As String = String.Empty
 
         Private Shared costCodeRecords As New List(Of CostCode)
+        ' The "none" entry (no cost code) that lists asked for with it start with.
+        Private Shared ReadOnly noCostCode As New CostCode
 
-        ''' <summary>The cost codes, read from the accounts when none are held or a reload is asked for.</summary>
-        Friend Shared Function getCostCodes(ByVal filter As AccountFilter, ByVal reload As Boolean, ByVal includeInactive As Boolean, ByVal includeRestricted As Boolean, ByVal excluded As List(Of String)) As List(Of CostCode)
+        ''' <summary>The cost codes, read from the accounts when none are held or a reload is asked for;
+        ''' when restricted, only those whose references are allowed; the "none" entry first when asked for.</summary>
+        Friend Shared Function getCostCodes(ByVal filter As AccountFilter, ByVal reload As Boolean, ByVal includeNone As Boolean, ByVal restricted As Boolean, ByVal allowed As List(Of String)) As List(Of CostCode)
             If reload OrElse costCodeRecords.Count = 0 Then costCodeRecords = ReadTable(Of CostCode)(StringTable.Lookup(-1251646509))
-            Return costCodeRecords
+            Dim costCodes = costCodeRecords.Where(Function(r) Not restricted OrElse allowed.Contains(r.Reference)).ToList()
+            If includeNone Then costCodes.Insert(0, noCostCode)
+            Return costCodes
         End Function
 
         ''' <summary>Keeps the list the server handed over in place of the one held.</summary>

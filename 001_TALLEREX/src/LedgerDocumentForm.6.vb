@@ -231,7 +231,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
     Friend Sub LoadDocument(qpx As DocumentContext)
         AttachLineItems()
         CurrentDocumentState = qpx
-        ApplyDocumentState(qpx.isReadOnly(), qpx.HasCustomNominalLedgers(), qpx.isCopy(), qpx.documentType(), qpx.documentStatus())
+        ApplyDocumentState(qpx.isNewDocument(), qpx.isCopy(), qpx.isReadOnly(), qpx.documentType(), qpx.documentStatus())
         ApplyBoldHeaderFont()
     End Sub
 

@@ -230,19 +230,20 @@ Public Module LedgerDocumentFunctions
         Public Property ReadOnlyMode As Boolean
         Public Property CopyMode As Boolean
         Public Property HasCustomNominalLedgers As Boolean
-        Public Property isNewDocument As Boolean
+        ' The three flags ApplyDocumentState takes, in the order LoadDocument passes them: editing (a
+        ' new document opens for editing), existing document, copy. Callers also name them irh/iri/irj,
+        ' SetFirstFlag/Second/Third and SetEditable/SetCanSave/SetCanPost.
+        Public Property isNewDocument As Boolean = True
         Public Property isCopy As Boolean
         Public Property isReadOnly As Boolean
         Public Property validationFlag As Boolean
         Public Property validationType As String = String.Empty
         Public Property irl As Boolean
-        ' The three flags the sales assistant sets (irh/iri/irj, also named SetFirstFlag/Second/Third).
-        Private firstFlag, secondFlag, thirdFlag As Boolean
         Friend Function irh() As Boolean
-            Return firstFlag
+            Return isNewDocument
         End Function
         Friend Sub irh(value As Boolean)
-            firstFlag = value
+            isNewDocument = value
         End Sub
         Friend Sub irh(value As SageDocumentType)
             documentType = value
@@ -251,10 +252,10 @@ Public Module LedgerDocumentFunctions
             mode = value
         End Sub
         Friend Sub iri(value As Boolean)
-            secondFlag = value
+            isCopy = value
         End Sub
         Friend Sub irj(value As Boolean)
-            thirdFlag = value
+            isReadOnly = value
         End Sub
         Friend Sub SetDocumentType(value As SageDocumentType)
             irh(value)
@@ -280,8 +281,9 @@ Public Module LedgerDocumentFunctions
         Public Property IsUpdating As Boolean
         Public Property HasUnsavedChanges As Boolean
         Public Property IsAdminMode As Boolean
+        ' ApplyDocumentState keeps its first (editing) flag in ReadOnlyMode.
         Friend Function enableEditing() As Boolean
-            Return Not ReadOnlyMode
+            Return ReadOnlyMode
         End Function
         Friend Function IsExistingDocument() As Boolean
             Return Not isNewDocument
@@ -329,20 +331,17 @@ Public Module LedgerDocumentFunctions
         Friend Function getLoadFullSupplierDetails() As Boolean
             Return loadFullSupplierDetails
         End Function
-        Public editable As Boolean = True
-        Public canSave As Boolean = True
-        Public canPost As Boolean = True
         Friend Sub SetMode(value As DocumentMode)
             mode = value
         End Sub
         Friend Sub SetEditable(value As Boolean)
-            editable = value
+            irh(value)
         End Sub
         Friend Sub SetCanSave(value As Boolean)
-            canSave = value
+            iri(value)
         End Sub
         Friend Sub SetCanPost(value As Boolean)
-            canPost = value
+            irj(value)
         End Sub
     End Class
 

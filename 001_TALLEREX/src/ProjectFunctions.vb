@@ -11,9 +11,9 @@ Public Module ProjectFunctions
 
         Public PROJECT_ID As Integer
 
-        ''' <summary>The held project of that id; an unknown id throws RecoverableException.</summary>
-        Friend Shared Function getProjectFromList(ByVal id As Integer, ByVal includeInactive As Boolean) As Project
-            Dim project = projectRecords.FirstOrDefault(Function(r) r.PROJECT_ID = id)
+        ''' <summary>The held project of that id (id 0 the "none" entry, when asked for); an unknown id throws RecoverableException.</summary>
+        Friend Shared Function getProjectFromList(ByVal id As Integer, ByVal includeNone As Boolean) As Project
+            Dim project = If(includeNone AndAlso id = 0, noProject, projectRecords.FirstOrDefault(Function(r) r.PROJECT_ID = id))
             If project Is Nothing Then Throw New AdvantageCommonCode.RecoverableException("There is no project " & id & ".")
             Return project
         End Function
@@ -46,11 +46,16 @@ Public Module ProjectFunctions
         End Sub
 
         Private Shared projectRecords As New List(Of Project)
+        ' The "none" entry (no project, takes postings) that lists asked for with it start with.
+        Private Shared ReadOnly noProject As New Project With {.StatusPostings = True}
 
-        ''' <summary>The projects, read from the accounts when none are held or a reload is asked for.</summary>
-        Friend Shared Function getProjects(ByVal filter As AccountFilter, ByVal reload As Boolean, ByVal includeInactive As Boolean, ByVal includeRestricted As Boolean, ByVal restrictions As Object, ByVal excluded As List(Of String)) As List(Of Project)
+        ''' <summary>The projects, read from the accounts when none are held or a reload is asked for;
+        ''' when restricted, only those whose references the restrictions list; the "none" entry first when asked for.</summary>
+        Friend Shared Function getProjects(ByVal filter As AccountFilter, ByVal reload As Boolean, ByVal includeNone As Boolean, ByVal restricted As Boolean, ByVal restrictions As Object, ByVal excluded As List(Of String)) As List(Of Project)
             If reload OrElse projectRecords.Count = 0 Then projectRecords = ReadTable(Of Project)(StringTable.Lookup(-1251480727))
-            Return projectRecords
+            Dim projects = projectRecords.Where(Function(r) Not restricted OrElse CType(restrictions, List(Of String)).Contains(r.Reference)).ToList()
+            If includeNone Then projects.Insert(0, noProject)
+            Return projects
         End Function
 
         ''' <summary>The Project records from record number start on.</summary>

@@ -302,10 +302,12 @@ Module PurchaseOrderModule
 
     ''' <summary>
     ''' The form is hidden first because Windows Forms refuses ShowDialog on a form that is already
-    ''' visible, and it was shown modeless during loading.
+    ''' visible, and it was shown modeless during loading. Mono's ShowDialog disables every open
+    ''' form, this one too once shown, so it is enabled again as the dialog's loop starts.
     ''' </summary>
     Private Sub ShowPurchaseOrderControlDialog()
         PurchaseOrderForm.Visible = False
+        PurchaseOrderForm.BeginInvoke(Sub() PurchaseOrderForm.Enabled = True)
         Try
             PurchaseOrderForm.ShowDialog()
         Catch ex As RecoverableException
