@@ -14,8 +14,8 @@ Public Class LedgerDocumentEditorTests
     ''' <summary>The accounts' lists as the purchase-order control holds them once loaded: two suppliers and the codes.</summary>
     Private Shared Sub LoadAccountsLists()
         SupplierFunctions.SupplierCode.setSupplierCodes(New List(Of SupplierFunctions.SupplierCode) From {
-            New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "SUP1", .NAME = "Fasteners Ltd", .ADDRESS_1 = "1 Mill Lane"},
-            New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "SUP2", .NAME = "Plates Ltd", .CURRENCY = 1}}, True)
+            New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "SUP01", .NAME = "Fasteners Ltd", .ADDRESS_1 = "1 Mill Lane"},
+            New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "SUP02", .NAME = "Plates Ltd", .CURRENCY = 1}}, True)
         ProjectFunctions.Project.setProjects(New List(Of ProjectFunctions.Project) From {New ProjectFunctions.Project With {.PROJECT_ID = 1, .Reference = "P1", .NAME = "Depot"}, New ProjectFunctions.Project With {.PROJECT_ID = 2, .Reference = "P2", .NAME = "Yard"}})
         CostCodeFunctions.CostCode.setCostCodes(New List(Of CostCodeFunctions.CostCode) From {New CostCodeFunctions.CostCode With {.COST_CODE_ID = 1, .Reference = "C1", .NAME = "Parts"}})
         DepartmentFunctions.DepartmentCode.setDepartmentCodes(New List(Of DepartmentFunctions.DepartmentCode) From {New DepartmentFunctions.DepartmentCode With {.DEPT_REF = 0, .NAME = "General"}})
@@ -77,6 +77,23 @@ Public Class LedgerDocumentEditorTests
     End Sub
 
     <Fact>
+    Public Sub TheSaveButtonWritesTheNewOrderWithItsLinesToTheServer()
+        PurchaseOrderControlTests.SeedServer()
+        Licence.getUser().emailAddress = "buyer@example.com"
+        PurchaseOrderModule.SetUserRights(New PurchaseOrderFunctions.PurchaseOrderUserRights With {.userRightsSet = True, .authorisationGroup = 1, .maxUnauthorisedPurchaseOrderValue = 1000})
+        PurchaseOrderModule.PurchaseOrderForm = New FrmPurchaseOrderControl
+        Dim po As New PurchaseOrderFunctions.PurchaseOrder With {.poGuid = Guid.NewGuid().ToString()}
+        po.lineItems.AddRange({New LineItem With {.STOCK_CODE = "PART-A", .QTY_ORDER = 2, .UNIT_PRICE = 5, .NET_AMOUNT = 10}, New LineItem With {.STOCK_CODE = "PART-B", .QTY_ORDER = 1, .UNIT_PRICE = 3, .NET_AMOUNT = 3}})
+        Dim editor = EditorOn(po)
+        editor.AccountComboBox.SelectedIndex = 0
+        editor.Show()
+        DialogsOpenedBy(Sub() editor.BottomButton3.PerformClick())
+        Dim saved = PurchaseOrderModule.SearchPurchaseOrders(Constants.AllowedUsers.everyUser, String.Empty, Constants.AllowedUsers.everyUser, 0, 0, String.Empty, String.Empty, String.Empty, String.Empty).poList.Single()
+        Assert.Equal("SUP01", saved.ACCOUNT_REF)
+        Assert.Equal({"PART-A", "PART-B"}, saved.lineItems.Select(Function(l) l.STOCK_CODE))
+    End Sub
+
+    <Fact>
     Public Sub ARestrictedUserSeesOnlyTheProjectsAndCostCodesAllowed()
         PurchaseOrderModule.SetUserRights(New PurchaseOrderFunctions.PurchaseOrderUserRights With {.userRightsSet = True, .areProjectsRestricted = True, .allowedProjectCodes = New List(Of String) From {"P2"}, .areCostCodesRestricted = True})
         Dim editor = EditorOn(New PurchaseOrderFunctions.PurchaseOrder)
@@ -109,7 +126,7 @@ Public Class LedgerDocumentEditorTests
 
     <Fact>
     Public Sub DeliveredLinesGoToTheSupplierInvoiceDialog()
-        Dim po As New PurchaseOrderFunctions.PurchaseOrder With {.ACCOUNT_REF = "SUP1"}
+        Dim po As New PurchaseOrderFunctions.PurchaseOrder With {.ACCOUNT_REF = "SUP01"}
         Dim editor = EditorOn(po)
         Dim grid As New DataGridView
         grid.Columns.Add("c0", "c0")

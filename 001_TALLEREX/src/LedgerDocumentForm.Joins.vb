@@ -115,7 +115,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         SupplierOrderNumberLabel = ToolLabel1 : TelephoneLabel = ToolLabel2 : ContactLabel = ToolLabel3 : TakenByLabel = ToolLabel4
         CarriageNetTextBox = OptionsTextBox1 : Analysis3TextBox = FooterLine4TextBox
         ItemsNetTextBox = SummaryTextBox1 : ItemsTaxTextBox = SummaryTextBox2 : CarriageNetTotalTextBox = SummaryTextBox3 : CarriageTaxTotalTextBox = SummaryTextBox4
-        SaveButton = BottomButton1 : ChangeDeliveryAddressButton = AdditionalButton
+        SaveButton = BottomButton3 : ChangeDeliveryAddressButton = AdditionalButton
         For Each p In GetType(LedgerDocumentForm).GetProperties(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.DeclaredOnly)
             If p.CanWrite AndAlso p.GetIndexParameters().Length = 0 AndAlso GetType(Component).IsAssignableFrom(p.PropertyType) AndAlso Not p.PropertyType.IsAbstract AndAlso p.GetValue(Me) Is Nothing Then p.SetValue(Me, Activator.CreateInstance(p.PropertyType))
         Next
@@ -123,7 +123,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         ' carriage fields and the line grid.
         AddHandler SaveButton.Click, AddressOf RefreshAuthorisedGroup
         AddHandler BottomButton2.Click, AddressOf AskChangeDeliveryAddress
-        AddHandler BottomButton3.Click, AddressOf OnMemoriseOrderClick
+        AddHandler BottomButton1.Click, AddressOf OnMemoriseOrderClick
         AddHandler BottomButton4.Click, AddressOf CreateDocumentCopy
         AddHandler BottomButton5.Click, AddressOf OnRecallMemorisedOrderClick
         AddHandler ActionButton.MouseClick, AddressOf AddLineItem

@@ -61,9 +61,9 @@ Public Module PurchaseOrderFunctions
             Return po
         End Function
 
-        ''' <summary>Whether any line has not been fully delivered.</summary>
+        ''' <summary>Whether the order is part delivered: something delivered, and some line not fully.</summary>
         Friend Function hasOutstandingItems() As Boolean
-            Return If(lineItems, New List(Of LineItemFunctions.LineItem)).Any(Function(l) l.QTY_DELIVERED < l.QTY_ORDER)
+            Return If(lineItems, New List(Of LineItemFunctions.LineItem)).Any(Function(l) l.QTY_DELIVERED < l.QTY_ORDER) AndAlso lineItems.Any(Function(l) l.QTY_DELIVERED > 0)
         End Function
 
         Friend Function hasPrepayItems() As Boolean
