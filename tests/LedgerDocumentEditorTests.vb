@@ -94,6 +94,15 @@ Public Class LedgerDocumentEditorTests
     End Sub
 
     <Fact>
+    Public Sub RightClickingALineGivesTheGridItsSplitAndDeleteMenu()
+        Dim po As New PurchaseOrderFunctions.PurchaseOrder
+        po.lineItems.Add(New LineItem With {.STOCK_CODE = "PART-A", .QTY_ORDER = 2})
+        Dim editor = EditorOn(po)
+        Invoke(editor, "OnLineItemRightClickSelect", editor.LineItemsGrid, New DataGridViewCellMouseEventArgs(0, 0, 1, 1, New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0)))
+        Assert.Equal(2, editor.LineItemsGrid.ContextMenuStrip.Items.Count)
+    End Sub
+
+    <Fact>
     Public Sub ARestrictedUserSeesOnlyTheProjectsAndCostCodesAllowed()
         PurchaseOrderModule.SetUserRights(New PurchaseOrderFunctions.PurchaseOrderUserRights With {.userRightsSet = True, .areProjectsRestricted = True, .allowedProjectCodes = New List(Of String) From {"P2"}, .areCostCodesRestricted = True})
         Dim editor = EditorOn(New PurchaseOrderFunctions.PurchaseOrder)

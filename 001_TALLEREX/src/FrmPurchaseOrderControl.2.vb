@@ -452,8 +452,8 @@ Partial Public Class FrmPurchaseOrderControl
 
             End If
             ' The list is reloaded after every click on a button column, even when the action
-            ' failed.
-            LoadPurchaseOrders()
+            ' failed, once the click is done: Mono's grid reads the clicked cell after this handler.
+            BeginInvoke(New MethodInvoker(AddressOf LoadPurchaseOrders))
         End If
 
     End Sub

@@ -43,7 +43,8 @@ Partial Public Class FrmPurchaseOrderControl
                 Catch ex As RecoverableException
                 End Try
             End If
-            LoadOrderSummaries()
+            ' Reloaded once the click is done: Mono's grid reads the clicked cell after this handler.
+            BeginInvoke(New MethodInvoker(AddressOf LoadOrderSummaries))
         End If
     End Sub
 

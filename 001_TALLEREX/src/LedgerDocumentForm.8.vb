@@ -142,6 +142,10 @@ Partial Public NotInheritable Class LedgerDocumentForm
             LineItemsGrid.CurrentCell = LineItemsGrid.Rows(e.RowIndex).Cells(e.ColumnIndex)
             'The current cell displays selected and now the row needs to be selected
             LineItemsGrid.Rows(e.RowIndex).Selected = True
+            ' Mono never asks for a cell's menu (CellContextMenuStripNeeded); it shows the grid's own.
+            Dim needed As New DataGridViewCellContextMenuStripNeededEventArgs(e.ColumnIndex, e.RowIndex)
+            OnLineItemContextMenuNeeded(LineItemsGrid, needed)
+            LineItemsGrid.ContextMenuStrip = needed.ContextMenuStrip
         End If
     End Sub
 

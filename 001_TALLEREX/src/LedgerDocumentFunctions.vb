@@ -224,7 +224,8 @@ Public Module LedgerDocumentFunctions
         Public useUnitValues As Object
         Public restrictedToNominals As Boolean
         Public restrictedNominals As List(Of String)
-        Public Property documentType As SageDocumentType
+        ' The purchase-order screens open their orders without naming the kind.
+        Public Property documentType As SageDocumentType = SageDocumentType.PURCHASE_ORDER
         Public mode As DocumentMode
         ' ---- The ledger document editor's state ----
         Public Property ReadOnlyMode As Boolean
