@@ -59,6 +59,11 @@ Public Module CostCodeFunctions
             Return If(Reference = String.Empty, String.Empty, Reference & " - " & NAME)
         End Function
 
+        ''' <summary>The cost code's code, as user rights restrict by it.</summary>
+        Public Overrides Function toCode() As String
+            Return Reference
+        End Function
+
     End Class
 
 End Module

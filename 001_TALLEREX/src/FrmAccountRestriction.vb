@@ -51,7 +51,7 @@ Public Class FrmAccountRestriction
         records = offered
         dgvObjectsToRestrict.Rows.Clear()
         For Each record In records
-            dgvObjectsToRestrict.Rows.Add(record.Selected, record.Code, record.Description)
+            dgvObjectsToRestrict.Rows.Add(record.Selected, record.toCode(), record.Description)
         Next
     End Sub
 

@@ -94,6 +94,11 @@ Public Module ProjectFunctions
             Return If(Reference = String.Empty, String.Empty, Reference & " - " & NAME)
         End Function
 
+        ''' <summary>The project's code, as user rights restrict by it.</summary>
+        Public Overrides Function toCode() As String
+            Return Reference
+        End Function
+
 
         Public ActualCost As Decimal
         Public BilledNet As Decimal
