@@ -29,7 +29,9 @@ Public Class LedgerDocumentEditorTests
     Private Shared Function EditorOn(po As PurchaseOrderFunctions.PurchaseOrder) As LedgerDocumentForm
         LoadAccountsLists()
         Dim editor As New LedgerDocumentForm(po)
-        editor.LoadDocument(New LedgerDocumentFunctions.DocumentContext With {.documentType = LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER})
+        Dim context As New LedgerDocumentFunctions.DocumentContext
+        context.setDocumentBeingCreated(LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER)
+        editor.LoadDocument(context)
         editor.PopulateFromDocument(po, False)
         Return editor
     End Function

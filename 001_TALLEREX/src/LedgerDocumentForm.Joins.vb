@@ -123,8 +123,8 @@ Partial Public NotInheritable Class LedgerDocumentForm
         ' carriage fields and the line grid.
         AddHandler SaveButton.Click, AddressOf RefreshAuthorisedGroup
         AddHandler BottomButton2.Click, AddressOf AskChangeDeliveryAddress
-        AddHandler BottomButton1.Click, AddressOf OnMemoriseOrderClick
-        AddHandler BottomButton4.Click, AddressOf CreateDocumentCopy
+        AddHandler BottomButton4.Click, AddressOf OnMemoriseOrderClick
+        AddHandler BottomButton1.Click, AddressOf CreateDocumentCopy
         AddHandler BottomButton5.Click, AddressOf OnRecallMemorisedOrderClick
         AddHandler ActionButton.MouseClick, AddressOf AddLineItem
         AddHandler ChangeDeliveryAddressButton.Click, AddressOf SelectDeliveryAddress

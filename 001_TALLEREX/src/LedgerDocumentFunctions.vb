@@ -232,9 +232,9 @@ Public Module LedgerDocumentFunctions
         Public Property CopyMode As Boolean
         Public Property HasCustomNominalLedgers As Boolean
         ' The three flags ApplyDocumentState takes, in the order LoadDocument passes them: editing (a
-        ' new document opens for editing), existing document, copy. Callers also name them irh/iri/irj,
-        ' SetFirstFlag/Second/Third and SetEditable/SetCanSave/SetCanPost.
-        Public Property isNewDocument As Boolean = True
+        ' document being created opens for editing, others for viewing), existing document, copy.
+        ' Callers also name them irh/iri/irj, SetFirstFlag/Second/Third and SetEditable/SetCanSave/SetCanPost.
+        Public Property isNewDocument As Boolean
         Public Property isCopy As Boolean
         Public Property isReadOnly As Boolean
         Public Property validationFlag As Boolean
@@ -316,6 +316,7 @@ Public Module LedgerDocumentFunctions
         End Sub
         Friend Sub setDocumentBeingCreated(value As SageDocumentType)
             documentType = value
+            isNewDocument = True
         End Sub
         Friend Sub setDocumentBeingCreated(value As DocumentMode)
             mode = value
