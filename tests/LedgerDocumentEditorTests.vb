@@ -65,7 +65,21 @@ Public Class LedgerDocumentEditorTests
         Dim editor = EditorOn(New PurchaseOrderFunctions.PurchaseOrder)
         editor.Show()
         Assert.True(editor.Notes1TextBox.Enabled And editor.OrderDatePicker.Enabled And editor.DeliveryAddress1TextBox.Enabled)
-        Assert.True(editor.BottomButton3.Visible And editor.BottomButton5.Visible)
+        Assert.True(editor.BottomButton4.Visible And editor.BottomButton5.Visible)
+        editor.Hide()
+    End Sub
+
+    <Fact>
+    Public Sub AnOpenedOrderIsViewedUntilRevised()
+        LoadAccountsLists()
+        Dim po As New PurchaseOrderFunctions.PurchaseOrder With {.id = 4, .ORDER_NUMBER = "3", .ACCOUNT_REF = "SUP01"}
+        Dim editor As New LedgerDocumentForm(po)
+        editor.LoadDocument(PurchaseOrderModule.CreateLedgerDocumentOptions())
+        editor.PopulateFromDocument(po, False)
+        editor.Show()
+        Assert.False(editor.OrderDatePicker.Enabled Or editor.BottomButton3.Visible)
+        editor.BottomButton1.PerformClick()
+        Assert.True(editor.OrderDatePicker.Enabled And editor.BottomButton3.Visible)
         editor.Hide()
     End Sub
 

@@ -577,7 +577,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         poClone.NOTES_1 = String.Empty
         poClone.NOTES_2 = String.Empty
         poClone.INVOICE_NUMBER = String.Empty
-        poClone.ORDER_NUMBER = String.Empty
+        poClone.ORDER_NUMBER = Nothing
 
         For Each li As LineItemFunctions.LineItem In poClone.lineItems
 
