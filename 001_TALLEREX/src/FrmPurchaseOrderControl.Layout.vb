@@ -423,12 +423,7 @@ Partial Public Class FrmPurchaseOrderControl
         AddHandler button18.Click, Sub()
                                        Dim orders = PurchaseOrderModule.SearchPurchaseOrders(Constants.AllowedUsers.everyUser, String.Empty, Constants.AllowedUsers.everyUser, 0, 0, PurchaseOrderConstants._COLUMN_NAME_ORDER_BY_RAISED_DATE, PurchaseOrderConstants._ORDER_BY_DESCENDING, String.Empty, String.Empty).poList
                                        Dim received = orders.SelectMany(Function(o) o.lineItems).Where(Function(l) l.QTY_DELIVERED > l.QTY_INVOICED).ToList()
-                                       Dim invoices = CType(PurchaseOrderModule.LinkHeaderDataToPoc(received), List(Of HeaderData))
-                                       If invoices Is Nothing Then Return
-                                       Try
-                                           MessageBox.Show(PurchaseOrderModule.LinkHeaderDataToPoc(invoices), "Supplier invoices", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                       Catch ex As RecoverableException
-                                       End Try
+                                       PurchaseOrderModule.LinkHeaderDataToPoc(received)
                                    End Sub
     End Sub
 #End Region

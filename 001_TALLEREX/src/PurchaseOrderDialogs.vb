@@ -123,12 +123,16 @@ Friend NotInheritable Class FrmBatchSupplierInvoices
         Return If(item.QTY_ORDER = 0, 0D, Math.Round(item.NET_AMOUNT * (item.QTY_DELIVERED - item.QTY_INVOICED) / item.QTY_ORDER, 2))
     End Function
 
-    ''' <summary>One invoice per supplier account of the lines, for their received net; no reference is refused.</summary>
+    ''' <summary>One invoice per supplier account of the lines, for their received net, a split per line; no reference is
+    ''' refused. The invoices are linked to their orders on the maker's server.</summary>
     Friend Function getSupplierInvoices() As List(Of HeaderData)
         If reference.Text.Trim() = String.Empty Then Throw New RecoverableException("Enter the supplier's invoice reference.")
-        Return items.GroupBy(Function(i) If(i.parentDocument?.ACCOUNT_REF, String.Empty)).Select(Function(g) New HeaderData With {
+        Dim invoices = items.GroupBy(Function(i) If(i.parentDocument?.ACCOUNT_REF, String.Empty)).Select(Function(g) New HeaderData With {
             .ACCOUNT_REF = g.Key, .INV_REF = reference.Text.Trim(), .[DATE] = invoiceDate.Value.Date, .NET_AMOUNT = g.Sum(Function(i) UninvoicedNet(i)),
-            .DETAILS = "Orders " & String.Join(",", g.Select(Function(i) i.parentDocument?.id).Distinct())}).ToList()
+            .DETAILS = "Orders " & String.Join(",", g.Select(Function(i) i.parentDocument?.id).Distinct()),
+            .splits = g.Select(Function(i) New SplitData With {.poId = If(i.parentDocument?.id, 0), .poItemId = i.ITEM_NUMBER, .qtyInvoiced = i.QTY_DELIVERED - i.QTY_INVOICED, .netAmount = UninvoicedNet(i)}).ToList()}).ToList()
+        MessageBox.Show(PurchaseOrderModule.LinkHeaderDataToPoc(invoices), "Supplier invoices", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Return invoices
     End Function
 End Class
 

@@ -249,8 +249,10 @@ Namespace AdvantageCommonCode.ServerCommunication
             Return "Purchase order " & CStr(po("id")) & " written."
         End Function
 
+        ''' <summary>An authorised order gets the next order number, and a list for its deliveries.</summary>
         Private Shared Sub AssignOrderNumber(po As JObject, orders As JArray)
             If CInt(Number(po("ORDER_NUMBER"))) = 0 Then po("ORDER_NUMBER") = orders.Max(Function(o) CInt(Number(o("ORDER_NUMBER")))) + 1
+            If TypeOf po("deliveries") IsNot JArray Then po("deliveries") = New JArray()
         End Sub
 
         ''' <summary>An approval moves the order up to the parent team when the approver's limit is below its amount, else authorises it; a rejection ends it.</summary>
@@ -433,6 +435,11 @@ Namespace AdvantageCommonCode.ServerCommunication
                 Dim invoices = If(TryCast(request("transactions"), JArray), New JArray())
                 For Each invoice In invoices
                     List(data, "poc.invoices").Add(invoice)
+                    ' Each split invoices a quantity of one order line.
+                    For Each invoiced As JToken In If(TryCast(invoice("splits"), JArray), New JArray())
+                        Dim line = TryCast(TryCast(FindById(List(data, "poc.orders"), CInt(Number(invoiced("poId"))))?("lineItems"), JArray)?.ElementAtOrDefault(CInt(Number(invoiced("poItemId")))), JObject)
+                        If line IsNot Nothing Then line("QTY_INVOICED") = Number(line("QTY_INVOICED")) + Number(invoiced("qtyInvoiced"))
+                    Next
                 Next
                 Return Ok(invoices.Count & " supplier invoice(s) linked to purchase orders.")
             End If
