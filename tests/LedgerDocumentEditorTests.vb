@@ -14,9 +14,9 @@ Public Class LedgerDocumentEditorTests
     ''' <summary>The accounts' lists as the purchase-order control holds them once loaded: two suppliers and the codes.</summary>
     Private Shared Sub LoadAccountsLists()
         SupplierFunctions.SupplierCode.setSupplierCodes(New List(Of SupplierFunctions.SupplierCode) From {
-            New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "SUP1", .NAME = "Fasteners Ltd", .ADDRESS_1 = "1 Mill Lane"},
-            New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "SUP2", .NAME = "Plates Ltd", .CURRENCY = 1}}, True)
-        ProjectFunctions.Project.setProjects(New List(Of ProjectFunctions.Project) From {New ProjectFunctions.Project With {.PROJECT_ID = 1, .Reference = "P1", .NAME = "Depot"}})
+            New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "SUP01", .NAME = "Fasteners Ltd", .ADDRESS_1 = "1 Mill Lane"},
+            New SupplierFunctions.SupplierCode With {.ACCOUNT_REF = "SUP02", .NAME = "Plates Ltd", .CURRENCY = 1}}, True)
+        ProjectFunctions.Project.setProjects(New List(Of ProjectFunctions.Project) From {New ProjectFunctions.Project With {.PROJECT_ID = 1, .Reference = "P1", .NAME = "Depot"}, New ProjectFunctions.Project With {.PROJECT_ID = 2, .Reference = "P2", .NAME = "Yard"}})
         CostCodeFunctions.CostCode.setCostCodes(New List(Of CostCodeFunctions.CostCode) From {New CostCodeFunctions.CostCode With {.COST_CODE_ID = 1, .Reference = "C1", .NAME = "Parts"}})
         DepartmentFunctions.DepartmentCode.setDepartmentCodes(New List(Of DepartmentFunctions.DepartmentCode) From {New DepartmentFunctions.DepartmentCode With {.DEPT_REF = 0, .NAME = "General"}})
         NominalFunctions.NominalCode.setNominalCodes(New List(Of NominalFunctions.NominalCode) From {New NominalFunctions.NominalCode With {.ACCOUNT_REF = "5000", .NAME = "Purchases"}})
@@ -29,7 +29,9 @@ Public Class LedgerDocumentEditorTests
     Private Shared Function EditorOn(po As PurchaseOrderFunctions.PurchaseOrder) As LedgerDocumentForm
         LoadAccountsLists()
         Dim editor As New LedgerDocumentForm(po)
-        editor.LoadDocument(New LedgerDocumentFunctions.DocumentContext With {.documentType = LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER})
+        Dim context As New LedgerDocumentFunctions.DocumentContext
+        context.setDocumentBeingCreated(LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER)
+        editor.LoadDocument(context)
         editor.PopulateFromDocument(po, False)
         Return editor
     End Function
@@ -47,14 +49,71 @@ Public Class LedgerDocumentEditorTests
     End Sub
 
     <Fact>
-    Public Sub AReadOnlyDocumentOpensReadOnlyNotAsACopy()
+    Public Sub ANewOrderOpensEditableWithMemoriseAndRecall()
+        PurchaseOrderModule.SetSystemSettings(New PurchaseOrderFunctions.PocSystemSettings With {.allowNotes1And2ToBeUsable = True})
+        Dim editor = EditorOn(New PurchaseOrderFunctions.PurchaseOrder)
+        editor.Show()
+        Assert.True(editor.Notes1TextBox.Enabled And editor.OrderDatePicker.Enabled And editor.DeliveryAddress1TextBox.Enabled)
+        Assert.True(editor.BottomButton4.Visible And editor.BottomButton5.Visible)
+        editor.Hide()
+    End Sub
+
+    <Fact>
+    Public Sub AnOpenedOrderIsViewedUntilRevised()
         LoadAccountsLists()
-        Dim context As New LedgerDocumentFunctions.DocumentContext With {.isReadOnly = True}
-        context.setDocumentBeingCreated(LedgerDocumentFunctions.SageDocumentType.PURCHASE_ORDER)
-        Dim editor As New LedgerDocumentForm(New PurchaseOrderFunctions.PurchaseOrder)
-        editor.LoadDocument(context)
-        Assert.True(context.ReadOnlyMode)
-        Assert.False(context.CopyMode)
+        Dim po As New PurchaseOrderFunctions.PurchaseOrder With {.id = 4, .ORDER_NUMBER = "3", .ACCOUNT_REF = "SUP01"}
+        Dim editor As New LedgerDocumentForm(po)
+        editor.LoadDocument(PurchaseOrderModule.CreateLedgerDocumentOptions())
+        editor.PopulateFromDocument(po, False)
+        editor.Show()
+        Assert.False(editor.OrderDatePicker.Enabled Or editor.BottomButton3.Visible)
+        editor.BottomButton1.PerformClick()
+        Assert.True(editor.OrderDatePicker.Enabled And editor.BottomButton3.Visible)
+        editor.Hide()
+    End Sub
+
+    <Fact>
+    Public Sub SavingWithNoProjectOrCostCodeGoesOnToTheLineCheck()
+        Dim editor = EditorOn(New PurchaseOrderFunctions.PurchaseOrder)
+        editor.AccountComboBox.SelectedIndex = 0
+        Dim opened = DialogsOpenedBy(Sub() Invoke(editor, "SaveDocument", 0))
+        Assert.Equal(0, editor.ProjectComboBox.SelectedIndex)
+        Assert.Contains(opened, Function(w) w.EndsWith(":" & StringTable.Lookup(-1251615537)))
+    End Sub
+
+    <Fact>
+    Public Sub TheSaveButtonWritesTheNewOrderWithItsLinesToTheServer()
+        PurchaseOrderControlTests.SeedServer()
+        Licence.getUser().emailAddress = "buyer@example.com"
+        PurchaseOrderModule.SetUserRights(New PurchaseOrderFunctions.PurchaseOrderUserRights With {.userRightsSet = True, .authorisationGroup = 1, .maxUnauthorisedPurchaseOrderValue = 1000})
+        PurchaseOrderModule.PurchaseOrderForm = New FrmPurchaseOrderControl
+        Dim po As New PurchaseOrderFunctions.PurchaseOrder With {.poGuid = Guid.NewGuid().ToString()}
+        po.lineItems.AddRange({New LineItem With {.STOCK_CODE = "PART-A", .QTY_ORDER = 2, .UNIT_PRICE = 5, .NET_AMOUNT = 10}, New LineItem With {.STOCK_CODE = "PART-B", .QTY_ORDER = 1, .UNIT_PRICE = 3, .NET_AMOUNT = 3}})
+        Dim editor = EditorOn(po)
+        editor.AccountComboBox.SelectedIndex = 0
+        editor.Show()
+        DialogsOpenedBy(Sub() editor.BottomButton3.PerformClick())
+        Dim saved = PurchaseOrderModule.SearchPurchaseOrders(Constants.AllowedUsers.everyUser, String.Empty, Constants.AllowedUsers.everyUser, 0, 0, String.Empty, String.Empty, String.Empty, String.Empty).poList.Single()
+        Assert.Equal("SUP01", saved.ACCOUNT_REF)
+        Assert.Equal({"PART-A", "PART-B"}, saved.lineItems.Select(Function(l) l.STOCK_CODE))
+    End Sub
+
+    <Fact>
+    Public Sub RightClickingALineGivesTheGridItsSplitAndDeleteMenu()
+        Dim po As New PurchaseOrderFunctions.PurchaseOrder
+        po.lineItems.Add(New LineItem With {.STOCK_CODE = "PART-A", .QTY_ORDER = 2})
+        Dim editor = EditorOn(po)
+        Invoke(editor, "OnLineItemRightClickSelect", editor.LineItemsGrid, New DataGridViewCellMouseEventArgs(0, 0, 1, 1, New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0)))
+        Assert.Equal(2, editor.LineItemsGrid.ContextMenuStrip.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub ARestrictedUserSeesOnlyTheProjectsAndCostCodesAllowed()
+        PurchaseOrderModule.SetUserRights(New PurchaseOrderFunctions.PurchaseOrderUserRights With {.userRightsSet = True, .areProjectsRestricted = True, .allowedProjectCodes = New List(Of String) From {"P2"}, .areCostCodesRestricted = True})
+        Dim editor = EditorOn(New PurchaseOrderFunctions.PurchaseOrder)
+        PurchaseOrderModule.SetUserRights(New PurchaseOrderFunctions.PurchaseOrderUserRights)
+        Assert.Equal({"", "P2 - Yard"}, editor.ProjectComboBox.Items.Cast(Of Object).Select(Function(p) p.ToString()))
+        Assert.Equal(1, editor.CostCodeComboBox.Items.Count)
     End Sub
 
     <Fact>
@@ -81,7 +140,7 @@ Public Class LedgerDocumentEditorTests
 
     <Fact>
     Public Sub DeliveredLinesGoToTheSupplierInvoiceDialog()
-        Dim po As New PurchaseOrderFunctions.PurchaseOrder With {.ACCOUNT_REF = "SUP1"}
+        Dim po As New PurchaseOrderFunctions.PurchaseOrder With {.ACCOUNT_REF = "SUP01"}
         Dim editor = EditorOn(po)
         Dim grid As New DataGridView
         grid.Columns.Add("c0", "c0")

@@ -224,25 +224,27 @@ Public Module LedgerDocumentFunctions
         Public useUnitValues As Object
         Public restrictedToNominals As Boolean
         Public restrictedNominals As List(Of String)
-        Public Property documentType As SageDocumentType
+        ' The purchase-order screens open their orders without naming the kind.
+        Public Property documentType As SageDocumentType = SageDocumentType.PURCHASE_ORDER
         Public mode As DocumentMode
         ' ---- The ledger document editor's state ----
         Public Property ReadOnlyMode As Boolean
         Public Property CopyMode As Boolean
         Public Property HasCustomNominalLedgers As Boolean
+        ' The three flags ApplyDocumentState takes, in the order LoadDocument passes them: editing (a
+        ' document being created opens for editing, others for viewing), existing document, copy.
+        ' Callers also name them irh/iri/irj, SetFirstFlag/Second/Third and SetEditable/SetCanSave/SetCanPost.
         Public Property isNewDocument As Boolean
         Public Property isCopy As Boolean
         Public Property isReadOnly As Boolean
         Public Property validationFlag As Boolean
         Public Property validationType As String = String.Empty
         Public Property irl As Boolean
-        ' The three flags the sales assistant sets (irh/iri/irj, also named SetFirstFlag/Second/Third).
-        Private firstFlag, secondFlag, thirdFlag As Boolean
         Friend Function irh() As Boolean
-            Return firstFlag
+            Return isNewDocument
         End Function
         Friend Sub irh(value As Boolean)
-            firstFlag = value
+            isNewDocument = value
         End Sub
         Friend Sub irh(value As SageDocumentType)
             documentType = value
@@ -251,10 +253,10 @@ Public Module LedgerDocumentFunctions
             mode = value
         End Sub
         Friend Sub iri(value As Boolean)
-            secondFlag = value
+            isCopy = value
         End Sub
         Friend Sub irj(value As Boolean)
-            thirdFlag = value
+            isReadOnly = value
         End Sub
         Friend Sub SetDocumentType(value As SageDocumentType)
             irh(value)
@@ -280,8 +282,9 @@ Public Module LedgerDocumentFunctions
         Public Property IsUpdating As Boolean
         Public Property HasUnsavedChanges As Boolean
         Public Property IsAdminMode As Boolean
+        ' ApplyDocumentState keeps its first (editing) flag in ReadOnlyMode.
         Friend Function enableEditing() As Boolean
-            Return Not ReadOnlyMode
+            Return ReadOnlyMode
         End Function
         Friend Function IsExistingDocument() As Boolean
             Return Not isNewDocument
@@ -313,6 +316,7 @@ Public Module LedgerDocumentFunctions
         End Sub
         Friend Sub setDocumentBeingCreated(value As SageDocumentType)
             documentType = value
+            isNewDocument = True
         End Sub
         Friend Sub setDocumentBeingCreated(value As DocumentMode)
             mode = value
@@ -329,20 +333,17 @@ Public Module LedgerDocumentFunctions
         Friend Function getLoadFullSupplierDetails() As Boolean
             Return loadFullSupplierDetails
         End Function
-        Public editable As Boolean = True
-        Public canSave As Boolean = True
-        Public canPost As Boolean = True
         Friend Sub SetMode(value As DocumentMode)
             mode = value
         End Sub
         Friend Sub SetEditable(value As Boolean)
-            editable = value
+            irh(value)
         End Sub
         Friend Sub SetCanSave(value As Boolean)
-            canSave = value
+            iri(value)
         End Sub
         Friend Sub SetCanPost(value As Boolean)
-            canPost = value
+            irj(value)
         End Sub
     End Class
 
