@@ -99,6 +99,17 @@ Public Class LedgerDocumentEditorTests
     End Sub
 
     <Fact>
+    Public Sub DoubleClickingTheLineHeaderOpensANewLineAndTheHelpButtonDoesNot()
+        Dim editor = EditorOn(New PurchaseOrderFunctions.PurchaseOrder)
+        editor.AccountComboBox.SelectedIndex = 0
+        editor.Show()
+        Assert.DoesNotContain(DialogsOpenedBy(Sub() Invoke(editor.ActionButton, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))), Function(w) w.StartsWith("LineItemForm"))
+        Dim opened = DialogsOpenedBy(Sub() Invoke(editor.LineItemsGrid, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)))
+        editor.Hide()
+        Assert.Contains(opened, Function(w) w.StartsWith("LineItemForm"))
+    End Sub
+
+    <Fact>
     Public Sub RightClickingALineGivesTheGridItsSplitAndDeleteMenu()
         Dim po As New PurchaseOrderFunctions.PurchaseOrder
         po.lineItems.Add(New LineItem With {.STOCK_CODE = "PART-A", .QTY_ORDER = 2})

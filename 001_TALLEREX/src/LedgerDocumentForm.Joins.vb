@@ -126,7 +126,8 @@ Partial Public NotInheritable Class LedgerDocumentForm
         AddHandler BottomButton4.Click, AddressOf OnMemoriseOrderClick
         AddHandler BottomButton1.Click, AddressOf CreateDocumentCopy
         AddHandler BottomButton5.Click, AddressOf OnRecallMemorisedOrderClick
-        AddHandler ActionButton.MouseClick, AddressOf AddLineItem
+        ' A double click on the line grid's header adds a line (Mono raises no header double click event).
+        AddHandler LineItemsGrid.MouseDoubleClick, Sub(s, e) If LineItemsGrid.HitTest(e.X, e.Y).RowIndex < 0 Then AddLineItem(s, e)
         AddHandler ChangeDeliveryAddressButton.Click, AddressOf SelectDeliveryAddress
         AddHandler AccountComboBox.SelectedIndexChanged, AddressOf OnAccountSelectionChanged
         AddHandler ProjectComboBox.SelectedIndexChanged, AddressOf OnProjectChanged
