@@ -120,6 +120,15 @@ Public Class PurchaseOrderControlTests
         Assert.True(enabled)
     End Sub
 
+    <Fact>
+    Public Sub MyOrdersAwaitingApprovalAreListedInTheOrderListColumns()
+        Licence.getUser().emailAddress = Me1
+        Seed(orders:="[" & Order(3, "Awaiting Authorisation", Me1, 90) & "]", groups:=Teams)
+        PurchaseOrderModule.PurchaseOrderForm = New FrmPurchaseOrderControl
+        PurchaseOrderModule.LoadPurchaseOrders()
+        Assert.Equal({"3", "Awaiting Authorisation"}, PurchaseOrderModule.PurchaseOrderForm.LinesGrid.Rows(0).Cells.Cast(Of DataGridViewCell).Take(2).Select(Function(c) CStr(c.Value)))
+    End Sub
+
     Private Shared Function AllOrders() As List(Of PurchaseOrder)
         Return PurchaseOrderModule.SearchPurchaseOrders(Constants.AllowedUsers.everyUser, String.Empty, Constants.AllowedUsers.everyUser, 0, 0, String.Empty, String.Empty, String.Empty, String.Empty).poList
     End Function

@@ -576,12 +576,12 @@ Public Module PurchaseOrderFunctions
         Public Const rowsInOrdersGrid As String = "ROWS_IN_ORDERS_GRID"
     End Class
 
-    ''' <summary>What an order grid lists.</summary>
+    ''' <summary>What an order grid lists: orders awaiting authorisation in the order list's columns, the last updated in the history's.</summary>
     Public Enum GridDisplayMode
         OrderList
         OrderHistory
-        AwaitingAuthorisation
-        LastUpdatedOn
+        AwaitingAuthorisation = OrderList
+        LastUpdatedOn = OrderHistory
     End Enum
     ''' <summary>The attachment drop's settings: the company folder setting and the temporary folder in it.</summary>
     Public NotInheritable Class DefaultSetting
