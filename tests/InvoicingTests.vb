@@ -167,9 +167,12 @@ Public Class InvoicingTests
     End Function
 
     <Fact>
-    Public Sub InvoiceFileImportStopsWhenNoFileIsChosen()
+    Public Sub InvoiceFileImportRunFirstLoadsTheServersProductsAndStopsWhenNoFileIsChosen()
+        File.Delete(ServerCommunication.MakerServer.DataFile)
+        ProductFunctions.ProductCode.setProductCodes(New List(Of ProductFunctions.ProductCode), True)
         Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.InvoiceFileImport), window))
         Assert.Single(opened)
+        Assert.NotNull(ProductFunctions.ProductCode.getProductInfoFromList("BOLT-M8"))
     End Sub
 
     <Fact>

@@ -195,9 +195,17 @@ Public Class ProductTests
     End Sub
 
     <Fact>
-    Public Sub CrmBulkChangeAsksForItsFileAndCodeType()
-        Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.CrmBulkCodeChange), window))
-        Assert.Contains(opened, Function(d) d.StartsWith("FrmBulkChangeCRM:"))
+    Public Sub CrmBulkChangeOfAFileThatDoesNotExistStopsWithAMessage()
+        Dim opened As New List(Of String)
+        WhenOpened(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.CrmBulkCodeChange), window),
+                   Sub(w)
+                       opened.Add(w.GetType().Name)
+                       Dim asked = TryCast(w, FrmBulkChangeCRM)
+                       If asked Is Nothing Then w.Close() : Return
+                       asked.FileBox.Text = Path.Combine(DataFolder, "no-such-codes.xlsx")
+                       asked.OkButton.PerformClick()
+                   End Sub)
+        Assert.Equal({"FrmBulkChangeCRM", "MessageBoxForm"}, opened)
     End Sub
 
 End Class

@@ -116,16 +116,50 @@ Public Class SalesAssistantTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub TheSalesOrdersOperationOpensOnTheOrders()
+    Private Function OpenSalesOrders() As FrmSalesAssistant
         ServerHoldsTwoInvoices()
         Dim orders As New JArray From {New JObject From {{"ORDER_NUMBER", 5}, {"ACCOUNT_REF", "CUST1"}}, New JObject From {{"ORDER_NUMBER", 6}, {"ACCOUNT_REF", "CUST2"}}}
         AdvantageCommonCode.ServerCommunication.MakerServer.Answer(New JObject From {{"command", "*set_LOAD_SALES_ORDERS_FOR_YOUR_REPS*"}, {"salesOrders", orders}, {"moreDataAvailable", False}})
         CurrencyFunctions.Currency.setCurrencies(New List(Of CurrencyFunctions.Currency) From {New CurrencyFunctions.Currency With {.NUMBER = 0, .EXCHANGE_RATE = 1, .CODE = "GBP"}})
         OperationMenu.ShowOperation(Operation.getOperationById(OperationId.SALES_ASSISTANT_SALES_ORDERS), window)
-        Dim assistant = DataService.salesAssistantForm
+        Return DataService.salesAssistantForm
+    End Function
+
+    <Fact>
+    Public Sub TheSalesOrdersOperationOpensOnTheOrders()
+        Dim assistant = OpenSalesOrders()
         Try
             Assert.Equal(2, assistant.PaymentsGrid.Rows.Count)
+        Finally
+            assistant.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ShowingAllSalesOrdersStopsWithTheProgramsMessageAndTheWindowStaysOpen()
+        Dim assistant = OpenSalesOrders()
+        Try
+            Assert.Equal({"MessageBoxForm::" & assistant.Text}, DialogsOpenedBy(Sub() assistant.CloseButton.PerformClick()))
+            Assert.True(assistant.Visible)
+        Finally
+            assistant.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AStartingCustomerShowsItsReminderPatternAndKeepsASwitchedOffStatement()
+        File.Delete(AdvantageCommonCode.ServerCommunication.MakerServer.DataFile)
+        OperationMenu.ShowOperation(Operation.getOperationById(OperationId.SALES_ASSISTANT_INVOICES), window)
+        Dim assistant = DataService.salesAssistantForm
+        Try
+            DialogsOpenedBy(Sub()
+                                assistant.MainTabControl.SelectedTab = assistant.SalesTab
+                                assistant.FilterDropdown.SelectedItem = CustomerFunctions.Customer.findByAccountRef("ACME")
+                            End Sub)
+            Assert.Equal("Standard reminders", assistant.HelpLink.Text)
+            Assert.True(assistant.ActiveCheckBox.Checked)
+            DialogsOpenedBy(Sub() assistant.ActiveCheckBox.Checked = False)
+            Assert.False(DataService.kok("ACME").sendStatements)
         Finally
             assistant.Close()
         End Try

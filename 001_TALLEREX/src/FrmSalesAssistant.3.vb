@@ -546,7 +546,7 @@ Partial Class FrmSalesAssistant
 
             ' Only customers not handled by an agency need a valid email address before reminders
             ' can be switched on.
-            If ccCustomer.agencyCode = String.Empty AndAlso ccCustomer.hasAnyValidEmailAddress() = False Then
+            If sender.Checked AndAlso ccCustomer.agencyCode = String.Empty AndAlso ccCustomer.hasAnyValidEmailAddress() = False Then
                 MessageBox.Show("This customer doesn't have any cc email addresses. If you want to send reminders or statements to them, you will need to add cc email addresses.", "No cc email addresses", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 ' Raise the flag around unchecking so this handler does not run again and save the
                 ' unchecked value.
@@ -587,7 +587,7 @@ Partial Class FrmSalesAssistant
 
             ' Only customers not handled by an agency need a valid email address before statements
             ' can be switched on.
-            If ccCustomer.agencyCode = String.Empty AndAlso ccCustomer.hasAnyValidEmailAddress() = False Then
+            If sender.Checked AndAlso ccCustomer.agencyCode = String.Empty AndAlso ccCustomer.hasAnyValidEmailAddress() = False Then
                 MessageBox.Show("This customer doesn't have any cc email addresses. If you want to send reminders or statements to them, you will need to add email addresses.", "No cc email addresses", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 ' Raise the flag around unchecking so this handler does not run again and save the
                 ' unchecked value.

@@ -31,20 +31,20 @@ Partial Public Class FrmSalesAssistant
         AddHandler MainTabControl.Selected, Sub() If MainTabControl.SelectedTab Is ParametersTab Then RefreshDueList()
         AddHandler MainTabControl.Selecting, Sub(s, a) ValidateTabSelection(MainTabControl, a)
         AddHandler PaymentsGrid.CellDoubleClick, Sub(s, a) RunStep(Sub() OpenOrderDocument(s, a))
-        AddHandler PaymentsGrid.ColumnHeaderMouseClick, AddressOf SortByColumn
+        AddHandler PaymentsGrid.ColumnHeaderMouseClick, Sub(s, a) RunStep(Sub() SortByColumn(s, a))
         AddHandler PaymentsGrid.CellMouseDown, AddressOf SelectRowOnRightClick
         AddHandler PaymentsGrid.CellMouseUp, AddressOf ShowOrderContextMenu
-        AddHandler PrintButton.Click, AddressOf ShowPreviousPage
-        AddHandler RefreshButton.Click, AddressOf ShowNextPage
+        AddHandler PrintButton.Click, Sub(s, a) RunStep(Sub() ShowPreviousPage(s, a))
+        AddHandler RefreshButton.Click, Sub(s, a) RunStep(Sub() ShowNextPage(s, a))
         AddHandler HistoryGrid.CellDoubleClick, Sub(s, a) RunStep(Sub() OpenInvoiceDocument(s, a))
         AddHandler HistoryGrid.ColumnHeaderMouseClick, AddressOf SortByColumnHeader
         AddHandler HistoryGrid.CellMouseDown, AddressOf SelectRowOnRightClick2
         AddHandler HistoryGrid.CellMouseUp, AddressOf ShowInvoiceContextMenu
         AddHandler EditButton.Click, AddressOf GoToPreviousPage
-        AddHandler CloseButton.Click, AddressOf ResetSalesOrderList
+        AddHandler CloseButton.Click, Sub(s, a) RunStep(Sub() ResetSalesOrderList(s, a))
         AddHandler DeleteButton.Click, AddressOf ResetInvoiceList
         AddHandler NewButton.Click, AddressOf ReloadCurrentPage
-        AddHandler ExportButton.Click, AddressOf ShowFirstPage
+        AddHandler ExportButton.Click, Sub(s, a) RunStep(Sub() ShowFirstPage(s, a))
         AddHandler ConfirmButton.Click, AddressOf GoToNextPage
         AddHandler OrdersGrid.CellMouseDown, AddressOf SelectRowOnRightClick3
         AddHandler OrdersGrid.CellMouseUp, AddressOf ShowTransactionMenuOnClick
@@ -57,7 +57,7 @@ Partial Public Class FrmSalesAssistant
         AddHandler HelpLink.LinkClicked, AddressOf OpenReminderPatternLink
         AddHandler GetLinkLabel13.LinkClicked, AddressOf OpenAllInvoicesLink
         AddHandler FilterDropdown.SelectedIndexChanged, Sub() If FilterDropdown.SelectedItem IsNot Nothing Then GetSelectedCustomer()
-        AddHandler BrowseButton.Click, AddressOf ShowSettingsAndReload
+        AddHandler BrowseButton.Click, Sub(s, a) RunStep(Sub() ShowSettingsAndReload(s, a))
         AddHandler AddButton.Click, AddressOf ShowInvoiceSettingsAndReload
         AddHandler GetButton7.Click, AddressOf ShowTemplateMenu
         AddHandler GetButton8.Click, AddressOf ShowInvoiceTemplateMenu

@@ -1,13 +1,15 @@
 Imports AdvantageCommonCode
 
 ''' <summary>
-''' The invoice file import from the menu: reads the chosen invoice file, warns of invoices whose
+''' The invoice file import from the menu: loads the customers and products, reads the chosen invoice file, warns of invoices whose
 ''' account is not a customer, has the user confirm each customer's volume, logs the statistics of
 ''' the invoices taken and creates them in the accounts.
 ''' </summary>
 Friend Module InvoiceFileImport
 
     Friend Sub RunImport()
+        DataLoader.LoadCustomers()
+        DataLoader.LoadProductCodes()
         Dim documents As List(Of LedgerDocumentFunctions.LedgerDocument) = InvoiceImportFunctions.importInvoices()
         If documents.Count = 0 Then Return
         Dim invoices = documents.Cast(Of SalesInvoiceFunctions.Invoice)().ToList()

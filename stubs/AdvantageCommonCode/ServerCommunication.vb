@@ -2,7 +2,8 @@
 ' served). Requests are JSON documents with a command; the server keeps what is saved in
 ' server.json in the program's data folder and answers each command from that data. A data
 ' folder with no server.json yet starts from server-start.json (built in): a few accounts records
-' of each kind and the demo licence's user as administrator.
+' of each kind, a reminder pattern with two customers under credit control, and the demo
+' licence's user as administrator.
 Imports System.IO
 Imports Newtonsoft.Json.Linq
 

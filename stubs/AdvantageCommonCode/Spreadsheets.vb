@@ -516,7 +516,7 @@ Namespace AdvantageCommonCode
             End Using
         End Function
 
-        ''' <summary>Reads an .xlsx/.xlsm workbook, or a .csv/.txt file as one sheet; with no path the user is asked, and cancelling throws RecoverableException.</summary>
+        ''' <summary>Reads an .xlsx/.xlsm workbook, or a .csv/.txt file as one sheet; with no path the user is asked. Cancelling, a missing file or one that is not a workbook throws RecoverableException.</summary>
         Friend Shared Function open(filePath As String) As ExcelDocument
             If String.IsNullOrEmpty(filePath) Then
                 Using dialog As New OpenFileDialog With {
@@ -526,7 +526,7 @@ Namespace AdvantageCommonCode
                     filePath = dialog.FileName
                 End Using
             End If
-            If Not File.Exists(filePath) Then Throw New FileNotFoundException("The file " & filePath & " does not exist.", filePath)
+            If Not File.Exists(filePath) Then Throw New RecoverableException("The file " & filePath & " does not exist.")
             Dim document As ExcelDocument
             Dim extension = Path.GetExtension(filePath).ToLowerInvariant()
             Using stream As New FileStream(filePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
@@ -546,7 +546,7 @@ Namespace AdvantageCommonCode
                             document.selectedIndex = Math.Max(0, package.Workbook.View.ActiveTab)
                         End Using
                     Catch ex As Exception When Not TypeOf ex Is IOException
-                        Throw New InvalidDataException("The file " & filePath & " could not be read as an Excel workbook (.xlsx): " & ex.Message, ex)
+                        Throw New RecoverableException("The file " & filePath & " could not be read as an Excel workbook (.xlsx): " & ex.Message)
                     End Try
                 End If
             End Using
