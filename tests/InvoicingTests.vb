@@ -150,7 +150,13 @@ Public Class InvoicingTests
     ''' <summary>An invoice page of the fixed-column invoice file: header fields on lines 10 to 17, items from line 22 to the *** line, then carriage.</summary>
     Private Shared Function InvoicePage(ByVal ParamArray items As String()) As InvoiceImporter
         Dim page As New InvoiceImporter
-        Dim lines = Enumerable.Repeat(String.Empty, 22).ToList()
+        InvoicePageLines(items).ForEach(Sub(l) page.AddLine(l))
+        Return page
+    End Function
+
+    ''' <summary>The lines of an invoice page; its blank lines hold a space, as an empty line ends a page in the file.</summary>
+    Private Shared Function InvoicePageLines(ByVal ParamArray items As String()) As List(Of String)
+        Dim lines = Enumerable.Repeat(" ", 22).ToList()
         lines(10) = "      Acme Ltd"
         lines(11) = "      1 High Street".PadRight(57) & "ACME"
         lines(12) = String.Empty.PadRight(61) & "1042"
@@ -158,8 +164,7 @@ Public Class InvoicingTests
         lines(17) = String.Empty.PadRight(71) & "SI 1"
         lines.AddRange(items)
         lines.AddRange({" ***", String.Empty.PadRight(60) & "CARRIAGE".PadRight(10) & "7.50"})
-        lines.ForEach(Sub(l) page.AddLine(l))
-        Return page
+        Return lines
     End Function
 
     Private Shared Function InvoiceItem(ByVal code As String, ByVal qty As Integer, ByVal volume As Integer, ByVal total As String) As String
@@ -167,12 +172,24 @@ Public Class InvoicingTests
     End Function
 
     <Fact>
-    Public Sub InvoiceFileImportRunFirstLoadsTheServersProductsAndStopsWhenNoFileIsChosen()
+    Public Sub InvoiceFileImportRunFirstListsTheFilesInvoicesForConfirmation()
         File.Delete(ServerCommunication.MakerServer.DataFile)
         ProductFunctions.ProductCode.setProductCodes(New List(Of ProductFunctions.ProductCode), True)
-        Dim opened = DialogsOpenedBy(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.InvoiceFileImport), window))
-        Assert.Single(opened)
-        Assert.NotNull(ProductFunctions.ProductCode.getProductInfoFromList("BOLT-M8"))
+        Dim invoiceFile = Path.Combine(DataFolder, "invoices.txt")
+        File.WriteAllLines(invoiceFile, InvoicePageLines(InvoiceItem("SKIP", 2, 6, "90.00")))
+        Dim listed As New List(Of String)
+        WhenOpened(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.InvoiceFileImport), window),
+                   Sub(w)
+                       Dim confirmation = TryCast(w, FrmImportInvoicesSettings)
+                       If confirmation IsNot Nothing Then
+                           listed.AddRange(confirmation.InvoicesGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
+                           confirmation.Close()
+                           Return
+                       End If
+                       AllControls(w).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = invoiceFile
+                       AllControls(w).OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                   End Sub)
+        Assert.Equal({"Acme Builders"}, listed)
     End Sub
 
     <Fact>
