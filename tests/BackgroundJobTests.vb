@@ -41,21 +41,15 @@ Public Class BackgroundJobTests
     Public Sub BackupServiceStatusSavesTheEditedPropertiesOnTheServer()
         Dim send = Function(request As Newtonsoft.Json.Linq.JObject) New ServerCommunication.ServerMessage(Of Newtonsoft.Json.Linq.JObject)(request).sendWithErrorHandler(True)
         send(New Newtonsoft.Json.Linq.JObject From {{"command", "*set_backup_service_properties*"}, {"folder", "/backups"}})
-        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Dim opened As New List(Of String)
-        Using timer As New Timer With {.Interval = 50}
-            AddHandler timer.Tick, Sub()
-                                       For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(w) known.Add(w)).ToList()
-                                           opened.Add(f.GetType().Name)
-                                           Dim status = TryCast(f, FrmServiceStatus)
-                                           If status Is Nothing Then f.Close() : Continue For
-                                           status.PropertiesGrid.Rows(0).Cells(1).Value = "/archive"
-                                           status.CommandButton.PerformClick()
-                                       Next
-                                   End Sub
-            timer.Start()
-            OperationMenu.ShowOperation(Operation.getOperationById(OperationId.BackupServiceStatus), window)
-        End Using
+        WhenOpened(Sub() OperationMenu.ShowOperation(Operation.getOperationById(OperationId.BackupServiceStatus), window),
+                   Sub(f)
+                       opened.Add(f.GetType().Name)
+                       Dim status = TryCast(f, FrmServiceStatus)
+                       If status Is Nothing Then f.Close() : Return
+                       status.PropertiesGrid.Rows(0).Cells(1).Value = "/archive"
+                       status.CommandButton.PerformClick()
+                   End Sub)
         ' read, edited and saved with no message
         Assert.Equal({"FrmServiceStatus"}, opened)
         Assert.Equal("/archive", send(New Newtonsoft.Json.Linq.JObject From {{"command", "*get_backup_service_properties*"}}).Value(Of String)("folder"))

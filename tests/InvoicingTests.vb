@@ -186,8 +186,7 @@ Public Class InvoicingTests
                            confirmation.Close()
                            Return
                        End If
-                       AllControls(w).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = invoiceFile
-                       AllControls(w).OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                       AnswerFileDialog(w, invoiceFile, "Open")
                    End Sub)
         Assert.Equal({"Acme Builders"}, listed)
     End Sub

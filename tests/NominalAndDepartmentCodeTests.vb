@@ -18,19 +18,12 @@ Public Class NominalAndDepartmentCodeTests
     ''' </summary>
     Friend Shared Function Drive(Of T As Form)(ByVal workflow As Type, ByVal stepName As String, ByVal act As Action(Of T)) As List(Of String)
         Dim runStep = workflow.GetMethod(stepName, BindingFlags.NonPublic Or BindingFlags.Static)
-        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Dim opened As New List(Of String)
-        Using timer As New Timer With {.Interval = 50}
-            AddHandler timer.Tick, Sub()
-                                       For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(w) Not known.Contains(w)).ToList()
-                                           known.Add(f)
-                                           opened.Add(f.GetType().Name)
-                                           If TypeOf f Is T Then f.BeginInvoke(Sub() act(CType(f, T))) Else f.Close()
-                                       Next
-                                   End Sub
-            timer.Start()
-            runStep.Invoke(Nothing, Nothing)
-        End Using
+        WhenOpened(Sub() runStep.Invoke(Nothing, Nothing),
+                   Sub(f)
+                       opened.Add(f.GetType().Name)
+                       If TypeOf f Is T Then f.BeginInvoke(Sub() act(CType(f, T))) Else f.Close()
+                   End Sub)
         Return opened
     End Function
 

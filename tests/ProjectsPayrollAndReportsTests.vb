@@ -189,37 +189,6 @@ Friend Module ReportTestSupport
 
     ''' <summary>Runs the step, answering the save dialog it opens with the file name, as a user would.</summary>
     Friend Sub SaveAs(ByVal fileName As String, ByVal stepToRun As Action)
-        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
-        Using answer As New Timer With {.Interval = 50}
-            AddHandler answer.Tick, Sub()
-                                        For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) Not known.Contains(f)).ToList()
-                                            known.Add(dialog)
-                                            Dim controls = AllControls(dialog).ToList()
-                                            controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
-                                            controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
-                                        Next
-                                    End Sub
-            answer.Start()
-            stepToRun()
-        End Using
+        WhenOpened(stepToRun, Sub(dialog) AnswerFileDialog(dialog, fileName, "Save"))
     End Sub
-
-    ''' <summary>Runs the step, handing each window it opens to answer, as a user would.</summary>
-    Friend Sub WhenOpened(ByVal stepToRun As Action, ByVal answerWindow As Action(Of Form))
-        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
-        Using closer As New Timer With {.Interval = 50}
-            AddHandler closer.Tick, Sub()
-                                        For Each w In Application.OpenForms.Cast(Of Form)().Where(Function(f) Not known.Contains(f)).ToList()
-                                            known.Add(w)
-                                            answerWindow(w)
-                                        Next
-                                    End Sub
-            closer.Start()
-            stepToRun()
-        End Using
-    End Sub
-
-    Friend Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
-    End Function
 End Module

@@ -23,11 +23,8 @@ Public Class SalesAssistantTests
 
     <Fact>
     Public Sub TheInvoicesOperationOpensTheSalesAssistantOnTheUnpaidInvoices()
-        ServerHoldsTwoInvoices()
         AdvantageCommonCode.ServerCommunication.MakerServer.Answer(New JObject From {{"command", "*set_DC_LIST_REMINDER_PATTERNS*"}, {"dcReminderPatterns", New JArray From {New JObject From {{"id", 1}, {"name", "Standard"}}, New JObject From {{"id", 2}, {"name", "Strict"}}}}})
-        CurrencyFunctions.Currency.setCurrencies(New List(Of CurrencyFunctions.Currency) From {New CurrencyFunctions.Currency With {.NUMBER = 0, .EXCHANGE_RATE = 1, .CODE = "GBP"}})
-        OperationMenu.ShowOperation(Operation.getOperationById(OperationId.SALES_ASSISTANT_INVOICES), window)
-        Dim assistant = DataService.salesAssistantForm
+        Dim assistant = OpenAssistant(OperationId.SALES_ASSISTANT_INVOICES)
         Try
             Assert.True(assistant.Visible)
             Assert.Same(assistant.HistoryTab, assistant.MainTabControl.SelectedTab)
@@ -43,16 +40,19 @@ Public Class SalesAssistantTests
         GetType(DataGridView).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, New Object() {args})
     End Sub
 
-    Private Function OpenInvoices() As FrmSalesAssistant
+    ''' <summary>Opens the assistant through the operation, on a server holding two invoices and two sales orders.</summary>
+    Private Function OpenAssistant(operationId As OperationId) As FrmSalesAssistant
         ServerHoldsTwoInvoices()
+        Dim orders As New JArray From {New JObject From {{"ORDER_NUMBER", 5}, {"ACCOUNT_REF", "CUST1"}}, New JObject From {{"ORDER_NUMBER", 6}, {"ACCOUNT_REF", "CUST2"}}}
+        AdvantageCommonCode.ServerCommunication.MakerServer.Answer(New JObject From {{"command", "*set_LOAD_SALES_ORDERS_FOR_YOUR_REPS*"}, {"salesOrders", orders}, {"moreDataAvailable", False}})
         CurrencyFunctions.Currency.setCurrencies(New List(Of CurrencyFunctions.Currency) From {New CurrencyFunctions.Currency With {.NUMBER = 0, .EXCHANGE_RATE = 1, .CODE = "GBP"}})
-        OperationMenu.ShowOperation(Operation.getOperationById(OperationId.SALES_ASSISTANT_INVOICES), window)
+        OperationMenu.ShowOperation(Operation.getOperationById(operationId), window)
         Return DataService.salesAssistantForm
     End Function
 
     <Fact>
     Public Sub DoubleClickingAnInvoiceStopsAtTheAccountsSessionWithItsMessage()
-        Dim assistant = OpenInvoices()
+        Dim assistant = OpenAssistant(OperationId.SALES_ASSISTANT_INVOICES)
         Try
             Assert.Equal({"MessageBoxForm::" & assistant.Text}, DialogsOpenedBy(Sub() Raise(assistant.HistoryGrid, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, 0))))
         Finally
@@ -62,7 +62,7 @@ Public Class SalesAssistantTests
 
     <Fact>
     Public Sub RightClickingAnInvoiceFindsItsCustomer()
-        Dim assistant = OpenInvoices()
+        Dim assistant = OpenAssistant(OperationId.SALES_ASSISTANT_INVOICES)
         Try
             Assert.Null(Record.Exception(Sub() Raise(assistant.HistoryGrid, "OnCellMouseUp", New DataGridViewCellMouseEventArgs(0, 0, 5, 5, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)))))
         Finally
@@ -72,7 +72,7 @@ Public Class SalesAssistantTests
 
     <Fact>
     Public Sub TheInvoiceTemplateButtonShowsTheTemplateMenu()
-        Dim assistant = OpenInvoices()
+        Dim assistant = OpenAssistant(OperationId.SALES_ASSISTANT_INVOICES)
         Try
             assistant.GetButton8.PerformClick()
             Assert.True(assistant.GetContextMenu10.Visible)
@@ -86,7 +86,7 @@ Public Class SalesAssistantTests
     <Fact>
     Public Sub TheCreditControlPanelShowsAPickedCustomerAndSendsALetter()
         AdvantageCommonCode.ServerCommunication.MakerServer.Answer(New JObject From {{"command", "*set_DC_LIST_REMINDER_PATTERNS*"}, {"dcReminderPatterns", New JArray From {New JObject From {{"id", 1}, {"name", "Standard"}}}}})
-        Dim assistant = OpenInvoices()
+        Dim assistant = OpenAssistant(OperationId.SALES_ASSISTANT_INVOICES)
         DataService.saveCcCustomer(New CreditControllerFunctions.CcCustomer With {.accountRef = "CUST1", .reminderPatternId = 1})
         Try
             Dim opened = DialogsOpenedBy(Sub()
@@ -116,18 +116,9 @@ Public Class SalesAssistantTests
         End Try
     End Sub
 
-    Private Function OpenSalesOrders() As FrmSalesAssistant
-        ServerHoldsTwoInvoices()
-        Dim orders As New JArray From {New JObject From {{"ORDER_NUMBER", 5}, {"ACCOUNT_REF", "CUST1"}}, New JObject From {{"ORDER_NUMBER", 6}, {"ACCOUNT_REF", "CUST2"}}}
-        AdvantageCommonCode.ServerCommunication.MakerServer.Answer(New JObject From {{"command", "*set_LOAD_SALES_ORDERS_FOR_YOUR_REPS*"}, {"salesOrders", orders}, {"moreDataAvailable", False}})
-        CurrencyFunctions.Currency.setCurrencies(New List(Of CurrencyFunctions.Currency) From {New CurrencyFunctions.Currency With {.NUMBER = 0, .EXCHANGE_RATE = 1, .CODE = "GBP"}})
-        OperationMenu.ShowOperation(Operation.getOperationById(OperationId.SALES_ASSISTANT_SALES_ORDERS), window)
-        Return DataService.salesAssistantForm
-    End Function
-
     <Fact>
     Public Sub TheSalesOrdersOperationOpensOnTheOrders()
-        Dim assistant = OpenSalesOrders()
+        Dim assistant = OpenAssistant(OperationId.SALES_ASSISTANT_SALES_ORDERS)
         Try
             Assert.Equal(2, assistant.PaymentsGrid.Rows.Count)
         Finally
@@ -137,7 +128,7 @@ Public Class SalesAssistantTests
 
     <Fact>
     Public Sub ShowingAllSalesOrdersStopsWithTheProgramsMessageAndTheWindowStaysOpen()
-        Dim assistant = OpenSalesOrders()
+        Dim assistant = OpenAssistant(OperationId.SALES_ASSISTANT_SALES_ORDERS)
         Try
             Assert.Equal({"MessageBoxForm::" & assistant.Text}, DialogsOpenedBy(Sub() assistant.CloseButton.PerformClick()))
             Assert.True(assistant.Visible)

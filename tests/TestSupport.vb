@@ -43,21 +43,42 @@ Public Module TestSupport
 
     ''' <summary>Runs the step and returns the name and text of each window it opened, closing them.</summary>
     Friend Function DialogsOpenedBy(ByVal stepToRun As Action) As List(Of String)
-        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Dim opened As New List(Of String)
+        WhenOpened(Sub()
+                       stepToRun()
+                       Application.DoEvents()
+                   End Sub,
+                   Sub(window)
+                       opened.Add(window.GetType().Name & ":" & window.Name & ":" & window.Text)
+                       window.Close()
+                   End Sub)
+        Return opened
+    End Function
+
+    ''' <summary>Runs the step, handing each window it opens to answer, as a user would.</summary>
+    Friend Sub WhenOpened(ByVal stepToRun As Action, ByVal answerWindow As Action(Of Form))
+        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Using closer As New Timer With {.Interval = 50}
             AddHandler closer.Tick, Sub()
-                                        For Each window In Application.OpenForms.Cast(Of Form)().Where(Function(f) Not known.Contains(f)).ToList()
-                                            known.Add(window)
-                                            opened.Add(window.GetType().Name & ":" & window.Name & ":" & window.Text)
-                                            window.Close()
+                                        For Each w In Application.OpenForms.Cast(Of Form)().Where(Function(f) Not known.Contains(f)).ToList()
+                                            known.Add(w)
+                                            answerWindow(w)
                                         Next
                                     End Sub
             closer.Start()
             stepToRun()
-            Application.DoEvents()
         End Using
-        Return opened
+    End Sub
+
+    ''' <summary>Answers a file dialog with the file name and its button (Open or Save), as a user would.</summary>
+    Friend Sub AnswerFileDialog(ByVal dialog As Form, ByVal fileName As String, ByVal buttonText As String)
+        Dim controls = AllControls(dialog).ToList()
+        controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+        controls.OfType(Of Button)().First(Function(b) b.Text = buttonText).PerformClick()
+    End Sub
+
+    Friend Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function
 
 End Module
