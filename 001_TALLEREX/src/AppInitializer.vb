@@ -22,7 +22,7 @@ Module AppInitializer
         End If
 
         'this sets up the logging for this run of the program, any errors after this time will be logged and saved
-        Dim clLogFilePath As String = AppEnvironment.CommonDataFolder & "\TALLEREXLogFile" & DateAndTime.Now.ToString("yyyy_MM_dd_ss") & ".txt"
+        Dim clLogFilePath As String = AppEnvironment.CommonDataFolder & "\TALLEREXLogFile" & DateAndTime.Now.ToString("yyyy_MM_dd_HH_mm_ss") & ".txt"
 
         Call Logger.WriteToFile(clLogFilePath, Logger.LogLevel.TRACE, "Setting up program default log file location" & ": " & clLogFilePath, False)
         Call Logger.WriteToFile(clLogFilePath, Logger.LogLevel.TRACE, "" & ": " & AppEnvironment.IsInitialized, False)
