@@ -190,7 +190,7 @@ Friend NotInheritable Class AttachmentDropForm
         Next
     End Sub
     Private Sub BrowseButton_Click(sender As Object, e As EventArgs) Handles BrowseButton.Click
-        Dim fd As OpenFileDialog = New OpenFileDialog()
+        Using fd As OpenFileDialog = New OpenFileDialog()
 
         fd.Filter = "PDF files (*.pdf)|*.pdf|All files (*.*)|*.*"
         fd.RestoreDirectory = True
@@ -202,5 +202,6 @@ Friend NotInheritable Class AttachmentDropForm
             ' Browsed paths are listed as they are, not copied into the temp folder.
             PopulateDropFileVisuals(fd.FileNames.ToList)
         End If
+        End Using
     End Sub
 End Class
