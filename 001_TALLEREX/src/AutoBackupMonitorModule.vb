@@ -200,9 +200,13 @@ Module AutoBackupMonitor
             ' The status form is registered as MainForm only while its dialog is open.
             AppEnvironment.MainForm = serviceStatusForm
             serviceStatusForm.ShowDialog()
-            AppEnvironment.MainForm = Nothing
         Catch ex As RecoverableException
             'already handled.
+        Finally
+            If AppEnvironment.MainForm Is serviceStatusForm Then
+                AppEnvironment.MainForm = Nothing
+            End If
+            serviceStatusForm.Dispose()
         End Try
         ' Clears any reported progress whether the dialog closed normally or with a
         ' RecoverableException.
