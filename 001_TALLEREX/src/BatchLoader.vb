@@ -207,9 +207,9 @@ Public NotInheritable Class BatchLoader
                 batch.SetRows(records.ToList().ConvertAll(Of SageDataObjectWithHash)(Function(record) New SageDataObjectWithHash(record, 0UI)))
             Catch ex As Exception
                 ' An unknown table name leaves records as Nothing, so ToList throws. That failure,
-                ' and any error while reading the records, gives an empty batch instead of an
-                ' exception. The caller cannot tell this apart from an empty table.
-                batch.SetRows(New List(Of SageDataObjectWithHash))
+                ' and any error while reading the records, is passed on to the caller so it is
+                ' not mistaken for an empty table.
+                Throw
             End Try
         End If
 
