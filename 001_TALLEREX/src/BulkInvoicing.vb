@@ -63,6 +63,7 @@ Module BulkInvoicing
         ' An empty sheet is rejected before the header row is indexed and before the wait cursor
         ' is set.
         If worksheet.spreadsheetRows.Count = 0 Then
+            document.Dispose()
             Throw New RecoverableException(StringTable.Lookup(-1251767275))
         End If
         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251769386), 0, 0, 0)
@@ -238,6 +239,7 @@ Module BulkInvoicing
             Throw
         End Try
         If worksheet.spreadsheetRows.Count = 0 Then
+            document.Dispose()
             Throw New RecoverableException(StringTable.Lookup(-1251767275))
         End If
         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251769386), 0, 0, 0)
@@ -330,6 +332,8 @@ Module BulkInvoicing
             Else
                 Throw New RecoverableException(dateText + StringTable.Lookup(-1251703100))
             End If
+        Catch ex As RecoverableException
+            Throw
         Catch ex As Exception
             Throw New RecoverableException(StringTable.Lookup(-1251703268))
         End Try
@@ -708,9 +712,10 @@ Module BulkInvoicing
         Next
         Dim missingDate As DateTime
         ' A month is included only while the date carried forward by AddMonths is on or before
-        ' endDate. AddMonths clips to the month's last day. For example, start 31 Jan and end 15
-        ' Mar gives 31 Jan, then 28 Feb, then 28 Mar, which stops the loop, so March is not
+        ' endDate. AddMonths clips to the month's last day. The date starts on the first of the
+        ' start month, so start 31 Jan and end 15 Mar gives 1 Jan, 1 Feb and 1 Mar, and March is
         ' covered.
+        monthDate = New DateTime(monthDate.Year, monthDate.Month, 1)
         Do While monthDate <= endDate
             reportYear = monthDate.Year
             reportMonth = monthDate.Month
@@ -772,6 +777,7 @@ Module BulkInvoicing
         Dim visitDate As DateTime
         monthDate = CDate(parameters(StringTable.Lookup(-1251763410)))
         endDate = CDate(parameters(StringTable.Lookup(-1251763444)))
+        monthDate = New DateTime(monthDate.Year, monthDate.Month, 1)
         Do While monthDate <= endDate
             reportYear = monthDate.Year
             reportMonth = monthDate.Month
