@@ -9,6 +9,7 @@ Partial Module CellClassifier
     ''' </summary>
     Private Function ClassifyCell(ByVal row As AdvantageCommonCode.SpreadsheetRow, ByVal columnNames As Dictionary(Of Integer, String)) As CellDescriptor
         Dim columnNumber As Integer
+        Dim columnFound As Boolean = False
         ' Dictionary enumeration order is not specified, so if two columns carry the matching
         ' name, which one is used is not fixed. The loop stops at the first match.
         For Each currentKey As Integer In columnNames.Keys
@@ -17,9 +18,13 @@ Partial Module CellClassifier
             ' String.Equals.
             If columnNames(currentKey).Equals(StringTable.Lookup(-1251728821)) Then
                 columnNumber = currentKey
+                columnFound = True
                 Exit For
             End If
         Next
+        If Not columnFound Then
+            Throw New AdvantageCommonCode.RecoverableException("The code column was not found in the header row.")
+        End If
 
         ' Declared as Object because the value comes from late-bound CallByName calls. As a
         ' result, each "=" comparison below is resolved at run time.
