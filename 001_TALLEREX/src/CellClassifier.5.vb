@@ -179,8 +179,6 @@ Partial Module CellClassifier
                     keepNote = StringTable.Lookup(-1251746316) & source.Values("Account_SK") & StringTable.Lookup(-1251746483)
                 End If
                 AppendLog("AdWordsMove", keepNote)
-            Else
-                target.MergeFrom(source, fieldTypes)
             End If
         ElseIf sourceIsNewer Then
             target.MergeFrom(source, fieldTypes)
