@@ -126,12 +126,12 @@ Partial Module CellClassifier
     End Sub
     ''' <summary>
     ''' Only two shapes are accepted and anything else raises RecoverableException. The second
-    ''' pattern admits only month names starting JAN, APR, JUL or OCT.
+    ''' admits only the short month names JAN, APR, JUL or OCT, as in "2020 JAN 5".
     ''' </summary>
     Private Function ParseDate(value As String) As Date
         Try
             Dim DateRegex As New Text.RegularExpressions.Regex("^(\d{1,2}/\d{1,2}/\d{4})$") '10/22/1989
-            Dim DateRegex2 As New Text.RegularExpressions.Regex("^(\d\d\d\d (JAN[A-Z]*|APR[A-Z]*|JUL[A-Z]*|OCT[A-Z]*)\d{1,2}$)")
+            Dim DateRegex2 As New Text.RegularExpressions.Regex("^(\d\d\d\d (JAN|APR|JUL|OCT) \d{1,2}$)")
 
 
             If DateRegex.IsMatch(value) Then '10/22/1989 
@@ -347,7 +347,8 @@ Partial Module CellClassifier
             SyncContacts(CDs)
 
         Catch ex As Exception
-
+            Logger.WriteLog(Logger.LogLevel.INFO, "Import failed: " & ex.Message, 0, 0, 0)
+            AppendLog("Import", "Import failed: " & ex.Message)
         End Try
 
     End Sub
