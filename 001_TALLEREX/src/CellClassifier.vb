@@ -251,6 +251,7 @@ Partial Module CellClassifier
     AddHandler AppEnvironment.CommonLibrary.ProgressChanged, AddressOf OnProgressChanged
     ImportForm.logTextBox.Text = String.Empty
     ImportForm.ShowDialog()
+    RemoveHandler AppEnvironment.CommonLibrary.ProgressChanged, AddressOf OnProgressChanged
   End Sub
 
   Friend Sub ImportFolder(ByVal pstrFolder As String)
