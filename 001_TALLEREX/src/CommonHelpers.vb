@@ -32,10 +32,9 @@ Public Module CommonHelpers
         ' the internal rounding function uses banker's rounding which is correct for
         ' average figures, but not for financial
 
-        Dim threeDProunded As Decimal = Math.Round(number, 4, MidpointRounding.AwayFromZero)
-        ' Both steps round away from zero, four places then two: 2.344951 becomes 2.3450 and then
-        ' 2.35, where a single two-place rounding gives 2.34.
-        Dim twoDProunded As Decimal = Math.Round(threeDProunded, 2, MidpointRounding.AwayFromZero)
+        ' The two-place rounding is taken from the original value, away from zero, so 2.344951
+        ' gives 2.34 rather than being pushed up by an intermediate rounding.
+        Dim twoDProunded As Decimal = Math.Round(number, 2, MidpointRounding.AwayFromZero)
 
         Return twoDProunded
 
