@@ -164,22 +164,27 @@ Partial Module CommonUtilities
     End Function
 
     Friend Function RestartService(ByVal serviceName As String) As Boolean
-        Dim sc As System.ServiceProcess.ServiceController = GetServiceController(serviceName)
+        Using sc As System.ServiceProcess.ServiceController = GetServiceController(serviceName)
         Dim result As Boolean = StopServiceAndWait(sc)
 
         ' Start is called only when the stop was confirmed and is not waited for. A timed-out stop
         ' returns False with the service left as it is.
         If result = True Then sc.Start()
         Return result
+        End Using
     End Function
 
     Friend Function StopServiceWait(ByVal serviceName As String) As Boolean
         'Get service controller
-        Return StopServiceAndWait(GetServiceController(serviceName))
+        Using sc As System.ServiceProcess.ServiceController = GetServiceController(serviceName)
+            Return StopServiceAndWait(sc)
+        End Using
     End Function
 
     Friend Sub StartService(ByVal serviceName As String)
-        GetServiceController(serviceName).Start()
+        Using sc As System.ServiceProcess.ServiceController = GetServiceController(serviceName)
+            sc.Start()
+        End Using
     End Sub
 
     'Stops the service and returns True if it managed to stop it, false otherwise
@@ -271,9 +276,9 @@ Partial Module CommonUtilities
         If negativeNumber Then
             num = Math.Abs(num)
         End If
-        Dim power As Double = 10 ^ decimalPlaces
-        ' Goes through Double, so digits beyond about 15 significant figures are not kept exactly.
-        TruncateDecimal = Math.Floor(Convert.ToDouble(num) * power) / power
+        Dim power As Decimal = CDec(10 ^ decimalPlaces)
+        ' Worked in Decimal, so the scaled value is exact before flooring.
+        TruncateDecimal = Math.Floor(num * power) / power
         If negativeNumber Then
             TruncateDecimal = -TruncateDecimal
         End If
