@@ -171,10 +171,11 @@ Module CostReportExport
         For Each analysis In analyses
             project = Nothing
             Try
-                ' A project missing from the loaded list drops its analysis silently, with no row
-                ' and no log entry.
+                ' A project missing from the loaded list drops its analysis, with no row but
+                ' with a log entry.
                 project = ProjectFunctions.Project.getProjectFromList(analysis.projectId, False)
             Catch ex As Exception
+                Logger.WriteLog(Logger.LogLevel.ERROR, ex.Message, 0, 0, 0)
                 Continue For
             End Try
             If criteria.NominalCodeFilterEnabled() Then
