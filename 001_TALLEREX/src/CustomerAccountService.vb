@@ -125,13 +125,15 @@ Module CustomerAccountService
 
         ' Read from the old account's record, opened in view mode, and passed only to the first
         ' call.
-        Dim record As Object = CallByName(LateBindingHelper.OpenRecord(StringTable.Lookup(-1251480591), New Dictionary(Of String, String) From {{StringTable.Lookup(-1251482664), customer.ACCOUNT_REF}}, LookupMode.View).GetInstance(), StringTable.Lookup(-1251512454), CallType.Get)
+        Dim accountRecord As LateBindingHelper.LateBoundObject = LateBindingHelper.OpenRecord(StringTable.Lookup(-1251480591), New Dictionary(Of String, String) From {{StringTable.Lookup(-1251482664), customer.ACCOUNT_REF}}, LookupMode.View)
+        Dim record As Object = CallByName(accountRecord.GetInstance(), StringTable.Lookup(-1251512454), CallType.Get)
 
         Dim extraNominalRows As List(Of NominalFunctions.AccountRange) = SageDataSync.LoadRecords(StringTable.Lookup(-1251491153), StringTable.Lookup(-1251490920), customer.ACCOUNT_REF, MessageKind.RenameAll,
             New List(Of ParameterModels.ChangeLogEntry) From {
                 New ParameterModels.ChangeLogEntry(StringTable.Lookup(-1251482664), customer.ACCOUNT_REF, customer.new_ACCOUNT_REF, StringTable.Lookup(-1251512465),
                     New List(Of String) From {StringTable.Lookup(-1251512496), StringTable.Lookup(-1251481611), StringTable.Lookup(-1251512488), StringTable.Lookup(-1251512512), StringTable.Lookup(-1251512504), StringTable.Lookup(-1251512528)})
             }, record)
+        LateBindingHelper.ReleaseObject(accountRecord)
 
         SageDataSync.LoadRecordsByMode(StringTable.Lookup(-1251491289), StringTable.Lookup(-1251491276), StringTable.Lookup(-1251482664), customer.ACCOUNT_REF, MessageKind.Merge,
             New List(Of ParameterModels.ChangeLogEntry) From {
@@ -219,6 +221,7 @@ Module CustomerAccountService
             result = CBool(CallByName(record.GetInstance(), StringTable.Lookup(-1251512776), CallType.Get))
         Catch
         End Try
+        LateBindingHelper.ReleaseObject(record)
 
         If Not result Then
             Logger.WriteLog(Logger.LogLevel.ERROR, StringTable.Lookup(-1251512787) & customer.ACCOUNT_REF, 0, 0, 0)
