@@ -295,10 +295,12 @@ Module CustomerMerge
                 MessageBox.Show(StringTable.Lookup(-1251800679), StringTable.Lookup(-1251593893), MessageBoxButtons.OK, MessageBoxIcon.Hand)
                 ' A currency mismatch ends the whole run instead of returning to the list.
                 AppEnvironment.ModuleState = AppEnvironment.MergeStep.Cancelled
+                codeList.Dispose()
                 codeList = Nothing
                 Return
             End If
         End If
+        codeList.Dispose()
         codeList = Nothing
     End Sub
 
@@ -310,6 +312,7 @@ Module CustomerMerge
         Dim confirmation As New TALLEREX.FrmConfirmation
         BuildConfirmation(confirmation, mergedCustomers, targetCustomer)
         confirmation.ShowDialog()
+        confirmation.Dispose()
         confirmation = Nothing
     End Sub
 
