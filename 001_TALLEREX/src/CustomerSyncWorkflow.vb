@@ -27,9 +27,14 @@ Module CustomerSyncWorkflow
             Throw New AdvantageCommonCode.RecoverableException
         End Try
 
-        ' This runs outside the Try below, so the Finally only covers failures from
-        ' SynchroniseRecords onward.
-        Call SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.SalesLedger, False, 0, 0, False, False)
+        ' A failure to open the session releases the backup here; the Finally below covers
+        ' failures from SynchroniseRecords onward.
+        Try
+            Call SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.SalesLedger, False, 0, 0, False, False)
+        Catch
+            Call DatabaseConfig.ReleaseBackup()
+            Throw
+        End Try
 
         Try
             Call SynchroniseRecords(mode)
@@ -179,6 +184,7 @@ Module CustomerSyncWorkflow
 
         ReadSelection(cliFrm, mode)
 
+        cliFrm.Dispose()
         cliFrm = Nothing
 
         ' The first step has no earlier step, so PREVIOUS_STEP cancels. If the form leaves the
@@ -270,23 +276,13 @@ Module CustomerSyncWorkflow
 
             Case SyncMode.CrmToSales
 
-                Dim cliSelectedIDs As New List(Of String)
-
-                For Each clItem As ListViewItem In form.lvAccounts.Items
-                    If clItem.Checked = True Then
-                        ' Index 2 is the name column. The match is by name, so CRM accounts that
-                        ' share a name are selected or cleared together.
-                        cliSelectedIDs.Add(clItem.SubItems.Item(2).Text)
-                    End If
-                Next
-
-                For Each cliAccount In crmAccounts
-                    ' Matching is by name, so ticking one of two accounts with the same name
-                    ' selects both.
-                    If cliSelectedIDs.Contains(cliAccount.Name) Then
-                        cliAccount.SetSelected(True)
+                ' Items were added in crmAccounts order, so each item is matched to its account by
+                ' position, and accounts that share a name are selected independently.
+                For i As Integer = 0 To crmAccounts.Count - 1
+                    If form.lvAccounts.Items(i).Checked = True Then
+                        crmAccounts(i).SetSelected(True)
                     Else
-                        cliAccount.SetSelected(False)
+                        crmAccounts(i).SetSelected(False)
                     End If
                 Next
 
@@ -307,6 +303,7 @@ Module CustomerSyncWorkflow
 
         cliFrmConfirm.ShowDialog()
 
+        cliFrmConfirm.Dispose()
         cliFrmConfirm = Nothing
 
         If AppEnvironment.ModuleState = AppEnvironment.MergeStep.NEXT_STEP Then
@@ -375,6 +372,7 @@ Module CustomerSyncWorkflow
                     clAcount.SetAccountRef(cliCrmPresentAccount.ACCOUNT_REF)
                     Call clAcount.Save()
                 Catch ex As ExportException
+                    Throw
                 End Try
             End If
         Next
