@@ -68,6 +68,7 @@ Module DatabaseConfig
       Else
         ' This is fatal rather than recoverable: imports cannot go ahead without a valid active
         ' cashflow group.
+        cashflowGroupDataReader.Close()
         Throw New FatalException("The active data cashflow_group value selected in the program's SETTINGS (" & activeDataCashflowGroup & ") was not found in the database's CASHFLOW_GROUPS table.")
       End If
 
