@@ -639,24 +639,28 @@ Public Module DataExporter
                             ' A StreamWriter built without an encoding argument writes UTF-8 with
                             ' no byte order mark.
                             Dim fileStream As FileStream = New FileStream(filePath, FileMode.CreateNew)
-                            Dim streamWriter As StreamWriter = New StreamWriter(fileStream)
+                            Dim streamWriter As StreamWriter = Nothing
 
-                            ' The enumeration order of a Dictionary is not specified. Line order
-                            ' in the file is therefore not guaranteed to follow the order of the
-                            ' Spreadsheets list.
-                            For Each objName As KeyValuePair(Of String, String) In record.ObjectNames
-                                ' One entry per field: the field name, a separator string, the
-                                ' display name, then a terminator string. Display names are
-                                ' written as read, with no escaping.
-                                streamWriter.Write(objName.Key + StringTable.Lookup(-1251537738) + objName.Value + StringTable.Lookup(-1251537730))
-                            Next
+                            Try
+                                streamWriter = New StreamWriter(fileStream)
 
-                            ' Closing the StreamWriter flushes its buffer into fileStream and
-                            ' closes that stream too, so the fileStream.Close that follows has
-                            ' nothing left to do. Without closing the writer, text still in its
-                            ' buffer would never reach the file.
-                            streamWriter.Close()
-                            fileStream.Close()
+                                ' The enumeration order of a Dictionary is not specified. Line order
+                                ' in the file is therefore not guaranteed to follow the order of the
+                                ' Spreadsheets list.
+                                For Each objName As KeyValuePair(Of String, String) In record.ObjectNames
+                                    ' One entry per field: the field name, a separator string, the
+                                    ' display name, then a terminator string. Display names are
+                                    ' written as read, with no escaping.
+                                    streamWriter.Write(objName.Key + StringTable.Lookup(-1251537738) + objName.Value + StringTable.Lookup(-1251537730))
+                                Next
+                            Finally
+                                ' Closing the StreamWriter flushes its buffer into fileStream and
+                                ' closes that stream too, so the fileStream.Close that follows has
+                                ' nothing left to do. Without closing the writer, text still in its
+                                ' buffer would never reach the file.
+                                If streamWriter IsNot Nothing Then streamWriter.Close()
+                                fileStream.Close()
+                            End Try
 
                             streamWriter = Nothing
                             fileStream = Nothing
@@ -773,19 +777,20 @@ Public Module DataExporter
         For Each objName As String In target.Spreadsheets
             ' This Try guards a single field. A field that cannot be read costs only its own line,
             ' not the whole tab.
+            Dim field As Object = Nothing
             Try
                 ' The field is fetched by name from the collection read above, with the name
                 ' passed as the argument of a late-bound property get.
-                Dim field As Object = CallByName(fields, StringTable.Lookup(-1251482665), CallType.Get, objName)
+                field = CallByName(fields, StringTable.Lookup(-1251482665), CallType.Get, objName)
 
                 ' Dictionary.Add throws on a key that is already present, and the catch below
                 ' drops it. So a name listed twice in Spreadsheets gives one line, and the first
                 ' value read is the one kept. The same catch drops any name the fields collection
                 ' does not know, so a list may name fields that a given tab does not have.
                 element.ObjectNames.Add(objName, CStr(CallByName(field, StringTable.Lookup(-1251491397), CallType.Get)))
-
-                CommonUtilities.ReleaseComObject(field)
             Catch ex As Exception
+            Finally
+                If field IsNot Nothing Then CommonUtilities.ReleaseComObject(field)
             End Try
         Next
 
