@@ -403,10 +403,9 @@ Module DataLoader
         }
         Dim response As DataLoadResponseMessage = New ServerMessage(Of DataLoadResponseMessage)(request).sendWithErrorHandler(True)
 
-        ' The success check sits inside the null check, so the error is only raised when an
-        ' objectValue came back. Without one, the caller gets the empty instance created above,
-        ' never Nothing.
-        If response.objectValue IsNot Nothing Then
+        ' A failed reply always raises the error. A successful reply without an objectValue
+        ' leaves the caller with the empty instance created above, never Nothing.
+        If response.objectValue IsNot Nothing OrElse Not response.operationSucceeded Then
             If response.operationSucceeded Then
                 ' objectValue carries the object as JSON text. It is read with the program's
                 ' shared JSON settings.
@@ -449,8 +448,8 @@ Module DataLoader
         Dim response As DataLoadResponseMessage = New ServerMessage(Of DataLoadResponseMessage)(request).sendWithErrorHandler(True)
 
         ' Unlike the discount load, this starts from Nothing, so callers must handle a Nothing
-        ' result when no object is stored. The error is only raised when an objectValue came back.
-        If response.objectValue IsNot Nothing Then
+        ' result when no object is stored. A failed reply always raises the error.
+        If response.objectValue IsNot Nothing OrElse Not response.operationSucceeded Then
             If response.operationSucceeded Then
                 ' objectValue carries the object as JSON text. It is read with the program's
                 ' shared JSON settings.
