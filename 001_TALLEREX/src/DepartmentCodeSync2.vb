@@ -149,7 +149,7 @@ Friend Module DepartmentCodeSync2
 	End Function
 
 	Private Sub CodeGrid_CellValueChanged(ByVal grid As DataGridView, ByVal e As DataGridViewCellEventArgs)
-		Dim newValue As String = CStr(grid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
+		Dim newValue As String = Convert.ToString(grid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
 		Dim code As DepartmentCode = CType(grid.Rows(e.RowIndex).Tag, DepartmentCode)
 		Try
 			ValidateCell(newValue, e.ColumnIndex, e.RowIndex)
@@ -226,6 +226,7 @@ Friend Module DepartmentCodeSync2
 		PopulateCodeGrid(underlyingSuite, DepartmentCode.getDepartmentCodes(AccountFilter.All, False, False, False, Nothing))
 		Cursor.Current = Cursors.Arrow
 		underlyingSuite.ShowDialog()
+		underlyingSuite.Dispose()
 		underlyingSuite = Nothing
 	End Sub
 
@@ -234,6 +235,7 @@ Friend Module DepartmentCodeSync2
 		Dim codes As List(Of DepartmentCode) = DepartmentCode.getDepartmentCodes(AccountFilter.All, False, False, False, Nothing)
 		PopulateConfirmation(_suite, codes)
 		_suite.ShowDialog()
+		_suite.Dispose()
 		_suite = Nothing
 	End Sub
 
