@@ -33,6 +33,7 @@ NotInheritable Class EchoServer
                 ' Perform a blocking call to accept requests.
                 ' You could also user server.AcceptSocket() here.
                 Dim client As TcpClient = server.AcceptTcpClient()
+                Try
                 Console.WriteLine("Connected!")
 
                 data = Nothing
@@ -64,8 +65,12 @@ NotInheritable Class EchoServer
                     i = stream.Read(bytes, 0, bytes.Length)
                 End While
 
-                ' Shutdown and end connection
-                client.Close()
+                Catch ex As System.IO.IOException
+                    Console.WriteLine("IOException: {0}", ex)
+                Finally
+                    ' Shutdown and end connection
+                    client.Close()
+                End Try
             End While
         Catch e As SocketException
             Console.WriteLine("SocketException: {0}", e)
