@@ -25,6 +25,7 @@ Public NotInheritable Class EmployeeListForm
         GridHelper.StyleGrid(dgvEmployees, False)
 
         If emps IsNot Nothing Then
+            dgvEmployees.Rows.Clear()
             ' Leavers and employees on hold are never listed. A Nothing list leaves the grid as it
             ' is.
             Dim goodEmployees As List(Of TALLEREX.Employee) = emps.Where(Function(e) Not e.isLeaverCurrently _
