@@ -22,6 +22,8 @@ Friend NotInheritable Class ExternalProcessRunner
         End With
         Dim WhichFg As Process = Process.Start(WhichFProcess)
         Try
+            ' Error output is read in the background so the process cannot block on it.
+            WhichFg.BeginErrorReadLine()
             'Writes the input to the process and copies its output into the output stream
             Dim WhichFwriter As IO.StreamWriter = WhichFg.StandardInput
             WhichFwriter.AutoFlush = True
