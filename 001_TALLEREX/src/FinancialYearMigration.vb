@@ -86,10 +86,12 @@ Module FinancialYearMigration
         records.MoveFirst()
         ' The loop body runs once before MoveNext is tested, starting from the first record.
         Do
-            records.Fields("DATE").Value = newDate(records.Fields("DATE").Value)
             ' The record is written only when Edit succeeds. A record that cannot be edited is not
             ' written.
-            If records.Edit(CInt(records.RecordNumber)) Then records.Update(CInt(records.RecordNumber))
+            If records.Edit(CInt(records.RecordNumber)) Then
+                records.Fields("DATE").Value = newDate(records.Fields("DATE").Value)
+                records.Update(CInt(records.RecordNumber))
+            End If
         Loop Until Not records.MoveNext
         records = Nothing
     End Sub
@@ -98,8 +100,10 @@ Module FinancialYearMigration
         Dim records As Object = SageAccountsSession.GetAccountsObject(False, False).CreateObject("HEADER_DATA")
         records.MoveFirst()
         Do
-            records.Fields("DATE").Value = newDate(records.Fields("DATE").Value)
-            If records.Edit(CInt(records.RecordNumber)) Then records.Update(CInt(records.RecordNumber))
+            If records.Edit(CInt(records.RecordNumber)) Then
+                records.Fields("DATE").Value = newDate(records.Fields("DATE").Value)
+                records.Update(CInt(records.RecordNumber))
+            End If
         Loop Until Not records.MoveNext
         records = Nothing
     End Sub
@@ -108,8 +112,10 @@ Module FinancialYearMigration
         Dim records As Object = SageAccountsSession.GetAccountsObject(False, False).CreateObject("INVOICE")
         records.MoveFirst()
         Do
-            records.Fields("ORDER_DATE").Value = newDate(records.Fields("ORDER_DATE").Value)
-            If records.Edit(CInt(records.RecordNumber)) Then records.Update(CInt(records.RecordNumber))
+            If records.Edit(CInt(records.RecordNumber)) Then
+                records.Fields("ORDER_DATE").Value = newDate(records.Fields("ORDER_DATE").Value)
+                records.Update(CInt(records.RecordNumber))
+            End If
         Loop Until Not records.MoveNext
         records = Nothing
     End Sub
@@ -118,8 +124,10 @@ Module FinancialYearMigration
         Dim records As Object = SageAccountsSession.GetAccountsObject(False, False).CreateObject("SOP_DATA")
         records.MoveFirst()
         Do
-            records.Fields("DESPATCH_DATE").Value = newDate(records.Fields("DESPATCH_DATE").Value)
-            If records.Edit(CInt(records.RecordNumber)) Then records.Update(CInt(records.RecordNumber))
+            If records.Edit(CInt(records.RecordNumber)) Then
+                records.Fields("DESPATCH_DATE").Value = newDate(records.Fields("DESPATCH_DATE").Value)
+                records.Update(CInt(records.RecordNumber))
+            End If
         Loop Until Not records.MoveNext
         records = Nothing
     End Sub
@@ -270,14 +278,16 @@ Module FinancialYearMigration
         Dim records As Object = SageAccountsSession.GetAccountsObject(False, False).CreateObject("RECURRING_ENTRY")
         records.MoveFirst()
         Do
-            records.Fields("START_DATE").Value = newDate(records.Fields("START_DATE").Value)
-            records.Fields("END_DATE").Value = newDate(records.Fields("END_DATE").Value)
-            ' The same one-year correction as for documents. Here an empty end date is detected as
-            ' Date.MinValue.
-            If records.Fields("END_DATE").Value < records.Fields("START_DATE").Value AndAlso records.Fields("END_DATE").Value <> Date.MinValue Then
-                records.Fields("END_DATE").Value = records.Fields("END_DATE").Value.AddYears(1)
+            If records.Edit(CInt(records.RecordNumber)) Then
+                records.Fields("START_DATE").Value = newDate(records.Fields("START_DATE").Value)
+                records.Fields("END_DATE").Value = newDate(records.Fields("END_DATE").Value)
+                ' The same one-year correction as for documents. Here an empty end date is detected as
+                ' Date.MinValue.
+                If records.Fields("END_DATE").Value < records.Fields("START_DATE").Value AndAlso records.Fields("END_DATE").Value <> Date.MinValue Then
+                    records.Fields("END_DATE").Value = records.Fields("END_DATE").Value.AddYears(1)
+                End If
+                records.Update(CInt(records.RecordNumber))
             End If
-            If records.Edit(CInt(records.RecordNumber)) Then records.Update(CInt(records.RecordNumber))
         Loop Until Not records.MoveNext
         records = Nothing
     End Sub
@@ -313,9 +323,9 @@ Module FinancialYearMigration
         Dim mon As Integer = oldDate.Month
         Dim daint As Integer = oldDate.Day
 
-        ' Months later than newStartMonth + 1 go to the year before newStartYear. Example: start
-        ' year 2024, start month 4: June becomes 2023, May and earlier become 2024.
-        If mon > newStartMonth + 1 Then
+        ' Months from newStartMonth onward go to the year before newStartYear. Example: start
+        ' year 2024, start month 4: April becomes 2023, March and earlier become 2024.
+        If mon >= newStartMonth Then
             yearint -= 1
         End If
 
