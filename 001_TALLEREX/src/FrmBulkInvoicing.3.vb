@@ -415,6 +415,7 @@ Partial Public Class FrmBulkInvoicing
             AddHandler tsmOption.Click, AddressOf OnRemoveSiteMenuClick
             cmsMenu.Items.Add(tsmOption)
         End If
+        AddHandler cmsMenu.Closed, Sub(s As Object, ev As ToolStripDropDownClosedEventArgs) Me.BeginInvoke(New MethodInvoker(AddressOf cmsMenu.Dispose))
         cmsMenu.Show(Me, pos)
 
     End Sub
