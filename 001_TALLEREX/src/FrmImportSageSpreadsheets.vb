@@ -32,14 +32,22 @@ Partial Public Class FrmImportSageSpreadsheets
         End If
     End Sub
 
+    Private trimmingLog As Boolean
+
     Private Sub logTextBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles logTextBox.TextChanged
+        If trimmingLog Then Return
         ' Keeps the log to 500 lines by cutting the oldest text through the first carriage return.
-        ' Setting Text raises this handler again.
-        Do While Me.logTextBox.Lines.Length > 500
-            Dim content = Me.logTextBox.Text
-            content = content.Remove(0, content.IndexOf(vbCr) + 1)
-            Me.logTextBox.Text = content
-        Loop
+        ' Setting Text raises this handler again; that nested call returns at once.
+        trimmingLog = True
+        Try
+            Do While Me.logTextBox.Lines.Length > 500
+                Dim content = Me.logTextBox.Text
+                content = content.Remove(0, content.IndexOf(vbCr) + 1)
+                Me.logTextBox.Text = content
+            Loop
+        Finally
+            trimmingLog = False
+        End Try
 
         ' Only the last non-blank line goes to the trace log.
         For i = Me.logTextBox.Lines.Count - 1 To 0 Step -1
