@@ -93,6 +93,7 @@ Public Class FrmMain
     Private Sub testSplitColumnFromFilter()
 
         SageAccountsSession.OpenSession(Constants.AccountFilter.None, False, 0, 0, False, False)
+        Try
         Dim lv As New ListView
         ' Clearing DetailsPanel removes the Accounting operation buttons that setCurrentOperation
         ' and HandleOperationClick look up by name.
@@ -148,9 +149,10 @@ Public Class FrmMain
 
         End If
 
-        ' Only reached if nothing above throws; an exception leaves the session opened above still
-        ' open.
+        Finally
+        ' Runs whether or not anything above throws, so the session opened above is always closed.
         SageAccountsSession.CloseSession(False, True, False)
+        End Try
 
     End Sub
 
