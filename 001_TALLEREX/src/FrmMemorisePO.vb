@@ -15,8 +15,8 @@ Public Class FrmMemorisePO
     End Sub
 
     Private Sub saveMemorisedPurchaseOrder()
-        ' Only an empty name is rejected; a name of spaces passes.
-        If NameTextBox.Text = String.Empty Then
+        ' An empty name or a name made only of spaces is rejected.
+        If String.IsNullOrWhiteSpace(NameTextBox.Text) Then
             MessageBox.Show("A Memorised name must be entered before saving memorised PO", "No Memorised Name", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
