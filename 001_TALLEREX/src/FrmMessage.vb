@@ -43,7 +43,11 @@ Public Class FrmMessage
     End Sub
     Friend Sub StopThread()
         pTh.Abort()
-        pTh.Priority = ThreadPriority.AboveNormal
+        Try
+            pTh.Priority = ThreadPriority.AboveNormal
+        Catch ex As ThreadStateException
+            ' The thread has already ended, so there is no priority to raise.
+        End Try
         ' Waits until the dialog thread has finished.
         pTh.Join()
     End Sub
