@@ -4,7 +4,7 @@ Public Class FrmProcessing
     Dim myGif As Image
 
     Private Sub FrmProcessing_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        myGif = New Bitmap(Resources2.GetImage24())
+        myGif = Resources2.GetImage24()
         ImageAnimator.Animate(myGif, AddressOf FrameChanged)
     End Sub
 
