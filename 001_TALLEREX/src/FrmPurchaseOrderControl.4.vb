@@ -5,6 +5,8 @@ Partial Public Class FrmPurchaseOrderControl
 
 #Region "Private Variables"
 
+    Private _rowContextMenu As ContextMenuStrip
+
 #End Region
 
 #Region "Private Methods"
@@ -316,6 +318,8 @@ Partial Public Class FrmPurchaseOrderControl
     Private Sub ShowActionMenu(theOrder As PurchaseOrderFunctions.PurchaseOrder, p As System.Drawing.Point, menuItemList As List(Of String))
 
         Dim theRightClickMenu As New ContextMenuStrip
+        If _rowContextMenu IsNot Nothing Then _rowContextMenu.Dispose()
+        _rowContextMenu = theRightClickMenu
 
         ' Items are added in a fixed order: open or export, internal email, supplier email,
         ' cancel, restore, delivery, then edit.
@@ -424,7 +428,7 @@ Partial Public Class FrmPurchaseOrderControl
             theRightClickMenu.Items.Add(editOrderMenuOption)
         End If
 
-        theRightClickMenu.Show(Me, p)
+        theRightClickMenu.Show(p)
 
     End Sub
 
