@@ -109,10 +109,16 @@ Public Class FrmRestrictProduct
 
     Private Sub btnSelectAll_Click(sender As Object, e As EventArgs) Handles RightButton.Click
         storedSelections = getSelectionsFromGrid()
+        For Each dr As DataGridViewRow In dgvObjectsToRestrict.Rows
+            dr.Cells(0).Value = True
+        Next
+        changesMade = True
     End Sub
     Private Sub btnDeselect_Click(sender As Object, e As EventArgs) Handles LeftButton.Click
-        ' An empty stored set leaves the grid with no rows.
-        populateGrid(storedSelections)
+        ' Clears every tick but keeps the rows.
+        For Each dr As DataGridViewRow In dgvObjectsToRestrict.Rows
+            dr.Cells(0).Value = False
+        Next
         changesMade = True
     End Sub
 
