@@ -494,6 +494,7 @@ Partial Public Class FrmSalesAssistant
 
         ' Getting the customer also reloads its credit control details before the letter is sent.
         Dim x As Customer = GetSelectedCustomer()
+        If x Is Nothing Then Exit Sub
 
         DataService.cps(x.ACCOUNT_REF, x.NAME)
 
