@@ -25,6 +25,7 @@ Partial Public Class FrmSalesAssistant
     Private DefaultSortApplied As Boolean
     Private SecondTabLoaded As Boolean
     Private _pageCounter As Integer
+    Private _orderMenu As ContextMenuStrip
 
 
     Private SortedColumn As DataGridViewColumn
@@ -193,6 +194,7 @@ Partial Public Class FrmSalesAssistant
 
     Private Sub ShowFirstPage(ByVal sender As Object, ByVal e As EventArgs)
 
+        _pageCounter = 0
         LoadOrdersPage(0, ColumnSortKey(SortedColumn), GetSortOrderText(CurrentSortOrder))
 
     End Sub
@@ -449,7 +451,11 @@ Partial Public Class FrmSalesAssistant
     ''' </summary>
     Private Sub BuildOrderContextMenu(ByVal order As SalesOrderFunctions.SalesOrder, ByVal location As Point, ByVal options As List(Of String))
 
+        If Not _orderMenu Is Nothing Then
+            _orderMenu.Dispose()
+        End If
         Dim menu As New ContextMenuStrip
+        _orderMenu = menu
 
 
         If options.Contains(StringTable.Lookup(-1251663782)) Then
