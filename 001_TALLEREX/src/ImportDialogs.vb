@@ -9,9 +9,10 @@ Friend Module ImportDialogs
 	Friend Sub ShowErrors(ByVal errorDictionary As Dictionary(Of Integer, List(Of String)))
 		' Capped at 100 messages. CollectMessages adds a notice when more exist.
 		Dim details As List(Of String) = CollectMessages(errorDictionary, 100, StringTable.Lookup(-1251693376))
-		Dim errorForm As New TALLEREX.FrmImportInvoicesError
-		errorForm.ShowErrors(details)
-		DirectCast(errorForm, Form).ShowDialog()
+		Using errorForm As New TALLEREX.FrmImportInvoicesError
+			errorForm.ShowErrors(details)
+			DirectCast(errorForm, Form).ShowDialog()
+		End Using
 	End Sub
 
 	Friend Function ShowWarnings(ByVal warningDictionary As Dictionary(Of Integer, List(Of String))) As DialogResult
