@@ -43,11 +43,12 @@ Module InvoiceImportFunctions
   Private Function readInvoiceFile(ByVal fileName As String) As List(Of InvoiceImporter)
     Dim importer As InvoiceImporter
     Dim importers As New List(Of InvoiceImporter)
+    Dim reader As StreamReader = Nothing
     Try
       Dim hasContent As Boolean
       Dim line As String
       Dim lineNumber As Integer
-      Dim reader As New StreamReader(fileName)
+      reader = New StreamReader(fileName)
       importer = New InvoiceImporter()
       importer.SetLineCursor(1)
       hasContent = False
@@ -56,9 +57,13 @@ Module InvoiceImportFunctions
         lineNumber += 1
         line = reader.ReadLine()
         If line Is Nothing Then
-          ' At end of file the pending record is added without the type check used at empty lines.
+          ' At end of file the pending record gets the same type check used at empty lines.
           If hasContent Then
-            importers.Add(importer)
+            If importer.ParseFieldAsInt() = 1 Then
+              importers.Add(importer)
+            Else
+              importers.Last().AddDetailLines(importer.GetDetailLines())
+            End If
           End If
           Exit Do
         End If
@@ -87,6 +92,10 @@ Module InvoiceImportFunctions
     Catch ex As Exception
       ' Errors are logged and the records parsed so far are still returned.
       Logger.WriteLog(Logger.LogLevel.ERROR, "" & ex.Message, 0, 0, 0)
+    Finally
+      If reader IsNot Nothing Then
+        reader.Close()
+      End If
     End Try
     Return importers
   End Function
@@ -172,11 +181,10 @@ Module InvoiceImportFunctions
     ' Excludes carriage. Items net 100 and tax 20 give 120; with carriage 10 and tax 2 the totals
     ' line gives 132.
     itemsLine &= formatColumn(itemsNet + itemsTax)
-    ' Net 100 over 4 lines gives 25. A zero line count, quantity or comment-2 total throws
-    ' DivideByZeroException.
-    itemsLine &= formatColumn(itemsNet / lineCount)
-    itemsLine &= formatColumn(itemsNet / quantityTotal)
-    itemsLine &= formatColumn(itemsNet / comment2Total)
+    ' Net 100 over 4 lines gives 25. A zero line count, quantity or comment-2 total gives 0.
+    itemsLine &= formatColumn(divideOrZero(itemsNet, lineCount))
+    itemsLine &= formatColumn(divideOrZero(itemsNet, quantityTotal))
+    itemsLine &= formatColumn(divideOrZero(itemsNet, comment2Total))
 
     totalsLine = formatColumn(invoiceCount)
     totalsLine &= formatColumn(lineCount)
@@ -185,9 +193,9 @@ Module InvoiceImportFunctions
     totalsLine &= formatColumn(itemsNet + carriageNet)
     totalsLine &= formatColumn(itemsTax + carriageTax)
     totalsLine &= formatColumn(itemsNet + itemsTax + carriageNet + carriageTax)
-    totalsLine &= formatColumn((itemsNet + carriageNet) / lineCount)
-    totalsLine &= formatColumn((itemsNet + carriageNet) / quantityTotal)
-    totalsLine &= formatColumn((itemsNet + carriageNet) / comment2Total)
+    totalsLine &= formatColumn(divideOrZero(itemsNet + carriageNet, lineCount))
+    totalsLine &= formatColumn(divideOrZero(itemsNet + carriageNet, quantityTotal))
+    totalsLine &= formatColumn(divideOrZero(itemsNet + carriageNet, comment2Total))
 
     Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)
     Logger.WriteLog(Logger.LogLevel.INFO, rangeLine, 0, 0, 0)
@@ -213,6 +221,13 @@ Module InvoiceImportFunctions
 
   Private Function formatColumn(ByVal value As Decimal) As Object
     Return Right(Space(12) & Format(Math.Round(value, 2), ""), 12)
+  End Function
+
+  Private Function divideOrZero(ByVal numerator As Decimal, ByVal denominator As Decimal) As Decimal
+    If denominator = 0 Then
+      Return 0
+    End If
+    Return numerator / denominator
   End Function
 
 End Module
