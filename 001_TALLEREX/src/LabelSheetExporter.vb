@@ -119,14 +119,20 @@ Friend Module LabelSheetExporter
         Dim startInfo As New ProcessStartInfo With {.Verb = "", .WindowStyle = ProcessWindowStyle.Hidden}
         Dim printer As New PrinterSettings
         Dim printerName As String = printer.PrinterName
-        Dim searcher As New ManagementObjectSearcher("")
-        searcher.Get()
+        Using searcher As New ManagementObjectSearcher("")
+            searcher.Get().Dispose()
+        End Using
         startInfo.FileName = labelFilePath
         Logger.WriteLog(Logger.LogLevel.INFO, "", 0, 0, 0)
-        Process.Start(startInfo)
+        Using printProcess As Process = Process.Start(startInfo)
+        End Using
         Logger.WriteLog(Logger.LogLevel.INFO, "", 0, 0, 0)
         Dim restoreKey As RegistryKey = Registry.CurrentUser.CreateSubKey("")
-        restoreKey.SetValue("", previousValue)
+        If previousValue Is Nothing Then
+            restoreKey.DeleteValue("", False)
+        Else
+            restoreKey.SetValue("", previousValue)
+        End If
         restoreKey.Flush()
         restoreKey.Close()
     End Sub
