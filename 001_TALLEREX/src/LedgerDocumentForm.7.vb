@@ -410,7 +410,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
             SetReferenceTextBox(CType(amountControl, TextBox))
         Else
 
-            Dim taxRate As Short = Convert.ToInt16(DirectCast(GetStatusComboBox().SelectedItem, TaxFunctions.TaxCode).RATE)
+            Dim taxRate As Decimal = Convert.ToDecimal(DirectCast(GetStatusComboBox().SelectedItem, TaxFunctions.TaxCode).RATE)
             tax = Math.Round(net * taxRate / 100, 2)
             GetCarriageTaxTextBox().Text = Format(tax, StringTable.Lookup(-1251573808))
         End If
