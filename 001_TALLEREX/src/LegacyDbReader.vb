@@ -82,8 +82,10 @@ Friend NotInheritable Class LegacyDbReader
         Dim tempString As String = tempSQL.ToString
         Try
             mRs = mCn.Execute(tempString)
-        Catch
+        Catch ex As Exception
             Debugger.Break()
+            Logger.WriteLog(Logger.LogLevel.ERROR, "Query execution failed: " & ex.ToString, 0, 0, 0)
+            Throw
         End Try
     End Sub
 
@@ -155,8 +157,8 @@ Friend NotInheritable Class LegacyDbReader
         ''' </summary>
         ''' <remarks></remarks>
 
-        mRs.Close()
-        ' The recordset is closed before its connection. Both must have been set by Execute2.
+        If mRs IsNot Nothing Then mRs.Close()
+        ' The recordset, if Execute2 set one, is closed before its connection.
         mCn.Close()
     End Sub
 End Class
