@@ -54,6 +54,7 @@ Friend NotInheritable Class MutexFactory
                 ' Waits up to 30000 ms (30 s) for ownership; on timeout it throws rather than
                 ' return an unowned mutex.
                 If Not newMutex.WaitOne(30000, False) Then
+                    newMutex.Close()
                     Throw New MutexNotObtainedException("Error timeout (" & 30 & "s) encountered waiting for a backup Mutex for read-only")
                 End If
             Catch ex As AbandonedMutexException
