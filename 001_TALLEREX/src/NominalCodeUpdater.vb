@@ -199,7 +199,7 @@ Module NominalCodeUpdater
     ''' apply step.
     ''' </summary>
     Private Sub DataGridViewCell_CellValueChanged(ByVal dg As DataGridView, ByVal e As DataGridViewCellEventArgs)
-        Dim newer_value As String = CStr(dg.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
+        Dim newer_value As String = Convert.ToString(dg.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
         Dim req_nc As NominalCode = dg.Rows(e.RowIndex).Tag
         Try
             DataGridViewCell_CellValueValidation(dg, newer_value, e.ColumnIndex, e.RowIndex)
@@ -312,7 +312,7 @@ Module NominalCodeUpdater
             End If
             If req_nc.NAME <> req_nc.new_NAME Then
                 Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)
-                Logger.WriteLog(Logger.LogLevel.INFO, CS.acc_code + req_nc.NAME + " ---> " + CS.LN_Name + " " + req_nc.new_NAME + " " + CS.data_will_be_updated, 0, 0, 0)
+                Logger.WriteLog(Logger.LogLevel.INFO, CS.acc_code + req_nc.new_ACCOUNT_REF + " " + CS.LN_Name + " " + req_nc.NAME + " ---> " + CS.LN_Name + " " + req_nc.new_NAME + " " + CS.data_will_be_updated, 0, 0, 0)
                 Dim fields As New List(Of ParameterModels.ChangeLogEntry)
                 fields.Add(New ParameterModels.ChangeLogEntry(CS.colAccName, req_nc.NAME, req_nc.new_NAME))
                 SageDataSync.LoadRecords(CS.technical_code, CS.colAcccode, req_nc.new_ACCOUNT_REF, MessageKind.NONE, fields, Nothing)
@@ -331,12 +331,14 @@ Module NominalCodeUpdater
         PopulateCodeGrid(frm)
         Cursor.Current = Cursors.Arrow
         frm.ShowDialog()
+        frm.Dispose()
         frm = Nothing
     End Sub
     Private Sub ShowConfirmation()
         Dim frm As New FrmConfirmation()
         PopulateConfirmation(frm)
         frm.ShowDialog()
+        frm.Dispose()
         frm = Nothing
     End Sub
 End Module
