@@ -334,6 +334,7 @@ Module NominalMergeWorkflow
             End If
         End While
 
+        FrmMerger.Dispose()
         FrmMerger = Nothing
     End Sub
 
@@ -343,6 +344,7 @@ Module NominalMergeWorkflow
         FillConfirmationList(FrmConfirmation, selectedUserCodes, selectedMasterCode)
         ' The dialog's outcome is read from AppEnvironment.ModuleState by RunMergeSteps.
         FrmConfirmation.ShowDialog()
+        FrmConfirmation.Dispose()
         FrmConfirmation = Nothing
     End Sub
 
