@@ -18,7 +18,13 @@ Friend Module NumericInputHelpers
             ' Keeps only digits and the culture's decimal separator, so "$1,234.50" parses as
             ' 1234.50 under a period-separator culture. The minus sign is dropped, so "-5" gives
             ' 5. The backslash makes the separator a literal inside the character class.
-            Dim regText As String = Regex.Replace(c.Text, "[^0-9\" & currentDecimalSeparator & "]", String.Empty)
+            ' Typed entries use a period, the only separator the keypress filters allow, so it is
+            ' read as the culture's decimal separator when that separator is not already present.
+            Dim inputText As String = c.Text
+            If currentDecimalSeparator <> "." AndAlso Not inputText.Contains(currentDecimalSeparator) Then
+                inputText = inputText.Replace(".", currentDecimalSeparator)
+            End If
+            Dim regText As String = Regex.Replace(inputText, "[^0-9\" & currentDecimalSeparator & "]", String.Empty)
             ParseControlDecimal = Decimal.Parse(regText)
 
         Catch ex As FormatException
