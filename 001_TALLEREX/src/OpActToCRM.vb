@@ -201,6 +201,7 @@ Friend Module OpActToCRM
 			'iterate over all contacts from ACT!
 			t = contacts.Count
 			For Each crmAppNativeContact As Contact In contacts
+				Dim actPerson As Person = Nothing
 				Try
 					If crmAppNativeContact Is Nothing Then Debugger.Break()
 					cppp += 1
@@ -209,7 +210,7 @@ Friend Module OpActToCRM
 					' Contact 3 of 8 reports CInt(37.5) = 38, because CInt rounds halves to even.
 					' With no contacts the loop never runs, so t = 0 is never divided by.
 					ProgressReporter2.ReportProgress(CInt(100 * cppp / t), "contact cache management: Enter " & cppp & " out of " & t, Nothing, Nothing, Nothing)
-					Dim actPerson As New Person
+					actPerson = New Person
 					actPerson.entityProperties.Add("CONTACTID", crmAppNativeContact.ID)
 					' With FILTER_ON_DATE_RANGE set, contacts for which Contact2.IsKnownContact
 					' returns True are dropped here, before any company or address is linked.
@@ -264,6 +265,7 @@ Friend Module OpActToCRM
 					End If
 					masterPeople.Add(actPerson)
 				Catch ex As Exception
+					If actPerson IsNot Nothing AndAlso actPerson.companyBelongsTo IsNot Nothing Then actPerson.companyBelongsTo.linkedPersons.Remove(actPerson)
 					Debugger.Break()
 				End Try
 			Next
@@ -545,7 +547,7 @@ Friend Module OpActToCRM
 		Dim pr As Decimal = c.Price
 		Dim rm As String = d.recordManager
 		quote.entityProperties.Add("QUOTECREATED", ld)
-		quote.entityProperties.Add("QUOTEDATE", nm)
+		quote.entityProperties.Add("QUOTEDATE", ld)
 		quote.entityProperties.Add("QUOTESTATUS", 0)
 		quote.entityProperties.Add("CUSTOMER", 3)
 		quote.entityProperties.Add("CURRENCY", 0)
@@ -892,9 +894,11 @@ Friend Module OpActToCRM
 					Debugger.Break()
 				End Try
 			Next
-			DatabaseConfig.cqv()
 		Catch ex As Exception
 			Debugger.Break()
+			Throw
+		Finally
+			DatabaseConfig.cqv()
 		End Try
 	End Sub
 
@@ -1054,18 +1058,21 @@ Friend Module OpActToCRM
 		' Reads only queue rows with a foreign key, queued within the last 18 years, oldest first.
 		Dim cms As New SqlCommand("select * from queuetable where ForeignKey is not null and QueueDate between dateadd(year, -18, getdate()) and getdate() order by QueueDate asc", DatabaseConfig.cql)
 		Dim R As SqlDataReader = cms.ExecuteReader()
-		DataAccessHelper.ResetOrdinalCache()
-		While R.Read
-			Dim o2 As IDataRecord = R
-			Dim tie As String = CStr(DataAccessHelper.ReadFieldValue(R, o2, "RelatesCRMTable", GetType(String)))
-			Dim key As String = CStr(DataAccessHelper.ReadFieldValue(R, o2, "FOREIGNKEY", GetType(String)))
-			Dim queueID As Integer = CInt(DataAccessHelper.ReadFieldValue(R, o2, "QUEUEID", GetType(Integer)))
-			' The key is the table, then "=(GUID)", then the foreign key: "customer" and "abc"
-			' give "customer=(GUID)abc". A repeated pair makes Add throw, which ends the whole
-			' update pass in the caller's catch.
-			If tie IsNot Nothing AndAlso key IsNot Nothing Then retVal.Add(tie & "=(GUID)" & key, queueID)
-		End While
-		R.Close()
+		Try
+			DataAccessHelper.ResetOrdinalCache()
+			While R.Read
+				Dim o2 As IDataRecord = R
+				Dim tie As String = CStr(DataAccessHelper.ReadFieldValue(R, o2, "RelatesCRMTable", GetType(String)))
+				Dim key As String = CStr(DataAccessHelper.ReadFieldValue(R, o2, "FOREIGNKEY", GetType(String)))
+				Dim queueID As Integer = CInt(DataAccessHelper.ReadFieldValue(R, o2, "QUEUEID", GetType(Integer)))
+				' The key is the table, then "=(GUID)", then the foreign key: "customer" and "abc"
+				' give "customer=(GUID)abc". A repeated pair makes Add throw, which ends the whole
+				' update pass in the caller's catch.
+				If tie IsNot Nothing AndAlso key IsNot Nothing Then retVal.Add(tie & "=(GUID)" & key, queueID)
+			End While
+		Finally
+			R.Close()
+		End Try
 		Return retVal
 	End Function
 
