@@ -84,8 +84,8 @@ Friend Module PathHelpers
 
     ''' <summary>
     ''' Files are moved rather than copied, and only the top-level files are moved; sub-folders stay
-    ''' in place. The catch is outside the loop, so one failing file stops the rest and leaves a
-    ''' partial move.
+    ''' in place. A file that cannot be moved is logged and left in place; the others are still
+    ''' moved.
     ''' </summary>
     Friend Sub CopyFolderContents(docType As AuditAction, fromFolder As String, toFolder As String)
         Dim pBasePath As String
@@ -104,7 +104,11 @@ Friend Module PathHelpers
                     ' Strips the folder path and one separator character, e.g. "C:\A\B" (6 chars)
                     ' and "C:\A\B\x.pdf" gives Substring(7) = "x.pdf".
                     Dim pFileName As String = pFile.Substring((pBasePath + fromFolder).Length + 1)
-                    System.IO.Directory.Move(pFile, System.IO.Path.Combine(pBasePath + toFolder, pFileName))
+                    Try
+                        System.IO.Directory.Move(pFile, System.IO.Path.Combine(pBasePath + toFolder, pFileName))
+                    Catch pErr As IO.IOException
+                        Logger.WriteLog(Logger.LogLevel.ERROR, StringTable.Lookup(-1251483372) & pFile & StringTable.Lookup(-1251483359) & pBasePath & toFolder & StringTable.Lookup(-1251483417), 0, 0, 0)
+                    End Try
                 Next
 
             End If
