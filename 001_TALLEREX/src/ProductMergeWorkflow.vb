@@ -256,11 +256,13 @@ Friend Module ProductMergeWorkflow
                 MessageBox.Show("Please select target stock code not within source stock code list" & vbNewLine & _
                                 "Or select 1 distinct source stock code", "Rename Product Codes", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 AppEnvironment.ModuleState = AppEnvironment.MergeStep.Cancelled
+                frmMergeCodeList.Dispose()
                 frmMergeCodeList = Nothing : Exit Sub
             End If
 
         End If
 
+        frmMergeCodeList.Dispose()
         frmMergeCodeList = Nothing
 
     End Sub
@@ -273,6 +275,7 @@ Friend Module ProductMergeWorkflow
 
         frmConfirm.ShowDialog()
 
+        frmConfirm.Dispose()
         frmConfirm = Nothing
 
     End Sub
