@@ -72,9 +72,8 @@ Public NotInheritable Class ProductRestrictions
             For Each currentCustomer As Customer In customerList
                 ' Create a list of strings containing the current customer's associated product codes
                 Dim currentCustomerProductCodes As List(Of String) = Nothing
-                ' A customer with no entry leaves the list Nothing. buildProductList then returns
-                ' an empty dictionary, not one with every product enabled.
-                GetRestrictionMap().TryGetValue(currentCustomer.ACCOUNT_REF, currentCustomerProductCodes)
+                ' A customer with no entry gets an empty list, so every product is enabled.
+                If Not GetRestrictionMap().TryGetValue(currentCustomer.ACCOUNT_REF, currentCustomerProductCodes) Then currentCustomerProductCodes = New List(Of String)
 
                 ' Construct dictionary with all products as keys and set their enabled values to the boolean opposite of the presence of the STOCK_CODE value in the customer's restricted products list.
                 Dim productFalse As Dictionary(Of String, Boolean) = buildProductList(productsList, currentCustomerProductCodes)
