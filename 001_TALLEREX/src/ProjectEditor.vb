@@ -38,6 +38,7 @@ Public NotInheritable Class ProjectEditor
             ' Runs even when opening the session or the dialog throws, so the session is always
             ' closed.
             Call SageAccountsSession.CloseSession(False, True, False)
+            editForm.Dispose()
             Cursor.Current = Cursors.Arrow
         End Try
     End Sub
