@@ -36,7 +36,7 @@ Partial Friend NotInheritable Class RecordGroupSet
     ''' </summary>
     Friend Shared Function Load(path As String, format As ExportFormat) As RecordGroupSet
         ' Load never throws. Groups read before a failure are kept, and the exception message is
-        ' added as group 0. If group 0 already exists from the records, the message is dropped.
+        ' added as group 0. If group 0 already exists from the records, the message is added to it.
         Dim result As New RecordGroupSet
         Dim groupId As Integer
         Dim records As List(Of Byte())
@@ -65,8 +65,9 @@ Partial Friend NotInheritable Class RecordGroupSet
             Next
         Catch ex As Exception
             If Not result.groups.ContainsKey(0) Then
-                result.groups.Add(0, New List(Of String) From {"" & ex.Message})
+                result.groups.Add(0, New List(Of String))
             End If
+            result.groups(0).Add("" & ex.Message)
         End Try
         Return result
     End Function
