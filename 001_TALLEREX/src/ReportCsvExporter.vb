@@ -88,10 +88,10 @@ Public NotInheritable Class ReportCsvExporter
 
         Using writer As StreamWriter = File.CreateText(OutputFilePath())
             Dim quoteFields As Boolean = False
-            ' ShouldQuote returns quoteFields, which stays False, so every field is written
-            ' unquoted. InvariantCulture keeps numbers and dates independent of the machine's
+            ' ShouldQuote quotes a field when quoteFields is set or when the field's content
+            ' needs quoting. InvariantCulture keeps numbers and dates independent of the machine's
             ' culture.
-            Dim configuration As New CsvConfiguration(CultureInfo.InvariantCulture) With {.ShouldQuote = Function(args) quoteFields}
+            Dim configuration As New CsvConfiguration(CultureInfo.InvariantCulture) With {.ShouldQuote = Function(args) quoteFields OrElse ConfigurationFunctions.ShouldQuote(args)}
             _csvWriter = New CsvWriter(writer, configuration)
 
             'Write the column headings to the CSV file.
