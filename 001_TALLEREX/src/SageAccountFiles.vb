@@ -419,6 +419,7 @@ Public NotInheritable Class RecordFile(Of T As Structure)
 
     Public Sub Append(ByVal record As T)
         Dim sizeRecord As T
+        EnsureFileExists()
         Dim recordNumber As Long = NextRecordNumber()
         Dim fileNumber = FreeFile()
         FileOpen(fileNumber, filePath, OpenMode.Random, OpenAccess.Default, OpenShare.Default, Len(sizeRecord))
