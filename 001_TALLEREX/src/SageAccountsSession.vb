@@ -266,6 +266,7 @@ Public NotInheritable Class SageAccountsSession
             Dim passwordKey As String
             Dim userName As String
             Dim errorReported As Boolean
+            Dim staleLoginRemoved As Boolean = False
             ' The loop repeats only through Continue Do, after a stale login has been removed.
             ' Every other path leaves through Exit Do or a throw.
             Do
@@ -309,10 +310,11 @@ Public NotInheritable Class SageAccountsSession
                     End If
                     ' Settings are reloaded so a retry reads the stored credentials afresh.
                     Settings.updateSettings(Nothing)
-                    ' Only a service clears its own stale login and retries. An interactive
+                    ' Only a service clears its own stale login and retries, once. An interactive
                     ' session with the same error falls through to the checks below.
-                    If isService AndAlso (ex.GetType().ToString() = StringTable.Lookup(-1251881949) And ex.Message = StringTable.Lookup(-1251884035)) Then
+                    If isService AndAlso Not staleLoginRemoved AndAlso (ex.GetType().ToString() = StringTable.Lookup(-1251881949) And ex.Message = StringTable.Lookup(-1251884035)) Then
                         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251884068) & userName & StringTable.Lookup(-1251884088), 17019, taskId, 0)
+                        staleLoginRemoved = True
                         RemoveUserLogin(dataPath, userName, taskId)
                         Continue Do
                     End If
