@@ -213,6 +213,7 @@ Module SageCrm
       ' Every reader in this module resets this cache after executing and before its first
       ' ReadFieldValue. New queries should keep that order.
       DataAccessHelper.ResetOrdinalCache()
+      Try
       If reader.Read() Then
         Dim row As IDataRecord = reader
         Fields.Add(StringLookup.Lookup(-1251915224), DataAccessHelper.ReadFieldValue(reader, row, StringLookup.Lookup(-1251915224), GetType(Integer)))
@@ -242,7 +243,9 @@ Module SageCrm
       Else
         Throw New FatalException(StringLookup.Lookup(-1251915499) & CStr(RecordId))
       End If
-      reader.Close()
+      Finally
+        reader.Close()
+      End Try
     End Sub
 
     Friend Sub SaveOpportunity()
@@ -658,10 +661,10 @@ Module SageCrm
         contact.Account = accountRec
         contacts.Add(contact)
       End While
+      reader.Close()
       If contacts.Count = 0 Then
         Throw New FatalException(StringLookup.Lookup(-1251914733) & CStr(accountRec.RecordId))
       End If
-      reader.Close()
       Return contacts
     End Function
 
@@ -1329,6 +1332,7 @@ Module SageCrm
       Dim row As IDataRecord
       Dim reader As SqlDataReader = command.ExecuteReader()
       DataAccessHelper.ResetOrdinalCache()
+      Try
       If reader.Read() Then
         row = reader
         Dim fieldName As String
@@ -1341,7 +1345,9 @@ Module SageCrm
       Else
         Throw New FatalException(StringLookup.Lookup(-1251912751) & CStr(RecordId))
       End If
-      reader.Close()
+      Finally
+        reader.Close()
+      End Try
     End Sub
 
     Friend Sub SaveLineItem()
@@ -1784,6 +1790,7 @@ Module SageCrm
       Dim row As IDataRecord
       Dim reader As SqlDataReader = command.ExecuteReader()
       DataAccessHelper.ResetOrdinalCache()
+      Try
       If reader.Read() Then
         row = reader
         Dim fieldName As String
@@ -1796,7 +1803,9 @@ Module SageCrm
       Else
         Throw New FatalException(StringLookup.Lookup(-1251910031) & CStr(RecordId))
       End If
-      reader.Close()
+      Finally
+        reader.Close()
+      End Try
     End Sub
 
     Friend Sub SaveQuote()
