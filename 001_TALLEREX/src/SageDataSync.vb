@@ -125,7 +125,7 @@ Friend Module SageDataSync
                 End If
 
                 ' The object has to be moved to the matched record before changes apply. A failed
-                ' move is only logged, and processing goes on with whatever record is current.
+                ' move is logged and this entry is skipped for the record.
                 Try
                   Select Case definition.GetKind()
                     Case FieldKind.Record, FieldKind.RecordSplit, FieldKind.Indexed, FieldKind.IndexedSplit
@@ -136,6 +136,7 @@ Friend Module SageDataSync
                 Catch ex As Exception
                   Dim strError As String = StringTable.Lookup(-1251490994) & CStr(recordNumber) & StringTable.Lookup(-1251491054) & definitionName & StringTable.Lookup(-1251491059) & ex.ToString
                   Logger.WriteLog(Logger.LogLevel.ERROR, strError, 14780, 0, 0)
+                  Continue For
                 End Try
                 ' Ranges are collected only for these three object names. Any other object is
                 ' changed but adds nothing to the result.
@@ -192,6 +193,7 @@ Friend Module SageDataSync
               Catch ex As Exception
                 Dim strError As String = StringTable.Lookup(-1251490994) & CStr(recordNumber) & StringTable.Lookup(-1251491054) & definitionName & StringTable.Lookup(-1251491059) & ex.ToString
                 Logger.WriteLog(Logger.LogLevel.ERROR, strError, 14780, 0, 0)
+                Continue For
               End Try
               ApplyChanges(definitionName, fieldName, fieldValue, dataObject, entries)
             End If
@@ -348,7 +350,7 @@ Friend Module SageDataSync
           Dim usedIndex As Integer = DtaFileHelper.ReadInt32(parentObjectData, keyLength + 1)
           Dim dataCheck As List(Of Byte()) = parentObject.ReadRecords(usedIndex, 1)
 
-          Dim keyCheck As String = DtaFileHelper.ReadField(dataCheck(0), codeOffset, 30)
+          Dim keyCheck As String = DtaFileHelper.ReadField(dataCheck(0), codeOffset, keyLength)
 
           ' The data record is changed only if it still carries the key that the index pointed to.
           ' A mismatch is logged and the index change is kept.
