@@ -309,16 +309,20 @@ Friend NotInheritable Class SageRecord
    Friend Shared Function GetCachedRecords() As List(Of SageRecord)
       ' The first read triggers loading, so callers never have to call EnsureRecordsLoaded
       ' themselves.
-      If Not GetRecordsLoaded() Then
-         EnsureRecordsLoaded()
-      End If
-      Return _cachedRecords
+      SyncLock _recordsLock
+         If Not GetRecordsLoaded() Then
+            EnsureRecordsLoaded()
+         End If
+         Return _cachedRecords
+      End SyncLock
    End Function
 
    Friend Shared Sub ClearCachedRecords()
       ' Clearing the loaded flag makes the next GetCachedRecords call read everything again.
-      _cachedRecords = Nothing
-      SetRecordsLoaded(False)
+      SyncLock _recordsLock
+         SetRecordsLoaded(False)
+         _cachedRecords = Nothing
+      End SyncLock
    End Sub
 
    Friend Shared Sub ReadRecordFiles(version As Integer)
