@@ -61,7 +61,7 @@ Module SearchWorkflow
                 End If
                 ' Compares text with case-sensitive String.Equals, so FieldValue must match the
                 ' value's ToString output exactly.
-                If (property1.GetValue(SDO, Nothing).ToString.Equals(FieldValue)) Then 'This should avoid the data type problems with long/int etc
+                If (property1.GetValue(SDO, Nothing) IsNot Nothing AndAlso property1.GetValue(SDO, Nothing).ToString.Equals(FieldValue)) Then 'This should avoid the data type problems with long/int etc
                     SDOList.Add(SDO)
                 End If
             Next SDOWithHash
