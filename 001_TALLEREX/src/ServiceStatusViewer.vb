@@ -27,6 +27,8 @@ Module ServiceStatusViewer
             AppEnvironment.MainForm = Nothing
         Catch ex As RecoverableException
 
+        Finally
+            frm.Dispose()
         End Try
 
         ReportProgress(0, String.Empty)
