@@ -317,7 +317,7 @@ Friend Module SupplierCodeUpdater
         Dim pNewValue As String
 
         ' Grab the new (current) value.
-        pNewValue = sender.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
+        pNewValue = Convert.ToString(sender.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
 
         Dim pCode As TALLEREX.SupplierFunctions.SupplierCode
 
@@ -421,8 +421,12 @@ Friend Module SupplierCodeUpdater
 
                 If SageAccountsSession.GetCompanyVersion() < 21 Then
 
-                    ' Bail out if this isn't version 21 or higher.
-                    Throw New AdvantageCommonCode.CellValidationException(StringTable.Lookup(-1251766075))
+                    pSupCode = CType(sender.Rows(pRowIndex).Tag, TALLEREX.SupplierFunctions.SupplierCode)
+
+                    ' Bail out if this isn't version 21 or higher and the flag differs from the original.
+                    If (pNewValue = StringTable.Lookup(-1251701331)) <> (pSupCode.INACTIVE_FLAG <> 0) Then
+                        Throw New AdvantageCommonCode.CellValidationException(StringTable.Lookup(-1251766075))
+                    End If
 
                 Else
 
@@ -545,6 +549,8 @@ Friend Module SupplierCodeUpdater
 
         pFrmConf.ShowDialog()
 
+        pFrmConf.Dispose()
+
         pFrmConf = Nothing
 
     End Sub
@@ -568,6 +574,8 @@ Friend Module SupplierCodeUpdater
         Cursor.Current = Cursors.Arrow
 
         pFrmGrid.ShowDialog()
+
+        pFrmGrid.Dispose()
 
         pFrmGrid = Nothing
 
