@@ -63,13 +63,22 @@ Friend Class ResourceFile
         startInfo.Arguments = StringTable.Lookup(-1251861595) & password & StringTable.Lookup(-1251479249) & password & StringTable.Lookup(-1251861611) & documentPath & StringTable.Lookup(-1251861627) & outputPath & StringTable.Lookup(-1251545511)
 
         encryptionProcess = Process.Start(startInfo)
+        encryptionProcess.BeginOutputReadLine()
+        encryptionProcess.BeginErrorReadLine()
+        Dim completed As Boolean = False
         Try
-            encryptionProcess.WaitForExit(10000)
+            completed = encryptionProcess.WaitForExit(10000)
+            If Not completed Then
+                Try
+                    encryptionProcess.Kill()
+                Catch ex As InvalidOperationException
+                End Try
+            End If
         Finally
             encryptionProcess.Dispose()
         End Try
 
-        If File.Exists(outputPath) Then
+        If completed AndAlso File.Exists(outputPath) Then
             File.Delete(documentPath)
             File.Move(outputPath, documentPath)
         End If
