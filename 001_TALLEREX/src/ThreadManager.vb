@@ -162,7 +162,7 @@ Friend Module BackgroundFileImporter
         Dim errorPath As String = rootPath & "\Error"
 
         'Establish log filename
-        logFileName = logPath & "\" & Now.ToString("yyyy-MM-dd hh.mm.ss") & ".log"
+        logFileName = logPath & "\" & Now.ToString("yyyy-MM-dd HH.mm.ss") & ".log"
 
 
         'Ensure that the directories exist
@@ -216,7 +216,7 @@ Friend Module BackgroundFileImporter
 
             ' LogOff below runs once per pass, but only when this check passed. That includes
             ' passes where the field names fail to resolve.
-            If ((dinfFiles.EnumerateFiles.Count > 0) AndAlso (ErrorReporter.RunWithLogging(AccessLevel.Shipping, logFileName))) Then
+            If ((dinfFiles.EnumerateFiles.Count > 0) AndAlso Directory.Exists(processedPath) AndAlso Directory.Exists(errorPath) AndAlso (ErrorReporter.RunWithLogging(AccessLevel.Shipping, logFileName))) Then
 
                 Dim companySetting As String = Settings.getValue("ShippingImportCompanyFieldName")
                 Dim locationSetting As String = Settings.getValue("ShippingImportLocationFieldName")
@@ -286,10 +286,14 @@ Friend Module BackgroundFileImporter
 
         Logger.WriteToFile(logFileName, Logger.LogLevel.INFO, "Moving file """ & file.Name & """ to the folder """ & outPath & """", True)
         Try
-            ' If MoveTo throws an IOException, for example because a file of the same name is
-            ' already in the target folder, the file stays in the watched folder and is tried
-            ' again on the next pass. Other exceptions are not caught here.
-            file.MoveTo(outPath & "\" & file.Name)
+            ' If MoveTo throws an IOException, the file stays in the watched folder and is tried
+            ' again on the next pass. Other exceptions are not caught here. A file of the same
+            ' name already in the target folder gets a time stamp added to the moved file's name.
+            Dim target As String = outPath & "\" & file.Name
+            If (System.IO.File.Exists(target)) Then
+                target = outPath & "\" & Path.GetFileNameWithoutExtension(file.Name) & " " & Now.ToString("yyyy-MM-dd HH.mm.ss.fff") & file.Extension
+            End If
+            file.MoveTo(target)
         Catch ex As IOException
             Logger.WriteToFile(logFileName, Logger.LogLevel.ERROR, "Was unable to move file, because: " & ex.Message, True)
         End Try
