@@ -4,8 +4,9 @@ Module ToolsLauncher
     ''' ShowDialog blocks until the tools form is closed.
     ''' </summary>
     Friend Sub ShowToolsDialog()
-        Dim AT As New TALLEREX.FrmAdvantageTools
-        AT.ShowDialog()
+        Using AT As New TALLEREX.FrmAdvantageTools
+            AT.ShowDialog()
+        End Using
     End Sub
 
 
