@@ -50,7 +50,7 @@ Imports Newtonsoft.Json
             If header.getNetAmount <= 0 Then
                 Logger.WriteLog(Logger.LogLevel.INFO, "total is " & header.NET_AMOUNT & "- not posting transaction", 27041, 0, 0)
             Else
-                Logger.WriteLog(Logger.LogLevel.INFO, "posting transaction " & ToString, 27042, 0, 0)
+                Logger.WriteLog(Logger.LogLevel.INFO, "posting transaction " & header.ACCOUNT_REF & " " & header.INV_REF, 27042, 0, 0)
                 header.createSingleTransactionPostOnceLoggedOn()
                 If header.linkToPoc Then
                     Logger.WriteLog(Logger.LogLevel.INFO, "links to poc have been updated. ", 27043, 0, 0)
