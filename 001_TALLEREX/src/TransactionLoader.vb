@@ -32,6 +32,7 @@ Module TransactionLoader
         Dim alphaSplits As New Dictionary(Of String, HeaderData)
 
         header.Execute2()
+        Try
         While Not header.IsEndOfFile()
             Dim sd As New HeaderData()
             sd.ACCOUNT_REF = header.GetFieldValue("ACCOUNT_REF")
@@ -89,7 +90,9 @@ Module TransactionLoader
             arr.Add(sd)
             header.MoveToNextRecord()
         End While
+        Finally
         header.CloseAll()
+        End Try
         Return arr
     End Function
 
@@ -120,6 +123,7 @@ Module TransactionLoader
 
         header.Execute2()
 
+        Try
         While Not header.IsEndOfFile()
             sh = New ProjectTransaction()
             sh.SetEntryId(header.GetFieldValue(ProjectTransaction.Fields.RECORD_NO))
@@ -173,7 +177,9 @@ Module TransactionLoader
         End While
 
 
+        Finally
         header.CloseAll()
+        End Try
 
         Return resultArr
 
