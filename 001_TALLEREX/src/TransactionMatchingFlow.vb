@@ -128,7 +128,7 @@ Friend Module TransactionMatchingFlow
 
         ProgressReporter2.ReportProgress(10, My.Resources.OPENING_MATCH_FILE, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
 
-        Dim transactionMatchingFile As ExcelDocument
+        Dim transactionMatchingFile As ExcelDocument = Nothing
         Dim transactionMatchingWorksheet As ExcelWorksheet
 
         Try
@@ -138,11 +138,16 @@ Friend Module TransactionMatchingFlow
             transactionMatchingFile = AppEnvironment.ExcelService.getExcelFileContents()
             transactionMatchingWorksheet = transactionMatchingFile.getSelectedWorksheet()
         Catch ex As RecoverableException
+            If transactionMatchingFile IsNot Nothing Then transactionMatchingFile.Dispose()
             Throw New RecoverableException()
+        Catch ex As Exception
+            If transactionMatchingFile IsNot Nothing Then transactionMatchingFile.Dispose()
+            Throw
         End Try
 
         ' An empty sheet stops here, before any row checks or progress past 10.
         If transactionMatchingWorksheet.spreadsheetRows.Count = 0 Then
+            transactionMatchingFile.Dispose()
             Throw New RecoverableException(My.Resources.MATCHSHEETEMPTY)
         End If
 
@@ -288,7 +293,7 @@ Friend Module TransactionMatchingFlow
                             transactionMatch.Errors.Add(My.Resources.TAX_CODE_ON_ & transactionMatch.TransactionNumber & My.Resources._AND & transactionMatchNumber)
                         End If
                     Catch ex As Exception
-                        transactionMatch.Errors.Add(My.Resources.PRIMARY_TRANSACTION_NUMBER & transactionMatch.TransactionNumber & My.Resources.DOES_NOT_EXIST_IN)
+                        transactionMatch.Errors.Add(CStr(transactionMatchNumber) & My.Resources.DOES_NOT_EXIST_IN)
                     End Try
                 End If
 
