@@ -133,16 +133,19 @@ Friend Module UpdateRunner
         End Try
         Dim isRunning As Boolean = False
         Try
-            isRunning = BackgroundServiceClient.IsBackgroundServiceRunning("")
-        Catch ex As RecoverableException
-            isRunning = False
+            Try
+                isRunning = BackgroundServiceClient.IsBackgroundServiceRunning("")
+            Catch ex As RecoverableException
+                isRunning = False
+            End Try
+            If isRunning Then
+                ' Only a running service is sent the user. Communication is closed afterwards either
+                ' way.
+                BackgroundServiceClient.SendUserToBackgroundService("")
+            End If
+        Finally
+            AppEnvironment.CommonLibrary.closeServerCommunication()
         End Try
-        If isRunning Then
-            ' Only a running service is sent the user. Communication is closed afterwards either
-            ' way.
-            BackgroundServiceClient.SendUserToBackgroundService("")
-        End If
-        AppEnvironment.CommonLibrary.closeServerCommunication()
         Return isRunning
     End Function
 
@@ -155,8 +158,11 @@ Friend Module UpdateRunner
             Return
         End Try
         ' Sent only after communication is established. Any failure to connect returns silently.
-        BackgroundServiceClient.SendServiceCommand("")
-        AppEnvironment.CommonLibrary.closeServerCommunication()
+        Try
+            BackgroundServiceClient.SendServiceCommand("")
+        Finally
+            AppEnvironment.CommonLibrary.closeServerCommunication()
+        End Try
     End Sub
 
 #Region "Register SDO"
@@ -165,8 +171,9 @@ Friend Module UpdateRunner
     ''' </summary>
     ''' <remarks></remarks>
     Friend Function ShowSdoRegistration() As Boolean
-        Dim frmRegister As New FrmRegisterSdo
-        frmRegister.ShowDialog()
+        Using frmRegister As New FrmRegisterSdo
+            frmRegister.ShowDialog()
+        End Using
         'Have to call the argument-less saveData() function here
         Return CBool(SageAccountsSession.GetApplicationObject().saveData())
     End Function
