@@ -148,7 +148,7 @@ Module YearEndFundDeptData
                         NominalGroups(i).getHeader.FOREIGN_TAX_AMOUNT = 0
                         .FOREIGN_AMOUNT_PAID += splt.foreignNetAmount * spltDirOut
                         .EURO_GROSS += splt.netAmount * spltDirOut
-                        .FOREIGN_GROSS += splt.netAmount * spltDirOut
+                        .FOREIGN_GROSS += splt.foreignNetAmount * spltDirOut
                     End With
                 Else
                     'register a new total for an account
@@ -166,7 +166,7 @@ Module YearEndFundDeptData
                         .AMOUNT_PAID = splt.netAmount * spltDirOut
                         .FOREIGN_AMOUNT_PAID = splt.foreignNetAmount * spltDirOut
                         .EURO_GROSS = splt.netAmount * spltDirOut
-                        .FOREIGN_GROSS = splt.netAmount * spltDirOut
+                        .FOREIGN_GROSS = splt.foreignNetAmount * spltDirOut
                         ' The group keys are set from the split here, and the search loops above
                         ' match on these fields.
                         detailsDummy.BANK_CODE = splt.NOMINAL_CODE
@@ -201,7 +201,7 @@ Module YearEndFundDeptData
                         FundGroups(i).getHeader.FOREIGN_TAX_AMOUNT = 0
                         .FOREIGN_AMOUNT_PAID += splt.foreignNetAmount * spltDirOut
                         .EURO_GROSS += splt.netAmount * spltDirOut
-                        .FOREIGN_GROSS += splt.netAmount * spltDirOut
+                        .FOREIGN_GROSS += splt.foreignNetAmount * spltDirOut
                     End With
                 Else
                     'register a new total for an account
@@ -217,7 +217,7 @@ Module YearEndFundDeptData
                         .AMOUNT_PAID = splt.netAmount * spltDirOut
                         .FOREIGN_AMOUNT_PAID = splt.foreignNetAmount * spltDirOut
                         .EURO_GROSS = splt.netAmount * spltDirOut
-                        .FOREIGN_GROSS = splt.netAmount * spltDirOut
+                        .FOREIGN_GROSS = splt.foreignNetAmount * spltDirOut
                         detailsDummy.CONTRA_FUND_CODE = CStr(splt.fundNumber)
                         detailsDummy.DEPT_CODE = CStr(splt.departmentCode)
                     End With
@@ -293,7 +293,7 @@ Module YearEndFundDeptData
             split.netAmount = details.getHeader.NET_AMOUNT
             split.amountPaid = details.getHeader.AMOUNT_PAID
             split.foreignGrossAmt = details.getHeader.FOREIGN_GROSS
-            split.DEPOSIT_DATE = Date.Now
+            split.DEPOSIT_DATE = details.getHeader.DATE
             split.VAT_RECONCILED_DATE = Nothing
             split.USER_NAME = details.getHeader.username
             split.NOMINAL_CODE = details.getHeader.BANK_CODE
@@ -346,11 +346,13 @@ Module YearEndFundDeptData
             split.netAmount = details.getHeader.NET_AMOUNT
             split.amountPaid = details.getHeader.AMOUNT_PAID
             split.foreignGrossAmt = details.getHeader.FOREIGN_GROSS
-            split.DEPOSIT_DATE = Date.Now
+            split.DEPOSIT_DATE = details.getHeader.DATE
             split.VAT_RECONCILED_DATE = Nothing
             split.USER_NAME = details.getHeader.username
             split.NOMINAL_CODE = details.getHeader.BANK_CODE
             split.taxCode = 9
+            split.type = details.getHeader.type
+            split.typeAsSdoInteger = details.getHeader.typeAsSdoInteger
             split.fundNumber = CInt(details.CONTRA_FUND_CODE)
             split.departmentCode = CUShort(details.DEPT_CODE)
             details.getHeader.splits.Add(split)
