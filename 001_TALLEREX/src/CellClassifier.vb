@@ -252,6 +252,7 @@ Partial Module CellClassifier
     ImportForm.logTextBox.Text = String.Empty
     ImportForm.ShowDialog()
     RemoveHandler AppEnvironment.CommonLibrary.ProgressChanged, AddressOf OnProgressChanged
+    ImportForm.Dispose()
   End Sub
 
   Friend Sub ImportFolder(ByVal pstrFolder As String)
@@ -261,7 +262,8 @@ Partial Module CellClassifier
       Dim dlgResponse As DialogResult
 
       dlgResponse = DialogResult.Cancel
-      With New SaveFileDialog
+      Using saveDialog As New SaveFileDialog
+      With saveDialog
         .AddExtension = True
         .DefaultExt = StringTable.Lookup(-1251725853)
         .FileName = StringTable.Lookup(-1251725867) & Now.ToString(StringTable.Lookup(-1251725875))
@@ -280,6 +282,7 @@ Partial Module CellClassifier
 
         LogFilePath = .FileName
       End With
+      End Using
 
       ' File.Create returns an open stream that holds the file. Closing it at once leaves an empty
       ' file and releases it, so AppendAllLines below can open it; it also empties a file the user

@@ -274,6 +274,7 @@ Module CustomerDeduplicator
         showConfirmation(FrmFilters, filteredData)
 
         FrmFilters.ShowDialog()
+        FrmFilters.Dispose()
         FrmFilters = Nothing
 
         If AppEnvironment.ModuleState = AppEnvironment.MergeStep.Accepted Then 'come back if they pressed ok 

@@ -416,7 +416,7 @@ Partial Public Class FrmBulkInvoicing
             cmsMenu.Items.Add(tsmOption)
         End If
         AddHandler cmsMenu.Closed, Sub(s As Object, ev As ToolStripDropDownClosedEventArgs) Me.BeginInvoke(New MethodInvoker(AddressOf cmsMenu.Dispose))
-        cmsMenu.Show(Me, pos)
+        cmsMenu.Show(pos)
 
     End Sub
 

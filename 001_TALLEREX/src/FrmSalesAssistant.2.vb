@@ -20,6 +20,7 @@ Partial Public Class FrmSalesAssistant
     ''' </summary>
     Private _invoiceSortColumn As DataGridViewColumn
     Private _invoiceSortOrder As SortOrder
+    Private _invoiceMenu As ContextMenuStrip
 
 #Region "Salesman Templates Form Layout Smart Code"
     Private Sub SendSalesOrder(sender As Object, e As EventArgs)
@@ -309,6 +310,8 @@ Partial Public Class FrmSalesAssistant
     Private Sub BuildInvoiceContextMenu(i As Invoice, point As Point, mnuIds As List(Of String))
         Dim c As Customer
         Dim cmMenu As New ContextMenuStrip
+        If _invoiceMenu IsNot Nothing Then _invoiceMenu.Dispose()
+        _invoiceMenu = cmMenu
         Dim selectedEmails As List(Of Integer)
 
         If mnuIds.Contains("Open Invoice") Then
@@ -386,7 +389,7 @@ Partial Public Class FrmSalesAssistant
             End If
         End If
 
-        cmMenu.Show(Me, point)
+        cmMenu.Show(point)
     End Sub
     Private Sub SendInvoice(sender As Object, e As EventArgs)
         Dim i As Invoice = sender.Tag

@@ -9,6 +9,7 @@ Partial Class FrmSalesAssistant
     Private _updatingControls As Boolean
 
     Private _dynamicControls As List(Of Control)
+    Private _transactionMenu As ContextMenuStrip
 
 
     Private Sub ShowCustomerDetails(ByRef customer As CustomerFunctions.Customer, ByVal cc As CreditControllerFunctions.CcCustomer)
@@ -280,6 +281,8 @@ Partial Class FrmSalesAssistant
         context.tran = tran
 
         Dim menu As New ContextMenuStrip
+        If _transactionMenu IsNot Nothing Then _transactionMenu.Dispose()
+        _transactionMenu = menu
 
         'remove from hold
         If options.Contains(StringLookup.Lookup(-1251670558)) Then
@@ -305,7 +308,7 @@ Partial Class FrmSalesAssistant
 
 
         'show menu
-        menu.Show(Me, location)
+        menu.Show(location)
 
     End Sub
 

@@ -554,7 +554,7 @@ Partial Public Class FrmSalesAssistant
 
         End If
 
-        menu.Show(Me, location)
+        menu.Show(location)
 
     End Sub
 

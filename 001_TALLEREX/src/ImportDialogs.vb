@@ -18,9 +18,10 @@ Friend Module ImportDialogs
 	Friend Function ShowWarnings(ByVal warningDictionary As Dictionary(Of Integer, List(Of String))) As DialogResult
 		Dim details As List(Of String) = CollectMessages(warningDictionary, 100, StringTable.Lookup(-1251693376))
 
-		Dim therForm As New TALLEREX.FrmImportInvoicesWarning
-		therForm.AddFileButtons(details)
-		Return therForm.ShowDialog()
+		Using therForm As New TALLEREX.FrmImportInvoicesWarning
+			therForm.AddFileButtons(details)
+			Return therForm.ShowDialog()
+		End Using
 	End Function
 
 	''' <summary>

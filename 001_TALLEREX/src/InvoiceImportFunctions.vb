@@ -20,7 +20,7 @@ Module InvoiceImportFunctions
   End Function
 
   Private Function selectImportFile() As String
-    Dim openFileDialog As New OpenFileDialog()
+    Using openFileDialog As New OpenFileDialog()
     openFileDialog.Filter = ""
     openFileDialog.FilterIndex = 2
     openFileDialog.RestoreDirectory = True
@@ -33,6 +33,7 @@ Module InvoiceImportFunctions
         Return fileName
       End If
     End If
+    End Using
     Throw New RecoverableException("")
   End Function
 

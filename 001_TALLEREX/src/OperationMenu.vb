@@ -220,6 +220,7 @@ Friend Module OperationMenu
                 Case OperationId.PayrollExporter
                     Dim payrollForm As New FrmPayrollExporter
                     payrollForm.ShowDialog()
+                    payrollForm.Dispose()
                 Case OperationId.PurchaseOrderTotals
                     RangeExporter.RunExport()
                 Case OperationId.CustomerAnalysis

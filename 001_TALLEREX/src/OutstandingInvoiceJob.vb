@@ -61,8 +61,14 @@ Public Module OutstandingInvoiceJob
             monitorForm.ShowSecondState()
         End If
         AppEnvironment.MainForm = monitorForm
-        monitorForm.ShowDialog()
-        AppEnvironment.MainForm = Nothing
+        Try
+            monitorForm.ShowDialog()
+        Finally
+            If AppEnvironment.MainForm Is monitorForm Then
+                AppEnvironment.MainForm = Nothing
+            End If
+            monitorForm.Dispose()
+        End Try
     End Sub
 
     Partial Friend Class ScheduleState

@@ -20,8 +20,12 @@ Friend Module ServiceStatusDialog
             ' MainForm points at the dialog only while it is shown modally.
             AppEnvironment.MainForm = statusForm
             statusForm.ShowDialog()
-            AppEnvironment.MainForm = Nothing
         Catch ex As RecoverableException
+        Finally
+            If AppEnvironment.MainForm Is statusForm Then
+                AppEnvironment.MainForm = Nothing
+            End If
+            statusForm.Dispose()
         End Try
         ' After the dialog, progress is reported with zero and empty values, and server
         ' communication is closed. This also happens when a RecoverableException was caught.
@@ -54,8 +58,12 @@ Friend Module AlternateStatusDialog
             statusForm.initialise(serviceName, serviceDescription, soundFile, executableName, configName, False, Nothing, TALLEREX.FrmServiceStatus.ServiceStatusMode.Address, False, queueOperationLicensed)
             AppEnvironment.MainForm = statusForm
             statusForm.ShowDialog()
-            AppEnvironment.MainForm = Nothing
         Catch ex As RecoverableException
+        Finally
+            If AppEnvironment.MainForm Is statusForm Then
+                AppEnvironment.MainForm = Nothing
+            End If
+            statusForm.Dispose()
         End Try
         Dim progress As Integer = 0
         Dim text As String = String.Empty

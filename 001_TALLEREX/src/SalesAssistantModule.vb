@@ -47,7 +47,7 @@ Friend Module SalesAssistantModule
 		End If
 	End Sub
 	Private Sub configureCreditLimitThresholdNotifications()
-		Dim frm As New FrmConfigureCreditLimitThresholdNotifications
+		Using frm As New FrmConfigureCreditLimitThresholdNotifications
 		frm.setList(salesConsultantList)
 		' The list is replaced and sent only on OK; any other result leaves the server data
 		' untouched.
@@ -55,6 +55,7 @@ Friend Module SalesAssistantModule
 			salesConsultantList = frm.getList()
 			doSendSalesConsultantList(salesConsultantList)
 		End If
+		End Using
 		AppEnvironment.CommonLibrary.closeServerCommunication()
 	End Sub
 End Module

@@ -30,6 +30,7 @@ Module SearchWorkflow
         'Show the data searcher form
         Dim FrmSearcher As New FrmDataSearcher
         FrmSearcher.ShowDialog()
+        FrmSearcher.Dispose()
     End Sub
 
     Friend Function FindMatchingObjects(ByVal DataSetName As String, ByVal FieldName As String, ByVal FieldValue As String) As List(Of SageDataObject)

@@ -22,9 +22,13 @@ Module ServiceStatusLauncher
             ' MainForm points at this form only while the modal dialog is open.
             AppEnvironment.MainForm = form
             CType(form, Form).ShowDialog()
-            AppEnvironment.MainForm = Nothing
         Catch ex As RecoverableException
             'exception already displayed to the user
+        Finally
+            If AppEnvironment.MainForm Is form Then
+                AppEnvironment.MainForm = Nothing
+            End If
+            form.Dispose()
         End Try
 
         ' Progress is reset to zero after the dialog closes, whether or not a RecoverableException

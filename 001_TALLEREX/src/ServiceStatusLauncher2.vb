@@ -26,10 +26,14 @@ Module ServiceStatusLauncher2
 
             AppEnvironment.MainForm = serviceForm
             serviceForm.ShowDialog()
-            AppEnvironment.MainForm = Nothing
         Catch ex As AdvantageCommonCode.RecoverableException
             'User may cancel this from changing which operation is about to occur.
 
+        Finally
+            If AppEnvironment.MainForm Is serviceForm Then
+                AppEnvironment.MainForm = Nothing
+            End If
+            serviceForm.Dispose()
         End Try
 
         ' Reached whether or not a RecoverableException was caught. Progress is reset to zero and

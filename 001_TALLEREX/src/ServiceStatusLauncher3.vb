@@ -16,9 +16,13 @@ Friend Module ServiceStatusLauncher3
             ss.Width = 850
             AppEnvironment.MainForm = ss
             ss.ShowDialog()
-            AppEnvironment.MainForm = Nothing
         Catch ex As AdvantageCommonCode.RecoverableException
             'user alerted, do nothing more
+        Finally
+            If AppEnvironment.MainForm Is ss Then
+                AppEnvironment.MainForm = Nothing
+            End If
+            ss.Dispose()
         End Try
 
         ' These steps follow the Try, so they also run after a caught RecoverableException; any

@@ -19,9 +19,13 @@ Friend Module ServiceStatusLauncher4
             ' MainForm points at the dialog only while it is open.
             AppEnvironment.MainForm = serviceStatus
             serviceStatus.ShowDialog()
-            AppEnvironment.MainForm = Nothing
         Catch ex As AdvantageCommonCode.RecoverableException
 
+        Finally
+            If AppEnvironment.MainForm Is serviceStatus Then
+                AppEnvironment.MainForm = Nothing
+            End If
+            serviceStatus.Dispose()
         End Try
 
         ' Reached also after a RecoverableException, which is swallowed, so progress and the

@@ -358,6 +358,7 @@ Module SupplierMergeHelper
         FillConfirmation(form, selectedCodes, targetCode)
 
         form.ShowDialog()
+        form.Dispose()
         form = Nothing
 
     End Sub

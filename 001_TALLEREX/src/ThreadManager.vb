@@ -64,9 +64,14 @@ Friend Module BackgroundFileImporter
         ' the dialog closes.
         AppEnvironment.MainForm = frm
 
-        frm.ShowDialog()
-
-        AppEnvironment.MainForm = Nothing
+        Try
+            frm.ShowDialog()
+        Finally
+            If AppEnvironment.MainForm Is frm Then
+                AppEnvironment.MainForm = Nothing
+            End If
+            frm.Dispose()
+        End Try
 
     End Sub
 

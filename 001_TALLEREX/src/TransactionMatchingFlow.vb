@@ -28,6 +28,7 @@ Friend Module TransactionMatchingFlow
 
             End If
         End If
+        frmTransactionMatching.Dispose()
     End Sub
 
     ''' <summary>

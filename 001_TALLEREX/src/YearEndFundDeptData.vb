@@ -32,6 +32,7 @@ Module YearEndFundDeptData
 
         Dim sageYrEndFundDeptFix As New FrmYearEndFundDeptFix
         sageYrEndFundDeptFix.ShowDialog()
+        sageYrEndFundDeptFix.Dispose()
 
     End Sub
     ''' <summary>
