@@ -154,7 +154,7 @@ Friend Module CodeListController
     End Function
 
     Private Sub Grid_CellValueChanged(ByVal grid As System.Windows.Forms.DataGridView, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
-        Dim value As String = CStr(grid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
+        Dim value As String = Convert.ToString(grid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
         Dim item As CodeData.CodeItem = CType(grid.Rows(e.RowIndex).Tag, CodeData.CodeItem)
         Try
             ValidateCell(value, e.ColumnIndex, e.RowIndex)
@@ -231,6 +231,7 @@ Friend Module CodeListController
         PopulateGrid(codeListForm, CodeData.Codes)
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Arrow
         codeListForm.ShowDialog()
+        codeListForm.Dispose()
         codeListForm = Nothing
     End Sub
 
@@ -238,6 +239,7 @@ Friend Module CodeListController
         Dim confirmationForm As New TALLEREX.FrmConfirmation
         PopulateConfirmation(confirmationForm, CodeData.Codes)
         confirmationForm.ShowDialog()
+        confirmationForm.Dispose()
         confirmationForm = Nothing
     End Sub
 

@@ -329,7 +329,7 @@ Module StockCodeUpdate
     End Function
     Private Sub grid_CellValueChanged(ByVal senderGrid As DataGridView, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
         ' The checkbox column's Boolean value arrives here converted to a String.
-        Dim theActualValue As String = CType(senderGrid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, String)
+        Dim theActualValue As String = Convert.ToString(senderGrid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
         Dim prodCode As ProductCode = CType(senderGrid.Rows(e.RowIndex).Tag, ProductCode)
 
         Try
@@ -404,12 +404,13 @@ Module StockCodeUpdate
 
             Case 2 'make inactive
 
-                ' A company version below 21 blocks both deactivating and reactivating.
-                If SageAccountsSession.GetCompanyVersion() < 21 Then
+                Dim prod As ProductCode = CType(senderGrid.Rows(RowNumber).Tag, ProductCode)
+
+                ' A company version below 21 blocks both deactivating and reactivating; the
+                ' original value, restored after a rejection, is let through.
+                If SageAccountsSession.GetCompanyVersion() < 21 AndAlso (value = YES_LONG) <> (prod.INACTIVE_FLAG <> 0) Then
                     Throw New CellValidationException("You cannot make code inactive.  The version of Sage you are using does not allow this.")
                 End If
-
-                Dim prod As ProductCode = CType(senderGrid.Rows(RowNumber).Tag, ProductCode)
 
                 ' Only deactivation depends on stock: both the in-stock and allocated quantities
                 ' must be zero. For example, 0 in stock with 2 allocated is rejected.
