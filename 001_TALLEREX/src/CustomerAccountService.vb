@@ -193,9 +193,10 @@ Module CustomerAccountService
             End If
         Next
 
-        ' Taken before ReleaseRecord so the record is not used after release.
+        ' Taken before ReleaseObject so the record is not used after release.
         Dim salesRecordNumber As Integer = CInt(CallByName(record.GetInstance(), StringTable.Lookup(-1251512706), CallType.Get))
         LateBindingHelper.SaveRecord(record)
+        LateBindingHelper.ReleaseObject(record)
 
         SageDataSync.LoadRecords(StringTable.Lookup(-1251480591), StringTable.Lookup(-1251482664), customer.ACCOUNT_REF, MessageKind.Update,
             New List(Of ParameterModels.ChangeLogEntry) From {

@@ -760,18 +760,22 @@ Public Module DataExporter
         element.TabIndex = CInt(CallByName(objects, StringTable.Lookup(-1251476483), CallType.Get))
 
         Dim fields As Object = CallByName(objects, StringTable.Lookup(-1251482656), CallType.Get)
+        Try
 
         ' When Window is set, that field's display value becomes SpreadsheetName and so part of
         ' the file name. This read is outside the per-field Try, so a tab without the Window field
         ' makes GetTab throw, and the caller drops the tab entirely.
         If target.Window <> String.Empty Then
             Dim sheetField As Object = CallByName(fields, StringTable.Lookup(-1251482665), CallType.Get, target.Window)
+            Try
 
             element.SpreadsheetName = CStr(CallByName(sheetField, StringTable.Lookup(-1251491397), CallType.Get))
 
             ' The COM reference is released now rather than left for garbage collection, so the
             ' session does not keep the field object alive while the remaining fields are read.
-            CommonUtilities.ReleaseComObject(sheetField)
+            Finally
+                CommonUtilities.ReleaseComObject(sheetField)
+            End Try
         End If
 
         For Each objName As String In target.Spreadsheets
@@ -797,7 +801,9 @@ Public Module DataExporter
         ' The collection is released only after every field has been read from it, because each
         ' field was fetched through it. Releasing it earlier would leave the reads above working
         ' on a released object.
-        CommonUtilities.ReleaseComObject(fields)
+        Finally
+            CommonUtilities.ReleaseComObject(fields)
+        End Try
 
         Return element
     End Function

@@ -77,6 +77,7 @@ Friend NotInheritable Class InstanceGuard
 
             ' Waits one time, up to 5000 ms, and treats a timeout as another instance running.
             If Not pMutex.WaitOne(5000, False) Then
+                pMutex.Close()
                 Throw New AdvantageCommonCode.FatalException(StringTable.Lookup(-1251923650) & CStr(maxMutexTries) & StringTable.Lookup(-1251880907))
             End If
         Catch pAbMutex

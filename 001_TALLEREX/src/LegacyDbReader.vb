@@ -85,6 +85,7 @@ Friend NotInheritable Class LegacyDbReader
         Catch ex As Exception
             Debugger.Break()
             Logger.WriteLog(Logger.LogLevel.ERROR, "Query execution failed: " & ex.ToString, 0, 0, 0)
+            mCn.Close()
             Throw
         End Try
     End Sub

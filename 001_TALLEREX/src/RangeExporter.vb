@@ -241,7 +241,7 @@ Module RangeExporter
         End If
 
         ' StreamWriter with only a path writes UTF-8 without a byte order mark.
-        Dim fs As StreamWriter = New StreamWriter(fName)
+        Using fs As StreamWriter = New StreamWriter(fName)
 
         fs.Write(ExportRow.getHeadings())
 
@@ -257,8 +257,9 @@ Module RangeExporter
             Next
         Next
 
-        ' Closing flushes the content before the file is handed to its associated application.
-        fs.Close()
+        ' End Using closes the writer, also when a write fails. Closing flushes the content before
+        ' the file is handed to its associated application.
+        End Using
         System.Diagnostics.Process.Start(fName)
     End Sub
 

@@ -644,6 +644,7 @@ Module SageCrm
       command.Parameters.AddWithValue(StringLookup.Lookup(-1251885793), accountRec.RecordId)
       Dim reader As SqlDataReader = command.ExecuteReader()
       DataAccessHelper.ResetOrdinalCache()
+      Try
       While reader.Read()
         Dim row As IDataRecord = reader
         Dim contact As Contact2 = New Contact2()
@@ -661,7 +662,9 @@ Module SageCrm
         contact.Account = accountRec
         contacts.Add(contact)
       End While
-      reader.Close()
+      Finally
+        reader.Close()
+      End Try
       If contacts.Count = 0 Then
         Throw New FatalException(StringLookup.Lookup(-1251914733) & CStr(accountRec.RecordId))
       End If
@@ -846,6 +849,7 @@ Module SageCrm
       sql &= StringLookup.Lookup(-1251916189)
       Dim reader As SqlDataReader = DataAccessHelper.ExecuteReaderFor(DatabaseConfig.LocalDBConnection, sql)
       DataAccessHelper.ResetOrdinalCache()
+      Try
       While reader.Read()
         Dim row As IDataRecord = reader
         Dim contact As Contact2 = New Contact2()
@@ -864,7 +868,9 @@ Module SageCrm
           End If
         End Try
       End While
-      reader.Close()
+      Finally
+        reader.Close()
+      End Try
       ' This flag is set only after a complete read. If the load throws, the next call retries
       ' with fresh collections.
       s_contactsLoaded = True

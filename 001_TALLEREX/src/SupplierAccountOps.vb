@@ -69,11 +69,13 @@ Module SupplierAccountOps
         Logger.WriteLog(Logger.LogLevel.NONE, StringTable.Lookup(-1251980466) & supplier.ACCOUNT_REF & StringTable.Lookup(-1251501373) & supplier.new_ACCOUNT_REF, 0, 0, 0)
         ' This is read from the old account before any pass changes it, and it is handed only to
         ' the first pass.
-        Dim analysis As Object = CallByName(LateBindingHelper.OpenRecord(StringTable.Lookup(-1251480605), New Dictionary(Of String, String) From {{StringTable.Lookup(-1251482664), supplier.ACCOUNT_REF}}, LookupMode.Read).GetInstance(), StringTable.Lookup(-1251980528), CallType.Get)
+        Dim accountRecord As LateBindingHelper.LateBoundObject = LateBindingHelper.OpenRecord(StringTable.Lookup(-1251480605), New Dictionary(Of String, String) From {{StringTable.Lookup(-1251482664), supplier.ACCOUNT_REF}}, LookupMode.Read)
+        Dim analysis As Object = CallByName(accountRecord.GetInstance(), StringTable.Lookup(-1251980528), CallType.Get)
         ' Only this pass's ranges are returned; the passes below run for their changes alone. The
         ' same six-field list appears again in the index pass below.
         Dim allRanges As List(Of AccountRange) = SageDataSync.LoadRecords(StringTable.Lookup(-1251491153), StringTable.Lookup(-1251490920), supplier.ACCOUNT_REF, MessageKind.Ledger,
                                                             New List(Of ParameterModels.ChangeLogEntry) From {New ParameterModels.ChangeLogEntry(StringTable.Lookup(-1251482664), supplier.ACCOUNT_REF, supplier.new_ACCOUNT_REF, StringTable.Lookup(-1251512465), New List(Of String) From {StringTable.Lookup(-1251596156), StringTable.Lookup(-1251596148), StringTable.Lookup(-1251596172), StringTable.Lookup(-1251596164), StringTable.Lookup(-1251596188), StringTable.Lookup(-1251594456)})}, analysis)
+        LateBindingHelper.ReleaseObject(accountRecord)
 
         SageDataSync.LoadRecords(StringTable.Lookup(-1251488611), StringTable.Lookup(-1251490920), supplier.ACCOUNT_REF, MessageKind.Detail, New List(Of ParameterModels.ChangeLogEntry) From {New ParameterModels.ChangeLogEntry(StringTable.Lookup(-1251538747), supplier.ACCOUNT_REF, supplier.new_ACCOUNT_REF)}, Nothing)
 
@@ -117,6 +119,7 @@ Module SupplierAccountOps
         ' The id is taken before the save and is used to mark the record after it.
         Dim recordId As Integer = CInt(CallByName(record.GetInstance(), StringTable.Lookup(-1251980597), CallType.Get))
         LateBindingHelper.SaveRecord(record)
+        LateBindingHelper.ReleaseObject(record)
         SupplierAccountMigration.MarkPurchaseRecord(recordId)
     End Sub
 
@@ -158,9 +161,11 @@ Module SupplierAccountOps
         Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)
 
         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251980746), 0, 0, 0)
-        If Not CallByName(LateBindingHelper.OpenRecord(StringTable.Lookup(-1251480605), New Dictionary(Of String, String) From {{StringTable.Lookup(-1251482664), supplier.ACCOUNT_REF}}, LookupMode.Read).GetInstance(), StringTable.Lookup(-1251980781), CallType.Get) Then
+        Dim record As LateBindingHelper.LateBoundObject = LateBindingHelper.OpenRecord(StringTable.Lookup(-1251480605), New Dictionary(Of String, String) From {{StringTable.Lookup(-1251482664), supplier.ACCOUNT_REF}}, LookupMode.Read)
+        If Not CallByName(record.GetInstance(), StringTable.Lookup(-1251980781), CallType.Get) Then
             Logger.WriteLog(Logger.LogLevel.[ERROR], StringTable.Lookup(-1251980796), 0, 0, 0)
         End If
+        LateBindingHelper.ReleaseObject(record)
     End Sub
 
     ''' <summary>
