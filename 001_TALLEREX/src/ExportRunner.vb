@@ -38,7 +38,7 @@ Friend NotInheritable Class ExportRunner
         Dim fields = GetType(Employee).GetFields().Where(Function(f) Not f.FieldType.IsGenericType AndAlso f.FieldType IsNot GetType(EmployeePaymentSummary)).ToList()
         Dim lines As New List(Of String) From {String.Join(",", fields.Select(Function(f) f.Name))}
         For Each employee In employees
-            lines.Add(String.Join(",", fields.Select(Function(f) Convert.ToString(f.GetValue(employee)))))
+            lines.Add(String.Join(",", fields.Select(Function(f) Convert.ToString(f.GetValue(employee))).Select(Function(t) If(t.IndexOfAny({","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0, """" & t.Replace("""", """""") & """", t))))
         Next
         File.WriteAllLines(fileName, lines)
     End Sub

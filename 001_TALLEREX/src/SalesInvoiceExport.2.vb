@@ -147,11 +147,11 @@ Partial Friend Module SalesInvoiceExport
             End Using
         End Sub
 
-        ''' <summary>The values as one CSV record; a value holding a comma or quote is quoted.</summary>
+        ''' <summary>The values as one CSV record; a value holding a comma, quote or line break is quoted.</summary>
         Friend Shared Function CsvRecord(ParamArray values As Object()) As String
             Return String.Join(",", values.Select(Function(v)
                                                       Dim text As String = If(TypeOf v Is Double, CDbl(v).ToString("0.00", Globalization.CultureInfo.InvariantCulture), Convert.ToString(v, Globalization.CultureInfo.InvariantCulture))
-                                                      Return If(text.IndexOfAny({","c, """"c}) >= 0, """" & text.Replace("""", """""") & """", text)
+                                                      Return If(text.IndexOfAny({","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0, """" & text.Replace("""", """""") & """", text)
                                                   End Function))
         End Function
 
