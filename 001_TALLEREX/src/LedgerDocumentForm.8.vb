@@ -31,12 +31,14 @@ Partial Public NotInheritable Class LedgerDocumentForm
     Private Sub OnRecallMemorisedOrderClick(sender As System.Object, e As System.EventArgs)
         Dim f As New FrmRecallMemorisedPO
         f.ShowDialog()
+        f.Dispose()
 
     End Sub
 
     Private Sub OnMemoriseOrderClick(sender As System.Object, e As System.EventArgs)
         Dim f As New FrmMemorisePO
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
     ''' <summary>
@@ -82,6 +84,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
             DeliveryAddress4TextBox.Text = address.addressLine4
             DeliveryAddress5TextBox.Text = address.addressLine5
         End If
+        addressForm.Dispose()
     End Sub
 
 #Region "GridViewFunctions"
@@ -634,7 +637,14 @@ Partial Public NotInheritable Class LedgerDocumentForm
         ' totals are not recalculated. Valid text is rewritten in the same money format the grid
         ' uses before totals run.
         Try
-            Dim rate As Decimal = Decimal.Parse(sender.Text)
+            ' A typed period, the only separator the keypress filter allows, is read as the
+            ' culture's decimal separator when that separator is not already present.
+            Dim inputText As String = sender.Text
+            Dim currentDecimalSeparator As String = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+            If currentDecimalSeparator <> "." AndAlso Not inputText.Contains(currentDecimalSeparator) Then
+                inputText = inputText.Replace(".", currentDecimalSeparator)
+            End If
+            Dim rate As Decimal = Decimal.Parse(inputText)
             sender.Text = Format(rate, StringTable.Lookup(-1251573808))
             Dim isHeaderDiscount As Boolean = False
             If sender Is txtHeaderDiscount Then

@@ -145,6 +145,7 @@ Module LedgerMaintenance
     Private Sub ShowTransactionDeleter()
         Dim transactionEditor As New FrmTransactionDeleter()
         transactionEditor.ShowDialog()
+        transactionEditor.Dispose()
     End Sub
 
     ''' <summary>
@@ -1187,10 +1188,10 @@ Module LedgerMaintenance
 
         Dim finYearMonth As Byte = SetupDataFunctions.SetupData.getSetupData(TALLEREX.Constants.AccountFilter.SINGLE, False).FINYEAR_MONTH
         Dim postedDateMonth As Integer = thisDate.Month
-        ' Example: with FINYEAR_MONTH 4, a May posting gives 12 - 4 + 5 = 13, which wraps to
-        ' period 1, and an April posting gives period 12. A result outside 1 to 12, which a
+        ' Example: with FINYEAR_MONTH 4, an April posting gives 13 - 4 + 4 = 13, which wraps to
+        ' period 1, and a March posting gives period 12. A result outside 1 to 12, which a
         ' FINYEAR_MONTH above 12 can produce, matches no Case and changes nothing.
-        Dim month As Integer = 12 - finYearMonth + postedDateMonth
+        Dim month As Integer = 13 - finYearMonth + postedDateMonth
 
         If month > 12 Then
             month -= 12
@@ -1524,8 +1525,8 @@ Module LedgerMaintenance
             ' FOREIGN_NET_AMOUNT 150.
             headerRecord.FOREIGN_TAX_AMOUNT = headerRecord.TAX_AMOUNT * headerRecord.FOREIGN_RATE
             headerRecord.FOREIGN_NET_AMOUNT = headerRecord.NET_AMOUNT * headerRecord.FOREIGN_RATE
-            headerRecord.FOREIGN_GROSS = headerRecord.NET_AMOUNT + headerRecord.FOREIGN_TAX_AMOUNT
-            headerRecord.EURO_GROSS = headerRecord.NET_AMOUNT + headerRecord.FOREIGN_TAX_AMOUNT
+            headerRecord.FOREIGN_GROSS = headerRecord.FOREIGN_NET_AMOUNT + headerRecord.FOREIGN_TAX_AMOUNT
+            headerRecord.EURO_GROSS = headerRecord.NET_AMOUNT + headerRecord.TAX_AMOUNT
 
             HeaderData.updateRecordByDirectFileAccess(headerRecord)
         End If

@@ -60,7 +60,13 @@ Friend Module NumericInputHelpers
             Dim currentNegativeSign As String = CultureInfo.CurrentCulture.NumberFormat.NegativeSign
             ' Unlike ParseControlDecimal, the culture's negative sign is kept, so "-$12.50"
             ' becomes "-12.50".
-            Dim regText As String = Regex.Replace(c, "[^0-9\" & currentDecimalSeparator & currentNegativeSign & "]", String.Empty)
+            ' A typed period is read as the culture's decimal separator when that separator is not
+            ' already present, as in ParseControlDecimal.
+            Dim inputText As String = c
+            If currentDecimalSeparator <> "." AndAlso Not inputText.Contains(currentDecimalSeparator) Then
+                inputText = inputText.Replace(".", currentDecimalSeparator)
+            End If
+            Dim regText As String = Regex.Replace(inputText, "[^0-9\" & currentDecimalSeparator & currentNegativeSign & "]", String.Empty)
             ParseDecimalText = Decimal.Parse(regText)
 
         Catch ex As FormatException
