@@ -103,7 +103,7 @@ Friend Module DepartmentCodeSync
         ' line.
         ClearRecordLine(c)
 
-        PathHelpers.MoveFolder(AuditAction.Department, combined.DEPT_REF, combined.new_DEPT_REF)
+        PathHelpers.CopyFolderContents(AuditAction.Department, combined.DEPT_REF, combined.new_DEPT_REF)
     End Sub
 
     Private Sub ClearRecordLine(ByVal c As TALLEREX.DepartmentFunctions.DepartmentCode)

@@ -31,6 +31,7 @@ Partial Public Class FrmPurchaseOrderControl
             Try
                 p = Project.getProjectFromList(pca.projectId, False)
             Catch ex As Exception
+                Logger.WriteLog(Logger.LogLevel.ERROR, ex.Message, 0, 0, 0)
                 Continue For
             End Try
 
