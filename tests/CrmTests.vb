@@ -51,6 +51,17 @@ Public Class CrmTests
     End Sub
 
     <Fact>
+    Public Sub AShippingFileOfANameAlreadyProcessedIsStillMovedAside()
+        Dim root = Path.Combine(DataFolder, Guid.NewGuid().ToString())
+        Directory.CreateDirectory(Path.Combine(root, "Processed"))
+        File.WriteAllText(Path.Combine(root, "Processed", "ship.csv"), "earlier")
+        File.WriteAllText(Path.Combine(root, "ship.csv"), "today")
+        GetType(BackgroundFileImporter).GetMethod("MoveFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {New FileInfo(Path.Combine(root, "ship.csv")), Path.Combine(root, "Processed")})
+        Assert.False(File.Exists(Path.Combine(root, "ship.csv")))
+        Assert.Equal(2, Directory.GetFiles(Path.Combine(root, "Processed")).Length)
+    End Sub
+
+    <Fact>
     Public Sub CrmConnectionCheckStopsAtTheConnectionWithItsMessage()
         SetCrmLink(True, "crm-check")
         Dim opened = Run(OperationId.CrmTestSetup)

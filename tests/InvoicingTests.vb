@@ -192,6 +192,16 @@ Public Class InvoicingTests
     End Sub
 
     <Fact>
+    Public Sub AContinuationPageAtTheEndOfTheFileJoinsThePreviousInvoice()
+        Dim invoiceFile = Path.Combine(DataFolder, "continued.txt")
+        Dim continuation = InvoicePageLines(InvoiceItem("SKIP", 1, 3, "45.00"))
+        continuation(17) = String.Empty.PadRight(71) & "SI 2"
+        File.WriteAllLines(invoiceFile, InvoicePageLines(InvoiceItem("SKIP", 2, 6, "90.00")).Concat({""}).Concat(continuation))
+        Dim read = CType(GetType(InvoiceImporter).Assembly.GetType("TALLEREX.InvoiceImportFunctions").GetMethod("readInvoiceFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {invoiceFile}), List(Of InvoiceImporter))
+        Assert.Single(read)
+    End Sub
+
+    <Fact>
     Public Sub AnInvoicePageBecomesAnInvoiceWithItsItemsAndCarriage()
         ProductFunctions.ProductCode.setProductCodes(New List(Of ProductFunctions.ProductCode) From {New ProductFunctions.ProductCode With {.STOCK_CODE = "SKP"}}, True)
         Dim invoice = CType(InvoicePage(InvoiceItem("SKP", 2, 6, "90.00"), InvoiceItem("SKP", 1, 3, "45.00")).BuildInvoice(), SalesInvoiceFunctions.Invoice)

@@ -20,7 +20,7 @@ Public Class LedgerDocumentEditorTests
         CostCodeFunctions.CostCode.setCostCodes(New List(Of CostCodeFunctions.CostCode) From {New CostCodeFunctions.CostCode With {.COST_CODE_ID = 1, .Reference = "C1", .NAME = "Parts"}})
         DepartmentFunctions.DepartmentCode.setDepartmentCodes(New List(Of DepartmentFunctions.DepartmentCode) From {New DepartmentFunctions.DepartmentCode With {.DEPT_REF = 0, .NAME = "General"}})
         NominalFunctions.NominalCode.setNominalCodes(New List(Of NominalFunctions.NominalCode) From {New NominalFunctions.NominalCode With {.ACCOUNT_REF = "5000", .NAME = "Purchases"}})
-        TaxFunctions.TaxCode.setTaxCodes(New List(Of TaxFunctions.TaxCode) From {New TaxFunctions.TaxCode With {.CODE = 0, .RATE = 0}, New TaxFunctions.TaxCode With {.CODE = 1, .RATE = 20}})
+        TaxFunctions.TaxCode.setTaxCodes(New List(Of TaxFunctions.TaxCode) From {New TaxFunctions.TaxCode With {.CODE = 0, .RATE = 0}, New TaxFunctions.TaxCode With {.CODE = 1, .RATE = 20}, New TaxFunctions.TaxCode With {.CODE = 2, .RATE = 17.5}})
         SetupDataFunctions.SetupData.setSetupData(New SetupDataFunctions.SetupData With {.ANALYSIS_LABEL_1 = "Job", .MAJOR_VERSION = 27})
         CurrencyFunctions.Currency.setCurrencies(New List(Of CurrencyFunctions.Currency) From {New CurrencyFunctions.Currency With {.NUMBER = 0, .EXCHANGE_RATE = 1}, New CurrencyFunctions.Currency With {.NUMBER = 1, .EXCHANGE_RATE = 1.25D}})
     End Sub
@@ -134,6 +134,14 @@ Public Class LedgerDocumentEditorTests
         editor.AccountComboBox.SelectedIndex = 1
         Assert.Equal(1, po.CURRENCYID)
         Assert.Equal(1.25D, po.FOREIGN_RATE)
+    End Sub
+
+    <Fact>
+    Public Sub CarriageTaxTakesTheTaxCodesFractionalRate()
+        Dim editor = EditorOn(New PurchaseOrderFunctions.PurchaseOrder)
+        editor.CarriageNetTextBox.Text = "1000"
+        editor.StatusComboBox.SelectedIndex = 2
+        Assert.Equal(Format(175D, StringTable.Lookup(-1251573808)), editor.ReferenceTextBox.Text)
     End Sub
 
     <Fact>

@@ -176,6 +176,12 @@ Public Class ProductTests
         Dim saved = DataLoader.LoadProductRestrictions().restrictions
         Assert.Equal({"KIT1", "PART-B"}, saved("C1").OrderBy(Function(c) c))
         Assert.Equal({"KIT2"}, saved("C2"))
+        ' saving closed the form; Deselect All on a new one restricts every product of the grid
+        restrictions = New FrmRestrictProduct
+        restrictions.Show()
+        Invoke(restrictions, "btnDeselect_Click", restrictions, EventArgs.Empty)
+        Invoke(restrictions, "btnSave_Click", restrictions, EventArgs.Empty)
+        Assert.Equal(ticks.Keys.OrderBy(Function(c) c), DataLoader.LoadProductRestrictions().restrictions("C1").OrderBy(Function(c) c))
         restrictions.Dispose()
     End Sub
 
