@@ -1,5 +1,5 @@
 ''' <summary>
-''' The installer-options program (002_My) run as a process, as the installer runs it: its
+''' The installer-options program (App) run as a process, as the installer runs it: its
 ''' switches come from the command line and its line goes into InstallOptions.reg.
 ''' </summary>
 Public Class InstallOptionsTests
