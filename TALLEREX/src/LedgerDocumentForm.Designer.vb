@@ -71,7 +71,7 @@ Partial NotInheritable Class LedgerDocumentForm
     Friend WithEvents _labelTitle As System.Windows.Forms.Label
     Friend WithEvents _panelHeader As System.Windows.Forms.Panel
     Friend WithEvents _textBoxHeaderOne As System.Windows.Forms.TextBox
-    ' The controls InitializeComponent (LedgerDocumentForm.2.vb) creates that no part declares
+    ' The controls InitializeComponent (LedgerDocumentForm.InitializeComponent.vb) creates that no part declares
     Friend WithEvents FooterLine1TextBox As TextBox
     Friend WithEvents FooterLine6TextBox As TextBox
     Friend WithEvents FooterLine2TextBox As TextBox

@@ -1,12 +1,13 @@
 Imports System.ComponentModel
 ''' <summary>
-''' Joins the names the editor's parts give one control: the .7 accessors point at the control the
-''' designer part (.2) creates or at the field .4 declares, which JoinDesignerControls sets to the
+''' Joins the names the editor's parts give one control: the accessors of LedgerDocumentForm.Saving.vb
+''' point at the control the designer part (LedgerDocumentForm.InitializeComponent.vb) creates or at the
+''' field LedgerDocumentForm.PopulateFromDocument.vb declares, which JoinDesignerControls sets to the
 ''' designer's control; it also attaches the handlers nothing attaches.
 ''' </summary>
 Partial Public NotInheritable Class LedgerDocumentForm
 
-    ' The .7 accessors
+    ' The accessors of LedgerDocumentForm.Saving.vb
     Private ReadOnly GetAccountComboBox As Func(Of Object) = Function() AccountComboBox
     Private ReadOnly GetActionButton As Func(Of Object) = Function() ActionButton
     Private ReadOnly GetAddress1TextBox As Func(Of Object) = Function() Address1TextBox
@@ -101,7 +102,8 @@ Partial Public NotInheritable Class LedgerDocumentForm
     End Sub
 
     ''' <summary>
-    ''' Points the fields .4 declares at the controls InitializeComponent creates; a field with no such
+    ''' Points the fields LedgerDocumentForm.PopulateFromDocument.vb declares at the controls
+    ''' InitializeComponent creates; a field with no such
     ''' control gets a plain control of its type that is not shown.
     ''' </summary>
     Private Sub JoinDesignerControls()
