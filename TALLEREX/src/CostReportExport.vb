@@ -33,7 +33,7 @@ Module CostReportExport
     End Sub
 
     Private Function ShowSettingsForm() As Object
-        AppEnvironment.CommonLibrary.showSettingsForm(CType(2, AdvantageCommonCode.Settings.SettingsSection), CType(0, AdvantageCommonCode.Licencing.ProgramTab), AdvantageCommonCode.Licencing.Operation.getOperationById(CType(114, AdvantageCommonCode.Licencing.OperationId)))
+        AppEnvironment.CommonLibrary.showSettingsForm(CType(2, AdvantageCommonCode.Settings.SettingsSection), CType(0, AdvantageCommonCode.Licencing.ProgramTab), AdvantageCommonCode.Licencing.Operation.getOperationById(AdvantageCommonCode.Licencing.OperationId.ProjectCostReport))
         Return Nothing
     End Function
 

@@ -1150,12 +1150,11 @@ Module SageCrm
       Dim linkId As Integer
       Select Case linkType
         Case StringLookup.Lookup(-1251480229)
-          ' 5 and 13 equal EntityKind.COMPANY and EntityKind.PERSON. Any other linkType leaves
-          ' entityType and entityId at 0.
-          entityType = 5
+          ' Any other linkType leaves entityType and entityId at 0.
+          entityType = CInt(EntityDescriptor.EntityKind.COMPANY)
           entityId = Me.Account.RecordId
         Case StringLookup.Lookup(-1251891093)
-          entityType = 13
+          entityType = CInt(EntityDescriptor.EntityKind.PERSON)
           entityId = Contact.RecordId
       End Select
       command = New SqlCommand(sql, DatabaseConfig.LocalDBConnection)
@@ -1861,10 +1860,6 @@ Module SageCrm
     Private mKind As EntityKind
     Private mRecord As DatabaseConfig.CrmContactRef
 
-    ''' <summary>
-    ''' InsertDetailLink writes 5 and 13 as literals matching COMPANY and PERSON, so those values
-    ''' must not change.
-    ''' </summary>
     ''' <summary>An unsaved note on the record of the given kind, its columns from the exported note.</summary>
     Friend Shared Function jkp(ByVal record As DatabaseConfig.CrmContactRef, ByVal kind As EntityKind, ByVal source As OpActToCRM.Note, ByVal idMap As Dictionary(Of String, Integer)) As EntityDescriptor
       Dim descriptor As New EntityDescriptor()

@@ -268,8 +268,8 @@ Partial Module SettingsRegistrar
 
         ' Neither of these two keys gets an addParameter call in this file. They are only linked
         ' to operation 114 here, and the False is passed for both.
-        AdvantageCommonCode.Settings.registerServerParamForOperation(CType(114, OperationId), StringTable.Lookup(-1251827200), False)
-        AdvantageCommonCode.Settings.registerServerParamForOperation(CType(114, OperationId), StringTable.Lookup(-1251827222), False)
+        AdvantageCommonCode.Settings.registerServerParamForOperation(OperationId.ProjectCostReport, StringTable.Lookup(-1251827200), False)
+        AdvantageCommonCode.Settings.registerServerParamForOperation(OperationId.ProjectCostReport, StringTable.Lookup(-1251827222), False)
     End Sub
 
     ''' <summary>

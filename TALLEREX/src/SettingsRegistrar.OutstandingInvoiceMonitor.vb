@@ -66,9 +66,7 @@ Partial Module SettingsRegistrar
         ' to NUMBERS, REFS or BOTH.
         Settings.addParameter(StringTable.Lookup(-1251670629), StringTable.Lookup(-1251933490), Settings.ShowInvoicesFormat.NUMBERS, StringTable.Lookup(-1251933557), Settings.ParameterType.Text, False, False, Settings.SettingsSection.Custom, False, String.Empty, Nothing, New List(Of String) From {Settings.ShowInvoicesFormat.NUMBERS, Settings.ShowInvoicesFormat.REFS, Settings.ShowInvoicesFormat.BOTH})
 
-        ' The literal 34 must stay equal to op above; otherwise the invoice display choice would
-        ' be tied to a different operation than the feature it belongs to.
-        Settings.registerOperation(StringTable.Lookup(-1251670629), 34)
+        Settings.registerOperation(StringTable.Lookup(-1251670629), op)
 
 
     End Sub
