@@ -152,13 +152,10 @@ Friend Module DepartmentMerge
         'Add codes for first list view
         For Each deptCode In allCodes
             Dim listViewItem As New ListViewItem
-            'Below is where enchancement 14374 plays a role.
-            'If the operation being performed is the fix for DI 2085,
-            'then the new code will be displayed. If the operation is
-            'the normal add merge code, the old code will bet dispayed.
+            'When the selection is reopened from the confirmation step,
+            'the new code is displayed; otherwise the old code is displayed.
             If previouslyRan Then
                 listViewItem.Text = deptCode.new_DEPT_REF
-                'DI 2803: mis-match of codes and names in merge codes.
                 'This code selects the previously merged codes in the
                 'source listview
                 If mercanseDepartmentToMergeList.Contains(deptCode) Then
@@ -170,7 +167,7 @@ Friend Module DepartmentMerge
             listViewItem.SubItems.Add(deptCode.NAME)
             form.lvCodeToMerge.Items.Add(listViewItem)
 
-            'DI 2586: The destination listview needed it's selected code setting passed
+            'The destination listview needed it's selected code setting passed
             'as it is setup at show time.
             Dim destcLV As ListViewItem = listViewItem.Clone()
             If previouslyRan AndAlso mercanseMergeIntoDepartment.Equals(deptCode) Then

@@ -8,7 +8,7 @@ Imports AdvantageCommonCode
 ''' <summary>
 ''' Simple holder for the heading and footer rows needed to create an AFM spreadsheet
 ''' </summary>
-''' <remarks>Used to reduce the number of parameters passed around the _XLS class methods</remarks>
+''' <remarks>Used to reduce the number of parameters passed around the report writer methods</remarks>
 Friend NotInheritable Class ReportSheetBuilder
 
     ''' <summary>
@@ -32,19 +32,19 @@ Friend NotInheritable Class ReportSheetBuilder
     ''' <summary>
     ''' List of spreadsheet rows, cells to be inserted at the top of the worksheet section (the heading for the Project/Dept/Nominal)
     ''' </summary>
-    ''' <remarks>Deliberately made a public field - saves having to pass these rows into every method of the _XLS class</remarks>
+    ''' <remarks>Deliberately made a public field - saves having to pass these rows into every method of the report writer</remarks>
     Friend HeadingRows As List(Of SpreadsheetRow)
 
     ''' <summary>
-    ''' List of additional spreadsheet rows, cells to be inserted somewhere in the middle of the worksheet where the _XLS class requires
+    ''' List of additional spreadsheet rows, cells to be inserted somewhere in the middle of the worksheet where the report writer requires
     ''' </summary>
-    ''' <remarks>Deliberately made a public field - saves having to pass these rows into every method of the _XLS class</remarks>
+    ''' <remarks>Deliberately made a public field - saves having to pass these rows into every method of the report writer</remarks>
     Friend AuxiliaryRows As List(Of SpreadsheetRow)
 
     ''' <summary>
     ''' List of spreadsheet rows, cells holding the totals (footer) of a table
     ''' </summary>
-    ''' <remarks>Deliberately made a public field - saves having to pass these rows into every method of the _XLS class</remarks>
+    ''' <remarks>Deliberately made a public field - saves having to pass these rows into every method of the report writer</remarks>
     Friend TotalRows As List(Of SpreadsheetRow)
 
     'Private fields to hold the actual values representing the footer totals
@@ -325,7 +325,7 @@ Friend NotInheritable Class ReportSheetBuilder
         Me.HeadingRows = New List(Of SpreadsheetRow) ' not passed in as arguments to class constructor, private object in the class
 
         Dim row As New SpreadsheetRow
-        '12/03/2014 changed - column A is the Nominal code, column B is the nominal name
+        'Column A is the nominal code, column B the nominal name
         row.cells.Add(New SpreadsheetCell("Nominal: " & Me.Nominal.ACCOUNT_REF, "default", 0))
         ' add the Nominal Name in column B
         row.cells.Add(New SpreadsheetCell(Me.Nominal.NAME, "default", 0))
