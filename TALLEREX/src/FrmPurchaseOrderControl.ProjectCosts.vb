@@ -9,8 +9,6 @@ Imports Act.Framework
 Imports AdvantageControls
 Imports TALLEREX.PurchaseOrderFunctions
 Imports TALLEREX.ProjectFunctions
-Imports Zenrorio.ASP.Reports.FilterSortSave
-Imports Zenrorio.ASP.BillingInvoiceFunctions
 
 Partial Public Class FrmPurchaseOrderControl
     Inherits FrmAdvantageBaseForm

@@ -1,4 +1,3 @@
-Imports TALLEREX.QueueProcessor
 Imports Newtonsoft.Json
 Imports AdvantageCommonCode.Licencing
 Imports System.Reflection

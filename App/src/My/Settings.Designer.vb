@@ -21,7 +21,7 @@ Namespace My
         <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
         Private Shared Sub AutoSaveSettings(ByVal sender As Global.System.Object, ByVal e As Global.System.EventArgs)
             If My.Application.SaveMySettingsOnExit Then
-                AppSettingsAccess.AppSettings.Save()
+                My.Settings.Save()
             End If
         End Sub
 #End If
@@ -44,16 +44,16 @@ Namespace My
             End Get
         End Property
     End Class
+
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+    Friend Module MySettingsProperty
+
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+        Friend ReadOnly Property Settings() As MySettings
+            Get
+                Return MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace
-
-<Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
- Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
-Friend Module AppSettingsAccess
-
-    <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
-    Friend ReadOnly Property AppSettings() As My.MySettings
-        Get
-            Return My.MySettings.Default
-        End Get
-    End Property
-End Module
