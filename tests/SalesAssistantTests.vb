@@ -150,7 +150,7 @@ Public Class SalesAssistantTests
             Assert.Equal("Standard reminders", assistant.HelpLink.Text)
             Assert.True(assistant.ActiveCheckBox.Checked)
             DialogsOpenedBy(Sub() assistant.ActiveCheckBox.Checked = False)
-            Assert.False(DataService.kok("ACME").sendStatements)
+            Assert.False(DataService.getCcCustomer("ACME").sendStatements)
         Finally
             assistant.Close()
         End Try

@@ -94,9 +94,9 @@ Module AppInitializer
             AppEnvironment.Company = New TALLEREX.Company
 
             ' Reading My.Forms.FrmMain creates its default instance if none exists yet.
-            ProgressReporter2.ProgressForm = My.Forms.FrmMain
-            ProgressReporter2.StatusProgressBar = My.Forms.FrmMain.ProgressBar.ProgressBar
-            ProgressReporter2.StatusLabel = My.Forms.FrmMain.StatusText
+            ProgressReporter.ProgressForm = My.Forms.FrmMain
+            ProgressReporter.StatusProgressBar = My.Forms.FrmMain.ProgressBar.ProgressBar
+            ProgressReporter.StatusLabel = My.Forms.FrmMain.StatusText
 
 
         Catch ex As Exception

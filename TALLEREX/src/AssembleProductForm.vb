@@ -115,13 +115,13 @@ Friend NotInheritable Class AssembleProductForm
                 ' units of that component.
                 qtyUsed = component.quantity * QuantityUpDown.Value 'depends how much of the building block we want to deconvert to stock.
                 currentArtStock = ProductCode.getProductInfoFromList(component.componentCode)
-                ' The cached component stock is raised before its transaction is recorded, so jnu
+                ' The cached component stock is raised before its transaction is recorded, so AddStockTransaction
                 ' receives the already updated figure.
                 currentArtStock.QTY_IN_STOCK += qtyUsed
-                jnu(currentArtStock, qtyUsed, ReferenceTextBox.Text, transName, dateSet.Value, StockTransactionKind.STOCK_DECONVERSION, currentArtStock.LAST_PURCHASE_PRICE, 0, 0)
+                AddStockTransaction(currentArtStock, qtyUsed, ReferenceTextBox.Text, transName, dateSet.Value, StockTransactionKind.STOCK_DECONVERSION, currentArtStock.LAST_PURCHASE_PRICE, 0, 0)
             Next
             Logger.WriteLog(Logger.LogLevel.TRACE, StringEnum.GetStringValue(Captions.INITIAL_STOCKCODE) & productInfo.STOCK_CODE, 0, 0, 0)
-            jnu(productInfo, QuantityUpDown.Value, ReferenceTextBox.Text, StringEnum.GetStringValue(Captions.STOCK_NOTE), dateSet.Value, StockTransactionKind.BUILDING_DECONVERSION, productInfo.LAST_PURCHASE_PRICE, 0, 0)
+            AddStockTransaction(productInfo, QuantityUpDown.Value, ReferenceTextBox.Text, StringEnum.GetStringValue(Captions.STOCK_NOTE), dateSet.Value, StockTransactionKind.BUILDING_DECONVERSION, productInfo.LAST_PURCHASE_PRICE, 0, 0)
             ' The building block's cached stock is lowered only after its own transaction is
             ' recorded, the reverse order of the components above.
             productInfo.QTY_IN_STOCK -= QuantityUpDown.Value

@@ -21,7 +21,7 @@ Module AutoBackupMonitor
     ''' Sets up the ui elements
     ''' </summary>
     Private Sub setUpAutoBackupMonitorConfiguration()
-        ProgressReporter2.ReportProgress(35, "Configuring users that receive notification of automatic backup events.", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(35, "Configuring users that receive notification of automatic backup events.", Nothing, Nothing, Nothing)
         RefreshMonitorData(False)
     End Sub
 
@@ -210,7 +210,7 @@ Module AutoBackupMonitor
         End Try
         ' Clears any reported progress whether the dialog closed normally or with a
         ' RecoverableException.
-        ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
     End Sub
 
 

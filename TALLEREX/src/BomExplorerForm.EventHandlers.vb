@@ -554,13 +554,13 @@ Partial Friend NotInheritable Class BomExplorerForm
     End Sub
 
     Private Sub ReportProgress(inPercentage As Integer, inText As String)
-        ' While the form is hidden, progress goes to ProgressReporter2 instead of the status bar.
+        ' While the form is hidden, progress goes to ProgressReporter instead of the status bar.
         If (Me.Visible) Then
             Me.ProgressBar.Value = inPercentage
             Me.StatusText.Text = inText
             Me.StatusBar.Refresh()
         Else
-            ProgressReporter2.ReportProgress(inPercentage, inText, Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(inPercentage, inText, Nothing, Nothing, Nothing)
         End If
     End Sub
 

@@ -11,7 +11,7 @@ Module BulkInvoicing
     End Sub
 
     Private Sub frmBulkInvoicingLoadMethod()
-        ProgressReporter2.ReportProgress(35, "Loading frmUpdateCustomers", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(35, "Loading frmUpdateCustomers", Nothing, Nothing, Nothing)
         ' Customers, products, sites and routes are loaded before the refresh calls that follow.
         BulkInvoicingForm.LoadDefaults()
         doResourceInitialisation()

@@ -81,7 +81,7 @@ Friend Module CodeListController
         Dim progressText As String = String.Empty
         Dim progressBar As System.Windows.Forms.ProgressBar = Nothing
         Dim progressLabel As System.Windows.Forms.Label = Nothing
-        ProgressReporter2.ReportProgress(progressValue, progressText, progressBar, progressLabel, Nothing)
+        ProgressReporter.ReportProgress(progressValue, progressText, progressBar, progressLabel, Nothing)
     End Sub
 
     Private Sub PopulateGrid(ByRef codeListForm As TALLEREX.FrmCodeList, ByVal items As List(Of CodeData.CodeItem))
@@ -212,7 +212,7 @@ Friend Module CodeListController
         For Each item As CodeData.CodeItem In items
             ' Progress counts every item, changed or not, so the 3rd of 8 gives CInt(37.5) = 38.
             ' An empty list never reaches the division.
-            ProgressReporter2.ReportProgress(CInt(100 * (items.IndexOf(item) + 1) / items.Count), StringTable.Lookup(-1251762524), Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(CInt(100 * (items.IndexOf(item) + 1) / items.Count), StringTable.Lookup(-1251762524), Nothing, Nothing, Nothing)
             If item.OriginalCode <> item.NewCode Then
                 Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)
                 Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251762534) + item.OriginalCode + StringTable.Lookup(-1251501373) + item.NewCode, 0, 0, 0)

@@ -46,7 +46,7 @@ Partial Module ConsolidatedBilling
       ' after an error.
       System.Windows.Forms.Cursor.Current = Cursors.Arrow
 
-      ProgressReporter2.ReportProgress(0, String.Empty, frmConsBilling.progressBar_Progress, frmConsBilling.label_ProgressPercent, frmConsBilling)
+      ProgressReporter.ReportProgress(0, String.Empty, frmConsBilling.progressBar_Progress, frmConsBilling.label_ProgressPercent, frmConsBilling)
       frmConsBilling.panel_Progress.Hide()
       SageAccountsSession.CloseSession(False, True, False)
     End Try
@@ -56,10 +56,10 @@ Partial Module ConsolidatedBilling
     Dim salesInvoice As SalesInvoiceFunctions.Invoice
     Dim invoicesListToFilter As List(Of SalesInvoiceFunctions.Invoice)
 
-    CustomErrors.ReservedMarker.getProductCodeList()
+    CustomErrors.AccountsLists.getProductCodeList()
 
     'update progress bar
-    ProgressReporter2.ReportProgress(10, StringTable.Lookup(-1251666392), frmConsBilling.progressBar_Progress, frmConsBilling.label_ProgressPercent, frmConsBilling)
+    ProgressReporter.ReportProgress(10, StringTable.Lookup(-1251666392), frmConsBilling.progressBar_Progress, frmConsBilling.label_ProgressPercent, frmConsBilling)
     System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
     'get a list of all sales invoices
@@ -141,7 +141,7 @@ Partial Module ConsolidatedBilling
 
   Private Sub generateInvoices(ByVal invoices As List(Of SalesInvoiceFunctions.Invoice))
     Try
-      ProgressReporter2.ReportProgress(20, StringTable.Lookup(-1251764931), frmConsBilling.progressBar_Progress, frmConsBilling.label_ProgressPercent, frmConsBilling)
+      ProgressReporter.ReportProgress(20, StringTable.Lookup(-1251764931), frmConsBilling.progressBar_Progress, frmConsBilling.label_ProgressPercent, frmConsBilling)
       SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.OPEN_FOR_MODIFY, False, 0S, 0, False, False)
 
       'get list of selected invoices
@@ -155,7 +155,7 @@ Partial Module ConsolidatedBilling
         ' second of three invoices gives 20 + (1 / 3 * 80) = 46.67, which is shown as 47. Progress
         ' stays within 20..99 until the final 100.
         Dim percentComplete As Integer = 20 + (currentInvoice / selectedInvoices.Count * 80)
-        ProgressReporter2.ReportProgress(percentComplete, StringTable.Lookup(-1251765003), frmConsBilling.progressBar_Progress, frmConsBilling.label_ProgressPercent, frmConsBilling)
+        ProgressReporter.ReportProgress(percentComplete, StringTable.Lookup(-1251765003), frmConsBilling.progressBar_Progress, frmConsBilling.label_ProgressPercent, frmConsBilling)
 
         ' The setting is read again for each invoice. An unrecognised value leaves the lines
         ' unsorted.
@@ -177,7 +177,7 @@ Partial Module ConsolidatedBilling
         currentInvoice = currentInvoice + 1
       Next
 
-      ProgressReporter2.ReportProgress(100, StringTable.Lookup(-1251765054), frmConsBilling.progressBar_Progress, frmConsBilling.label_ProgressPercent, frmConsBilling)
+      ProgressReporter.ReportProgress(100, StringTable.Lookup(-1251765054), frmConsBilling.progressBar_Progress, frmConsBilling.label_ProgressPercent, frmConsBilling)
     Catch ex As SageAccountsExclusiveModeException
       MessageBox.Show(StringTable.Lookup(-1251666246), StringTable.Lookup(-1251666360), MessageBoxButtons.OK, MessageBoxIcon.Information)
     Catch ex As RecoverableException
@@ -192,7 +192,7 @@ Partial Module ConsolidatedBilling
       Throw New RecoverableException()
     Finally
       System.Windows.Forms.Cursor.Current = Cursors.Arrow
-      ProgressReporter2.ReportProgress(0, String.Empty, frmConsBilling.progressBar_Progress, frmConsBilling.label_ProgressPercent, frmConsBilling)
+      ProgressReporter.ReportProgress(0, String.Empty, frmConsBilling.progressBar_Progress, frmConsBilling.label_ProgressPercent, frmConsBilling)
       frmConsBilling.panel_Progress.Hide()
       SageAccountsSession.CloseSession(False, True, False)
     End Try

@@ -18,7 +18,7 @@ Module CostReportExport
     Private Sub LoadReportData()
         ' Progress is reported against the form held in reportForm. Before ShowReportForm has run,
         ' that is Nothing.
-        Call ProgressReporter2.ReportProgress(10, StringTable.Lookup(-1251666392), progressBar, progressLabel, reportForm)
+        Call ProgressReporter.ReportProgress(10, StringTable.Lookup(-1251666392), progressBar, progressLabel, reportForm)
 
         Call DataLoader.LoadProjects(Nothing)
         Call DataLoader.LoadCostCodes()

@@ -1,6 +1,6 @@
 Partial Public Module CustomErrors
 
-    Partial Friend NotInheritable Class ReservedMarker
+    Partial Friend NotInheritable Class AccountsLists
 
         ''' <summary>Clears the marker after the accounts session is reset; the marker holds no state of its own.</summary>
         Friend Shared Sub Reset()

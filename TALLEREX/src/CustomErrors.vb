@@ -1,6 +1,6 @@
 Public Module CustomErrors
 
-    Friend NotInheritable Class ReservedMarker
+    Friend NotInheritable Class AccountsLists
     End Class
 
     ''' <summary>

@@ -7,7 +7,7 @@ Imports System.Text.RegularExpressions
 ''' </summary>
 Module CustomerDeduplicator
 
-    Private remgvList As List(Of String) = New List(Of String)()
+    Private matchFields As List(Of String) = New List(Of String)()
     Private filteredData As SortedDictionary(Of CustomerFunctions.Customer, List(Of CustomerFunctions.Customer)) = New SortedDictionary(Of CustomerFunctions.Customer, List(Of CustomerFunctions.Customer))()
     Private allCustomers As List(Of CustomerFunctions.Customer)
     Private doCloseForm As Boolean = False
@@ -38,7 +38,7 @@ Module CustomerDeduplicator
     End Sub
 
     Private Sub removeDuplicatesFromList_()
-        remgvList = New List(Of String)()
+        matchFields = New List(Of String)()
         filteredData = New SortedDictionary(Of CustomerFunctions.Customer, List(Of CustomerFunctions.Customer))()
         AppEnvironment.ModuleState = AppEnvironment.MergeStep.SelectFields
         ' Each step method sets ModuleState to the next step. Cancelled leaves the sub at once,
@@ -48,7 +48,7 @@ Module CustomerDeduplicator
             Select Case AppEnvironment.ModuleState
                 Case AppEnvironment.MergeStep.SelectFields
 
-                    remgvform()
+                    ShowFieldSelection()
 
                 Case AppEnvironment.MergeStep.SelectCustomers
 
@@ -59,7 +59,7 @@ Module CustomerDeduplicator
 
                 Case AppEnvironment.MergeStep.Cancelled
                     'try to close the form
-                    ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+                    ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
                     Exit Sub
             End Select
 
@@ -68,7 +68,7 @@ Module CustomerDeduplicator
         ' This is checked after the user confirms but before anything is merged, so leaving here
         ' changes no data.
         If OperationMenu.ShowDemoWarning() Then
-            ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
             Exit Sub
         End If
 
@@ -115,7 +115,7 @@ Module CustomerDeduplicator
             MessageBox.Show("message_exceptionblurb_1 " & ex.GetType().Name & " - " & ex.Message & " message_exceptionblurb_2", "title_exceptionblurb", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
-        ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub showConfirmation(ByRef form As FrmConfirmation, ByVal filteredData As SortedDictionary(Of CustomerFunctions.Customer, List(Of CustomerFunctions.Customer)))
@@ -142,7 +142,7 @@ Module CustomerDeduplicator
             ' Progress restarts for each group. With 3 duplicates the values are 33, 67 and 100.
             ' IndexOf returns the first equal item, so a repeated entry repeats its percentage.
             Dim currentProgressBarValue As Integer = CInt(((customerList.IndexOf(customerToMerge) + 1) * 100) / customerList.Count)
-            ProgressReporter2.ReportProgress(currentProgressBarValue, "message_progressbar_performanceprogress", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(currentProgressBarValue, "message_progressbar_performanceprogress", Nothing, Nothing, Nothing)
 
             Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)
             Logger.WriteLog(Logger.LogLevel.INFO, "Combining the data of customer " & customerToMerge.ACCOUNT_REF & " - " & customerToMerge.NAME & " will be combined with " & customer.ACCOUNT_REF & " - " & customer.NAME & " - last statement being executed: ", 0, 0, 0)
@@ -201,15 +201,15 @@ Module CustomerDeduplicator
 
     End Function
 
-    Private Sub remgvform()
-        Dim remgvDialog As New OptionSelectionForm(remgvList)
-        If remgvDialog.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
+    Private Sub ShowFieldSelection()
+        Dim fieldDialog As New OptionSelectionForm(matchFields)
+        If fieldDialog.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
             AppEnvironment.ModuleState = AppEnvironment.MergeStep.Cancelled
         Else
             ' If the user picks fields again, allCustomers is cleared so that selectCustomerGrid
             ' reloads and re-filters with the new fields.
-            remgvList = remgvDialog.Tag
-            remgvDialog = Nothing
+            matchFields = fieldDialog.Tag
+            fieldDialog = Nothing
             allCustomers = Nothing
             AppEnvironment.ModuleState = AppEnvironment.MergeStep.SelectCustomers
         End If
@@ -221,11 +221,11 @@ Module CustomerDeduplicator
         ' groups the user already edited, not a fresh filter.
         If allCustomers Is Nothing Then
 
-            ProgressReporter2.ReportProgress(20, "message_progressbar_loadingmessagecenter", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(20, "message_progressbar_loadingmessagecenter", Nothing, Nothing, Nothing)
 
             allCustomers = CustomerFunctions.Customer.getCustomers(TALLEREX.Constants.AccountFilter.All, False, True, TALLEREX.Constants.OpenStatus.All, Nothing)
 
-            filteredData = filterDuplicateCustomers(allCustomers, remgvList)
+            filteredData = filterDuplicateCustomers(allCustomers, matchFields)
 
             ' With no groups, the user goes back to field selection. allCustomers stays loaded,
             ' but it is cleared again once new fields are accepted.
@@ -237,14 +237,14 @@ Module CustomerDeduplicator
 
         End If
 
-        ProgressReporter2.ReportProgress(80, "message_progressbar_mailmerge_mergingcontacts", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(80, "message_progressbar_mailmerge_mergingcontacts", Nothing, Nothing, Nothing)
 
         Dim frmSelectCustomerGrid As CustomerHierarchyForm = New CustomerHierarchyForm()
 
         frmSelectCustomerGrid.LoadCustomerGroups(filteredData)
 
-        ProgressReporter2.ReportProgress(100, "message_progressbar_messagecenter", Nothing, Nothing, Nothing)
-        ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(100, "message_progressbar_messagecenter", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
 
         Cursor.Current = Cursors.Arrow
         frmSelectCustomerGrid.ShowDialog()

@@ -114,7 +114,7 @@ Module CustomerMerge
                 MessageBox.Show(StringTable.Lookup(-1251764130) & ex.GetType.Name & StringTable.Lookup(-1251484354) & ex.Message & StringTable.Lookup(-1251763947), StringTable.Lookup(-1251764125), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End Try
             ' Clears the progress shown during MergeCustomers on every path through this block.
-            ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
         End If
     End Sub
 
@@ -247,7 +247,7 @@ Module CustomerMerge
         For Each customer As TALLEREX.CustomerFunctions.Customer In customers
             ' Percent done after this account. For example, the 2nd of 4 gives (1+1)*100/4 = 50,
             ' and the 1st of 3 gives CInt(33.3) = 33.
-            ProgressReporter2.ReportProgress(CInt((customers.IndexOf(customer) + 1) * 100 / customers.Count), StringTable.Lookup(-1251763082), Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(CInt((customers.IndexOf(customer) + 1) * 100 / customers.Count), StringTable.Lookup(-1251763082), Nothing, Nothing, Nothing)
 
             Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)
             Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251800616) & customer.ACCOUNT_REF & StringTable.Lookup(-1251533523) & customer.NAME & StringTable.Lookup(-1251800598) & target.ACCOUNT_REF & StringTable.Lookup(-1251533523) & target.NAME & StringTable.Lookup(-1251489823), 0, 0, 0)

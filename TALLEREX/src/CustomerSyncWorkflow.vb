@@ -120,7 +120,7 @@ Module CustomerSyncWorkflow
             End Try
 
             ' Resets the progress display after either outcome.
-            Call ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+            Call ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
 
         End If
 

@@ -151,17 +151,11 @@ Module DatabaseConfig
 
 #Region " Other names the callers use "
   ' The CRM database's connection under the names the CRM link and customer jobs use.
-  Friend Sub cqu()
-    openDBConnection()
-  End Sub
   Friend Sub GetLocalDBConnection()
     openDBConnection()
   End Sub
   Friend Sub OpenConnection()
     openDBConnection()
-  End Sub
-  Friend Sub cqv()
-    closeDBConnection()
   End Sub
   Friend Sub CloseLocalDBConnection()
     closeDBConnection()
@@ -169,11 +163,6 @@ Module DatabaseConfig
   Friend Sub CloseConnection()
     closeDBConnection()
   End Sub
-  Friend ReadOnly Property cql As SqlConnection
-    Get
-      Return sqlConn
-    End Get
-  End Property
   Friend ReadOnly Property LocalDBConnection As SqlConnection
     Get
       Return sqlConn

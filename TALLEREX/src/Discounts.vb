@@ -20,12 +20,12 @@ Friend Module Discounts
 #Region " Constructors "
 
         ''' <summary>
-        ''' A percentage rejected by zCheckDiscountForBadPercents is logged and the constructor
+        ''' A percentage rejected by IsInvalidPercent is logged and the constructor
         ''' returns early, leaving id, quantity and percentage at zero.
         ''' </summary>
         Friend Sub New(ByVal id As Int16, ByVal quantity As Decimal, ByVal discountPerc As Decimal)
 
-            If zCheckDiscountForBadPercents(discountPerc) Then 'We have failed to set discount/price so return.
+            If IsInvalidPercent(discountPerc) Then 'We have failed to set discount/price so return.
                 Logger.WriteLog(Logger.LogLevel.ERROR, StringTable.Lookup(-1251970780) & discountPerc.ToString & StringTable.Lookup(-1251970804), 0, 0, 0)
                 Exit Sub
             End If
@@ -90,7 +90,7 @@ Friend Module Discounts
             ' All ten percentages are checked before any level is built, so a bad value throws
             ' without creating a partial schedule.
             For lp As Integer = 0 To 9 Step 1
-                If DiscountLevel.zCheckDiscountForBadPercents(levels(lp * 2 + 1)) Then
+                If DiscountLevel.IsInvalidPercent(levels(lp * 2 + 1)) Then
                     Throw New ArgumentException(StringTable.Lookup(-1251970897))
                 End If
             Next

@@ -7,10 +7,10 @@ Module FinancialYearMigration
 
     Friend Sub RunYearConversion()
         Cursor.Current = Cursors.WaitCursor
-        ProgressReporter2.ReportProgress(20, "Starting XMLTypeTransfer...", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(20, "Starting XMLTypeTransfer...", Nothing, Nothing, Nothing)
         SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.YearEnd, False, 0, 0, False, False)
         Try
-            gotoHellInternal()
+            MigrateLedgerData()
         Catch ex As Exception
             ' The failure is logged and then rethrown to the caller.
             Logger.WriteLog(Logger.LogLevel.ERROR, ex.Message, 0, 0, 0)
@@ -19,66 +19,66 @@ Module FinancialYearMigration
             ' The session is closed whether the migration succeeds or fails.
             SageAccountsSession.CloseSession(False, True, False)
         End Try
-        ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
         Cursor.Current = Cursors.Arrow
     End Sub
 
-    Private Sub gotoHellInternal()
-        ProgressReporter2.ReportProgress(30, "Starting Ledger Data Migration...", Nothing, Nothing, Nothing)
+    Private Sub MigrateLedgerData()
+        ProgressReporter.ReportProgress(30, "Starting Ledger Data Migration...", Nothing, Nothing, Nothing)
         ' CInt throws here if the setting is missing or not numeric, before anything is written.
         newStartYear = CInt(AdvantageCommonCode.Settings.getValue("newstartyear"))
         ' Must run before any step that calls newDate, because it loads newStartMonth.
         migrateFinyear()
 
-        ProgressReporter2.ReportProgress(35, "Starting SPLIT_LEDGER (2f) Data Migration...", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(35, "Starting SPLIT_LEDGER (2f) Data Migration...", Nothing, Nothing, Nothing)
         migrateSplitRecords()
 
-        ProgressReporter2.ReportProgress(40, "Starting HEADER (2e) Data Migration...", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(40, "Starting HEADER (2e) Data Migration...", Nothing, Nothing, Nothing)
         migrateHeaderRecords()
 
-        ProgressReporter2.ReportProgress(45, "Starting Sales Invoice (SL) Data Migration...", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(45, "Starting Sales Invoice (SL) Data Migration...", Nothing, Nothing, Nothing)
         migrateInvoiceRecords()
 
         dtDocTransfer("", "SL_LINE_ITEM")
-        ProgressReporter2.ReportProgress(48, "Starting Sales Order (SO) Data Migration...", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(48, "Starting Sales Order (SO) Data Migration...", Nothing, Nothing, Nothing)
         migrateOrderRecords()
 
-        ProgressReporter2.ReportProgress(50, "Starting Sales Order Line Item (SO) Data Migration...", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(50, "Starting Sales Order Line Item (SO) Data Migration...", Nothing, Nothing, Nothing)
         migrateSplitAndHeaderData()
 
-        ProgressReporter2.ReportProgress(60, "Starting Customer Data Migration...", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(60, "Starting Customer Data Migration...", Nothing, Nothing, Nothing)
         ' Invoices are migrated before their line items, so the line checks compare against
         ' invoice dates that are already shifted. The same order is kept for sales orders and
         ' purchase orders below.
         migrateSLInvoice()
         migrateSLLineItem()
 
-        ProgressReporter2.ReportProgress(65, "Starting Purchase Order (PO) Data Migration...", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(65, "Starting Purchase Order (PO) Data Migration...", Nothing, Nothing, Nothing)
         migrateSalesOrder()
         migrateSOLineItem()
 
-        ProgressReporter2.ReportProgress(68, "Starting Purchase Order Line Item (PO) Data Migration...", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(68, "Starting Purchase Order Line Item (PO) Data Migration...", Nothing, Nothing, Nothing)
         migrateCustomerData()
 
-        ProgressReporter2.ReportProgress(70, "Starting Supplier Data Migration...", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(70, "Starting Supplier Data Migration...", Nothing, Nothing, Nothing)
         migratePurchaseOrder()
         migratePOLineItem()
 
-        ProgressReporter2.ReportProgress(78, "Starting Stock Update Data Migration...", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(78, "Starting Stock Update Data Migration...", Nothing, Nothing, Nothing)
         migrateSupplierData()
 
-        ProgressReporter2.ReportProgress(80, "Starting Recurring Entry Migration...", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(80, "Starting Recurring Entry Migration...", Nothing, Nothing, Nothing)
         migrateStockUpdate()
 
-        ProgressReporter2.ReportProgress(90, "Starting Line Item Reorder Migration...", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(90, "Starting Line Item Reorder Migration...", Nothing, Nothing, Nothing)
         migrateLineItemReorder()
 
-        ProgressReporter2.ReportProgress(95, "Starting Sage Document Reorder Migration...", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(95, "Starting Sage Document Reorder Migration...", Nothing, Nothing, Nothing)
         migrateSageDocumentReorder()
 
-        ProgressReporter2.ReportProgress(100, "Finished", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(100, "Finished", Nothing, Nothing, Nothing)
         System.Windows.Forms.MessageBox.Show("Migration Completed.", "Finished", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
-        ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub migrateSplitRecords()

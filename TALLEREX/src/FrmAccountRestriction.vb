@@ -32,11 +32,11 @@ Public Class FrmAccountRestriction
         Me.Controls.Add(Panel1)
         Me.Controls.Add(Panel2)
         Me.CancelButton = btnCancel
-        dxe(KEY_PROD, "Records", False, PROD_DESC, "")
+        SetUpColumns(KEY_PROD, "Records", False, PROD_DESC, "")
     End Sub
 
     ''' <summary>Sets up the grid: a tick column, the key column and its description column.</summary>
-    Protected Sub dxe(ByVal keyHeading As String, ByVal heading As String, ByVal readOnlyTicks As Boolean, ByVal descriptionHeading As String, ByVal filter As String)
+    Protected Sub SetUpColumns(ByVal keyHeading As String, ByVal heading As String, ByVal readOnlyTicks As Boolean, ByVal descriptionHeading As String, ByVal filter As String)
         lblHeading.Text = heading
         dgvObjectsToRestrict.Columns.Clear()
         dgvObjectsToRestrict.Columns.Add(New DataGridViewCheckBoxColumn With {.HeaderText = String.Empty, .Width = 40, .ReadOnly = readOnlyTicks})

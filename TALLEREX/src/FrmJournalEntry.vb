@@ -289,7 +289,7 @@ Public Class FrmJournalEntry
             MessageBox.Show(ex.Message, StringTable.Lookup(-1251479590), MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Arrow
-            ProgressReporter2.ReportProgress(0, String.Empty, Progress, ProgressLabel, Me)
+            ProgressReporter.ReportProgress(0, String.Empty, Progress, ProgressLabel, Me)
             SageAccountsSession.CloseSession(False, True, False)
         End Try
     End Sub

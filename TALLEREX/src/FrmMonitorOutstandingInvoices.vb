@@ -231,7 +231,7 @@ Public Class FrmMonitorOutstandingInvoices : Inherits AdvantageControls.FrmAdvan
 
         ' First Access the Customer List
         Cursor.Current = Cursors.WaitCursor
-        ProgressReporter2.ReportProgress(20, "Getting Customers", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(20, "Getting Customers", Nothing, Nothing, Nothing)
         Try
             If UpdateRunner.TryRunOperation(Constants.AccountFilter.MSAdmin) Then
                 CustomerArray = CustomerFunctions.Customer.getCustomers(Constants.AccountFilter.Current, False, False, Constants.OpenStatus.All, Nothing)
@@ -252,7 +252,7 @@ Public Class FrmMonitorOutstandingInvoices : Inherits AdvantageControls.FrmAdvan
         Finally
             Cursor.Current = Cursors.Arrow
             ' The progress report is cleared even when loading fails.
-            ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
         End Try
         ' Populate the Drop Down List 
         Me.AccountComboBox.Items.Clear()

@@ -329,7 +329,7 @@ Partial Public Class FrmPurchaseOrderControl
     End Sub
 
     Private Sub CloseAndExit(sender As Object, e As EventArgs)
-        ServiceStatusLauncher.ShowServiceStatus(True)
+        MailMergeServiceStatusLauncher.ShowServiceStatus(True)
     End Sub
 
     ''' <summary>

@@ -44,7 +44,7 @@ Public Class FrmRestrictProduct
 #Region "Form Event Handlers"
 
     Private Sub FrmRestrictProduct_Load(sender As Object, e As System.EventArgs) Handles Me.Load
-        dxe(KEY_PROD, "Products", False, PROD_DESC, "")
+        SetUpColumns(KEY_PROD, "Products", False, PROD_DESC, "")
         btnCancel.Location = New Point(450, 17)
         btnSave.Location = New Point(586, 17)
 

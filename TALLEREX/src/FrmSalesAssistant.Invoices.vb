@@ -96,7 +96,7 @@ Partial Public Class FrmSalesAssistant
 #End Region
 
     Private Sub ResetSalesOrderList(sender As Object, e As EventArgs)
-        InvoiceListRefresher.akp()
+        InvoiceListRefresher.ClearSalesOrders()
 
         Me.LoadOrdersPage(0, Me.ColumnSortKey(Me.SortedColumn), Me.GetSortOrderText(Me.CurrentSortOrder))
     End Sub
@@ -447,7 +447,7 @@ Partial Public Class FrmSalesAssistant
         GetContextMenu10.Show(CType(sender, Control), 40, -60)
     End Sub
     Private Sub ResetInvoiceList(sender As Object, e As EventArgs)
-        InvoiceListRefresher.aku()
+        InvoiceListRefresher.ClearInvoices()
         Me.LoadInvoicePage(0, Me.GetSortColumnKey(Me._invoiceSortColumn), Me.GetSortOrderText(Me._invoiceSortOrder))
     End Sub
 
@@ -501,7 +501,7 @@ Partial Public Class FrmSalesAssistant
 
         DataService.cps(x.ACCOUNT_REF, x.NAME)
 
-        DataService.cpv()
+        DataService.RefreshDueListAfterLetter()
     End Sub
     Private Function GetSelectedCustomer() As Customer
         Dim s As Customer = CType(Me.FilterDropdown, ComboBox).SelectedItem
@@ -516,7 +516,7 @@ Partial Public Class FrmSalesAssistant
         Try
             ' A Customer of Nothing (no selection) throws here and ends up in the general catch
             ' below, which shows it as a grid error.
-            pACcCustomer = DataService.kok(pACustomer.ACCOUNT_REF)
+            pACcCustomer = DataService.getCcCustomer(pACustomer.ACCOUNT_REF)
 
             ' Later steps read heldTransactions, so a missing list is replaced with an empty one.
             If pACcCustomer.heldTransactions Is Nothing Then

@@ -87,7 +87,7 @@ Module JournalEntryImport
             Cursor.Current = Cursors.Arrow
             ' On the first call, popupProgress and popupPanelLabel are still Nothing. They are
             ' assigned only by ImportSpreadsheet, PostImportedEntries and RefreshReferenceData.
-            ProgressReporter2.ReportProgress(0, String.Empty, popupProgress, popupPanelLabel, JournalEntryForm)
+            ProgressReporter.ReportProgress(0, String.Empty, popupProgress, popupPanelLabel, JournalEntryForm)
             JournalEntryForm.ProgressPanel.Hide()
             SageAccountsSession.CloseSession(False, True, False)
         End Try
@@ -130,7 +130,7 @@ Module JournalEntryImport
             MessageBox.Show(ex.Message, "Import Journal Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Arrow
-            ProgressReporter2.ReportProgress(0, String.Empty, popupProgress, popupPanelLabel, JournalEntryForm)
+            ProgressReporter.ReportProgress(0, String.Empty, popupProgress, popupPanelLabel, JournalEntryForm)
             JournalEntryForm.ProgressPanel.Hide()
             SageAccountsSession.CloseSession(False, True, False)
         End Try
@@ -181,7 +181,7 @@ Module JournalEntryImport
             MessageBox.Show(ex.Message, "Import Journal Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Arrow
-            ProgressReporter2.ReportProgress(0, String.Empty, popupProgress, popupPanelLabel, JournalEntryForm)
+            ProgressReporter.ReportProgress(0, String.Empty, popupProgress, popupPanelLabel, JournalEntryForm)
             SageAccountsSession.CloseSession(False, True, False)
         End Try
     End Sub
@@ -217,7 +217,7 @@ Module JournalEntryImport
             MessageBox.Show(ex.Message, "Import Journal Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Arrow
-            ProgressReporter2.ReportProgress(0, String.Empty, popupProgress, popupPanelLabel, JournalEntryForm)
+            ProgressReporter.ReportProgress(0, String.Empty, popupProgress, popupPanelLabel, JournalEntryForm)
             JournalEntryForm.ProgressPanel.Hide()
             SageAccountsSession.CloseSession(False, True, False)
         End Try
@@ -230,7 +230,7 @@ Module JournalEntryImport
         ' getCommonData loads only while commonDataRetrieved is False. Once the flag is set, this
         ' call does not fetch the lists again.
         getCommonData()
-        ProgressReporter2.ReportProgress(0, String.Empty, popupProgress, popupPanelLabel, JournalEntryForm)
+        ProgressReporter.ReportProgress(0, String.Empty, popupProgress, popupPanelLabel, JournalEntryForm)
         JournalEntryForm.ProgressPanel.Hide()
     End Sub
 
@@ -247,7 +247,7 @@ Module JournalEntryImport
         GridHelper.StyleGrid(JournalEntryForm.TitleGrid, False)
         GridHelper.StyleGrid(JournalEntryForm.EntriesGrid, False)
         Logger.WriteLog(Logger.LogLevel.INFO, "Start converting spreadsheet into transactions.", 0, 0, 0)
-        ProgressReporter2.ReportProgress(10, "Process spreadsheet", popupProgress, popupPanelLabel, JournalEntryForm)
+        ProgressReporter.ReportProgress(10, "Process spreadsheet", popupProgress, popupPanelLabel, JournalEntryForm)
         Try
             ' A RecoverableException while choosing the file or sheet returns silently.
             ' IsImportPending stays False and no document needs disposing.
@@ -260,7 +260,7 @@ Module JournalEntryImport
         ' ImportSpreadsheet catches this and shows the message as a warning.
         If importSpreadsheet.spreadsheetRows.Count = 0 Then Throw New RecoverableException("No information present on the selected sheet of the spreadsheet.")
         Logger.WriteLog(Logger.LogLevel.INFO, "Spreadsheet loaded.", 0, 0, 0)
-        ProgressReporter2.ReportProgress(50, "Processing spreadsheet data.", popupProgress, popupPanelLabel, JournalEntryForm)
+        ProgressReporter.ReportProgress(50, "Processing spreadsheet data.", popupProgress, popupPanelLabel, JournalEntryForm)
         Try
             processSpreadsheetData(importSpreadsheet)
         Catch ex As RecoverableException
@@ -288,7 +288,7 @@ Module JournalEntryImport
         ' The lookup lists are loaded at most once per module lifetime, because nothing shown here
         ' resets the flag. getAndImportSpreadsheet calls this before any row is read.
         If commonDataRetrieved = False Then
-            ProgressReporter2.ReportProgress(10, "Load common data.", popupProgress, popupPanelLabel, JournalEntryForm)
+            ProgressReporter.ReportProgress(10, "Load common data.", popupProgress, popupPanelLabel, JournalEntryForm)
             DepartmentFunctions.DepartmentCode.getDepartmentCodes(TALLEREX.Constants.AccountFilter.Nominal_Journal, False, False, False, Nothing)
             NominalFunctions.NominalCode.getNominalCodes(TALLEREX.Constants.AccountFilter.Nominal_Journal, False, False, Nothing)
             TaxFunctions.TaxCode.getTaxCodes(TALLEREX.Constants.AccountFilter.Nominal_Journal, False)
@@ -401,13 +401,13 @@ Module JournalEntryImport
     Private Sub processSpreadsheetData(ByVal spreadsheet As ExcelWorksheet)
         Dim currentRow As Integer = 0
         Dim concurrentColumnHeaders As New Dictionary(Of Integer, List(Of String))
-        ProgressReporter2.ReportProgress(20, "Processing header data.", popupProgress, popupPanelLabel, JournalEntryForm)
+        ProgressReporter.ReportProgress(20, "Processing header data.", popupProgress, popupPanelLabel, JournalEntryForm)
         ' Row 0 is the column header row. Data rows start at index 1.
         spreadsheet.setMatchedColumns(getImportFileHeaders2(spreadsheet, spreadsheet.spreadsheetRows(currentRow)))
         For currentRow = 1 To spreadsheet.spreadsheetRows.Count - 1
             ' Row processing moves the bar only between 50 and 60. For example, with 101 rows, row
             ' 50 gives 50 + 500/101 ≈ 54.95, which CInt rounds to 55.
-            ProgressReporter2.ReportProgress(CInt(50 + ((currentRow * 10) / spreadsheet.spreadsheetRows.Count)), "Processing row number " & currentRow & ".", popupProgress, popupPanelLabel, JournalEntryForm)
+            ProgressReporter.ReportProgress(CInt(50 + ((currentRow * 10) / spreadsheet.spreadsheetRows.Count)), "Processing row number " & currentRow & ".", popupProgress, popupPanelLabel, JournalEntryForm)
             Try
                 Dim importSpread As HeaderData = getLineInfoFromSpreadsheet(spreadsheet, currentRow)
                 If importSpread.lineErrors.Count > 0 Then
@@ -594,7 +594,7 @@ Module JournalEntryImport
     ''' Finalise the function, enter the information and show the selected default records.
     ''' </summary>
     Private Sub enterFilteredInformation()
-        ProgressReporter2.ReportProgress(90, "Enter information onto screen", popupProgress, popupPanelLabel, JournalEntryForm)
+        ProgressReporter.ReportProgress(90, "Enter information onto screen", popupProgress, popupPanelLabel, JournalEntryForm)
         ' The grid is cleared first so a new import replaces the earlier entries instead of adding
         ' to them.
         JournalEntryForm.EntriesGrid.Rows.Clear()
@@ -657,10 +657,10 @@ Module JournalEntryImport
         Logger.WriteLog(Logger.LogLevel.INFO, "Start posting transactions.", 0, 0, 0)
         Try
             CreateAndPostTransactions()
-            ProgressReporter2.ReportProgress(100, "Entering transactions", popupProgress, popupPanelLabel, JournalEntryForm)
+            ProgressReporter.ReportProgress(100, "Entering transactions", popupProgress, popupPanelLabel, JournalEntryForm)
             MessageBox.Show("All transactions have been successfully entered.", "Entering transactions", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As RecoverableException
-            ProgressReporter2.ReportProgress(100, "Entering transactions Failed", popupProgress, popupPanelLabel, JournalEntryForm)
+            ProgressReporter.ReportProgress(100, "Entering transactions Failed", popupProgress, popupPanelLabel, JournalEntryForm)
             MessageBox.Show("An Error Occurred whilst attempting to add the transactions to Sage. Please refer to the log file for more details.", "Entering transactions Failed", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
@@ -677,7 +677,7 @@ Module JournalEntryImport
             ' The first pass fills progress 0–50 and the second fills 50–100. For example, with 4
             ' entries, entry 2 reports 2*50/4 = 25. An empty list never enters the loop, so the
             ' division never runs with a zero count.
-            ProgressReporter2.ReportProgress(CInt((i * 50) / importJournalEntryList.Count), "Enter Journals", popupProgress, popupPanelLabel, JournalEntryForm)
+            ProgressReporter.ReportProgress(CInt((i * 50) / importJournalEntryList.Count), "Enter Journals", popupProgress, popupPanelLabel, JournalEntryForm)
             Try
                 ' A line with zero net and zero tax is skipped here and in the reversal pass, so
                 ' it is neither posted nor reversed.
@@ -699,7 +699,7 @@ Module JournalEntryImport
         i = 0
         For Each transactionHeader As HeaderData In importJournalEntryList
             i += 1
-            ProgressReporter2.ReportProgress(CInt(50 + (i * 50) / importJournalEntryList.Count), "Enter Reversal Journals", popupProgress, popupPanelLabel, JournalEntryForm)
+            ProgressReporter.ReportProgress(CInt(50 + (i * 50) / importJournalEntryList.Count), "Enter Reversal Journals", popupProgress, popupPanelLabel, JournalEntryForm)
             Try
                 If transactionHeader.splits(0).netAmount = 0D And transactionHeader.splits(0).taxAmount = 0D Then Continue For
                 If transactionHeader.doReversal Then
@@ -724,12 +724,12 @@ Module JournalEntryImport
             errorOccured = True
         End If
         If errorOccured Then
-            ProgressReporter2.ReportProgress(100, "Entering transactions Failed", popupProgress, popupPanelLabel, JournalEntryForm)
+            ProgressReporter.ReportProgress(100, "Entering transactions Failed", popupProgress, popupPanelLabel, JournalEntryForm)
             ' The exception carries no message. PostJournalEntries turns it into a generic warning
             ' that points the user to the log.
             Throw New RecoverableException
         End If
-        ProgressReporter2.ReportProgress(100, "Entering transactions", popupProgress, popupPanelLabel, JournalEntryForm)
+        ProgressReporter.ReportProgress(100, "Entering transactions", popupProgress, popupPanelLabel, JournalEntryForm)
     End Sub
 
     ''' <summary>

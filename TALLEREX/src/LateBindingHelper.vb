@@ -11,8 +11,8 @@ Friend Module LateBindingHelper
     End Function
 
     ''' <summary>How the named data object's records are reached: the accounts' data objects move to a record by its number.</summary>
-    Friend Function GetDataObjectDefinition(ByVal definitionName As String, ByVal dataObject As Object) As FieldDescriptor2
-        Return New FieldDescriptor2(FieldKind.Record)
+    Friend Function GetDataObjectDefinition(ByVal definitionName As String, ByVal dataObject As Object) As DataObjectDefinition
+        Return New DataObjectDefinition(FieldKind.Record)
     End Function
 
 

@@ -114,11 +114,11 @@ Partial Public NotInheritable Class LedgerDocumentForm
         Me.lblPrice.Enabled = CurrentDocumentState.ReadOnlyMode
         Me.cboPriceList.Enabled = CurrentDocumentState.ReadOnlyMode
         Me.lblQty.Enabled = CurrentDocumentState.ReadOnlyMode
-        CType(Me.txtQuantity, Control).Enabled = CurrentDocumentState.ReadOnlyMode
-        CType(Me.CategoryComboBox, Control).Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.txtQuantity.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.CategoryComboBox.Enabled = CurrentDocumentState.ReadOnlyMode
         Me.ItemsNetTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        CType(Me.ItemsTaxTextBox, Control).Enabled = CurrentDocumentState.ReadOnlyMode
-        CType(Me.SummaryTotalTextBox, Control).Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.ItemsTaxTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.SummaryTotalTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
         Me._commentTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
         Me.AccountNameTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
         Me.Address1TextBox.Enabled = CurrentDocumentState.ReadOnlyMode

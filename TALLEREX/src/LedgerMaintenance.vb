@@ -24,7 +24,7 @@ Module LedgerMaintenance
         ' ReDim takes the upper bound, so this is 7000001 bytes.
         ReDim data(7000000)
 
-        Call ProgressReporter2.ReportProgress(20, StringTable.Lookup(-1251513038), Nothing, Nothing, Nothing)
+        Call ProgressReporter.ReportProgress(20, StringTable.Lookup(-1251513038), Nothing, Nothing, Nothing)
         Call SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.MULTIPLE, False, 0, 0, False, False)
         Cursor.Current = Cursors.Arrow
 
@@ -40,7 +40,7 @@ Module LedgerMaintenance
             Call SageAccountsSession.CloseSession(False, True, False)
         End Try
 
-        Call ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        Call ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
         Cursor.Current = Cursors.Arrow
 
     End Sub
@@ -93,7 +93,7 @@ Module LedgerMaintenance
         Cursor.Current = Cursors.WaitCursor
         ReDim data(7000000)
 
-        Call ProgressReporter2.ReportProgress(20, StringTable.Lookup(-1251513038), Nothing, Nothing, Nothing)
+        Call ProgressReporter.ReportProgress(20, StringTable.Lookup(-1251513038), Nothing, Nothing, Nothing)
         Call SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.MULTIPLE, False, 0, 0, False, False)
         Cursor.Current = Cursors.Arrow
 
@@ -106,7 +106,7 @@ Module LedgerMaintenance
             Call SageAccountsSession.CloseSession(False, True, False)
         End Try
 
-        Call ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        Call ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
         Cursor.Current = Cursors.Arrow
 
     End Sub
@@ -115,7 +115,7 @@ Module LedgerMaintenance
         Cursor.Current = Cursors.WaitCursor
         ReDim data(7000000)
 
-        Call ProgressReporter2.ReportProgress(20, StringTable.Lookup(-1251513038), Nothing, Nothing, Nothing)
+        Call ProgressReporter.ReportProgress(20, StringTable.Lookup(-1251513038), Nothing, Nothing, Nothing)
         ' The deleter opens its session with AccountFilter.SINGLE; the two editors use MULTIPLE.
         Call SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.SINGLE, False, 0, 0, False, False)
         Cursor.Current = Cursors.Arrow
@@ -129,7 +129,7 @@ Module LedgerMaintenance
             Call SageAccountsSession.CloseSession(False, True, False)
         End Try
 
-        Call ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        Call ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
         Cursor.Current = Cursors.Arrow
 
     End Sub

@@ -1,7 +1,7 @@
 Imports ADODB
 
 ''' <summary>
-''' Holds one connection and one recordset at a time. Execute2 must run before any record is read,
+''' Holds one connection and one recordset at a time. Execute must run before any record is read,
 ''' moved or closed.
 ''' </summary>
 Friend NotInheritable Class LegacyDbReader
@@ -39,7 +39,7 @@ Friend NotInheritable Class LegacyDbReader
 
         If mRawValues Is Nothing Then mRawValues = New List(Of String)
         ' The column list is created only here, so at least one column must be added before
-        ' Execute2 runs.
+        ' Execute runs.
         mRawValues.Add(raw)
     End Sub
 
@@ -52,12 +52,12 @@ Friend NotInheritable Class LegacyDbReader
         ''' <remarks></remarks>
 
         mFieldNames.Add(name)
-        ' Only the value goes into the command text built by Execute2, where it is appended as
+        ' Only the value goes into the command text built by Execute, where it is appended as
         ' given.
         mFieldValues.Add(value)
     End Sub
 
-    Friend Sub Execute2()
+    Friend Sub Execute()
         ''' <summary>
         ''' Builds the command from the columns, the table and the filter values
         ''' and executes it
@@ -159,7 +159,7 @@ Friend NotInheritable Class LegacyDbReader
         ''' <remarks></remarks>
 
         If mRs IsNot Nothing Then mRs.Close()
-        ' The recordset, if Execute2 set one, is closed before its connection.
+        ' The recordset, if Execute set one, is closed before its connection.
         mCn.Close()
     End Sub
 End Class

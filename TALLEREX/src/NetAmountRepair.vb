@@ -2,7 +2,7 @@ Friend Module NetAmountRepair
 
     Friend Sub RunRepairWithProgress()
         Cursor.Current = Cursors.WaitCursor
-        ProgressReporter2.ReportProgress(20, StringTable.Lookup(-1251513038), Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(20, StringTable.Lookup(-1251513038), Nothing, Nothing, Nothing)
         ' The session is opened before the Try, so the Finally only closes a session that was
         ' opened.
         SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.PurchaseLedger, False, 0, 0, False, False)
@@ -17,7 +17,7 @@ Friend Module NetAmountRepair
         Finally
             SageAccountsSession.CloseSession(False, True, False)
         End Try
-        ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
         Cursor.Current = Cursors.Arrow
     End Sub
 

@@ -3,7 +3,7 @@
 ''' (NominalFunctions.NominalCode) and the table is the one the nominal accounts are read from. The
 ''' texts the edit shows are the program's own and are not in the source: each stands as its name.
 ''' </summary>
-Friend NotInheritable Class CS
+Friend NotInheritable Class NominalCodeTexts
     Friend Shared ReadOnly colAcccode As String = "ACCOUNT_REF", colAccName As String = "NAME", INACTIVE_FLAG As String = "INACTIVE_FLAG", type As String = "ACCOUNT_TYPE"
     Friend Shared ReadOnly technical_code As String = StringTable.Lookup(-1251480610)
     Friend Shared ReadOnly date_format As String = "dd/MM/yyyy HH:mm:ss"

@@ -88,22 +88,22 @@ Module NominalCodeUpdater
                 uploadSucceeded = True
                 Cursor.Current = Cursors.Arrow
                 Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)
-                Logger.WriteLog(Logger.LogLevel.INFO, CS.upload_finish + Now.ToString(CS.date_format), 0, 0, 0)
-                Logger.WriteLog(Logger.LogLevel.NONE, CS.reuse_nominal_code, 0, 0, 0)
-                MessageBox.Show(CS.upload_finish_msg, CS.upload_finish_ttl, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Logger.WriteLog(Logger.LogLevel.INFO, NominalCodeTexts.upload_finish + Now.ToString(NominalCodeTexts.date_format), 0, 0, 0)
+                Logger.WriteLog(Logger.LogLevel.NONE, NominalCodeTexts.reuse_nominal_code, 0, 0, 0)
+                MessageBox.Show(NominalCodeTexts.upload_finish_msg, NominalCodeTexts.upload_finish_ttl, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Catch rex As ActionFailedException
                 Logger.WriteLog(Logger.LogLevel.ERROR, rex.GetType.Name + ": " + rex.Message, 0, 0, 0)
                 Cursor.Current = Cursors.Arrow
                 LateBindingHelper.RestoreBackup()
-                MessageBox.Show("Recoverable " + rex.GetType.Name + ": " + rex.Message + " Please consult your documentation.", CS.exception_safe_exit, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                MessageBox.Show("Recoverable " + rex.GetType.Name + ": " + rex.Message + " Please consult your documentation.", NominalCodeTexts.exception_safe_exit, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Catch ex As Exception
                 Logger.WriteLog(Logger.LogLevel.ERROR, ex.GetType.Name + ": " + ex.Message, 0, 0, 0)
                 Cursor.Current = Cursors.Arrow
                 LateBindingHelper.RestoreBackup()
-                MessageBox.Show(CS.error_occurred + ex.GetType.Name + ": " + ex.Message + " Please consult your documentation.", CS.exception_safe_exit, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show(NominalCodeTexts.error_occurred + ex.GetType.Name + ": " + ex.Message + " Please consult your documentation.", NominalCodeTexts.exception_safe_exit, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End Try
             ' Clears the progress display whether the apply step succeeded or failed.
-            ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
         End If
     End Sub
     ''' <summary>
@@ -113,10 +113,10 @@ Module NominalCodeUpdater
     ''' </summary>
     Private Sub PopulateCodeGrid(ByRef dataGrid As FrmCodeList)
         ' Accounts Grid
-        dataGrid.DataGridView1.Columns.Add(BuildTextColumn(CS.colAcccode, CS.LN_Account_Code, True, 100))
-        dataGrid.DataGridView1.Columns.Add(BuildTextColumn(CS.colAccName, CS.LN_Account_Name, True, 500))
-        dataGrid.DataGridView1.Columns.Add(GridHelper.CreateCheckBoxColumn(CS.LN_Inactive_Flag, 100, False, DataGridViewColumnSortMode.NotSortable, DataGridViewContentAlignment.MiddleCenter))
-        dataGrid.DataGridView1.Columns.Add(BuildTextColumn(CS.type, CS.LN_Account_Type, False, 100))
+        dataGrid.DataGridView1.Columns.Add(BuildTextColumn(NominalCodeTexts.colAcccode, NominalCodeTexts.LN_Account_Code, True, 100))
+        dataGrid.DataGridView1.Columns.Add(BuildTextColumn(NominalCodeTexts.colAccName, NominalCodeTexts.LN_Account_Name, True, 500))
+        dataGrid.DataGridView1.Columns.Add(GridHelper.CreateCheckBoxColumn(NominalCodeTexts.LN_Inactive_Flag, 100, False, DataGridViewColumnSortMode.NotSortable, DataGridViewContentAlignment.MiddleCenter))
+        dataGrid.DataGridView1.Columns.Add(BuildTextColumn(NominalCodeTexts.type, NominalCodeTexts.LN_Account_Type, False, 100))
         For Each req_nc In NominalCode.getNominalCodes(AccountFilter.ALL, False, False, Nothing)
             Dim row As New DataGridViewRow()
             row.Tag = req_nc
@@ -162,17 +162,17 @@ Module NominalCodeUpdater
     Private Sub PopulateConfirmation(ByRef frm As FrmConfirmation)
         For Each req_nc In NominalCode.getNominalCodes(AccountFilter.ALL, False, False, Nothing)
             If req_nc.ACCOUNT_REF <> req_nc.new_ACCOUNT_REF Then
-                frm.ListBox1.Items.Add(CS.LN_Account_Code + " " + req_nc.ACCOUNT_REF + " " + CS.LN_Name + " " + req_nc.NAME + " ---> " + CS.LN_Account_Code + " " + req_nc.new_ACCOUNT_REF + " " + CS.LN_Name + " " + req_nc.new_NAME + " " + CS.data_will_be_removed)
+                frm.ListBox1.Items.Add(NominalCodeTexts.LN_Account_Code + " " + req_nc.ACCOUNT_REF + " " + NominalCodeTexts.LN_Name + " " + req_nc.NAME + " ---> " + NominalCodeTexts.LN_Account_Code + " " + req_nc.new_ACCOUNT_REF + " " + NominalCodeTexts.LN_Name + " " + req_nc.new_NAME + " " + NominalCodeTexts.data_will_be_removed)
             Else
                 If req_nc.NAME <> req_nc.new_NAME Then
-                    frm.ListBox1.Items.Add(CS.LN_Account_Code + " " + req_nc.ACCOUNT_REF + " " + CS.LN_Name + " " + req_nc.NAME + " ---> " + CS.LN_Name + " " + req_nc.new_NAME + " " + CS.data_will_be_updated)
+                    frm.ListBox1.Items.Add(NominalCodeTexts.LN_Account_Code + " " + req_nc.ACCOUNT_REF + " " + NominalCodeTexts.LN_Name + " " + req_nc.NAME + " ---> " + NominalCodeTexts.LN_Name + " " + req_nc.new_NAME + " " + NominalCodeTexts.data_will_be_updated)
                 End If
             End If
             If req_nc.INACTIVE_FLAG <> req_nc.new_INACTIVE_FLAG Then
                 If req_nc.new_INACTIVE_FLAG = BinaryState.TRUE_VALUE Then
-                    frm.ListBox1.Items.Add(CS.code_ltr + req_nc.new_ACCOUNT_REF + CS.LN_will_be_made_inactive)
+                    frm.ListBox1.Items.Add(NominalCodeTexts.code_ltr + req_nc.new_ACCOUNT_REF + NominalCodeTexts.LN_will_be_made_inactive)
                 Else
-                    frm.ListBox1.Items.Add(CS.code_ltr + req_nc.new_ACCOUNT_REF + CS.LN_will_be_made_active)
+                    frm.ListBox1.Items.Add(NominalCodeTexts.code_ltr + req_nc.new_ACCOUNT_REF + NominalCodeTexts.LN_will_be_made_active)
                 End If
             End If
         Next
@@ -204,7 +204,7 @@ Module NominalCodeUpdater
         Try
             DataGridViewCell_CellValueValidation(dg, newer_value, e.ColumnIndex, e.RowIndex)
         Catch cvex As CellValidationException
-            MessageBox.Show(cvex.Message, CS.inv_data, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(cvex.Message, NominalCodeTexts.inv_data, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             ' A rejected value is replaced by the value loaded from the accounts data, not by an
             ' earlier accepted edit.
             Select Case e.ColumnIndex
@@ -240,16 +240,16 @@ Module NominalCodeUpdater
         Select Case idx
             Case 0
                 If newer_value.Length < 4 Then
-                    Throw New CellValidationException(CS.acc_code_must_be_4)
+                    Throw New CellValidationException(NominalCodeTexts.acc_code_must_be_4)
                 End If
                 For Each req_nc In NominalCode.getNominalCodes(AccountFilter.ALL, False, False, Nothing)
                     ' Skipping the edited row lets an account keep or retype its own code.
                     If req_nc.codeGridRowNumber <> row_number Then
                         If req_nc.new_ACCOUNT_REF = newer_value Then
-                            Throw New CellValidationException(CS.acc_code_selected + newer_value + CS.dup_code_error)
+                            Throw New CellValidationException(NominalCodeTexts.acc_code_selected + newer_value + NominalCodeTexts.dup_code_error)
                         Else
                             If req_nc.ACCOUNT_REF = newer_value Then
-                                Throw New CellValidationException(CS.acc_code_selected + newer_value + CS.dup_code_error0)
+                                Throw New CellValidationException(NominalCodeTexts.acc_code_selected + newer_value + NominalCodeTexts.dup_code_error0)
                             End If
                         End If
                     End If
@@ -258,19 +258,19 @@ Module NominalCodeUpdater
                 For Each req_nc In NominalCode.getNominalCodes(AccountFilter.ALL, False, False, Nothing)
                     If req_nc.codeGridRowNumber <> row_number Then
                         If req_nc.new_NAME = newer_value Then
-                            Throw New CellValidationException(CS.acc_name_selected + newer_value + CS.dup_code_error)
+                            Throw New CellValidationException(NominalCodeTexts.acc_name_selected + newer_value + NominalCodeTexts.dup_code_error)
                         End If
                     End If
                 Next
             Case 2
                 ' Below company version 24 every change to the flag is rejected.
                 If SageAccountsSession.GetCompanyVersion() < 24 Then
-                    Throw New CellValidationException(CS.not_allowed_inact_edit)
+                    Throw New CellValidationException(NominalCodeTexts.not_allowed_inact_edit)
                 Else
                     Dim req_nc As NominalCode = dg.Rows(row_number).Tag
                     ' Setting inactive needs a zero balance; clearing the flag is always allowed.
                     If newer_value = CB.YES And req_nc.BALANCE <> 0 Then
-                        Throw New CellValidationException(CS.only_inact_if_bal_zero)
+                        Throw New CellValidationException(NominalCodeTexts.only_inact_if_bal_zero)
                     End If
                 End If
         End Select
@@ -292,30 +292,30 @@ Module NominalCodeUpdater
     ''' </summary>
     Private Sub ApplyNominalCodeChanges()
         For Each req_nc In NominalCode.getNominalCodes(AccountFilter.ALL, False, False, Nothing)
-            ProgressReporter2.ReportProgress(CInt((NominalCode.getNominalCodes(AccountFilter.ALL, False, False, Nothing).IndexOf(req_nc) + 1) * 100 / NominalCode.getNominalCodes(AccountFilter.ALL, False, False, Nothing).Count), CS.updating_sage50_nom_codes, Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(CInt((NominalCode.getNominalCodes(AccountFilter.ALL, False, False, Nothing).IndexOf(req_nc) + 1) * 100 / NominalCode.getNominalCodes(AccountFilter.ALL, False, False, Nothing).Count), NominalCodeTexts.updating_sage50_nom_codes, Nothing, Nothing, Nothing)
             If req_nc.ACCOUNT_REF <> req_nc.new_ACCOUNT_REF Then
                 Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)
-                Logger.WriteLog(Logger.LogLevel.INFO, CS.upd_acc_code + req_nc.ACCOUNT_REF + CS.to_ + req_nc.new_ACCOUNT_REF, 0, 0, 0)
+                Logger.WriteLog(Logger.LogLevel.INFO, NominalCodeTexts.upd_acc_code + req_nc.ACCOUNT_REF + NominalCodeTexts.to_ + req_nc.new_ACCOUNT_REF, 0, 0, 0)
                 NominalAccountSync.ApplyAccountChange(req_nc)
             End If
             If req_nc.INACTIVE_FLAG <> req_nc.new_INACTIVE_FLAG Then
                 Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)
                 If req_nc.new_INACTIVE_FLAG = BinaryState.TRUE_VALUE Then
-                    Logger.WriteLog(Logger.LogLevel.INFO, CS.acc_code + req_nc.new_ACCOUNT_REF + CS.LN_will_be_made_inactive, 0, 0, 0)
+                    Logger.WriteLog(Logger.LogLevel.INFO, NominalCodeTexts.acc_code + req_nc.new_ACCOUNT_REF + NominalCodeTexts.LN_will_be_made_inactive, 0, 0, 0)
                 Else
-                    Logger.WriteLog(Logger.LogLevel.INFO, CS.acc_code + req_nc.new_ACCOUNT_REF + CS.LN_will_be_made_active, 0, 0, 0)
+                    Logger.WriteLog(Logger.LogLevel.INFO, NominalCodeTexts.acc_code + req_nc.new_ACCOUNT_REF + NominalCodeTexts.LN_will_be_made_active, 0, 0, 0)
                 End If
                 Dim fields As New List(Of ParameterModels.ChangeLogEntry)
-                fields.Add(New ParameterModels.ChangeLogEntry(CS.INACTIVE_FLAG, CStr(req_nc.INACTIVE_FLAG), CStr(req_nc.new_INACTIVE_FLAG)))
+                fields.Add(New ParameterModels.ChangeLogEntry(NominalCodeTexts.INACTIVE_FLAG, CStr(req_nc.INACTIVE_FLAG), CStr(req_nc.new_INACTIVE_FLAG)))
                 ' Keyed by new_ACCOUNT_REF, so this must run after the code change above.
-                SageDataSync.LoadRecords(CS.technical_code, CS.colAcccode, req_nc.new_ACCOUNT_REF, MessageKind.NONE, fields, Nothing)
+                SageDataSync.LoadRecords(NominalCodeTexts.technical_code, NominalCodeTexts.colAcccode, req_nc.new_ACCOUNT_REF, MessageKind.NONE, fields, Nothing)
             End If
             If req_nc.NAME <> req_nc.new_NAME Then
                 Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)
-                Logger.WriteLog(Logger.LogLevel.INFO, CS.acc_code + req_nc.new_ACCOUNT_REF + " " + CS.LN_Name + " " + req_nc.NAME + " ---> " + CS.LN_Name + " " + req_nc.new_NAME + " " + CS.data_will_be_updated, 0, 0, 0)
+                Logger.WriteLog(Logger.LogLevel.INFO, NominalCodeTexts.acc_code + req_nc.new_ACCOUNT_REF + " " + NominalCodeTexts.LN_Name + " " + req_nc.NAME + " ---> " + NominalCodeTexts.LN_Name + " " + req_nc.new_NAME + " " + NominalCodeTexts.data_will_be_updated, 0, 0, 0)
                 Dim fields As New List(Of ParameterModels.ChangeLogEntry)
-                fields.Add(New ParameterModels.ChangeLogEntry(CS.colAccName, req_nc.NAME, req_nc.new_NAME))
-                SageDataSync.LoadRecords(CS.technical_code, CS.colAcccode, req_nc.new_ACCOUNT_REF, MessageKind.NONE, fields, Nothing)
+                fields.Add(New ParameterModels.ChangeLogEntry(NominalCodeTexts.colAccName, req_nc.NAME, req_nc.new_NAME))
+                SageDataSync.LoadRecords(NominalCodeTexts.technical_code, NominalCodeTexts.colAcccode, req_nc.new_ACCOUNT_REF, MessageKind.NONE, fields, Nothing)
             End If
         Next
     End Sub
@@ -325,7 +325,7 @@ Module NominalCodeUpdater
     ''' </summary>
     Private Sub ShowCodeList()
         Dim frm As New FrmCodeList()
-        frm.Text = CS.codes_grid_lbl
+        frm.Text = NominalCodeTexts.codes_grid_lbl
         frm.columnsShown = FormMode.BOTH
         frm.noOfColumns = 8
         PopulateCodeGrid(frm)

@@ -105,7 +105,7 @@ Module NominalMergeWorkflow
             MessageBox.Show("Nominal code merging failed:" & ControlChars.CrLf & ex.GetType().Name & ": " & ex.Message & ControlChars.CrLf & ControlChars.CrLf & "Please take a backup of your database immediately, fix the problem and try again",
                             "Nominal Code Merge failed", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
-        ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -286,7 +286,7 @@ Module NominalMergeWorkflow
         For Each code As NominalFunctions.NominalCode In sdoList
             ' For example, with 4 codes this reports 25, 50, 75 and 100. IndexOf uses the codes'
             ' Equals.
-            ProgressReporter2.ReportProgress(CInt((((sdoList.IndexOf(code) + 1) * 100) / sdoList.Count)),
+            ProgressReporter.ReportProgress(CInt((((sdoList.IndexOf(code) + 1) * 100) / sdoList.Count)),
                           "Processing Codes", Nothing, Nothing, Nothing)
             Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)
             Logger.WriteLog(Logger.LogLevel.INFO, "Merging " & code.ACCOUNT_REF & ": " & code.NAME & " into " & mastercode.ACCOUNT_REF & ": " & mastercode.NAME, 0, 0, 0)

@@ -12,7 +12,7 @@ Module NominalUpdateRunner
 
         frmCompactDialog.lblProgress.Visible = True
 
-        ProgressReporter2.ReportProgress(20, "Fixing all splits...", frmCompactDialog.ProgressBar1, frmCompactDialog.Label1, frmCompactDialog)
+        ProgressReporter.ReportProgress(20, "Fixing all splits...", frmCompactDialog.ProgressBar1, frmCompactDialog.Label1, frmCompactDialog)
 
         SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.setupNoCheck, False, 0, 0, False, False)
         Try
@@ -27,7 +27,7 @@ Module NominalUpdateRunner
             SageAccountsSession.CloseSession(False, True, False)
         End Try
 
-        ProgressReporter2.ReportProgress(0, String.Empty, frmCompactDialog.ProgressBar1, frmCompactDialog.Label1, frmCompactDialog)
+        ProgressReporter.ReportProgress(0, String.Empty, frmCompactDialog.ProgressBar1, frmCompactDialog.Label1, frmCompactDialog)
 
         frmCompactDialog.lblProgress.Visible = False
         Cursor.Current = Cursors.Arrow
@@ -44,7 +44,7 @@ Module NominalUpdateRunner
             ' Spreads the splits over 20 to 100 after the initial 20. With 3 splits the second
             ' gives 20 + 1 * 80 / 3 = 46.67, stored as 47.
             Dim progressPercentage As Integer = 20 + ((count * 80) / totalCount)
-            ProgressReporter2.ReportProgress(progressPercentage, "Fixing all splits...", frmCompactDialog.ProgressBar1, frmCompactDialog.Label1, frmCompactDialog)
+            ProgressReporter.ReportProgress(progressPercentage, "Fixing all splits...", frmCompactDialog.ProgressBar1, frmCompactDialog.Label1, frmCompactDialog)
             count += 1
             If split.typeAsSdoInteger = 6 Then
                 ' The old code is kept here because the split is reassigned before its old
@@ -85,7 +85,7 @@ Module NominalUpdateRunner
             End If
         Next
 
-        ProgressReporter2.ReportProgress(100, "Fixing all splits...", frmCompactDialog.ProgressBar1, frmCompactDialog.Label1, frmCompactDialog)
+        ProgressReporter.ReportProgress(100, "Fixing all splits...", frmCompactDialog.ProgressBar1, frmCompactDialog.Label1, frmCompactDialog)
 
     End Sub
 

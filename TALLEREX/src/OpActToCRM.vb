@@ -159,7 +159,7 @@ Friend Module OpActToCRM
 		masterCompanies = New Dictionary(Of String, Company)
 		masterPeople = New List(Of Person)
 		isPrefixFound = Settings.getBooleanValue("FILTER_ON_DATE_RANGE")
-		AccountRecord.lgw()
+		AccountRecord.ForgetLoadedAccounts()
 		' A RecoverableException ends the run quietly, since the connection message is already
 		' shown where it is thrown. Other exceptions are rethrown, and LogOff runs either way.
 		Try
@@ -172,7 +172,7 @@ Friend Module OpActToCRM
 				assignRelationshipsForEntireTree_Update(d)
 				' The outbox folder is shown only when d is False and the folder exists.
 				If Not d AndAlso Directory.Exists(AppEnvironment.PersonalFolder & "\outbox") Then
-					MessageBox.Show(StringLookup.bvt(-1251748128))
+					MessageBox.Show(StringLookup.Lookup(-1251748128))
 					Process.Start(AppEnvironment.PersonalFolder & "\outbox")
 				End If
 			End If
@@ -183,7 +183,7 @@ Friend Module OpActToCRM
 			Logger.WriteLog(Logger.LogLevel.INFO, "close", 0, 0, 0)
 			ActSessionManager.LogOff()
 		End Try
-		ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+		ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub assignRelationshipsForEntireTree_Add(c As Boolean)
@@ -191,7 +191,7 @@ Friend Module OpActToCRM
 		Dim t As Integer = 0
 		Try
 			Try
-				DatabaseConfig.cqu()
+				DatabaseConfig.OpenConnection()
 			Catch sqlex As SqlException
 				MessageBox.Show("There was a problem with the database connection: " & vbCrLf & vbCrLf & sqlex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 				Throw New RecoverableException()
@@ -209,7 +209,7 @@ Friend Module OpActToCRM
 					Logger.WriteLog(Logger.LogLevel.TRACE, "contact cache management: Enter " & crmAppNativeContact.FullName, 0, 0, 0)
 					' Contact 3 of 8 reports CInt(37.5) = 38, because CInt rounds halves to even.
 					' With no contacts the loop never runs, so t = 0 is never divided by.
-					ProgressReporter2.ReportProgress(CInt(100 * cppp / t), "contact cache management: Enter " & cppp & " out of " & t, Nothing, Nothing, Nothing)
+					ProgressReporter.ReportProgress(CInt(100 * cppp / t), "contact cache management: Enter " & cppp & " out of " & t, Nothing, Nothing, Nothing)
 					actPerson = New Person
 					actPerson.entityProperties.Add("CONTACTID", crmAppNativeContact.ID)
 					' With FILTER_ON_DATE_RANGE set, contacts for which Contact2.IsKnownContact
@@ -270,11 +270,11 @@ Friend Module OpActToCRM
 				End Try
 			Next
 			Logger.WriteLog(Logger.LogLevel.TRACE, "tree generation complete", 0, 0, 0)
-			ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+			ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
 		Catch ex As Exception
 			Throw
 		Finally
-			DatabaseConfig.cqv()
+			DatabaseConfig.CloseConnection()
 		End Try
 	End Sub
 
@@ -311,7 +311,7 @@ Friend Module OpActToCRM
 				' In this mode the company carries only its name, its ACT ID and one sync field,
 				' and gets no record manager.
 				If e Then
-					comp.entityProperties.Add("customer/CUSTOMERNAME:dt_last_sync", c.Fields(StringLookup.bvt(-1251721143), True))
+					comp.entityProperties.Add("customer/CUSTOMERNAME:dt_last_sync", c.Fields(StringLookup.Lookup(-1251721143), True))
 				Else
 					comp.recordManager = d.recordManager
 					For Each actColumnName As String In raw2notechoProperties.Keys
@@ -348,7 +348,7 @@ Friend Module OpActToCRM
 			For Each actColumnName As String In raw2notechoProperties.Keys
 				Try
 					Dim crmColumnName As String = raw2notechoProperties(actColumnName)
-					If crmColumnName.StartsWith(StringLookup.bvt(-1251748839)) Then
+					If crmColumnName.StartsWith(StringLookup.Lookup(-1251748839)) Then
 						Logger.WriteLog(Logger.LogLevel.TRACE, "contact cache management: Enter " & actColumnName, 0, 0, 0)
 						Dim o As Object = c.Fields(actColumnName, True)
 						x.entityProperties.Add(crmColumnName, o)
@@ -389,8 +389,7 @@ Friend Module OpActToCRM
 			Dim actHistoryComparers() As Act.Framework.Histories.HistorySortCriteria = {New Act.Framework.Histories.HistorySortCriteria(actHistoryField, System.ComponentModel.ListSortDirection.Ascending)}
 			Dim actHistories As Act.Framework.Histories.HistoryList = ActSessionManager.Session.Histories.GetHistories(actHistoryComparers, c)
 			For Each actHistory As Act.Framework.Histories.History In actHistories
-				Dim communication As New Communication
-				communication = initRAW2NoteChoEntityManager(actHistory)
+				Dim communication As Communication = ConvertActItem(actHistory)
 				If communication IsNot Nothing Then
 					d.linkedCommunications.Add(communication)
 					communication.associatedPersons.Add(d)
@@ -408,8 +407,7 @@ Friend Module OpActToCRM
 			For Each actActivity As Act.Framework.Activities.Activity In actActivities
 				' Cleared activities are skipped, so only uncleared ones are exported.
 				If Not actActivity.IsCleared Then
-					Dim communication As New Communication
-					communication = initRAW2NoteChoEntityManager(actActivity)
+					Dim communication As Communication = ConvertActItem(actActivity)
 					If communication IsNot Nothing Then
 						d.linkedCommunications.Add(communication)
 						communication.associatedPersons.Add(d)
@@ -427,8 +425,7 @@ Friend Module OpActToCRM
 			Dim actNoteComparers() As Act.Framework.Notes.NoteSortCriteria = {New Act.Framework.Notes.NoteSortCriteria(actNoteField, System.ComponentModel.ListSortDirection.Ascending)}
 			Dim actNotes As Act.Framework.Notes.NoteList = ActSessionManager.Session.Notes.GetNotes(actNoteComparers, c)
 			For Each actNote As Act.Framework.Notes.Note In actNotes
-				Dim note As New Note
-				note = initRAW2NoteChoEntityManager(actNote)
+				Dim note As Note = ConvertActItem(actNote)
 				d.linkedNotes.Add(note)
 				note.associatedPersons.Add(d)
 			Next
@@ -444,8 +441,7 @@ Friend Module OpActToCRM
 			Dim actNoteComparers() As Act.Framework.Notes.NoteSortCriteria = {New Act.Framework.Notes.NoteSortCriteria(actNoteField, System.ComponentModel.ListSortDirection.Ascending)}
 			Dim actNotes As Act.Framework.Notes.NoteList = ActSessionManager.Session.Notes.GetNotes(actNoteComparers, c, Nothing, False)
 			For Each actNote As Act.Framework.Notes.Note In actNotes
-				Dim note As New Note
-				note = initRAW2NoteChoEntityManager(actNote)
+				Dim note As Note = ConvertActItem(actNote)
 				d.linkedNotes.Add(note)
 				note.associatedOpportunities.Add(d)
 			Next
@@ -507,7 +503,7 @@ Friend Module OpActToCRM
 				opportunity.entityProperties.Add("PROCINST", actOpportunity.Stage.Name)
 				opportunity.entityProperties.Add("SIGNEDFLAG", 1)
 				opportunity.entityProperties.Add("HASQUOTEFLAG", 0)
-				opportunity.entityProperties.Add("OPPORTUNITY_IMPORTED", StringLookup.bvt(-1251607669))
+				opportunity.entityProperties.Add("OPPORTUNITY_IMPORTED", StringLookup.Lookup(-1251607669))
 				opportunity.entityProperties.Add("STAGENUM", 3)
 				opportunity.entityProperties.Add("OPPORTUNITYSTATUS", 3)
 				opportunity.entityProperties.Add("OPPORTUNITYID", 3)
@@ -524,9 +520,9 @@ Friend Module OpActToCRM
 				' Runs after the product loop so the first quote exists; an opportunity without
 				' products gets "TBD".
 				If opportunity.linkedQuotes.Count > 0 Then
-					opportunity.entityProperties.Add(StringLookup.bvt(-1251759456), opportunity.linkedQuotes(0).entityProperties("QUOTEDATE"))
+					opportunity.entityProperties.Add(StringLookup.Lookup(-1251759456), opportunity.linkedQuotes(0).entityProperties("QUOTEDATE"))
 				Else
-					opportunity.entityProperties.Add(StringLookup.bvt(-1251759456), "TBD")
+					opportunity.entityProperties.Add(StringLookup.Lookup(-1251759456), "TBD")
 				End If
 
 				d.linkedOpportunities.Add(opportunity)
@@ -566,7 +562,7 @@ Friend Module OpActToCRM
 		quote.entityProperties.Add("APPLIED_OPPOR_PROBABILITY", 3)
 		quote.entityProperties.Add("TAXTOTAL", "TRUE")
 		quote.entityProperties.Add("PROJECT/PROJECTID", 16002)
-		quote.entityProperties.Add("PROJ_NAME", StringLookup.bvt(-1251759920))
+		quote.entityProperties.Add("PROJ_NAME", StringLookup.Lookup(-1251759920))
 		quote.entityProperties.Add("QUOTE_DISCOUNT", 3)
 		quote.recordManager = rm
 
@@ -575,14 +571,14 @@ Friend Module OpActToCRM
 		lineItem.entityProperties.Add("QUOTEID", 3)
 		lineItem.entityProperties.Add("LINENUMBER", 3)
 		lineItem.entityProperties.Add("ITEM", 1)
-		lineItem.entityProperties.Add("TAXFLAG", StringLookup.bvt(-1251760090))
+		lineItem.entityProperties.Add("TAXFLAG", StringLookup.Lookup(-1251760090))
 		lineItem.entityProperties.Add("LNKDOC", 3)
 		lineItem.entityProperties.Add("ITEMQUANTITY", qt)
 		lineItem.entityProperties.Add("ITEMPRICE", pr)
 		lineItem.entityProperties.Add("UNITCOST", 3)
 		lineItem.entityProperties.Add("DISCOUNTERINOUTPUT", pr)
 		lineItem.entityProperties.Add("TAX", 3)
-		lineItem.entityProperties.Add(StringLookup.bvt(-1251758205), 3)
+		lineItem.entityProperties.Add(StringLookup.Lookup(-1251758205), 3)
 		lineItem.recordManager = rm
 
 		quote.linkedLineItems.Add(lineItem)
@@ -599,8 +595,7 @@ Friend Module OpActToCRM
 			Dim actHistoryComparers() As Act.Framework.Histories.HistorySortCriteria = {New Act.Framework.Histories.HistorySortCriteria(actHistoryField, System.ComponentModel.ListSortDirection.Ascending)}
 			Dim actHistories As Act.Framework.Histories.HistoryList = ActSessionManager.Session.Histories.GetHistories(actHistoryComparers, c)
 			For Each actHistory As Act.Framework.Histories.History In actHistories
-				Dim communication As New Communication
-				communication = initRAW2NoteChoEntityManager(actHistory)
+				Dim communication As Communication = ConvertActItem(actHistory)
 				d.linkedCommunications.Add(communication)
 				communication.associatedOpportunities.Add(d)
 			Next
@@ -609,7 +604,7 @@ Friend Module OpActToCRM
 		End Try
 	End Sub
 
-	Private Function initRAW2NoteChoEntityManager(c As Act.Framework.Histories.History) As Communication
+	Private Function ConvertActItem(c As Act.Framework.Histories.History) As Communication
 		Dim x As New Communication
 		' The name is lowercased, so every case label below must match lowercase text.
 		Dim typeName As String = c.HistoryType.Name.ToLower
@@ -618,95 +613,95 @@ Friend Module OpActToCRM
 		' no label breaks into the debugger and still returns a communication without COMMTYPE or
 		' IN_OUTBOUND.
 		Select Case typeName
-			Case StringLookup.bvt(-1251758212), StringLookup.bvt(-1251758229), StringLookup.bvt(-1251758271), StringLookup.bvt(-1251758274),
-				 StringLookup.bvt(-1251758316), StringLookup.bvt(-1251758323), StringLookup.bvt(-1251758342), StringLookup.bvt(-1251758359),
-				 StringLookup.bvt(-1251758396), StringLookup.bvt(-1251758416), StringLookup.bvt(-1251758432), StringLookup.bvt(-1251727939),
-				 StringLookup.bvt(-1251758445), StringLookup.bvt(-1251758449), StringLookup.bvt(-1251758490), StringLookup.bvt(-1251758486),
-				 StringLookup.bvt(-1251758527), StringLookup.bvt(-1251758518), StringLookup.bvt(-1251758534), StringLookup.bvt(-1251758575),
-				 StringLookup.bvt(-1251758599), StringLookup.bvt(-1251758642), StringLookup.bvt(-1251758664), StringLookup.bvt(-1251758694),
-				 StringLookup.bvt(-1251758705), StringLookup.bvt(-1251758725), StringLookup.bvt(-1251758764), StringLookup.bvt(-1251758794),
-				 StringLookup.bvt(-1251758832), StringLookup.bvt(-1251758850), StringLookup.bvt(-1251758888), StringLookup.bvt(-1251758922),
-				 StringLookup.bvt(-1251758933), StringLookup.bvt(-1251758976), StringLookup.bvt(-1251758981), StringLookup.bvt(-1251759016),
-				 StringLookup.bvt(-1251759050), StringLookup.bvt(-1251759046), StringLookup.bvt(-1251759077), StringLookup.bvt(-1251761166),
-				 StringLookup.bvt(-1251761195), StringLookup.bvt(-1251761204)
+			Case StringLookup.Lookup(-1251758212), StringLookup.Lookup(-1251758229), StringLookup.Lookup(-1251758271), StringLookup.Lookup(-1251758274),
+				 StringLookup.Lookup(-1251758316), StringLookup.Lookup(-1251758323), StringLookup.Lookup(-1251758342), StringLookup.Lookup(-1251758359),
+				 StringLookup.Lookup(-1251758396), StringLookup.Lookup(-1251758416), StringLookup.Lookup(-1251758432), StringLookup.Lookup(-1251727939),
+				 StringLookup.Lookup(-1251758445), StringLookup.Lookup(-1251758449), StringLookup.Lookup(-1251758490), StringLookup.Lookup(-1251758486),
+				 StringLookup.Lookup(-1251758527), StringLookup.Lookup(-1251758518), StringLookup.Lookup(-1251758534), StringLookup.Lookup(-1251758575),
+				 StringLookup.Lookup(-1251758599), StringLookup.Lookup(-1251758642), StringLookup.Lookup(-1251758664), StringLookup.Lookup(-1251758694),
+				 StringLookup.Lookup(-1251758705), StringLookup.Lookup(-1251758725), StringLookup.Lookup(-1251758764), StringLookup.Lookup(-1251758794),
+				 StringLookup.Lookup(-1251758832), StringLookup.Lookup(-1251758850), StringLookup.Lookup(-1251758888), StringLookup.Lookup(-1251758922),
+				 StringLookup.Lookup(-1251758933), StringLookup.Lookup(-1251758976), StringLookup.Lookup(-1251758981), StringLookup.Lookup(-1251759016),
+				 StringLookup.Lookup(-1251759050), StringLookup.Lookup(-1251759046), StringLookup.Lookup(-1251759077), StringLookup.Lookup(-1251761166),
+				 StringLookup.Lookup(-1251761195), StringLookup.Lookup(-1251761204)
 				Return Nothing
-			Case StringLookup.bvt(-1251761245)
-				x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761694))
-				x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251761726))
-			Case StringLookup.bvt(-1251761273)
-				x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761694))
-				x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251492454))
-			Case StringLookup.bvt(-1251761305), StringLookup.bvt(-1251761322)
+			Case StringLookup.Lookup(-1251761245)
+				x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761694))
+				x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251761726))
+			Case StringLookup.Lookup(-1251761273)
+				x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761694))
+				x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251492454))
+			Case StringLookup.Lookup(-1251761305), StringLookup.Lookup(-1251761322)
 				x.attachmentPath = c.AttachmentFileName
-				x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761741))
-				x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251761726))
-			Case StringLookup.bvt(-1251761329)
-				x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761756))
-				x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251761771))
-			Case StringLookup.bvt(-1251761350)
-				x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761756))
-				x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251761726))
-			Case StringLookup.bvt(-1251761391)
-				x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761756))
-				x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251761726))
-			Case StringLookup.bvt(-1251761399), StringLookup.bvt(-1251761435)
-				x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761787))
-				x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251761726))
-			Case StringLookup.bvt(-1251761445)
+				x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761741))
+				x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251761726))
+			Case StringLookup.Lookup(-1251761329)
+				x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761756))
+				x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251761771))
+			Case StringLookup.Lookup(-1251761350)
+				x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761756))
+				x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251761726))
+			Case StringLookup.Lookup(-1251761391)
+				x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761756))
+				x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251761726))
+			Case StringLookup.Lookup(-1251761399), StringLookup.Lookup(-1251761435)
+				x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761787))
+				x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251761726))
+			Case StringLookup.Lookup(-1251761445)
 				' For this type the lowercased activity type name decides the mapping.
 				Dim activityTypeName As String = c.HistoryType.ActivityTypeName.ToLower
 				Select Case activityTypeName
-					Case StringLookup.bvt(-1251761781), StringLookup.bvt(-1251761811)
+					Case StringLookup.Lookup(-1251761781), StringLookup.Lookup(-1251761811)
 						Return Nothing
-					Case StringLookup.bvt(-1251761851)
-						x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761875))
-						x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251761726))
-					Case StringLookup.bvt(-1251761865)
-						x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761892))
-						x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251761726))
+					Case StringLookup.Lookup(-1251761851)
+						x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761875))
+						x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251761726))
+					Case StringLookup.Lookup(-1251761865)
+						x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761892))
+						x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251761726))
 					Case Else
 						Debugger.Break()
 				End Select
-			Case StringLookup.bvt(-1251761461)
-				x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761909))
-				x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251761726))
+			Case StringLookup.Lookup(-1251761461)
+				x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761909))
+				x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251761726))
 				x.attachmentPath = c.AttachmentFileName
-			Case StringLookup.bvt(-1251761501)
-				x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761928))
-				x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251761726))
-			Case StringLookup.bvt(-1251761511), StringLookup.bvt(-1251761525)
-				x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761909))
-				x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251761726))
+			Case StringLookup.Lookup(-1251761501)
+				x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761928))
+				x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251761726))
+			Case StringLookup.Lookup(-1251761511), StringLookup.Lookup(-1251761525)
+				x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761909))
+				x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251761726))
 				x.attachmentPath = c.AttachmentFileName
-			Case StringLookup.bvt(-1251761542)
-				x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761938))
-				x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251761726))
-			Case StringLookup.bvt(-1251761580)
-				x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761694))
-				x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251761726))
-			Case StringLookup.bvt(-1251761599)
-				x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761694))
-				x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251492454))
-			Case StringLookup.bvt(-1251761602)
+			Case StringLookup.Lookup(-1251761542)
+				x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761938))
+				x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251761726))
+			Case StringLookup.Lookup(-1251761580)
+				x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761694))
+				x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251761726))
+			Case StringLookup.Lookup(-1251761599)
+				x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761694))
+				x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251492454))
+			Case StringLookup.Lookup(-1251761602)
 				Dim linkedTypeName As String = c.HistoryType.ActivityTypeName.ToLower
 				Select Case linkedTypeName
-					Case StringLookup.bvt(-1251761781), StringLookup.bvt(-1251761954)
+					Case StringLookup.Lookup(-1251761781), StringLookup.Lookup(-1251761954)
 						Return Nothing
-					Case StringLookup.bvt(-1251761851)
-						x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761875))
-						x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251492454))
-					Case StringLookup.bvt(-1251761865)
-						x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761892))
-						x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251492454))
+					Case StringLookup.Lookup(-1251761851)
+						x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761875))
+						x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251492454))
+					Case StringLookup.Lookup(-1251761865)
+						x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761892))
+						x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251492454))
 					Case Else
 						Debugger.Break()
 				End Select
-			Case StringLookup.bvt(-1251761622)
-				x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761741))
-				x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251761726))
-			Case StringLookup.bvt(-1251761659)
-				x.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761741))
-				x.entityProperties.Add("IN_OUTBOUND", StringLookup.bvt(-1251492454))
+			Case StringLookup.Lookup(-1251761622)
+				x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761741))
+				x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251761726))
+			Case StringLookup.Lookup(-1251761659)
+				x.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761741))
+				x.entityProperties.Add("IN_OUTBOUND", StringLookup.Lookup(-1251492454))
 			Case Else
 				Debugger.Break()
 		End Select
@@ -720,7 +715,7 @@ Friend Module OpActToCRM
 		End If
 		x.recordManager = c.ManageUserName
 		x.entityProperties.Add("SCHEDULETYPE", "HISTORY")
-		x.entityProperties.Add("PRIORITY", StringLookup.bvt(-1251607669))
+		x.entityProperties.Add("PRIORITY", StringLookup.Lookup(-1251607669))
 		' Rebuilding from Ticks keeps the clock time but leaves Kind Unspecified.
 		Dim key As Date = New Date(c.StartTime.Ticks)
 		Dim value As Date = New Date(c.EndTime.Ticks)
@@ -729,34 +724,34 @@ Friend Module OpActToCRM
 		x.entityProperties.Add("HISTCREATE", c.CreateDate)
 		' Set to the export time, not to a value from the source record.
 		x.entityProperties.Add("HISTMOD", Now)
-		x.entityProperties.Add(StringLookup.bvt(-1251762166), Now)
+		x.entityProperties.Add(StringLookup.Lookup(-1251762166), Now)
 
 		Return x
 	End Function
 
-	Private Function initRAW2NoteChoEntityManager(c As Act.Framework.Activities.Activity) As Communication
+	Private Function ConvertActItem(c As Act.Framework.Activities.Activity) As Communication
 		Dim retVal As New Communication
 		' Unlike the history overload, this name is not lowercased, so labels must match case
 		' exactly.
 		Dim typeName As String = c.Type.Name
 		Select Case typeName
-			Case StringLookup.bvt(-1251760157), StringLookup.bvt(-1251760166), StringLookup.bvt(-1251760206), StringLookup.bvt(-1251760222),
-				 StringLookup.bvt(-1251760226), StringLookup.bvt(-1251760245), StringLookup.bvt(-1251760285), StringLookup.bvt(-1251760315)
+			Case StringLookup.Lookup(-1251760157), StringLookup.Lookup(-1251760166), StringLookup.Lookup(-1251760206), StringLookup.Lookup(-1251760222),
+				 StringLookup.Lookup(-1251760226), StringLookup.Lookup(-1251760245), StringLookup.Lookup(-1251760285), StringLookup.Lookup(-1251760315)
 				Return Nothing
-			Case StringLookup.bvt(-1251760324)
-				retVal.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761756))
-			Case StringLookup.bvt(-1251760338)
-				retVal.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761756))
-			Case StringLookup.bvt(-1251760365)
-				retVal.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761909))
-			Case StringLookup.bvt(-1251761694)
-				retVal.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761694))
-			Case StringLookup.bvt(-1251760378)
-				retVal.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761875))
-			Case StringLookup.bvt(-1251760400)
-				retVal.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761892))
-			Case StringLookup.bvt(-1251760402)
-				retVal.entityProperties.Add("COMMTYPE", StringLookup.bvt(-1251761741))
+			Case StringLookup.Lookup(-1251760324)
+				retVal.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761756))
+			Case StringLookup.Lookup(-1251760338)
+				retVal.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761756))
+			Case StringLookup.Lookup(-1251760365)
+				retVal.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761909))
+			Case StringLookup.Lookup(-1251761694)
+				retVal.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761694))
+			Case StringLookup.Lookup(-1251760378)
+				retVal.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761875))
+			Case StringLookup.Lookup(-1251760400)
+				retVal.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761892))
+			Case StringLookup.Lookup(-1251760402)
+				retVal.entityProperties.Add("COMMTYPE", StringLookup.Lookup(-1251761741))
 			Case Else
 				Debugger.Break()
 		End Select
@@ -792,14 +787,14 @@ Friend Module OpActToCRM
 
 		retVal.entityProperties.Add("HISTCREATE", c.CreateDate)
 		retVal.entityProperties.Add("HISTMOD", Now)
-		retVal.entityProperties.Add(StringLookup.bvt(-1251762166), Now)
+		retVal.entityProperties.Add(StringLookup.Lookup(-1251762166), Now)
 
 		' Priority names other than these leave PRIORITY unset.
 		Select Case c.Priority.Name
 			Case "Low"
 				retVal.entityProperties.Add("PRIORITY", "Low")
 			Case "High", "Very High"
-				retVal.entityProperties.Add("PRIORITY", StringLookup.bvt(-1251607669))
+				retVal.entityProperties.Add("PRIORITY", StringLookup.Lookup(-1251607669))
 			Case "Normal"
 				retVal.entityProperties.Add("PRIORITY", "Normal")
 		End Select
@@ -807,7 +802,7 @@ Friend Module OpActToCRM
 		Return retVal
 	End Function
 
-	Private Function initRAW2NoteChoEntityManager(c As Act.Framework.Notes.Note) As Note
+	Private Function ConvertActItem(c As Act.Framework.Notes.Note) As Note
 		Dim retVal As New Note
 		retVal.entityProperties.Add("DISPLAYDATE", c.DisplayDate)
 		Dim f As String = c.NoteText
@@ -823,7 +818,7 @@ Friend Module OpActToCRM
 		Try
 			' Cleared first so a later run does not keep mappings from an earlier file.
 			raw2notechoProperties.Clear()
-			Logger.WriteLog(Logger.LogLevel.TRACE, StringLookup.bvt(-1251712649) & c, 0, 0, 0)
+			Logger.WriteLog(Logger.LogLevel.TRACE, StringLookup.Lookup(-1251712649) & c, 0, 0, 0)
 			' Each line must be "source,target" with exactly one comma. A blank line, or a comma
 			' inside a name, splits into other than two parts and stops the import, which reports
 			' the 1-based line number. A repeated source name also stops it.
@@ -831,7 +826,7 @@ Friend Module OpActToCRM
 			For i As Integer = 0 To s.Count - 1
 				Dim k() As String = s(i).Split(","c)
 				If k.Count <> 2 Then Throw New RecoverableException("Error on line " & CStr(i + 1) & " out of " & s.Count & " of the tablePairedGuids import file " & c)
-				If raw2notechoProperties.ContainsKey(k(0)) Then Throw New RecoverableException(StringLookup.bvt(-1251707710))
+				If raw2notechoProperties.ContainsKey(k(0)) Then Throw New RecoverableException(StringLookup.Lookup(-1251707710))
 				raw2notechoProperties.Add(k(0), k(1))
 			Next
 		Catch ex As Exception
@@ -848,7 +843,7 @@ Friend Module OpActToCRM
 		Dim currentCo As Company
 		Try
 			Try
-				DatabaseConfig.cqu()
+				DatabaseConfig.OpenConnection()
 			Catch sqlex As SqlException
 				MessageBox.Show("There was a problem with the database connection: " & vbCrLf & vbCrLf & sqlex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 				Throw New RecoverableException()
@@ -873,19 +868,19 @@ Friend Module OpActToCRM
 					Else
 						Logger.WriteLog(Logger.LogLevel.TRACE, "company cache management: Enter " & firstChildName, 0, 0, 0)
 					End If
-					ProgressReporter2.ReportProgress(CInt(100 * cppp / t), "company cache management: Enter " & cppp & " out of " & t, Nothing, Nothing, Nothing)
+					ProgressReporter.ReportProgress(CInt(100 * cppp / t), "company cache management: Enter " & cppp & " out of " & t, Nothing, Nothing, Nothing)
 					truncName = firstChildName
 					' A 75-character name keeps its first 60 characters; names sharing those 60
 					' characters map to the same truncated name.
 					If truncName.Length > 60 Then truncName = truncName.Substring(0, 60)
-					' With c True, only companies for which AccountRecord.lgy returns True are
+					' With c True, only companies for which AccountRecord.ExistsByName returns True are
 					' handled. Otherwise those companies are skipped unless the date-range filter
 					' is on.
 					If c Then
-						If Not AccountRecord.lgy(truncName) Then Continue For
+						If Not AccountRecord.ExistsByName(truncName) Then Continue For
 						joinCompany(truncName, currentCo, cpiies)
 					Else
-						If Not isPrefixFound AndAlso AccountRecord.lgy(truncName) Then Continue For
+						If Not isPrefixFound AndAlso AccountRecord.ExistsByName(truncName) Then Continue For
 						updateCompany(truncName, currentCo, cpiies)
 					End If
 				Catch ex As Exception
@@ -898,18 +893,18 @@ Friend Module OpActToCRM
 			Debugger.Break()
 			Throw
 		Finally
-			DatabaseConfig.cqv()
+			DatabaseConfig.CloseConnection()
 		End Try
 	End Sub
 
 	Private Sub joinCompany(c As String, d As Company, e As Dictionary(Of String, Integer))
-		AccountRecord.lgz(c).lgx()
+		AccountRecord.FindByName(c).MarkUpdated()
 	End Sub
 
 	Private Sub updateCompany(c As String, d As Company, e As Dictionary(Of String, Integer))
 		Dim crmCompany As AccountRecord
-		If isPrefixFound And AccountRecord.lgy(c) Then
-			crmCompany = AccountRecord.lgz(c)
+		If isPrefixFound And AccountRecord.ExistsByName(c) Then
+			crmCompany = AccountRecord.FindByName(c)
 		Else
 			crmCompany = AccountRecord.jkc(c, d, e)
 		End If
@@ -934,30 +929,30 @@ Friend Module OpActToCRM
 		' opportunities, communications and notes all attach to the contact created here.
 		For Each cpi_pers_ In d.linkedPersons
 			cpi_pers = Contact2.CreateFromPerson(crmCompany, cpi_pers_, e)
-			crmCompany.lgp().Add(cpi_pers)
+			crmCompany.Contacts().Add(cpi_pers)
 			cpi_pers_.SetCrmPerson(cpi_pers)
 			If cpi_pers_.Equals(d.primaryContact) Then
 				crmCompany.jkc(cpi_pers)
-				If cpi_pers.Notes().Count > 0 Then cpi_pers.Notes()(0).jiv(crmCompany)
+				If cpi_pers.Notes().Count > 0 Then cpi_pers.Notes()(0).AttachToAccount(crmCompany)
 			End If
 
 			For Each cpi_oppo In cpi_pers_.linkedOpportunities
 				crm_oppo = OpportunityRecord.CreateOpportunityRecord(crmCompany, cpi_pers, cpi_oppo, e)
-				crmCompany.lgs().Add(crm_oppo)
+				crmCompany.Opportunities().Add(crm_oppo)
 			Next
 			For Each cpi_hist In cpi_pers_.linkedCommunications
-				crm_cmmail = ContactAssignment.jht(crmCompany, cpi_pers, cpi_hist, e)
-				crmCompany.lgt().Add(crm_cmmail)
+				crm_cmmail = ContactAssignment.FromExport(crmCompany, cpi_pers, cpi_hist, e)
+				crmCompany.Histories().Add(crm_cmmail)
 			Next
 			For Each cpi_comnote In cpi_pers_.linkedNotes
-				crm_comnote = EntityDescriptor.jkp(cpi_pers, EntityDescriptor.EntityKind.PERSON, cpi_comnote, e)
-				crmCompany.lgu().Add(crm_comnote)
+				crm_comnote = EntityDescriptor.FromExport(cpi_pers, EntityDescriptor.EntityKind.PERSON, cpi_comnote, e)
+				crmCompany.Notes().Add(crm_comnote)
 			Next
 		Next
 		crmCompany.jkc(New List(Of CompanyRecord))
 		For Each cpi_pajoin In d.linkedAddresses
-			Q = CompanyRecord.jgb(crmCompany, cpi_pajoin)
-			crmCompany.lgo().Add(Q)
+			Q = CompanyRecord.FromExport(crmCompany, cpi_pajoin)
+			crmCompany.Addresses().Add(Q)
 			'doubly linked person <-> address join
 			For Each cpi_pers_ In d.linkedPersons
 				' Contains also goes through Entity.Equals, so the match is by content.
@@ -972,23 +967,23 @@ Friend Module OpActToCRM
 			Try
 				' If this throws RecoverableException, the method returns and none of this
 				' company's records are saved.
-				crmCompany.lhe()
+				crmCompany.SaveNew()
 			Catch ex As RecoverableException
 				Exit Sub
 			End Try
 
 			' Contacts are saved before the records that refer to them. Each opportunity is saved
 			' before its quotes, and each quote before its line items.
-			For Each crm_pers In crmCompany.lgp()
+			For Each crm_pers In crmCompany.Contacts()
 				crm_pers.SaveContact()
 				For Each detail In crm_pers.Details()
 					detail.SaveDetail()
 				Next
 				For Each cnf In crm_pers.Notes()
-					cnf.lgf()
+					cnf.SaveNote()
 				Next
 			Next
-			For Each crm_oppo In crmCompany.lgs()
+			For Each crm_oppo In crmCompany.Opportunities()
 				crm_oppo.SaveOpportunity()
 				For Each crm_opplines In crm_oppo.Quotes
 					crm_opplines.SaveQuote()
@@ -998,22 +993,22 @@ Friend Module OpActToCRM
 					Next
 				Next
 			Next
-			For Each crm_cmmail In crmCompany.lgt()
-				crm_cmmail.jhu()
+			For Each crm_cmmail In crmCompany.Histories()
+				crm_cmmail.SaveCommunication()
 			Next
-			For Each crm_comnote In crmCompany.lgu()
-				crm_comnote.jkq()
+			For Each crm_comnote In crmCompany.Notes()
+				crm_comnote.SaveNote()
 			Next
-			For Each crm_pa In crmCompany.lgo()
-				crm_pa.lev()
+			For Each crm_pa In crmCompany.Addresses()
+				crm_pa.SaveAddress()
 			Next
 
-			If Not isPrefixFound And AccountRecord.lgy(crmCompany.lgl()) Then
-				crmCompany.lhk()
+			If Not isPrefixFound And AccountRecord.ExistsByName(crmCompany.Name) Then
+				crmCompany.LinkPrimaryContactAndAddress()
 			End If
 
 			' Runs only after all saves for this company.
-			For Each ctp In crmCompany.lgp()
+			For Each ctp In crmCompany.Contacts()
 				ctp.RemoveContact()
 			Next
 		Catch ex As Exception
@@ -1022,41 +1017,41 @@ Friend Module OpActToCRM
 	End Sub
 
 	Friend Sub ExecuteSetupScripts()
-		executeSetupScript(StringLookup.bvt(-1251760718))
-		executeSetupScript(StringLookup.bvt(-1251595509))
-		executeSetupScript(StringLookup.bvt(-1251760721))
-		executeSetupScript(StringLookup.bvt(-1251760739))
-		executeSetupScript(StringLookup.bvt(-1251605572))
-		executeSetupScript(StringLookup.bvt(-1251760755))
-		executeSetupScript(StringLookup.bvt(-1251760769))
-		executeSetupScript(StringLookup.bvt(-1251760798))
-		executeSetupScript(StringLookup.bvt(-1251760814))
-		executeSetupScript(StringLookup.bvt(-1251760826))
-		executeSetupScript(StringLookup.bvt(-1251760848))
-		executeSetupScript(StringLookup.bvt(-1251760853))
-		executeSetupScript(StringLookup.bvt(-1251760895))
-		executeSetupScript(StringLookup.bvt(-1251760901))
-		executeSetupScript(StringLookup.bvt(-1251760918))
-		executeSetupScript(StringLookup.bvt(-1251760935))
-		executeSetupScript(StringLookup.bvt(-1251760952))
-		executeSetupScript(StringLookup.bvt(-1251760961))
-		executeSetupScript(StringLookup.bvt(-1251760981))
-		executeSetupScript(StringLookup.bvt(-1251760997))
-		executeSetupScript(StringLookup.bvt(-1251761014))
-		executeSetupScript(StringLookup.bvt(-1251480001))
+		executeSetupScript(StringLookup.Lookup(-1251760718))
+		executeSetupScript(StringLookup.Lookup(-1251595509))
+		executeSetupScript(StringLookup.Lookup(-1251760721))
+		executeSetupScript(StringLookup.Lookup(-1251760739))
+		executeSetupScript(StringLookup.Lookup(-1251605572))
+		executeSetupScript(StringLookup.Lookup(-1251760755))
+		executeSetupScript(StringLookup.Lookup(-1251760769))
+		executeSetupScript(StringLookup.Lookup(-1251760798))
+		executeSetupScript(StringLookup.Lookup(-1251760814))
+		executeSetupScript(StringLookup.Lookup(-1251760826))
+		executeSetupScript(StringLookup.Lookup(-1251760848))
+		executeSetupScript(StringLookup.Lookup(-1251760853))
+		executeSetupScript(StringLookup.Lookup(-1251760895))
+		executeSetupScript(StringLookup.Lookup(-1251760901))
+		executeSetupScript(StringLookup.Lookup(-1251760918))
+		executeSetupScript(StringLookup.Lookup(-1251760935))
+		executeSetupScript(StringLookup.Lookup(-1251760952))
+		executeSetupScript(StringLookup.Lookup(-1251760961))
+		executeSetupScript(StringLookup.Lookup(-1251760981))
+		executeSetupScript(StringLookup.Lookup(-1251760997))
+		executeSetupScript(StringLookup.Lookup(-1251761014))
+		executeSetupScript(StringLookup.Lookup(-1251480001))
 	End Sub
 
 	Private Sub executeSetupScript(c As String)
 		' The script name is wrapped between two looked-up strings to form the command, which runs
-		' on DatabaseConfig.cql.
-		Dim cmd As String = StringLookup.bvt(-1251761032) & c & StringLookup.bvt(-1251761068)
-		Call New SqlCommand(cmd, DatabaseConfig.cql).ExecuteNonQuery()
+		' on DatabaseConfig.LocalDBConnection.
+		Dim cmd As String = StringLookup.Lookup(-1251761032) & c & StringLookup.Lookup(-1251761068)
+		Call New SqlCommand(cmd, DatabaseConfig.LocalDBConnection).ExecuteNonQuery()
 	End Sub
 
 	Private Function queryFKs() As Dictionary(Of String, Integer)
 		Dim retVal As New Dictionary(Of String, Integer)
 		' Reads only queue rows with a foreign key, queued within the last 18 years, oldest first.
-		Dim cms As New SqlCommand("select * from queuetable where ForeignKey is not null and QueueDate between dateadd(year, -18, getdate()) and getdate() order by QueueDate asc", DatabaseConfig.cql)
+		Dim cms As New SqlCommand("select * from queuetable where ForeignKey is not null and QueueDate between dateadd(year, -18, getdate()) and getdate() order by QueueDate asc", DatabaseConfig.LocalDBConnection)
 		Dim R As SqlDataReader = cms.ExecuteReader()
 		Try
 			DataAccessHelper.ResetOrdinalCache()

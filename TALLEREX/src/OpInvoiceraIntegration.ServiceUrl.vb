@@ -12,7 +12,7 @@ Partial Module OpInvoiceraIntegration
 End Module
 
 ''' <summary>The ledger transaction type codes.</summary>
-Friend NotInheritable Class ledgerTranactionTypes
+Friend NotInheritable Class LedgerTransactionTypes
     Friend Const SI As String = "SI"
 End Class
 

@@ -56,21 +56,21 @@ Public Module OpInvoiceraIntegration
         integrationFrm.ProgressPanel.Show()
 
         Try
-            ProgressReporter2.ReportProgress(5, "Initialising Invoicera Integration...", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
+            ProgressReporter.ReportProgress(5, "Initialising Invoicera Integration...", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
             ' The session opened here is closed in the Finally block on every path, including the
             ' early exits through the exception handlers.
             SageAccountsSession.OpenSession(AccountFilter.InvoiceraIntegration, False, 0, 0, False, False)
 
             getInitialInvoiceraIntegrationData()
-            ProgressReporter2.ReportProgress(30, "Retrieving Invoicera Client details...", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
+            ProgressReporter.ReportProgress(30, "Retrieving Invoicera Client details...", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
             Dim allInvoices As List(Of InvoiceraInvoice) = getAllInvoicesFromService(startDate, endDate)
-            ProgressReporter2.ReportProgress(50, "Making sure all clients exist...", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
+            ProgressReporter.ReportProgress(50, "Making sure all clients exist...", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
             Dim customersMissingAccountRef As Dictionary(Of Integer, List(Of String)) = MakeSureClientExists(allInvoices)
             ' A single problem client holds back the whole batch, not just that client's invoices.
             If customersMissingAccountRef.Count > 0 Then
                 populateErrorTable(customersMissingAccountRef)
             Else
-                ProgressReporter2.ReportProgress(80, "Populating details for next step...", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
+                ProgressReporter.ReportProgress(80, "Populating details for next step...", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
                 ' all customers were found, we can start building our transactions
                 allDetails = translateInvoiceraIntoSageTransactions(allInvoices)
                 PopulatePendingGrid()
@@ -90,7 +90,7 @@ Public Module OpInvoiceraIntegration
             refreshingInvoiceraInvoices = False
         Finally
             Cursor.Current = Cursors.Arrow
-            ProgressReporter2.ReportProgress(0, String.Empty, integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
+            ProgressReporter.ReportProgress(0, String.Empty, integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
             integrationFrm.ProgressPanel.Hide()
             SageAccountsSession.CloseSession(False, True, False)
         End Try
@@ -101,10 +101,10 @@ Public Module OpInvoiceraIntegration
         If Not clientsInitialised Then
             ' Initialise Currencies, Tax Codes, Accounts, Product Codes, Departments and Customers accounts. 
             ' This is so that customers created during this sync will be immediately available.
-            CustomErrors.ReservedMarker.getCurrencyList()
+            CustomErrors.AccountsLists.getCurrencyList()
             PriceFunctions.PriceLoader.getListOfTaxRates()
 
-            ProgressReporter2.ReportProgress(10, "Initialising User Settings Data...", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
+            ProgressReporter.ReportProgress(10, "Initialising User Settings Data...", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
             CustomerFunctions.Customer.getCustomers(AccountFilter.None, False, True, OpenStatus.Open, Nothing)
             DepartmentFunctions.DepartmentCode.getDepartmentCodes(AccountFilter.None, False, False, False, Nothing)
             NominalFunctions.NominalCode.getNominalCodes(AccountFilter.None, False, False, Nothing)
@@ -240,7 +240,7 @@ Public Module OpInvoiceraIntegration
             allInvoices.AddRange(pagedInvoices)
         Loop While pageNo < count
 
-        ProgressReporter2.ReportProgress(70, "Retrieving Billing Customer Account data...", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
+        ProgressReporter.ReportProgress(70, "Retrieving Billing Customer Account data...", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
 
         ' Each distinct client_id is fetched once. Every invoice's client is then replaced with
         ' that single fetched object, so all invoices of one client share it.
@@ -437,7 +437,7 @@ Public Module OpInvoiceraIntegration
             MessageBox.Show(ex.Message, "Integration Issue", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Arrow
-            ProgressReporter2.ReportProgress(0, String.Empty, integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
+            ProgressReporter.ReportProgress(0, String.Empty, integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
             integrationFrm.ProgressPanel.Hide()
             SageAccountsSession.CloseSession(False, True, False)
         End Try
@@ -470,12 +470,12 @@ Public Module OpInvoiceraIntegration
 
         Try
             PostSelectedTransactions()
-            ProgressReporter2.ReportProgress(100, "Process complete :-)", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
+            ProgressReporter.ReportProgress(100, "Process complete :-)", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
             MessageBox.Show("All selected lines have been successfully posted.", "Process complete :-)", MessageBoxButtons.OK, MessageBoxIcon.Information)
             integrationFrm.Close()
 
         Catch ex As RecoverableException
-            ProgressReporter2.ReportProgress(100, "Process complete with errors :-(", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
+            ProgressReporter.ReportProgress(100, "Process complete with errors :-(", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
             MessageBox.Show("Some lines did not successfully post. Please see the logged errors for details.", "Some posts failed", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
@@ -486,7 +486,7 @@ Public Module OpInvoiceraIntegration
         Dim lineCounter As Integer = 0
         For Each line In allDetails
             lineCounter += 1
-            ProgressReporter2.ReportProgress(CInt((lineCounter * 100) / allDetails.Count), "Posting Invoice... ", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
+            ProgressReporter.ReportProgress(CInt((lineCounter * 100) / allDetails.Count), "Posting Invoice... ", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
             If line.selected Then
                 ' An exchange rate of exactly 1 is treated as unset and replaced with the rate
                 ' currently held on the currency record.
@@ -513,10 +513,10 @@ Public Module OpInvoiceraIntegration
             End If
         Next
         If postErrors Then
-            ProgressReporter2.ReportProgress(100, "Process stopped due to errors.", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
+            ProgressReporter.ReportProgress(100, "Process stopped due to errors.", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
             Throw New RecoverableException
         Else
-            ProgressReporter2.ReportProgress(100, "Process complete.", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
+            ProgressReporter.ReportProgress(100, "Process complete.", integrationFrm.ProgressIndicator, integrationFrm.ProgressLabel, integrationFrm)
         End If
     End Sub
 
@@ -758,7 +758,7 @@ Public Module OpInvoiceraIntegration
 
         Private Function toHeaderData() As HeaderData
             Dim item As New HeaderData
-            item.type = ledgerTranactionTypes.SI
+            item.type = LedgerTransactionTypes.SI
             item.typeAsSdoInteger = 1
             ' Date.Parse uses the current culture, so the same date text can be read differently
             ' on machines with different regional settings.

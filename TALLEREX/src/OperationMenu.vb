@@ -112,11 +112,11 @@ Friend Module OperationMenu
                 Case OperationId.BackupServiceStatus
                     AutoBackupMonitor.ShowServiceStatus()
                 Case OperationId.CrmServiceStatus
-                    ServiceStatusLauncher2.ShowServiceStatus()
+                    CrmServiceStatusLauncher.ShowServiceStatus()
                 Case OperationId.PackageServiceStatus
-                    ServiceStatusLauncher3.ShowServiceStatus()
+                    PackageServiceStatusLauncher.ShowServiceStatus()
                 Case OperationId.WorkflowServiceStatus
-                    ServiceStatusLauncher4.ShowServiceStatus()
+                    WorkflowServiceStatusLauncher.ShowServiceStatus()
                 Case OperationId.ServiceStatusViewer
                     ServiceStatusViewer.ShowServiceStatus()
                 Case OperationId.AccountsUpdate
@@ -190,7 +190,7 @@ Friend Module OperationMenu
                 Case OperationId.NominalCodeMerge
                     NominalMergeWorkflow.RunMergeWizard()
                 Case OperationId.DepartmentCodeEdit
-                    DepartmentCodeSync2.SyncDepartmentCodes()
+                    DepartmentCodeEditWizard.SyncDepartmentCodes()
                 Case OperationId.DepartmentCodeMerge
                     DepartmentMerge.Run()
                 Case OperationId.CodeListEdit

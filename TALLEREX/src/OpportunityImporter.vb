@@ -128,7 +128,7 @@ Module OpportunityImporter
                     ' The value is worked out before the row is processed. For example, row 4 of 8
                     ' has c_num = 3 and shows 100*3/8 = 37.5, floored to 37.
                     Dim percent = CInt(Math.Floor(100 * c_num / row_count))
-                    ProgressReporter2.ReportProgress(percent, StringTable.Lookup(-1251707877) & c_num + 1 & StringTable.Lookup(-1251507221) & row_count, Nothing, Nothing, Nothing)
+                    ProgressReporter.ReportProgress(percent, StringTable.Lookup(-1251707877) & c_num + 1 & StringTable.Lookup(-1251507221) & row_count, Nothing, Nothing, Nothing)
 
                     ' The column index map is built once, from the first row, because every row
                     ' shares the same schema.
@@ -216,7 +216,7 @@ Module OpportunityImporter
 
             End Using
 
-            ProgressReporter2.ReportProgress(0, "", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(0, "", Nothing, Nothing, Nothing)
 
             Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251711293), 0, 0, 0)
             ' The session ends only after a successful run. Any later CRM work needs a new logon.

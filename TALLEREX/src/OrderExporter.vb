@@ -19,7 +19,7 @@ Partial Module OrderExporter
         End Try
         Cursor.Current = Cursors.WaitCursor
 
-        ProgressReporter2.ReportProgress(20, "Setting Up Stock Ordering Module", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(20, "Setting Up Stock Ordering Module", Nothing, Nothing, Nothing)
 
         SageAccountsSession.OpenSession(AccountFilter.Suppliers, False, 0, 0, False, False)
         ' The Finally block closes the session whether generation succeeds or throws. The error is
@@ -33,7 +33,7 @@ Partial Module OrderExporter
             SageAccountsSession.CloseSession(False, True, False)
         End Try
 
-        ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
 
 
         Cursor.Current = Cursors.Arrow
@@ -44,7 +44,7 @@ Partial Module OrderExporter
         ProductCode.resetList()
         DepartmentCode.resetList()
 
-        ProgressReporter2.ReportProgress(30, "Preparing to Generate the Reports", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(30, "Preparing to Generate the Reports", Nothing, Nothing, Nothing)
 
         Dim ordersDepartmentName As String = Settings.getValue(ORDERS_DEPARTMENT_NAME)
         Dim ordersDepartmentCode As Integer = 0
@@ -70,22 +70,22 @@ Partial Module OrderExporter
         Dim previousOrderNumber As Integer = Settings.getNumericValue(LAST_ORDER_GENERATED)
 
 
-        ProgressReporter2.ReportProgress(40, "Loading past 14 days of Purchase Orders", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(40, "Loading past 14 days of Purchase Orders", Nothing, Nothing, Nothing)
 
         Dim unprocessedPurchaseOrders As List(Of PurchaseOrder) = PurchaseOrder.loadPurchaseOrders(previousOrderNumber)
 
-        ProgressReporter2.ReportProgress(50, "Finding Orders in Supplier", Nothing, Nothing, Nothing)
-        ProgressReporter2.ReportProgress(60, "Loading Order Line Items", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(50, "Finding Orders in Supplier", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(60, "Loading Order Line Items", Nothing, Nothing, Nothing)
 
         Dim stockOrders As List(Of ExportOrder) = loadUnreceivedOrderLineItems(unprocessedPurchaseOrders, ordersDepartmentCode)
 
-        ProgressReporter2.ReportProgress(80, "Loaded past purchase orders into Sage Pastel", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(80, "Loaded past purchase orders into Sage Pastel", Nothing, Nothing, Nothing)
         ' The session is closed before the Excel files are written. RunExport's Finally closes it
         ' again.
         SageAccountsSession.CloseSession(False, True, False)
 
         If stockOrders.Count > 0 Then
-            ProgressReporter2.ReportProgress(90, "Generating Excel Reports", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(90, "Generating Excel Reports", Nothing, Nothing, Nothing)
             Logger.WriteLog(Logger.LogLevel.INFO, "Writing Excel file for supplier " + Settings.getValue(ORDERS_FOLDER), 0, 0, 0)
 
             For Each stockOrder As ExportOrder In stockOrders
@@ -103,7 +103,7 @@ Partial Module OrderExporter
 
             Next
 
-            ProgressReporter2.ReportProgress(100, "Excel Reports Created Successfully", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(100, "Excel Reports Created Successfully", Nothing, Nothing, Nothing)
 
             If Not OperationMenu.IsInDemoMode() Then
                 ' The maximum covers every loaded order, including those skipped for department,
@@ -127,7 +127,7 @@ Partial Module OrderExporter
 
             ' Nothing is saved on this path, so the same purchase orders are loaded again on the
             ' next run.
-            ProgressReporter2.ReportProgress(100, "Excel Reports Created Successfully", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(100, "Excel Reports Created Successfully", Nothing, Nothing, Nothing)
             MessageBox.Show("There are no unreceived orders in Suppler " + CStr(previousOrderNumber) + " that match the description '" + Settings.getValue(ORDERS_DEPARTMENT_NAME) + "', so no orders were generated",
                             ProgramTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
 

@@ -33,7 +33,7 @@ Partial Module PriorYearCalculator
         ' setp 1 is to extract all the prior period values and set the 
         ' corresponding values into the nominal codes.
 
-        Call ProgressReporter2.ReportProgress(10, "Updating Material forcasting.", Nothing, Nothing, Nothing)
+        Call ProgressReporter.ReportProgress(10, "Updating Material forcasting.", Nothing, Nothing, Nothing)
 
         Dim da As SplitData
         Dim ydm As PeriodPosition
@@ -51,7 +51,7 @@ Partial Module PriorYearCalculator
         PeriodPosition.FinYearStart = myCodes.FINYEAR_YEAR
         PeriodPosition.FinYearMonth = myCodes.FINYEAR_MONTH
 
-        Call ProgressReporter2.ReportProgress(30, "Updating Material forcasting.", Nothing, Nothing, Nothing)
+        Call ProgressReporter.ReportProgress(30, "Updating Material forcasting.", Nothing, Nothing, Nothing)
 
         Dim d1 As Decimal
 
@@ -99,21 +99,21 @@ Partial Module PriorYearCalculator
 
         Next
 
-        Call ProgressReporter2.ReportProgress(60, "Updating Material forcasting.", Nothing, Nothing, Nothing)
+        Call ProgressReporter.ReportProgress(60, "Updating Material forcasting.", Nothing, Nothing, Nothing)
 
         For Each da2 In myNominalCodes
             da2.updatePriorYearValues(ProjectionData)
 
         Next
 
-        Call ProgressReporter2.ReportProgress(100, "Updating Material forcasting.", Nothing, Nothing, Nothing)
+        Call ProgressReporter.ReportProgress(100, "Updating Material forcasting.", Nothing, Nothing, Nothing)
 
         MessageBox.Show("Updating Material forcasting.", "Complete!", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         ' Set only after all nominal codes are updated.
         sysMatProjecionUpdated = True
         MessageBox.Show("The System needs to be restarted for changes to take effect.", "Important Notice", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-        Call ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        Call ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
 
     End Sub
 

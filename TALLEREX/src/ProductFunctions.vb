@@ -146,10 +146,10 @@ Public Module ProductFunctions
                 Dim part = heldProduct(component.componentCode)
                 If part Is Nothing OrElse part.isServiceProduct Then Continue For
                 Dim used As Decimal = CDec(component.quantity) * qty
-                StockUpdateFunctions.jnu(part, used, reference, details, transactionDate, StockUpdateFunctions.StockTransactionKind.STOCK_CONVERSION, part.LAST_PURCHASE_PRICE, 0, 0)
+                StockUpdateFunctions.AddStockTransaction(part, used, reference, details, transactionDate, StockUpdateFunctions.StockTransactionKind.STOCK_CONVERSION, part.LAST_PURCHASE_PRICE, 0, 0)
                 part.QTY_IN_STOCK -= used
             Next
-            StockUpdateFunctions.jnu(Me, qty, reference, details, transactionDate, StockUpdateFunctions.StockTransactionKind.BUILDING_CONVERSION, calculatedCostPrice, 0, 0)
+            StockUpdateFunctions.AddStockTransaction(Me, qty, reference, details, transactionDate, StockUpdateFunctions.StockTransactionKind.BUILDING_CONVERSION, calculatedCostPrice, 0, 0)
             QTY_IN_STOCK += qty
             Return qty & " x " & STOCK_CODE & " (" & QTY_IN_STOCK & ")"
         End Function

@@ -113,7 +113,7 @@ Friend Module ProductMergeWorkflow
 
             ' Clears the progress bar and label after success or failure. Passing Nothing targets
             ' the module-level progress form.
-            ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
 
         End If
 
@@ -216,7 +216,7 @@ Friend Module ProductMergeWorkflow
             ' the first match, so duplicate entries repeat a percentage. An empty list never
             ' divides.
             Dim progress As Integer = CType(((c.IndexOf(pc) + 1) * 100) / c.Count, Integer)
-            ProgressReporter2.ReportProgress(progress, "Merging Product Codes...", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(progress, "Merging Product Codes...", Nothing, Nothing, Nothing)
             ' A blank entry separates each move in the log.
             Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)
             Logger.WriteLog(Logger.LogLevel.INFO, "Connecting WCS for reason: Move Product Code " & pc.STOCK_CODE & " (" & pc.DESCRIPTION & ") to " & d.STOCK_CODE & " (" & d.DESCRIPTION & ")", 0, 0, 0)

@@ -39,7 +39,7 @@ Module ProjectReportModule
             ' These steps run whether or not loading succeeded, so the cursor, progress display,
             ' panel and session are always reset.
             Cursor.Current = Cursors.Arrow
-            ProgressReporter2.ReportProgress(0, String.Empty, prgProgress, lblProgress, reportsForm)
+            ProgressReporter.ReportProgress(0, String.Empty, prgProgress, lblProgress, reportsForm)
             reportsForm.ProgressPanel.Hide()
             SageAccountsSession.CloseSession(False, True, False)
         End Try
@@ -48,9 +48,9 @@ Module ProjectReportModule
     Private Sub LoadCachedData()
         If dataLoaded = False Then
             Dim useCache As Boolean = True
-            CustomErrors.ReservedMarker.cleanCache()
+            CustomErrors.AccountsLists.cleanCache()
 
-            ProgressReporter2.ReportProgress(10, StringTable.GetString(-1251666392), prgProgress, lblProgress, reportsForm)
+            ProgressReporter.ReportProgress(10, StringTable.GetString(-1251666392), prgProgress, lblProgress, reportsForm)
             TALLEREX.DepartmentFunctions.DepartmentCode.getDepartmentCodes(TALLEREX.Constants.AccountFilter.UserConnection, useCache, True, False, Nothing)
             TALLEREX.NominalFunctions.NominalCode.getNominalCodes(TALLEREX.Constants.AccountFilter.UserConnection, useCache, False, Nothing)
             TALLEREX.TaxFunctions.TaxCode.getTaxCodes(TALLEREX.Constants.AccountFilter.UserConnection, True)

@@ -17,7 +17,7 @@ Module PurchaseOrderBatchTasks
         currentForm = toolsForm
         Cursor.Current = Cursors.WaitCursor
         currentForm.ProgressGroupBox.Visible = True
-        ProgressReporter2.ReportProgress(20, "Loading List of Purchase Orders", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
+        ProgressReporter.ReportProgress(20, "Loading List of Purchase Orders", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
         ' The session is opened before the orders are loaded, and the Finally block closes it
         ' whether the work succeeds or throws.
         SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.PRODUCT_TOOLS, False, 0, 0, False, False)
@@ -38,7 +38,7 @@ Module PurchaseOrderBatchTasks
             SageAccountsSession.CloseSession(False, True, False)
         End Try
 
-        ProgressReporter2.ReportProgress(0, String.Empty, currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
+        ProgressReporter.ReportProgress(0, String.Empty, currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
         currentForm.ProgressGroupBox.Visible = False
         Cursor.Current = Cursors.Arrow
     End Sub
@@ -53,7 +53,7 @@ Module PurchaseOrderBatchTasks
         For Each orderLoop As TALLEREX.PurchaseOrderFunctions.PurchaseOrder In poa
             ' Progress runs from 20 to just under 100. For example, with 200 orders and pc = 50
             ' the value is 20 + 4000 / 200 = 40.
-            ProgressReporter2.ReportProgress(CInt(20 + ((pc * 80) / poCount)), "Updating POs", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
+            ProgressReporter.ReportProgress(CInt(20 + ((pc * 80) / poCount)), "Updating POs", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
             pc += 1
             Dim douIt As Boolean = False
             '' Loop (check for default accounts)
@@ -79,7 +79,7 @@ Module PurchaseOrderBatchTasks
             End If
         Next
 
-        ProgressReporter2.ReportProgress(100, "Nominal Codes Updated", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
+        ProgressReporter.ReportProgress(100, "Nominal Codes Updated", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
     End Sub
 
     ''' <summary>
@@ -90,7 +90,7 @@ Module PurchaseOrderBatchTasks
         currentForm = toolsForm
         Cursor.Current = Cursors.WaitCursor
         currentForm.ProgressGroupBox.Visible = True
-        ProgressReporter2.ReportProgress(20, "Loading List of Purchase Orders", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
+        ProgressReporter.ReportProgress(20, "Loading List of Purchase Orders", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
         SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.PRODUCT_TOOLS, False, 0, 0, False, False)
         Try
             '' --- Do Bit --- 
@@ -107,7 +107,7 @@ Module PurchaseOrderBatchTasks
             SageAccountsSession.CloseSession(False, True, False)
         End Try
 
-        ProgressReporter2.ReportProgress(0, String.Empty, currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
+        ProgressReporter.ReportProgress(0, String.Empty, currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
         currentForm.ProgressGroupBox.Visible = False
         Cursor.Current = Cursors.Arrow
     End Sub
@@ -121,7 +121,7 @@ Module PurchaseOrderBatchTasks
         Dim poCount As Integer = poa.Count
 
         For Each orderLoop As TALLEREX.PurchaseOrderFunctions.PurchaseOrder In poa
-            ProgressReporter2.ReportProgress(CInt(20 + ((pc * 80) / poCount)), "Updating POs", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
+            ProgressReporter.ReportProgress(CInt(20 + ((pc * 80) / poCount)), "Updating POs", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
             pc += 1
 
             ' This matches orders 4878 to 7944 inclusive, minus the listed ones. Or does not
@@ -134,7 +134,7 @@ Module PurchaseOrderBatchTasks
             End If
         Next
 
-        ProgressReporter2.ReportProgress(100, "Invoice Status Updated", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
+        ProgressReporter.ReportProgress(100, "Invoice Status Updated", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
     End Sub
 
     ''' <summary>
@@ -145,7 +145,7 @@ Module PurchaseOrderBatchTasks
         currentForm = toolsForm
         Cursor.Current = Cursors.WaitCursor
         currentForm.ProgressGroupBox.Visible = True
-        ProgressReporter2.ReportProgress(20, "Loading List of Purchase Orders", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
+        ProgressReporter.ReportProgress(20, "Loading List of Purchase Orders", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
         SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.PRODUCT_TOOLS, False, 0, 0, False, False)
         Try
             '' --- Do Bit --- 
@@ -162,7 +162,7 @@ Module PurchaseOrderBatchTasks
             SageAccountsSession.CloseSession(False, True, False)
         End Try
 
-        ProgressReporter2.ReportProgress(0, String.Empty, currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
+        ProgressReporter.ReportProgress(0, String.Empty, currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
         currentForm.ProgressGroupBox.Visible = False
         Cursor.Current = Cursors.Arrow
     End Sub
@@ -174,7 +174,7 @@ Module PurchaseOrderBatchTasks
         Dim poCount As Integer = poa.Count
 
         For Each orderLoop As TALLEREX.PurchaseOrderFunctions.PurchaseOrder In poa
-            ProgressReporter2.ReportProgress(CInt(20 + ((pc * 80) / poCount)), "Updating POs", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
+            ProgressReporter.ReportProgress(CInt(20 + ((pc * 80) / poCount)), "Updating POs", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
             pc += 1
 
             ' Only orders numbered 9017 or above that have an invoice number are processed.
@@ -198,6 +198,6 @@ Module PurchaseOrderBatchTasks
             End If
         Next
 
-        ProgressReporter2.ReportProgress(100, "Supplier Department Updated", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
+        ProgressReporter.ReportProgress(100, "Supplier Department Updated", currentForm.ProgressBar, currentForm.ProgressMessage, currentForm)
     End Sub
 End Module

@@ -61,7 +61,7 @@ Module PurchaseOrderImport
 
         PurchaseOrderModule.PurchaseOrderForm.GetProgressPanel().Show()
 
-        ' Cached for the ProgressReporter2 calls in the import steps, which read these fields
+        ' Cached for the ProgressReporter calls in the import steps, which read these fields
         ' rather than the form.
         importProgressPanel = PurchaseOrderModule.PurchaseOrderForm.GetProgressPanel()
         importProgressBar = PurchaseOrderModule.PurchaseOrderForm.GetProgressBar()
@@ -86,7 +86,7 @@ Module PurchaseOrderImport
             ' error.
             Cursor.Current = Cursors.Arrow
 
-            ProgressReporter2.ReportProgress(0, String.Empty, importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
+            ProgressReporter.ReportProgress(0, String.Empty, importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
             PurchaseOrderModule.PurchaseOrderForm.GetProgressPanel().Hide()
         End Try
     End Sub
@@ -130,7 +130,7 @@ Module PurchaseOrderImport
 
             Cursor.Current = Cursors.Arrow
 
-            ProgressReporter2.ReportProgress(0, String.Empty, importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
+            ProgressReporter.ReportProgress(0, String.Empty, importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
         End Try
     End Sub
 
@@ -178,7 +178,7 @@ Module PurchaseOrderImport
         End If
 
         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251695703), 0, 0, 0)
-        ProgressReporter2.ReportProgress(10, StringTable.Lookup(-1251782733), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
+        ProgressReporter.ReportProgress(10, StringTable.Lookup(-1251782733), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
 
         ' Recreated on every load, so existence results from a previous load are dropped.
         existingOrders = New Dictionary(Of Integer, Boolean)
@@ -218,7 +218,7 @@ Module PurchaseOrderImport
         End If
 
         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251769386), 0, 0, 0)
-        ProgressReporter2.ReportProgress(50, StringTable.Lookup(-1251782761), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
+        ProgressReporter.ReportProgress(50, StringTable.Lookup(-1251782761), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
 
         ' A RecoverableException from ImportRows is shown here and not passed on; anything else is
         ' rethrown to RunImport. The document is disposed in both cases.
@@ -813,7 +813,7 @@ Module PurchaseOrderImport
             AdvantageCommonCode.Settings.saveSettings()
         End If
 
-        ProgressReporter2.ReportProgress(20, StringTable.Lookup(-1251778989), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
+        ProgressReporter.ReportProgress(20, StringTable.Lookup(-1251778989), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
 
 
         If useColumnHeadings = True Then
@@ -830,7 +830,7 @@ Module PurchaseOrderImport
 
             ' Rows move the bar from 50 toward 60. With 200 rows, row 100 reports 50 + 100 * 10 /
             ' 200 = 55.
-            ProgressReporter2.ReportProgress(50 + rowIndex * 10 / worksheet.spreadsheetRows.Count, StringTable.Lookup(-1251779011) & CStr(rowIndex) & StringTable.Lookup(-1251574260), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
+            ProgressReporter.ReportProgress(50 + rowIndex * 10 / worksheet.spreadsheetRows.Count, StringTable.Lookup(-1251779011) & CStr(rowIndex) & StringTable.Lookup(-1251574260), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
 
             ' A RecoverableException from one row, such as a blank account reference in ReadRow,
             ' skips that row silently. Other exceptions, including FatalException from the order
@@ -1278,7 +1278,7 @@ Module PurchaseOrderImport
 
     Private Sub ShowImportedOrders()
 
-        ProgressReporter2.ReportProgress(90, StringTable.Lookup(-1251781791), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
+        ProgressReporter.ReportProgress(90, StringTable.Lookup(-1251781791), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
 
         ' With this setting off, every order's dates are overwritten with the date picker's value,
         ' replacing the dates read from the sheet. Grouping by date has already used the sheet
@@ -1389,12 +1389,12 @@ Module PurchaseOrderImport
 
             PostOrdersToLedger()
 
-            ProgressReporter2.ReportProgress(100, StringTable.Lookup(-1251712554), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
+            ProgressReporter.ReportProgress(100, StringTable.Lookup(-1251712554), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
             MessageBox.Show(StringTable.Lookup(-1251781966), StringTable.Lookup(-1251712554), MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch recoverable As AdvantageCommonCode.RecoverableException
             ' Reached when PostOrdersToLedger reports that one or more orders failed; the others
             ' may already be posted.
-            ProgressReporter2.ReportProgress(100, StringTable.Lookup(-1251781986), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
+            ProgressReporter.ReportProgress(100, StringTable.Lookup(-1251781986), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
             MessageBox.Show(StringTable.Lookup(-1251782044), StringTable.Lookup(-1251782176), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
 
@@ -1424,7 +1424,7 @@ Module PurchaseOrderImport
 
             ' Progress counts every order, ticked or not. With 4 orders, the third reports 3 * 100
             ' / 4 = 75.
-            ProgressReporter2.ReportProgress(orderCount * 100 / importedOrders.Count, StringTable.Lookup(-1251782182) & documentName & StringTable.Lookup(-1251782198), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
+            ProgressReporter.ReportProgress(orderCount * 100 / importedOrders.Count, StringTable.Lookup(-1251782182) & documentName & StringTable.Lookup(-1251782198), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
             If order.selected Then
 
 
@@ -1449,12 +1449,12 @@ Module PurchaseOrderImport
 
         If hadErrors Then
             Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251782309), 0, 0, 0)
-            ProgressReporter2.ReportProgress(100, StringTable.Lookup(-1251782350) & documentName & StringTable.Lookup(-1251782358), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
+            ProgressReporter.ReportProgress(100, StringTable.Lookup(-1251782350) & documentName & StringTable.Lookup(-1251782358), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
             Throw New AdvantageCommonCode.RecoverableException
         End If
 
         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251593960), 0, 0, 0)
-        ProgressReporter2.ReportProgress(100, StringTable.Lookup(-1251782399) & documentName & StringTable.Lookup(-1251643674), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
+        ProgressReporter.ReportProgress(100, StringTable.Lookup(-1251782399) & documentName & StringTable.Lookup(-1251643674), importProgressBar, importProgressLabel, PurchaseOrderModule.PurchaseOrderForm)
 
     End Sub
 

@@ -152,7 +152,7 @@ Module PurchaseOrderModule
             PurchaseOrderForm.ContentTabs.TabPages.Remove(PurchaseOrderForm.AnalysisTab)
             PurchaseOrderForm.Show(My.Application.ApplicationContext.MainForm)
             Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251826600), 0, 0, 0)
-            ProgressReporter2.ReportProgress(10, StringTable.Lookup(-1251826649), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
+            ProgressReporter.ReportProgress(10, StringTable.Lookup(-1251826649), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
             Try
                 AppEnvironment.CommonLibrary.establishServerCommunication(False, AppEnvironment.DefaultCaption, AppEnvironment.DefaultTitle, 68, Application.ProductVersion.ToString(), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
                 Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251826680), 0, 0, 0)
@@ -172,22 +172,22 @@ Module PurchaseOrderModule
                 If errorMessage = String.Empty Then
                     errorMessage = StringTable.Lookup(-1251820610)
                 End If
-                ProgressReporter2.ReportProgress(0, errorMessage, PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
+                ProgressReporter.ReportProgress(0, errorMessage, PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
                 Return
             Catch ex As Exception
                 Cursor.Current = Cursors.Arrow
                 Logger.WriteLog(Logger.LogLevel.ERROR, StringTable.Lookup(-1251820709) & ex.ToString(), 0, 0, 0)
-                ProgressReporter2.ReportProgress(0, StringTable.Lookup(-1251820759), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
+                ProgressReporter.ReportProgress(0, StringTable.Lookup(-1251820759), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
                 Return
             End Try
             Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251820976), 0, 0, 0)
-            ProgressReporter2.ReportProgress(100, StringTable.Lookup(-1251821024), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
+            ProgressReporter.ReportProgress(100, StringTable.Lookup(-1251821024), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
             Try
                 ShowAvailableTabs()
             Catch ex As Exception
                 Cursor.Current = Cursors.Arrow
                 Logger.WriteLog(Logger.LogLevel.ERROR, StringTable.Lookup(-1251821031) & ex.ToString(), 0, 0, 0)
-                ProgressReporter2.ReportProgress(0, StringTable.Lookup(-1251821086), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
+                ProgressReporter.ReportProgress(0, StringTable.Lookup(-1251821086), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
                 Return
             End Try
             Cursor.Current = Cursors.Arrow
@@ -195,7 +195,7 @@ Module PurchaseOrderModule
                 ShowPurchaseOrderControlDialog()
             Catch ex As Exception
                 Logger.WriteLog(Logger.LogLevel.ERROR, StringTable.Lookup(-1251821276) & ex.ToString(), 0, 0, 0)
-                ProgressReporter2.ReportProgress(0, StringTable.Lookup(-1251821086), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
+                ProgressReporter.ReportProgress(0, StringTable.Lookup(-1251821086), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
                 Return
             End Try
             ' Reached only after the modal dialog has closed.
@@ -209,13 +209,13 @@ Module PurchaseOrderModule
     ''' place before any order is written, because the approval check reads it.
     ''' </summary>
     Private Sub InitialisePurchaseOrderControl()
-        ProgressReporter2.ReportProgress(35, StringTable.Lookup(-1251821298), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
+        ProgressReporter.ReportProgress(35, StringTable.Lookup(-1251821298), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251821335), 0, 0, 0)
         SetSystemSettings(getSettingObject(PurchaseOrderFunctions.PurchaseOrderConstants._OBJECT_NAME_SYSTEM_SETTINGS, String.Empty))
         If currentSystemSettings Is Nothing Then
             currentSystemSettings = New PurchaseOrderFunctions.PocSystemSettings
         End If
-        ProgressReporter2.ReportProgress(40, StringTable.Lookup(-1251767083), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
+        ProgressReporter.ReportProgress(40, StringTable.Lookup(-1251767083), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251821389), 0, 0, 0)
         If Not LoadReferenceData() Then
             ' LoadReferenceData has already shown its own message. The empty message makes
@@ -228,7 +228,7 @@ Module PurchaseOrderModule
         projectActualCostsToPurchaseOrderCosts = getSettingObject(PurchaseOrderFunctions.PurchaseOrderConstants._OBJECT_NAME_ACTUALS_PO_COSTS, String.Empty)
         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251821530), 0, 0, 0)
         LoadAuthorisationGroups()
-        ProgressReporter2.ReportProgress(80, StringTable.Lookup(-1251821566), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
+        ProgressReporter.ReportProgress(80, StringTable.Lookup(-1251821566), PurchaseOrderForm.LoadProgress, PurchaseOrderForm.TitleLabel, PurchaseOrderForm)
         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251819551), 0, 0, 0)
         currentUserRights = If(GetUserRightsForUser(Licence.getUser()), New PurchaseOrderFunctions.PurchaseOrderUserRights)
         ' Users without rights set, or blocked users, are limited to their own orders, get no

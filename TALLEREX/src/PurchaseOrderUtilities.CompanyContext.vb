@@ -21,7 +21,7 @@ Partial Module PurchaseOrderUtilities
         End Sub
 
         ''' <summary>The calling thread's context, to hand to work run on another thread.</summary>
-        Friend Shared Function ahw() As ValueHolder
+        Friend Shared Function Capture() As ValueHolder
             Return New ValueHolder(_threadCount)
         End Function
 

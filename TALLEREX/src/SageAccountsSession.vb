@@ -732,7 +732,7 @@ Public NotInheritable Class SageAccountsSession
         ' Each step swallows its own RecoverableException, so this step still runs when closing
         ' fails.
         Try
-            CustomErrors.ReservedMarker.Reset()
+            CustomErrors.AccountsLists.Reset()
         Catch ex As RecoverableException
         End Try
     End Sub

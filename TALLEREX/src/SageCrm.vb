@@ -106,7 +106,7 @@ Module SageCrm
     Private mSource As String
 
     ''' <summary>An unsaved address of the account, its columns from the exported address.</summary>
-    Friend Shared Function jgb(ByVal accountRec As AccountRecord, ByVal source As OpActToCRM.Address) As CompanyRecord
+    Friend Shared Function FromExport(ByVal accountRec As AccountRecord, ByVal source As OpActToCRM.Address) As CompanyRecord
       Dim record As New CompanyRecord()
       record.Account = accountRec
       record.Contacts = New List(Of Contact2)()
@@ -115,7 +115,7 @@ Module SageCrm
     End Function
 
     ''' <summary>Saves the address and links it to its account and to each of its contacts.</summary>
-    Friend Sub lev()
+    Friend Sub SaveAddress()
       Dim newId As Integer = InsertRow("Address", Fields())
       If newId = 0 Then Throw New FatalException("The address was not saved.")
       SetRecordId(newId)
@@ -894,7 +894,7 @@ Module SageCrm
     End Property
 
     ''' <summary>An unsaved history of the contact, its columns from the exported communication.</summary>
-    Friend Shared Function jht(ByVal accountRec As AccountRecord, ByVal contactRec As Contact2, ByVal source As OpActToCRM.Communication, ByVal idMap As Dictionary(Of String, Integer)) As ContactAssignment
+    Friend Shared Function FromExport(ByVal accountRec As AccountRecord, ByVal contactRec As Contact2, ByVal source As OpActToCRM.Communication, ByVal idMap As Dictionary(Of String, Integer)) As ContactAssignment
       Dim record As New ContactAssignment()
       record.Account = accountRec
       record.Contact = contactRec
@@ -904,7 +904,7 @@ Module SageCrm
     End Function
 
     ''' <summary>Saves the history and links it to its contact and account.</summary>
-    Friend Sub jhu()
+    Friend Sub SaveCommunication()
       Dim newId As Integer = InsertRow("Communication", Fields())
       If newId = 0 Then Throw New FatalException("The history was not saved.")
       SetRecordId(newId)
@@ -1269,12 +1269,12 @@ Module SageCrm
     End Property
 
     ''' <summary>Puts the note on the account as well (the account's primary contact's note).</summary>
-    Friend Sub jiv(ByVal accountRec As AccountRecord)
+    Friend Sub AttachToAccount(ByVal accountRec As AccountRecord)
       Account = accountRec
     End Sub
 
     ''' <summary>Saves the note on its contact (and its account when set).</summary>
-    Friend Sub lgf()
+    Friend Sub SaveNote()
       Dim values As New Dictionary(Of String, Object) From {{"Note_ForeignTableId", CInt(EntityDescriptor.EntityKind.PERSON)}, {"Note_ForeignId", Contact.RecordId},
         {"Note_Note", Text}, {"Note_CreatedBy", Sequence}, {"Note_CreatedDate", CreatedDate}, {"Note_UpdatedBy", Flags}, {"Note_UpdatedDate", ModifiedDate}}
       Dim newId As Integer = InsertRow("Notes", values)
@@ -1437,7 +1437,7 @@ Module SageCrm
     End Enum
 
     ''' <summary>Forgets the accounts read so far, so the next look-up reads them again.</summary>
-    Friend Shared Sub lgw()
+    Friend Shared Sub ForgetLoadedAccounts()
       s_accountsLoaded = False
       s_accounts = Nothing
       s_accountsByCode = Nothing
@@ -1465,13 +1465,13 @@ Module SageCrm
     End Sub
 
     ''' <summary>True when the CRM has an account of this name.</summary>
-    Friend Shared Function lgy(ByVal name As String) As Boolean
+    Friend Shared Function ExistsByName(ByVal name As String) As Boolean
       If Not s_accountsLoaded Then LoadAll()
       Return s_accountsByCode.ContainsKey(name)
     End Function
 
     ''' <summary>The CRM's account of this name.</summary>
-    Friend Shared Function lgz(ByVal name As String) As AccountRecord
+    Friend Shared Function FindByName(ByVal name As String) As AccountRecord
       If Not s_accountsLoaded Then LoadAll()
       Return s_accountsByCode(name)
     End Function
@@ -1510,27 +1510,23 @@ Module SageCrm
     Friend Sub jkc(ByVal primaryAddress As CompanyRecord)
       mCompany = primaryAddress
     End Sub
-    Friend Function lgp() As List(Of Contact2)
+    Friend Function Contacts() As List(Of Contact2)
       Return mContacts
     End Function
-    Friend Function lgs() As List(Of OpportunityRecord)
+    Friend Function Opportunities() As List(Of OpportunityRecord)
       Return mOpportunities
     End Function
-    Friend Function lgt() As List(Of ContactAssignment)
+    Friend Function Histories() As List(Of ContactAssignment)
       Return mAssignments
     End Function
-    Friend Function lgu() As List(Of EntityDescriptor)
+    Friend Function Notes() As List(Of EntityDescriptor)
       Return mEntities
     End Function
-    Friend Function lgo() As List(Of CompanyRecord)
+    Friend Function Addresses() As List(Of CompanyRecord)
       Return mCompanies
     End Function
-    Friend Function lgl() As String
-      Return mName
-    End Function
-
     ''' <summary>Saves a new account; one the CRM does not take raises RecoverableException.</summary>
-    Friend Sub lhe()
+    Friend Sub SaveNew()
       Fields()("Comp_Name") = mName
       Fields()("Comp_CreatedBy") = mCreatedBy
       Fields()("Comp_CreatedDate") = mCreatedDate
@@ -1546,7 +1542,7 @@ Module SageCrm
     End Sub
 
     ''' <summary>Points the saved account at its primary contact and primary address.</summary>
-    Friend Sub lhk()
+    Friend Sub LinkPrimaryContactAndAddress()
       Dim values As New Dictionary(Of String, Object)
       If mPrimaryContact IsNot Nothing Then values("Comp_PrimaryPersonId") = mPrimaryContact.RecordId
       If mCompany IsNot Nothing Then values("Comp_PrimaryAddressId") = mCompany.RecordId
@@ -1554,7 +1550,7 @@ Module SageCrm
     End Sub
 
     ''' <summary>Joins an existing account to the export: marks it updated now.</summary>
-    Friend Sub lgx()
+    Friend Sub MarkUpdated()
       UpdateRow("Company", "Comp_CompanyId", RecordId, New Dictionary(Of String, Object) From {{"Comp_UpdatedDate", Now}})
     End Sub
 
@@ -1861,7 +1857,7 @@ Module SageCrm
     Private mRecord As DatabaseConfig.CrmContactRef
 
     ''' <summary>An unsaved note on the record of the given kind, its columns from the exported note.</summary>
-    Friend Shared Function jkp(ByVal record As DatabaseConfig.CrmContactRef, ByVal kind As EntityKind, ByVal source As OpActToCRM.Note, ByVal idMap As Dictionary(Of String, Integer)) As EntityDescriptor
+    Friend Shared Function FromExport(ByVal record As DatabaseConfig.CrmContactRef, ByVal kind As EntityKind, ByVal source As OpActToCRM.Note, ByVal idMap As Dictionary(Of String, Integer)) As EntityDescriptor
       Dim descriptor As New EntityDescriptor()
       descriptor.mRecord = record
       descriptor.mKind = kind
@@ -1871,7 +1867,7 @@ Module SageCrm
     End Function
 
     ''' <summary>Saves the note against its record, which must already be saved.</summary>
-    Friend Sub jkq()
+    Friend Sub SaveNote()
       Fields()("Note_ForeignTableId") = CInt(mKind)
       Fields()("Note_ForeignId") = mRecord.RecordId
       Dim newId As Integer = InsertRow("Notes", Fields())

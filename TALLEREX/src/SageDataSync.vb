@@ -97,7 +97,7 @@ Friend Module SageDataSync
     Dim knownObject As Boolean = SageDataObject.IsKnownObject(SageAccountsSession.GetCompanyVersion(), objectName)
     ' The definition is resolved once per call. Its kind decides which positioning call is used
     ' for every matching row.
-    Dim definition As FieldDescriptor2 = LateBindingHelper.GetDataObjectDefinition(definitionName, dataObject)
+    Dim definition As DataObjectDefinition = LateBindingHelper.GetDataObjectDefinition(definitionName, dataObject)
     Do While hasMoreData = True
       ' Batches are requested from record 1. Each batch gives the next start and whether more data
       ' follows, and a Nothing batch also ends the loop.
@@ -598,7 +598,7 @@ Friend Module SageDataSync
   ''' and matches its old value is rewritten, and the record is then saved once.
   ''' </summary>
   Friend Sub ProcessFilteredRecords(ByVal definitionName As String, ByVal fieldName As String, ByVal fieldValue As String, ByRef dataObject As Object, ByVal entries As List(Of ChangeLogEntry))
-    Dim definition As FieldDescriptor2 = LateBindingHelper.GetDataObjectDefinition(definitionName, dataObject)
+    Dim definition As DataObjectDefinition = LateBindingHelper.GetDataObjectDefinition(definitionName, dataObject)
     Dim setDefinitionField As Boolean = False
     Dim mode As ResultKind
     ' Record and indexed kinds read the current record by its number. Report kinds always proceed.
@@ -698,7 +698,7 @@ Friend Module SageDataSync
   ''' This logs every entry and then saves the current record. No field is assigned here.
   ''' </summary>
   Friend Sub ProcessMatchedFields(ByVal definitionName As String, ByRef dataObject As Object, ByVal entries As List(Of ChangeLogEntry))
-    Dim definition As FieldDescriptor2 = LateBindingHelper.GetDataObjectDefinition(definitionName, dataObject)
+    Dim definition As DataObjectDefinition = LateBindingHelper.GetDataObjectDefinition(definitionName, dataObject)
     Dim setDefinitionField As Boolean = False
     Dim mode As ResultKind
     Select Case definition.GetKind()

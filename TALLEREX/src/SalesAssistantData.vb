@@ -51,11 +51,11 @@ End Class
 ''' <summary>Drops the sales lists held, so the next page is read from the server afresh.</summary>
 Friend Module InvoiceListRefresher
     ''' <summary>The sales orders.</summary>
-    Friend Sub akp()
+    Friend Sub ClearSalesOrders()
         SalesOrderFunctions.SalesOrder.setSalesOrders(Nothing, True)
     End Sub
     ''' <summary>The unpaid invoices.</summary>
-    Friend Sub aku()
+    Friend Sub ClearInvoices()
         SalesInvoiceFunctions.Invoice.setInvoices(Nothing)
     End Sub
 End Module
@@ -105,7 +105,7 @@ Friend Module DataService
     End Sub
 
     ''' <summary>The customer's credit-control record; none kept raises RecoverableException with no message.</summary>
-    Friend Function kok(accountRef As String) As CcCustomer
+    Friend Function getCcCustomer(accountRef As String) As CcCustomer
         Dim kept = Load(Of CcCustomer)("ccCustomer_" & accountRef)
         If kept Is Nothing Then Throw New RecoverableException(String.Empty)
         Return kept
@@ -194,7 +194,7 @@ Friend Module DataService
     End Sub
 
     ''' <summary>Brings the due list up to date after a letter.</summary>
-    Friend Sub cpv()
+    Friend Sub RefreshDueListAfterLetter()
         runRefresh()
     End Sub
 

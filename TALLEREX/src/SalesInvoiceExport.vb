@@ -19,7 +19,7 @@ Friend Module SalesInvoiceExport
 
         Cursor.Current = Cursors.WaitCursor
 
-        ProgressReporter2.ReportProgress(20, StringTable.Lookup(-1251513038), Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(20, StringTable.Lookup(-1251513038), Nothing, Nothing, Nothing)
 
         ' Every exit from here, including an exception from ExportInvoices, passes through the
         ' Finally that closes the session.
@@ -35,7 +35,7 @@ Friend Module SalesInvoiceExport
             SageAccountsSession.CloseSession(False, True, False)
         End Try
 
-        ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
         Cursor.Current = Cursors.Arrow
 
     End Sub
@@ -48,17 +48,17 @@ Friend Module SalesInvoiceExport
         ' Entries are split on commas only and not trimmed, so in "A, B" the second entry is " B".
         Dim categoriesToImportFrom As List(Of String) = AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251775223)).Split(","c).ToList()
 
-        ProgressReporter2.ReportProgress(40, StringTable.Lookup(-1251775254), Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(40, StringTable.Lookup(-1251775254), Nothing, Nothing, Nothing)
 
         Dim invoices As List(Of SalesInvoiceFunctions.Invoice) = SalesInvoiceFunctions.Invoice.getInvoices(TALLEREX.Constants.AccountFilter.None, False, importCount)
         Dim categoryCustomers As List(Of CustomerFunctions.Customer) = CustomerFunctions.Customer.getCustomers(TALLEREX.Constants.AccountFilter.None, False, True, TALLEREX.Constants.OpenStatus.All, categoriesToImportFrom)
 
-        ProgressReporter2.ReportProgress(60, StringTable.Lookup(-1251775284), Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(60, StringTable.Lookup(-1251775284), Nothing, Nothing, Nothing)
 
         'Lets add the line items into the invoices (in our class structure)
         Dim theseInvs As List(Of ExportInvoice) = getInvoicesAndLineItems(invoices, categoryCustomers.Select(Function(c) c.ACCOUNT_REF).ToList())
 
-        ProgressReporter2.ReportProgress(80, StringTable.Lookup(-1251775325), Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(80, StringTable.Lookup(-1251775325), Nothing, Nothing, Nothing)
 
         ' The session is closed once all data is read, before any file is written; the Finally in
         ' RunExport closes it again afterwards.
@@ -66,7 +66,7 @@ Friend Module SalesInvoiceExport
 
         If theseInvs.Count > 0 Then
 
-            ProgressReporter2.ReportProgress(90, StringTable.Lookup(-1251775370), Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(90, StringTable.Lookup(-1251775370), Nothing, Nothing, Nothing)
 
             'Log
             Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251775381) & AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251776207)), 0, 0, 0)
@@ -77,7 +77,7 @@ Friend Module SalesInvoiceExport
                 Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251775436) & inv.getExportInvoiceNumber(), 0, 0, 0)
             Next
 
-            ProgressReporter2.ReportProgress(100, StringTable.Lookup(-1251775467), Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(100, StringTable.Lookup(-1251775467), Nothing, Nothing, Nothing)
 
             Dim newInvoiceNumber As Integer
 
@@ -96,7 +96,7 @@ Friend Module SalesInvoiceExport
 
         Else
 
-            ProgressReporter2.ReportProgress(100, StringTable.Lookup(-1251775467), Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(100, StringTable.Lookup(-1251775467), Nothing, Nothing, Nothing)
             MessageBox.Show(StringTable.Lookup(-1251775473) & CStr(importCount) & StringTable.Lookup(-1251777627) & AdvantageCommonCode.Settings.getValue(StringTable.Lookup(-1251775223)) & StringTable.Lookup(-1251777668), StringTable.Lookup(-1251591348), MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         End If

@@ -7,7 +7,7 @@ Module SearchWorkflow
         ' Allocates 7,000,001 bytes (indexes 0 to 7000000), kept alive by the module field until
         ' the next call replaces it.
         ReDim reservedBuffer(7000000)
-        ProgressReporter2.ReportProgress(20, "Clearing third party codes", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(20, "Clearing third party codes", Nothing, Nothing, Nothing)
         ' The session is opened before the Try, so if opening throws, the Finally close below does
         ' not run.
         SageAccountsSession.OpenSession(TALLEREX.Constants.AccountFilter.DataSearcher, False, 0, 0, False, False)
@@ -22,7 +22,7 @@ Module SearchWorkflow
             ' any logged exception propagates to the caller.
             SageAccountsSession.CloseSession(False, True, False)
         End Try
-        ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
         Cursor.Current = Cursors.Arrow
     End Sub
 

@@ -41,7 +41,7 @@ Friend Module ServerConnectionModule
 		Try
 			firstDelegate.Invoke()
 		Catch ex As RecoverableException
-			ProgressReporter2.ReportProgress(0, "There was an error during processing: " + ex.Message, Nothing, Nothing, Nothing)
+			ProgressReporter.ReportProgress(0, "There was an error during processing: " + ex.Message, Nothing, Nothing, Nothing)
 			' A RecoverableException with an empty message aborts after the status update, with no
 			' message box.
 			If ex.Message <> String.Empty Then
@@ -52,14 +52,14 @@ Friend Module ServerConnectionModule
 			Cursor.Current = Cursors.Arrow
 		End Try
 
-		ProgressReporter2.ReportProgress(100, "Sending data to the server...", Nothing, Nothing, Nothing)
+		ProgressReporter.ReportProgress(100, "Sending data to the server...", Nothing, Nothing, Nothing)
 		' Exceptions from the completion step propagate after the close and status reset below.
 		Try
 			secondDelegate.Invoke()
 		Finally
 			AppEnvironment.CommonLibrary.closeServerCommunication()
 			' Progress 0 with an empty text clears the status display.
-			ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+			ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
 		End Try
 
 	End Sub
@@ -94,7 +94,7 @@ Friend Module ServerConnectionModule
 		Finally
 			' The connection closes and progress clears whether or not the process succeeded.
 			AppEnvironment.CommonLibrary.closeServerCommunication()
-			ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+			ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
 		End Try
 
 		Return retval

@@ -5,7 +5,7 @@ Partial Friend Module Discounts
 
     Partial Friend NotInheritable Class DiscountLevel
         ''' <summary>True for a percentage a discount cannot take: below 0 or above 100.</summary>
-        Friend Shared Function zCheckDiscountForBadPercents(percent As Decimal) As Boolean
+        Friend Shared Function IsInvalidPercent(percent As Decimal) As Boolean
             Return percent < 0 OrElse percent > 100
         End Function
     End Class

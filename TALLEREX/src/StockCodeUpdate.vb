@@ -136,7 +136,7 @@ Module StockCodeUpdate
             End Try
 
             ' Clears the progress display after both success and failure.
-            ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
 
         End If
     End Sub
@@ -515,7 +515,7 @@ Module StockCodeUpdate
         ' written inside the loop.
         If listEasyCheck.Count > 0 Then
 
-            ProgressReporter2.ReportProgress(10, "Updating Individual Stock Records", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(10, "Updating Individual Stock Records", Nothing, Nothing, Nothing)
             ' DoEvents lets the progress display repaint between the long file passes, since this
             ' runs on the UI thread.
             Application.DoEvents()
@@ -524,44 +524,44 @@ Module StockCodeUpdate
             ' old-to-new list.
             ProductCode.updateProductCodesFileByDirectFileAccess(changeEntries)
 
-            ProgressReporter2.ReportProgress(20, "Updating Individual Stock Records Complete", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(20, "Updating Individual Stock Records Complete", Nothing, Nothing, Nothing)
             Application.DoEvents()
 
             SageDataSync.UpdateFileRecords("", CStr(80), 30, True, changeEntries)
 
-            ProgressReporter2.ReportProgress(25, "Updating Other Code Related Data", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(25, "Updating Other Code Related Data", Nothing, Nothing, Nothing)
             Application.DoEvents()
 
             SageDataSync.UpdateFileRecords("", CStr(78), 30, True, changeEntries)
-            ProgressReporter2.ReportProgress(30, "", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(30, "", Nothing, Nothing, Nothing)
             Application.DoEvents()
 
             SageDataSync.UpdateFileRecords("", CStr(29), 30, False, changeEntries)
-            ProgressReporter2.ReportProgress(40, "", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(40, "", Nothing, Nothing, Nothing)
             Application.DoEvents()
 
             SageDataSync.UpdateFileRecords("", CStr(56), 30, False, changeEntries)
-            ProgressReporter2.ReportProgress(50, "", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(50, "", Nothing, Nothing, Nothing)
             Application.DoEvents()
 
             SageDataSync.UpdateFileRecords("", CStr(72), 30, False, changeEntries)
-            ProgressReporter2.ReportProgress(60, "", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(60, "", Nothing, Nothing, Nothing)
             Application.DoEvents()
 
             SageDataSync.UpdateFileRecords("", CStr(81), 30, False, changeEntries)
-            ProgressReporter2.ReportProgress(70, "", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(70, "", Nothing, Nothing, Nothing)
             Application.DoEvents()
 
             SageDataSync.UpdateFileRecords("", CStr(24), 30, False, changeEntries)
-            ProgressReporter2.ReportProgress(75, "", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(75, "", Nothing, Nothing, Nothing)
             Application.DoEvents()
 
             SageDataSync.UpdateFileRecords("", CStr(25), 30, False, changeEntries)
-            ProgressReporter2.ReportProgress(80, "", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(80, "", Nothing, Nothing, Nothing)
             Application.DoEvents()
 
             StockCodeChangeExporter.ExportStockCodeChanges(changeEntries, DtaFileHelper.AccountStage.CREATE_NEW_SAGE_RECORDS)
-            ProgressReporter2.ReportProgress(100, "", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(100, "", Nothing, Nothing, Nothing)
             Application.DoEvents()
 
         End If

@@ -9,7 +9,7 @@ Public Module StockUpdateFunctions
     Public Class StockTransaction
         Inherits SageDataObject
 
-        ' ---- Stock transaction fields written by jnu ----
+        ' ---- Stock transaction fields written by AddStockTransaction ----
         Public STOCK_CODE As String = String.Empty
         Public TYPE As Integer
         Public [DATE] As Date
@@ -54,7 +54,7 @@ Public Module StockUpdateFunctions
     ''' Records one stock movement of the product in the accounts' stock transactions: components leave stock
     ''' when a bill of materials is built and come back when it is broken down; the product does the opposite.
     ''' </summary>
-    Friend Sub jnu(ByVal product As ProductFunctions.ProductCode, ByVal quantity As Decimal, ByVal reference As String, ByVal details As String, ByVal transactionDate As Date, ByVal kind As StockTransactionKind, ByVal costPrice As Double, ByVal salesPrice As Double, ByVal unused As Integer)
+    Friend Sub AddStockTransaction(ByVal product As ProductFunctions.ProductCode, ByVal quantity As Decimal, ByVal reference As String, ByVal details As String, ByVal transactionDate As Date, ByVal kind As StockTransactionKind, ByVal costPrice As Double, ByVal salesPrice As Double, ByVal unused As Integer)
         Dim outOfStock As Boolean = (kind = StockTransactionKind.STOCK_CONVERSION OrElse kind = StockTransactionKind.BUILDING_DECONVERSION)
         Dim transaction As New StockTransaction With {
             .STOCK_CODE = product.STOCK_CODE,

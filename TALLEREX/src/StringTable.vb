@@ -27,9 +27,4 @@ Friend Module StringLookup
         Return StringTable.Lookup(id)
     End Function
 
-    ''' <summary>The same lookup, under the name the CRM export uses.</summary>
-    Friend Function bvt(ByVal id As Integer) As String
-        Return StringTable.Lookup(id)
-    End Function
-
 End Module

@@ -20,7 +20,7 @@ Friend Module SupplierCodeUpdater
 
     ''' <summary>
     ''' The session is always closed in Finally, and the runner re-registers only if
-    ''' TryRunExclusiveOperation returned True. Exceptions from doIt are logged and rethrown after
+    ''' TryRunExclusiveOperation returned True. Exceptions from RunWizard are logged and rethrown after
     ''' this cleanup.
     ''' </summary>
     Friend Sub Run()
@@ -35,7 +35,7 @@ Friend Module SupplierCodeUpdater
 
         Try
 
-            doIt()
+            RunWizard()
 
         Catch pEx As Exception
 
@@ -63,7 +63,7 @@ Friend Module SupplierCodeUpdater
     ''' than completedOK or goBack cancels, so a dialog that leaves the state unchanged cannot loop
     ''' forever.
     ''' </summary>
-    Private Sub doIt()
+    Private Sub RunWizard()
 
         AppEnvironment.ModuleState = AppEnvironment.MergeStep.enterCodes
 
@@ -137,7 +137,7 @@ Friend Module SupplierCodeUpdater
             End Try
 
             ' Clears the progress display whether applying succeeded or failed.
-            ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
 
         End If
 
@@ -487,7 +487,7 @@ Friend Module SupplierCodeUpdater
 
             ' Percent complete is (position + 1) * 100 / count, e.g. the 3rd of 8 gives 300 / 8 =
             ' 37.5, which CInt rounds to 38.
-            ProgressReporter2.ReportProgress(CInt(((TALLEREX.SupplierFunctions.SupplierCode.getSupplierCodes(AccountFilter.None, False, False, True, False, Nothing, Nothing).IndexOf(pCode) + 1) * 100) / TALLEREX.SupplierFunctions.SupplierCode.getSupplierCodes(AccountFilter.None, False, False, True, False, Nothing, Nothing).Count), StringTable.Lookup(-1251764745), Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(CInt(((TALLEREX.SupplierFunctions.SupplierCode.getSupplierCodes(AccountFilter.None, False, False, True, False, Nothing, Nothing).IndexOf(pCode) + 1) * 100) / TALLEREX.SupplierFunctions.SupplierCode.getSupplierCodes(AccountFilter.None, False, False, True, False, Nothing, Nothing).Count), StringTable.Lookup(-1251764745), Nothing, Nothing, Nothing)
 
             ' The reference change runs first, so the name and inactive updates below are keyed on
             ' new_ACCOUNT_REF.
@@ -539,7 +539,7 @@ Friend Module SupplierCodeUpdater
     End Sub
 
     ''' <summary>
-    ''' doIt reads AppEnvironment.ModuleState after this returns to choose the next step.
+    ''' RunWizard reads AppEnvironment.ModuleState after this returns to choose the next step.
     ''' </summary>
     Private Sub confirmChanges()
 
@@ -556,7 +556,7 @@ Friend Module SupplierCodeUpdater
     End Sub
 
     ''' <summary>
-    ''' doIt reads AppEnvironment.ModuleState after this returns to choose the next step.
+    ''' RunWizard reads AppEnvironment.ModuleState after this returns to choose the next step.
     ''' </summary>
     Private Sub editCodes()
 

@@ -140,7 +140,7 @@ Module SupplierMergeHelper
             End Try
 
             ' Reset progress bar
-            ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
         End If
 
     End Sub
@@ -301,7 +301,7 @@ Module SupplierMergeHelper
             ' Gives 1-based progress. For example, with 3 codes the values are 33, 67 and 100. An
             ' empty list never enters the loop, so Count is never a zero divisor.
             Dim percent = CInt(((codes.IndexOf(code) + 1) * 100) / codes.Count)
-            ProgressReporter2.ReportProgress(percent, "Merging supplier codes...", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(percent, "Merging supplier codes...", Nothing, Nothing, Nothing)
             Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)
             Logger.WriteLog(Logger.LogLevel.INFO, "Merging " + code.ACCOUNT_REF + " - " + code.NAME + " to " + target.ACCOUNT_REF + " - " + target.NAME + ".", 0, 0, 0)
 

@@ -11,7 +11,7 @@ Module TimesheetProcessor
 
         If timesheetAdjustments.GetRecordsByDate().Count > 0 Then
             Logger.WriteLog(Logger.LogLevel.TRACE, "CREATING " & timesheetAdjustments.GetRecordsByDate().Count & " TIMESHEETS FOR USERS", 65501, 0, 0)
-            ExclusiveRunner.ExecuteWithSettingsLock(New ExclusiveRunner.WorkDelegate(AddressOf timesheetAdjustments.ProcessTodayRecords), ProcessMapping.ProcessArea.PROJECT_COSTING, StringTable.Lookup(-1251979451), StringTable.Lookup(-1251979470) & timesheetAdjustments.ToString & StringTable.Lookup(-1251979515), StringTable.Lookup(-1251979470) & timesheetAdjustments.ToString & StringTable.Lookup(-1251979549), 0, PurchaseOrderUtilities.CompanyContext.ahw())
+            ExclusiveRunner.ExecuteWithSettingsLock(New ExclusiveRunner.WorkDelegate(AddressOf timesheetAdjustments.ProcessTodayRecords), ProcessMapping.ProcessArea.PROJECT_COSTING, StringTable.Lookup(-1251979451), StringTable.Lookup(-1251979470) & timesheetAdjustments.ToString & StringTable.Lookup(-1251979515), StringTable.Lookup(-1251979470) & timesheetAdjustments.ToString & StringTable.Lookup(-1251979549), 0, PurchaseOrderUtilities.CompanyContext.Capture())
         Else
             Logger.WriteLog(Logger.LogLevel.TRACE, "NO PENDING TIMESHEETS", 65506, 0, 0)
         End If

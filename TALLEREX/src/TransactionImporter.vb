@@ -53,7 +53,7 @@ Friend Module TransactionImporter
             ' Runs whether the form completes, is cancelled or throws. It restores the cursor,
             ' clears progress and closes the session.
             Cursor.Current = Cursors.Arrow
-            ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
             SageAccountsSession.CloseSession(False, True, False)
         End Try
     End Sub

@@ -31,7 +31,7 @@ Module TransactionLoader
         ' it.
         Dim alphaSplits As New Dictionary(Of String, HeaderData)
 
-        header.Execute2()
+        header.Execute()
         Try
         While Not header.IsEndOfFile()
             Dim sd As New HeaderData()
@@ -121,7 +121,7 @@ Module TransactionLoader
         header.AddColumn("ANALYSIS_CODE")
         header.AddColumn("TAX_AMOUNT")
 
-        header.Execute2()
+        header.Execute()
 
         Try
         While Not header.IsEndOfFile()

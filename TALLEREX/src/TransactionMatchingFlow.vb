@@ -54,7 +54,7 @@ Friend Module TransactionMatchingFlow
             MessageBox.Show(ex.Message, My.Resources.CAPTION_RECOVERABLEERROR, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Arrow
-            ProgressReporter2.ReportProgress(0, String.Empty, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
+            ProgressReporter.ReportProgress(0, String.Empty, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
 
             frmTransactionMatching.panelFooter.Hide()
             SageAccountsSession.CloseSession(False, True, False)
@@ -67,8 +67,8 @@ Friend Module TransactionMatchingFlow
     ''' </summary>
     Private Sub loadSageData()
         If Not hasLoadedData Then
-            CustomErrors.ReservedMarker.getAllSdoObjects()
-            ProgressReporter2.ReportProgress(10, My.Resources.LOADING_HEADER, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
+            CustomErrors.AccountsLists.getAllSdoObjects()
+            ProgressReporter.ReportProgress(10, My.Resources.LOADING_HEADER, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
 
             HeaderData.getHeaders(Constants.AccountFilter.All, True)
             SplitData.getSplits(Constants.AccountFilter.All, True)
@@ -110,7 +110,7 @@ Friend Module TransactionMatchingFlow
             MessageBox.Show(ex.Message, My.Resources.CAPTION_RECOVERABLEERROR, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor.Current = Cursors.Arrow
-            ProgressReporter2.ReportProgress(0, String.Empty, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
+            ProgressReporter.ReportProgress(0, String.Empty, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
 
             frmTransactionMatching.panelFooter.Hide()
             SageAccountsSession.CloseSession(False, True, False)
@@ -127,7 +127,7 @@ Friend Module TransactionMatchingFlow
         loadSageData()
         Logger.WriteLog(Logger.LogLevel.INFO, "Opening transaction data file", 0, 0, 0)
 
-        ProgressReporter2.ReportProgress(10, My.Resources.OPENING_MATCH_FILE, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
+        ProgressReporter.ReportProgress(10, My.Resources.OPENING_MATCH_FILE, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
 
         Dim transactionMatchingFile As ExcelDocument = Nothing
         Dim transactionMatchingWorksheet As ExcelWorksheet
@@ -154,7 +154,7 @@ Friend Module TransactionMatchingFlow
 
         Logger.WriteLog(Logger.LogLevel.INFO, "Opened transaction data file", 0, 0, 0)
 
-        ProgressReporter2.ReportProgress(50, My.Resources.VERIFYING_MATCH_FILE, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
+        ProgressReporter.ReportProgress(50, My.Resources.VERIFYING_MATCH_FILE, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
 
         ' Only used at the update step, which is reached solely when the assignment below
         ' succeeded; the catch returns and other exceptions are rethrown.
@@ -178,7 +178,7 @@ Friend Module TransactionMatchingFlow
 
         updateTransactionMatchingFile(transactionMatches)
 
-        ProgressReporter2.ReportProgress(100, My.Resources.SUCCESS_IMPORT_MATCHES, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
+        ProgressReporter.ReportProgress(100, My.Resources.SUCCESS_IMPORT_MATCHES, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
 
         MessageBox.Show(My.Resources.SUCCESS_VERIFIED_MATCH_FILE, My.Resources.VERIFICATION_COMPLETE, MessageBoxButtons.OK, MessageBoxIcon.Information)
         Return True
@@ -197,7 +197,7 @@ Friend Module TransactionMatchingFlow
             ' Row progress spans 50 to 60. For example, 200 rows at i = 100 gives 50 + 100 * 10 /
             ' 200 = 55. The label shows the zero-based i, while errors use RowNumber, which is i +
             ' 1.
-            ProgressReporter2.ReportProgress(CInt(50 + (i * 10 / worksheet.spreadsheetRows.Count)), My.Resources.VERIFYING_ROW_ & CStr(i) & ")", frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
+            ProgressReporter.ReportProgress(CInt(50 + (i * 10 / worksheet.spreadsheetRows.Count)), My.Resources.VERIFYING_ROW_ & CStr(i) & ")", frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
 
             Try
                 Dim transactionMatch As MatchGroup = verifyData(worksheet, i)
@@ -212,7 +212,7 @@ Friend Module TransactionMatchingFlow
 
         displayMatchingErrorResults(failedRows)
 
-        ProgressReporter2.ReportProgress(60, My.Resources.VERIFICATION_OF_ROWS_COMPLETE, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
+        ProgressReporter.ReportProgress(60, My.Resources.VERIFICATION_OF_ROWS_COMPLETE, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
 
         If failedRows.Count > 0 Then
             MessageBox.Show(My.Resources.VERIFICATION_ERRORS_OPEN_MATCH_FILE, My.Resources.RECOVERABLE_ERROR_CAPTION, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -365,7 +365,7 @@ Friend Module TransactionMatchingFlow
         Finally
 
             Cursor.Current = Cursors.Arrow
-            ProgressReporter2.ReportProgress(0, String.Empty, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
+            ProgressReporter.ReportProgress(0, String.Empty, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
 
             frmTransactionMatching.panelFooter.Hide()
             SageAccountsSession.CloseSession(False, True, False)
@@ -386,7 +386,7 @@ Friend Module TransactionMatchingFlow
                 ' The counter is incremented after reporting, so progress runs from 70 up to just
                 ' below 100. With 4 matches it reports 70, 78, 85 and 92, since CInt rounds 77.5
                 ' and 92.5 to even.
-                ProgressReporter2.ReportProgress(CInt(70 + (matchCounter * 30 / transactionMatches.Count)), My.Resources.LINKING_SHEET_NUMBER, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
+                ProgressReporter.ReportProgress(CInt(70 + (matchCounter * 30 / transactionMatches.Count)), My.Resources.LINKING_SHEET_NUMBER, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
                 matchCounter += 1
 
                 Dim firstSplit As SplitData = SplitData.getSplitDataByTransactionNumber(transactionMatch.TransactionNumber)

@@ -1,7 +1,7 @@
 Imports AdvantageCommonCode
 Imports AdvantageCommonCode.Licencing
 
-Module ServiceStatusLauncher
+Module MailMergeServiceStatusLauncher
     Friend Sub ShowServiceStatus(ByVal allowClosing As Boolean)
 
         Dim form As New TALLEREX.FrmServiceStatus
@@ -21,7 +21,7 @@ Module ServiceStatusLauncher
             form.initialise(processName, processDescription, initialStatus, productVersion, Nothing, False, Nothing, TALLEREX.FrmServiceStatus.ServiceStatusMode.MailMerge, allowClosing, may_apply_internet_time_limit)
             ' MainForm points at this form only while the modal dialog is open.
             AppEnvironment.MainForm = form
-            CType(form, Form).ShowDialog()
+            form.ShowDialog()
         Catch ex As RecoverableException
             'exception already displayed to the user
         Finally
@@ -33,6 +33,6 @@ Module ServiceStatusLauncher
 
         ' Progress is reset to zero after the dialog closes, whether or not a RecoverableException
         ' was caught.
-        ProgressReporter2.ReportProgress(0, "", Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(0, "", Nothing, Nothing, Nothing)
     End Sub
 End Module

@@ -1,7 +1,7 @@
 Option Explicit On
 Option Infer Off
 
-Friend Module ServiceStatusLauncher4
+Friend Module WorkflowServiceStatusLauncher
 
     Friend Sub ShowServiceStatus()
         Dim serviceStatus As New FrmServiceStatus
@@ -30,7 +30,7 @@ Friend Module ServiceStatusLauncher4
 
         ' Reached also after a RecoverableException, which is swallowed, so progress and the
         ' server connection are reset either way.
-        ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
         AppEnvironment.CommonLibrary.closeServerCommunication()
 
     End Sub

@@ -1,7 +1,7 @@
 Imports TALLEREX.Constants
 Imports TALLEREX.DepartmentFunctions
 
-Friend Module DepartmentCodeSync2
+Friend Module DepartmentCodeEditWizard
 
 	Private showNewCodes As Boolean = False
 	Private updateCompleted As Boolean = False
@@ -86,7 +86,7 @@ Friend Module DepartmentCodeSync2
 				MessageBox.Show(StringTable.Lookup(-1251764130) & ex.[GetType]().Name & StringTable.Lookup(-1251484354) & ex.Message & StringTable.Lookup(-1251763947), StringTable.Lookup(-1251764125), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 			End Try
 			' Resets the progress display after both success and failure.
-			ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+			ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
 		End If
 	End Sub
 
@@ -207,7 +207,7 @@ Friend Module DepartmentCodeSync2
 		For Each code As DepartmentCode In DepartmentCode.getDepartmentCodes(AccountFilter.All, False, False, False, Nothing)
 			' The percent comes from the position in the list. For example, the 5th of 10 codes
 			' gives (4+1)*100/10 = 50.
-			ProgressReporter2.ReportProgress(CInt((DepartmentCode.getDepartmentCodes(AccountFilter.All, False, False, False, Nothing).IndexOf(code) + 1) * 100 / DepartmentCode.getDepartmentCodes(AccountFilter.All, False, False, False, Nothing).Count), StringTable.Lookup(-1251765406), Nothing, Nothing, Nothing)
+			ProgressReporter.ReportProgress(CInt((DepartmentCode.getDepartmentCodes(AccountFilter.All, False, False, False, Nothing).IndexOf(code) + 1) * 100 / DepartmentCode.getDepartmentCodes(AccountFilter.All, False, False, False, Nothing).Count), StringTable.Lookup(-1251765406), Nothing, Nothing, Nothing)
 			If code.DEPT_REF <> code.new_DEPT_REF Then
 				' An empty NONE-level entry is written before each change's INFO line.
 				Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)

@@ -33,7 +33,7 @@ Friend Module ServiceStatusDialog
         Dim text As String = String.Empty
         Dim progressBar As ProgressBar = Nothing
         Dim statusLabel As Label = Nothing
-        ProgressReporter2.ReportProgress(progress, text, progressBar, statusLabel, Nothing)
+        ProgressReporter.ReportProgress(progress, text, progressBar, statusLabel, Nothing)
         AppEnvironment.CommonLibrary.closeServerCommunication()
     End Sub
 
@@ -69,7 +69,7 @@ Friend Module AlternateStatusDialog
         Dim text As String = String.Empty
         Dim progressBar As ProgressBar = Nothing
         Dim statusLabel As Label = Nothing
-        ProgressReporter2.ReportProgress(progress, text, progressBar, statusLabel, Nothing)
+        ProgressReporter.ReportProgress(progress, text, progressBar, statusLabel, Nothing)
         AppEnvironment.CommonLibrary.closeServerCommunication()
     End Sub
 

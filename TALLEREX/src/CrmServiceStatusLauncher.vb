@@ -1,4 +1,4 @@
-Module ServiceStatusLauncher2
+Module CrmServiceStatusLauncher
     ''' <summary>
     ''' Shows the service-status error dialog and passes whether CRM startup is licensed. The dialog
     ''' is MainForm while it is open.
@@ -38,7 +38,7 @@ Module ServiceStatusLauncher2
 
         ' Reached whether or not a RecoverableException was caught. Progress is reset to zero and
         ' server communication is closed.
-        ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
 
         AppEnvironment.CommonLibrary.closeServerCommunication()
     End Sub

@@ -1,4 +1,4 @@
-Friend Module ServiceStatusLauncher3
+Friend Module PackageServiceStatusLauncher
     Friend Sub ShowServiceStatus()
 
         Dim ss As New TALLEREX.FrmServiceStatus
@@ -27,7 +27,7 @@ Friend Module ServiceStatusLauncher3
 
         ' These steps follow the Try, so they also run after a caught RecoverableException; any
         ' other exception skips them.
-        ProgressReporter2.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
+        ProgressReporter.ReportProgress(0, String.Empty, Nothing, Nothing, Nothing)
 
         'now close the server
         AppEnvironment.CommonLibrary.closeServerCommunication()

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' How the records of a data object are reached: by record number, index, key or report.
 ''' </summary>
-Friend NotInheritable Class FieldDescriptor2
+Friend NotInheritable Class DataObjectDefinition
 
     Private ReadOnly kind As FieldKind
 

@@ -10,10 +10,10 @@ Friend Module DepartmentMerge
     ''' Selection kept between the selection dialog, the confirmation dialog and MergeOne.
     ''' PopulateMerge clears both after each selection dialog closes.
     ''' </summary>
-    Private mercanseDepartmentToMergeList As List(Of DepartmentCode) = Nothing
-    Private mercanseMergeIntoDepartment As DepartmentCode = Nothing
+    Private departmentsToMerge As List(Of DepartmentCode) = Nothing
+    Private mergeIntoDepartment As DepartmentCode = Nothing
     ''' <summary>
-    ''' True only when the selection dialog is reopened from the confirmation step, so popMe shows
+    ''' True only when the selection dialog is reopened from the confirmation step, so FillMergeForm shows
     ''' new_DEPT_REF and reselects the earlier choice.
     ''' </summary>
     Private previouslyRan As Boolean = False
@@ -79,7 +79,7 @@ Friend Module DepartmentMerge
                     If AppEnvironment.ModuleState = AppEnvironment.MergeStep.ACCEPTED Then
                         AppEnvironment.ModuleState = AppEnvironment.MergeStep.FINISHED
                     ElseIf AppEnvironment.ModuleState = AppEnvironment.MergeStep.GO_BACK Then
-                        ' Lets popMe reselect the codes chosen on the previous pass.
+                        ' Lets FillMergeForm reselect the codes chosen on the previous pass.
                         previouslyRan = True
                         AppEnvironment.ModuleState = AppEnvironment.MergeStep.SELECT_CODES
                     Else
@@ -94,7 +94,7 @@ Friend Module DepartmentMerge
             Try
                 Cursor.Current = Cursors.WaitCursor
                 LateBindingHelper.CreateBackup()
-                MergeOne(mercanseDepartmentToMergeList, mercanseMergeIntoDepartment)
+                MergeOne(departmentsToMerge, mergeIntoDepartment)
                 ' Reached only after every code is synced. A failure partway does not undo codes
                 ' already merged.
                 mergedSuccessfully = True
@@ -118,7 +118,7 @@ Friend Module DepartmentMerge
             Dim progressBarObjRef As ProgressBar = Nothing
             Dim progressLabelObjRef As Label = Nothing
             ' Runs after success and failure alike, putting the bar back to 0 with an empty label.
-            ProgressReporter2.ReportProgress(progress, progressLabelValue, progressBarObjRef, progressLabelObjRef, Nothing)
+            ProgressReporter.ReportProgress(progress, progressLabelValue, progressBarObjRef, progressLabelObjRef, Nothing)
         End If
     End Sub
 
@@ -127,7 +127,7 @@ Friend Module DepartmentMerge
     ''' controls.
     ''' </summary>
     ''' <param name="form"></param>
-    Private Sub popMe(ByRef form As FrmMergeCodeList, ByVal allCodes As List(Of DepartmentCode))
+    Private Sub FillMergeForm(ByRef form As FrmMergeCodeList, ByVal allCodes As List(Of DepartmentCode))
         'Construct first set of columns
         form.lvCodeToMerge.Columns.Add("Code", 100)
         form.lvCodeToMerge.Columns.Add("Name", 601)
@@ -158,7 +158,7 @@ Friend Module DepartmentMerge
                 listViewItem.Text = deptCode.new_DEPT_REF
                 'This code selects the previously merged codes in the
                 'source listview
-                If mercanseDepartmentToMergeList.Contains(deptCode) Then
+                If departmentsToMerge.Contains(deptCode) Then
                     listViewItem.Selected = True
                 End If
             Else
@@ -170,7 +170,7 @@ Friend Module DepartmentMerge
             'The destination listview needed it's selected code setting passed
             'as it is setup at show time.
             Dim destcLV As ListViewItem = listViewItem.Clone()
-            If previouslyRan AndAlso mercanseMergeIntoDepartment.Equals(deptCode) Then
+            If previouslyRan AndAlso mergeIntoDepartment.Equals(deptCode) Then
                 destcLV.Selected = True
             End If
             form.lvMergeIntoCode.Items.Add(destcLV)
@@ -240,7 +240,7 @@ Friend Module DepartmentMerge
             ' while the last code is still merging. An empty list never enters the loop, so Count
             ' is never zero here.
             progress = (((codesToMerge.IndexOf(code) + 1) * 100) / codesToMerge.Count)
-            ProgressReporter2.ReportProgress(progress, "Merging codes", Nothing, Nothing, Nothing)
+            ProgressReporter.ReportProgress(progress, "Merging codes", Nothing, Nothing, Nothing)
 
             ' An empty NONE-level entry is written before each code's INFO line.
             Logger.WriteLog(Logger.LogLevel.NONE, String.Empty, 0, 0, 0)
@@ -258,21 +258,21 @@ Friend Module DepartmentMerge
         Dim frmMod As New FrmMergeCodeList
         frmMod.Text = "Merge Department Codes"
         frmMod.formName = FormMode.MERGE_DEPARTMENTS
-        popMe(frmMod, DepartmentCode.getDepartmentCodes(AccountFilter.ALL, False, False, False, Nothing))
+        FillMergeForm(frmMod, DepartmentCode.getDepartmentCodes(AccountFilter.ALL, False, False, False, Nothing))
         ' Run set the wait cursor, so the arrow is restored before the modal dialog.
         Cursor.Current = Cursors.Arrow
         frmMod.ShowDialog()
         'VT 2032: If the operation was canceled or interupted, this method is called
         'And everything must be reset before reentering the method.
-        mercanseDepartmentToMergeList = Nothing
-        mercanseMergeIntoDepartment = Nothing
+        departmentsToMerge = Nothing
+        mergeIntoDepartment = Nothing
         If AppEnvironment.ModuleState = AppEnvironment.MergeStep.ACCEPTED Then
-            mercanseDepartmentToMergeList = GetSelectedDepartments(frmMod)
+            departmentsToMerge = GetSelectedDepartments(frmMod)
             ' ACCEPTED is expected only with a merge-into row selected. SelectedItems(0) throws
             ' otherwise.
-            mercanseMergeIntoDepartment = FindDepartmentByRef(frmMod.lvMergeIntoCode.SelectedItems(0).Text)
+            mergeIntoDepartment = FindDepartmentByRef(frmMod.lvMergeIntoCode.SelectedItems(0).Text)
 
-            If Not CanAddDepartment(mercanseDepartmentToMergeList, mercanseMergeIntoDepartment) Then
+            If Not CanAddDepartment(departmentsToMerge, mergeIntoDepartment) Then
                 MessageBox.Show(StringTable.Lookup(-1251800948), "Error: Merging Department codes", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 AppEnvironment.ModuleState = AppEnvironment.MergeStep.CANCELLED
                 frmMod = Nothing
@@ -286,7 +286,7 @@ Friend Module DepartmentMerge
     Private Sub ConfirmMerge()
         Dim frmconfirm As New FrmConfirmation()
 
-        displayConfirmationDialog(frmconfirm, mercanseDepartmentToMergeList, mercanseMergeIntoDepartment)
+        displayConfirmationDialog(frmconfirm, departmentsToMerge, mergeIntoDepartment)
         ' The dialog reports its outcome through AppEnvironment.ModuleState, which
         ' SelectCodesForMerging reads. The ShowDialog result is not used.
         frmconfirm.ShowDialog()
