@@ -216,7 +216,7 @@ Partial Friend Class BomExplorerForm
 
 #Region "Event Handlers - Common Controls"
 
-    Private Sub OnExportClick2(sender As Object, e As EventArgs) Handles EditButton.Click
+    Private Sub OnCopyTransactionFileClick(sender As Object, e As EventArgs) Handles EditButton.Click
 
         ' Builds a dated name from the year, then the month and day each padded to two digits
         ' (March gives "03"). Every export on the same day uses the same file name.

@@ -69,7 +69,7 @@ Partial Public Class FrmBulkInvoicing
         End If
     End Sub
 
-    Private Sub OnRefreshClick2(sender As Object, e As EventArgs)
+    Private Sub OnRouteFilterChanged(sender As Object, e As EventArgs)
         RefreshGrid()
     End Sub
 

@@ -354,7 +354,7 @@ Partial Public Class FrmBulkInvoicing
     ''' <summary>
     ''' Closing is refused while schedule changes are unsaved.
     ''' </summary>
-    Private Sub OnFormClosing2(sender As Object, e As FormClosingEventArgs)
+    Private Sub OnClosingWithUnsavedSchedule(sender As Object, e As FormClosingEventArgs)
 
         If Me._hasUnsavedChanges Then
 

@@ -22,7 +22,7 @@ Partial Public Class FrmBulkInvoicing
         AddHandler PrintButton.Click, AddressOf OnDeleteSiteClick
         AddHandler LineItemGrid.CellContentClick, AddressOf OnRouteCellClick
         AddHandler NextButton.Click, AddressOf OnNewRouteClick
-        AddHandler RouteFilterBox.SelectedIndexChanged, AddressOf OnRefreshClick2
+        AddHandler RouteFilterBox.SelectedIndexChanged, AddressOf OnRouteFilterChanged
         AddHandler DatePicker.ValueChanged, AddressOf OnMonthChanged
         AddHandler AddSiteButton.Click, AddressOf OnCreateInvoicesClick
         AddHandler ConfirmButton.Click, AddressOf OnClearRouteClick
@@ -37,7 +37,7 @@ Partial Public Class FrmBulkInvoicing
         AddHandler SiteFilterBox.SelectedIndexChanged, AddressOf OnRunTypeChanged
         AddHandler AddRouteButton.Click, AddressOf OnRunButtonClick
         AddHandler MainTabControl.Selecting, AddressOf OnTabSelecting
-        AddHandler FormClosing, AddressOf OnFormClosing2
+        AddHandler FormClosing, AddressOf OnClosingWithUnsavedSchedule
     End Sub
 
     Private ReadOnly Property dtpMonth As DateTimePicker

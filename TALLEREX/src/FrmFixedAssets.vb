@@ -6,7 +6,7 @@ Public Class FrmFixedAssets
         Me.Close()
     End Sub
 
-    Private Sub FrmFinancialStatementSage50_Load() Handles MyBase.Load
+    Private Sub FrmFixedAssets_Load() Handles MyBase.Load
         ' Indices 2 to 5 follow the column order set in the designer, so moving a column
         ' shifts which header is right-aligned.
         AssetsGrid.Columns(2).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
@@ -18,7 +18,7 @@ Public Class FrmFixedAssets
         AssetsGrid.ClearSelection()
     End Sub
 
-    Private Sub Sage50GridOverVue_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles AssetsGrid.CellMouseDoubleClick
+    Private Sub AssetsGrid_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles AssetsGrid.CellMouseDoubleClick
         ' A header click gives index -1, so header double-clicks are ignored.
         If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
             ' IdColumn is hidden but still holds the value; an empty cell throws here.

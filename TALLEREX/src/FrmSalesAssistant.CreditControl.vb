@@ -220,7 +220,7 @@ Partial Class FrmSalesAssistant
     End Function
 
 
-    Private Sub SelectRowOnRightClick3(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
+    Private Sub SelectTransactionRowOnRightClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
 
 
         ' Negative indices are header clicks and are ignored.

@@ -273,17 +273,17 @@ Partial Public Class FrmSalesAssistant
         If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
             Dim x As New DocumentPrintOptions()
 
-            x.irh(SageDocumentType.INVOICE)
-            x.irh(DocumentMode.USE_DEFAULT)
-            x.irh(False)
-            x.iri(False)
-            x.irj(False)
+            x.SetDocumentType(SageDocumentType.INVOICE)
+            x.SetDocumentMode(DocumentMode.USE_DEFAULT)
+            x.SetIsNewDocument(False)
+            x.SetIsCopy(False)
+            x.SetIsReadOnly(False)
 
             OperationMenu.RunInSession(Sub() PurchaseOrderModule.EditLedgerDocument(CType(Me.HistoryGrid.Rows(e.RowIndex).Tag, LedgerDocument), x))
         End If
     End Sub
 
-    Private Sub SelectRowOnRightClick2(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub SelectInvoiceRowOnRightClick(sender As Object, e As DataGridViewCellMouseEventArgs)
         If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 AndAlso e.Button = MouseButtons.Right Then
             ' Moving the current cell makes a right-click select the row under the cursor.
             Me.HistoryGrid.CurrentCell = Me.HistoryGrid.Rows(e.RowIndex).Cells(e.ColumnIndex)

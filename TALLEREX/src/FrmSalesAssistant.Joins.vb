@@ -38,7 +38,7 @@ Partial Public Class FrmSalesAssistant
         AddHandler RefreshButton.Click, Sub(s, a) RunStep(Sub() ShowNextPage(s, a))
         AddHandler HistoryGrid.CellDoubleClick, Sub(s, a) RunStep(Sub() OpenInvoiceDocument(s, a))
         AddHandler HistoryGrid.ColumnHeaderMouseClick, AddressOf SortByColumnHeader
-        AddHandler HistoryGrid.CellMouseDown, AddressOf SelectRowOnRightClick2
+        AddHandler HistoryGrid.CellMouseDown, AddressOf SelectInvoiceRowOnRightClick
         AddHandler HistoryGrid.CellMouseUp, AddressOf ShowInvoiceContextMenu
         AddHandler EditButton.Click, AddressOf GoToPreviousPage
         AddHandler CloseButton.Click, Sub(s, a) RunStep(Sub() ResetSalesOrderList(s, a))
@@ -46,7 +46,7 @@ Partial Public Class FrmSalesAssistant
         AddHandler NewButton.Click, AddressOf ReloadCurrentPage
         AddHandler ExportButton.Click, Sub(s, a) RunStep(Sub() ShowFirstPage(s, a))
         AddHandler ConfirmButton.Click, AddressOf GoToNextPage
-        AddHandler OrdersGrid.CellMouseDown, AddressOf SelectRowOnRightClick3
+        AddHandler OrdersGrid.CellMouseDown, AddressOf SelectTransactionRowOnRightClick
         AddHandler OrdersGrid.CellMouseUp, AddressOf ShowTransactionMenuOnClick
         AddHandler ItemsGrid.CellMouseDoubleClick, AddressOf OpenEmailDetails
         AddHandler DueListGrid.CellMouseDoubleClick, AddressOf OpenCustomerFromGrid

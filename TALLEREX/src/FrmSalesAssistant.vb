@@ -403,9 +403,9 @@ Partial Public Class FrmSalesAssistant
             Dim context As New LedgerDocumentFunctions.DocumentContext
             context.SetDocumentType(LedgerDocumentFunctions.SageDocumentType.SALES_ORDER)
             context.SetDocumentMode(LedgerDocumentFunctions.DocumentMode.invoice)
-            context.SetFirstFlag(False)
-            context.SetSecondFlag(False)
-            context.SetThirdFlag(False)
+            context.SetIsNewDocument(False)
+            context.SetIsCopy(False)
+            context.SetIsReadOnly(False)
 
             OperationMenu.RunInSession(Sub() PurchaseOrderModule.EditLedgerDocument(document, context))
 

@@ -67,11 +67,11 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
     ' This will finalise most of the form during the form's initialisation
     ' ====================================================================
-    Friend Sub ApplyDocumentState(ByVal readOnlyMode As Boolean, ByVal customNominalLedgersMode As Boolean, ByVal copyMode As Boolean, ByVal sageDocType As SageDocumentType, ByVal documentMode As DocumentMode)
+    Friend Sub ApplyDocumentState(ByVal editingEnabled As Boolean, ByVal customNominalLedgersMode As Boolean, ByVal copyMode As Boolean, ByVal sageDocType As SageDocumentType, ByVal documentMode As DocumentMode)
 
         ' Store the info received at initialisation in the class variables
         ' ----------------------------------------------------------------
-        Me.CurrentDocumentState.ReadOnlyMode = readOnlyMode
+        Me.CurrentDocumentState.EditingEnabled = editingEnabled
         ' The state must be stored first, because every later step reads CurrentDocumentState
         ' rather than the parameters.
         Me.CurrentDocumentState.HasCustomNominalLedgers = customNominalLedgersMode
@@ -81,11 +81,11 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
         ' The flag is True only for a read-only purchase order. Every other document type, and
         ' every editable form, loads the dropdowns with False.
-        LoadDropdowns(CurrentDocumentState.ReadOnlyMode And sageDocType = SageDocumentType.PURCHASE_ORDER)
+        LoadDropdowns(CurrentDocumentState.EditingEnabled And sageDocType = SageDocumentType.PURCHASE_ORDER)
 
         ' Set the form's title
         ' --------------------
-        If CurrentDocumentState.ReadOnlyMode Then
+        If CurrentDocumentState.EditingEnabled Then
             ' The read-only title takes precedence over the document type. A document type outside
             ' the three cases leaves the title unchanged, since there is no Case Else.
             Me.Text = "Viewing Customer Account"
@@ -105,54 +105,54 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
         ' Enable/Disable editing
         ' ----------------------
-        Me._numberTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        ' Each control's Enabled tracks ReadOnlyMode directly, so changing one of these lines
+        Me._numberTextBox.Enabled = CurrentDocumentState.EditingEnabled
+        ' Each control's Enabled tracks EditingEnabled directly, so changing one of these lines
         ' affects both modes at once.
-        Me.cboPrintTemplate.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.lblProduct.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.cboProductList.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.lblPrice.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.cboPriceList.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.lblQty.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.txtQuantity.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.CategoryComboBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.ItemsNetTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.ItemsTaxTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.SummaryTotalTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me._commentTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.AccountNameTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.Address1TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.Address2TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.Address3TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.Address4TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.btnCancelled.Visible = CurrentDocumentState.ReadOnlyMode
+        Me.cboPrintTemplate.Enabled = CurrentDocumentState.EditingEnabled
+        Me.lblProduct.Enabled = CurrentDocumentState.EditingEnabled
+        Me.cboProductList.Enabled = CurrentDocumentState.EditingEnabled
+        Me.lblPrice.Enabled = CurrentDocumentState.EditingEnabled
+        Me.cboPriceList.Enabled = CurrentDocumentState.EditingEnabled
+        Me.lblQty.Enabled = CurrentDocumentState.EditingEnabled
+        Me.txtQuantity.Enabled = CurrentDocumentState.EditingEnabled
+        Me.CategoryComboBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me.ItemsNetTextBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me.ItemsTaxTextBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me.SummaryTotalTextBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me._commentTextBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me.AccountNameTextBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me.Address1TextBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me.Address2TextBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me.Address3TextBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me.Address4TextBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me.btnCancelled.Visible = CurrentDocumentState.EditingEnabled
 
         ' When the setting is off, both notes boxes stay disabled in every mode. ApplyBackColour
         ' greys them only under the same setting.
         If PurchaseOrderModule.GetSystemSettings().allowNotes1And2ToBeUsable Then
-            Me.Notes1TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-            Me.Notes2TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
+            Me.Notes1TextBox.Enabled = CurrentDocumentState.EditingEnabled
+            Me.Notes2TextBox.Enabled = CurrentDocumentState.EditingEnabled
         Else
             ' Notes 1 & 2
             Notes1TextBox.Enabled = False
             Notes2TextBox.Enabled = False
         End If
 
-        Me.cboSageDelAct1.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me._textBoxStatusThree.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me._dueDateTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me._approvalTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.DeliveryAddress1TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.DeliveryAddress2TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.DeliveryAddress3TextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.OrderDatePicker.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me.txtLiftAndAccessories.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me._referenceTextBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me._comboBoxPeriod.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me._categoryComboBox.Enabled = CurrentDocumentState.ReadOnlyMode
-        Me._comboBoxPaymentMethod.Enabled = CurrentDocumentState.ReadOnlyMode
+        Me.cboSageDelAct1.Enabled = CurrentDocumentState.EditingEnabled
+        Me._textBoxStatusThree.Enabled = CurrentDocumentState.EditingEnabled
+        Me._dueDateTextBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me._approvalTextBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me.DeliveryAddress1TextBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me.DeliveryAddress2TextBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me.DeliveryAddress3TextBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me.OrderDatePicker.Enabled = CurrentDocumentState.EditingEnabled
+        Me.txtLiftAndAccessories.Enabled = CurrentDocumentState.EditingEnabled
+        Me._referenceTextBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me._comboBoxPeriod.Enabled = CurrentDocumentState.EditingEnabled
+        Me._categoryComboBox.Enabled = CurrentDocumentState.EditingEnabled
+        Me._comboBoxPaymentMethod.Enabled = CurrentDocumentState.EditingEnabled
 
-        If CurrentDocumentState.ReadOnlyMode Then
+        If CurrentDocumentState.EditingEnabled Then
             ' ApplyBackColour runs only in this branch, so the grey background appears only in
             ' this mode.
             ApplyBackColour()

@@ -137,7 +137,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         End Try
     End Sub
 
-    Private Sub BuildDeliveryTab2(ByVal order As PurchaseOrderFunctions.PurchaseOrder)
+    Private Sub BuildItemsTab(ByVal order As PurchaseOrderFunctions.PurchaseOrder)
 
         ' An existing items tab is removed first, so rebuilding never leaves two tabs with the
         ' same key.
@@ -236,7 +236,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         Next
 
         ' The handler is attached after the rows are pre-selected, so that pre-selection never
-        ' raises it; BuildDeliveryTab2 calls it directly instead.
+        ' raises it; BuildItemsTab calls it directly instead.
         AddHandler dgv.SelectionChanged, AddressOf Me.UpdateDeliveryButtonState
 
         Return dgv

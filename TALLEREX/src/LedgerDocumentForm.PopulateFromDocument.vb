@@ -381,7 +381,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         ' numbers. A value outside the list range throws here and is not caught.
         Me.StatusComboBox.SelectedIndex = Me._currentDocument.CARR_TAX_CODE
 
-        ' If both irl() and irh() return True, the info label keeps its previous text.
+        ' If both irl() and isNewDocument are True, the info label keeps its previous text.
         If CurrentDocumentState.irl() = False Then
 
             If Not Me._currentDocument.memorisedName = String.Empty Then
@@ -404,7 +404,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
                 End Select
             End If
 
-        ElseIf CurrentDocumentState.irh() = False Then
+        ElseIf CurrentDocumentState.isNewDocument = False Then
             Select Case Me._currentDocument.documentType
                 Case SageDocumentType.INVOICE
                     Me.DocumentInfoLabel.Text = "Invoice"
@@ -428,7 +428,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
         ' Only these two values move to a specific tab. Any other value leaves the current tab
         ' selected.
-        Select Case CurrentDocumentState.lba()
+        Select Case CurrentDocumentState.InitialTab
             Case "delivery"
                 Me.DocumentTabControl.SelectedTab = Me.DocumentTabControl.TabPages.Item("TabPage59")
             Case "supplier_delivery_note"
@@ -469,7 +469,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
                 ' This tab also needs the user right to process invoices, while the one above
                 ' needs delivery management enabled.
                 If PurchaseOrderStatusRules.orderStatuses.Contains(order.poStatus) AndAlso PurchaseOrderModule.GetUserRights().canProcessInvoices Then
-                    Me.BuildDeliveryTab2(order)
+                    Me.BuildItemsTab(order)
                 End If
 
                 ' Every purchase order gets an attachments tab, whatever its status.

@@ -228,52 +228,33 @@ Public Module LedgerDocumentFunctions
         Public Property documentType As SageDocumentType = SageDocumentType.PURCHASE_ORDER
         Public mode As DocumentMode
         ' ---- The ledger document editor's state ----
-        Public Property ReadOnlyMode As Boolean
+        Public Property EditingEnabled As Boolean
         Public Property CopyMode As Boolean
         Public Property HasCustomNominalLedgers As Boolean
         ' The three flags ApplyDocumentState takes, in the order LoadDocument passes them: editing (a
         ' document being created opens for editing, others for viewing), existing document, copy.
-        ' Callers also name them irh/iri/irj, SetFirstFlag/Second/Third and SetEditable/SetCanSave/SetCanPost.
         Public Property isNewDocument As Boolean
         Public Property isCopy As Boolean
         Public Property isReadOnly As Boolean
         Public Property validationFlag As Boolean
         Public Property validationType As String = String.Empty
         Public Property irl As Boolean
-        Friend Function irh() As Boolean
-            Return isNewDocument
-        End Function
-        Friend Sub irh(value As Boolean)
+        Friend Sub SetIsNewDocument(value As Boolean)
             isNewDocument = value
         End Sub
-        Friend Sub irh(value As SageDocumentType)
-            documentType = value
-        End Sub
-        Friend Sub irh(value As DocumentMode)
-            mode = value
-        End Sub
-        Friend Sub iri(value As Boolean)
+        Friend Sub SetIsCopy(value As Boolean)
             isCopy = value
         End Sub
-        Friend Sub irj(value As Boolean)
+        Friend Sub SetIsReadOnly(value As Boolean)
             isReadOnly = value
         End Sub
         Friend Sub SetDocumentType(value As SageDocumentType)
-            irh(value)
+            documentType = value
         End Sub
         Friend Sub SetDocumentMode(value As DocumentMode)
-            irh(value)
+            mode = value
         End Sub
-        Friend Sub SetFirstFlag(value As Boolean)
-            irh(value)
-        End Sub
-        Friend Sub SetSecondFlag(value As Boolean)
-            iri(value)
-        End Sub
-        Friend Sub SetThirdFlag(value As Boolean)
-            irj(value)
-        End Sub
-        Public Property lba As String = String.Empty
+        Public Property InitialTab As String = String.Empty
         Public Property isDocumentFromExcel As Boolean
         Public Property isDocumentFromCSV As Boolean
         Public Property isAwaitingAuthorisation As Boolean
@@ -282,9 +263,9 @@ Public Module LedgerDocumentFunctions
         Public Property IsUpdating As Boolean
         Public Property HasUnsavedChanges As Boolean
         Public Property IsAdminMode As Boolean
-        ' ApplyDocumentState keeps its first (editing) flag in ReadOnlyMode.
+        ' ApplyDocumentState keeps its first (editing) flag in EditingEnabled.
         Friend Function enableEditing() As Boolean
-            Return ReadOnlyMode
+            Return EditingEnabled
         End Function
         Friend Function IsExistingDocument() As Boolean
             Return Not isNewDocument
@@ -335,15 +316,6 @@ Public Module LedgerDocumentFunctions
         End Function
         Friend Sub SetMode(value As DocumentMode)
             mode = value
-        End Sub
-        Friend Sub SetEditable(value As Boolean)
-            irh(value)
-        End Sub
-        Friend Sub SetCanSave(value As Boolean)
-            iri(value)
-        End Sub
-        Friend Sub SetCanPost(value As Boolean)
-            irj(value)
         End Sub
     End Class
 

@@ -1346,9 +1346,9 @@ Module PurchaseOrderImport
 
         context.SetDocumentType(SageDocumentType.PURCHASE_ORDER)
         context.SetMode(DocumentMode.View)
-        context.SetEditable(False)
-        context.SetCanSave(False)
-        context.SetCanPost(False)
+        context.SetIsNewDocument(False)
+        context.SetIsCopy(False)
+        context.SetIsReadOnly(False)
 
         Call PurchaseOrderModule.EditLedgerDocument(importedOrders.Item(index), context)
     End Sub
