@@ -29,7 +29,7 @@ Partial Public Class FrmSalesAssistant
         Try
             ' RecoverableException is swallowed without a message; any other exception propagates
             ' to the caller.
-            DataService.cps(s)
+            DataService.PrintDocument(s)
         Catch ex As RecoverableException
 
         End Try
@@ -40,7 +40,7 @@ Partial Public Class FrmSalesAssistant
         Dim s As SalesOrder = sender.Tag
 
         Try
-            DataService.cps(s, EmailTarget.INTERNAL)
+            DataService.EmailDocument(s, EmailTarget.INTERNAL)
         Catch ex As RecoverableException
 
         End Try
@@ -55,7 +55,7 @@ Partial Public Class FrmSalesAssistant
         s.targetCustomerEmailIds = t.jnd()
 
         Try
-            DataService.cps(s, EmailTarget.CUSTOMER)
+            DataService.EmailDocument(s, EmailTarget.CUSTOMER)
         Catch ex As RecoverableException
 
         End Try
@@ -319,7 +319,7 @@ Partial Public Class FrmSalesAssistant
             cm.Text = "Open Invoice: " & i.INVOICE_NUMBER
             cm.Tag = i
 
-            ' "Open Invoice" sends through cps with no email target.
+            ' "Open Invoice" sends through PrintDocument, with no email target.
             AddHandler cm.Click, AddressOf SendInvoice
             cmMenu.Items.Add(cm)
         End If
@@ -395,7 +395,7 @@ Partial Public Class FrmSalesAssistant
         Dim i As Invoice = sender.Tag
 
         Try
-            DataService.cps(i)
+            DataService.PrintDocument(i)
         Catch ex As RecoverableException
 
         End Try
@@ -404,7 +404,7 @@ Partial Public Class FrmSalesAssistant
         Dim i As Invoice = sender.Tag
 
         Try
-            DataService.cps(i, EmailTarget.INTERNAL)
+            DataService.EmailDocument(i, EmailTarget.INTERNAL)
         Catch ex As RecoverableException
 
         End Try
@@ -418,7 +418,7 @@ Partial Public Class FrmSalesAssistant
         i.targetCustomerEmailIds = t.jmn()
 
         Try
-            DataService.cps(i, EmailTarget.CUSTOMER)
+            DataService.EmailDocument(i, EmailTarget.CUSTOMER)
         Catch ex As RecoverableException
 
         End Try
@@ -466,7 +466,7 @@ Partial Public Class FrmSalesAssistant
 
 #Region "Sales Assistant Customer Contacts Grid"
     Private Sub RunTemplateMenuItem(sender As ToolStripMenuItem, e As EventArgs)
-        DataService.cps(CType(sender.Tag, SalesAssistantTemplateTypes))
+        DataService.EditTemplate(CType(sender.Tag, SalesAssistantTemplateTypes))
     End Sub
 
     Private Sub AddTemplateMenuItem(c As SalesAssistantTemplateTypes, ByRef t As ContextMenuStrip)
@@ -499,7 +499,7 @@ Partial Public Class FrmSalesAssistant
         Dim x As Customer = GetSelectedCustomer()
         If x Is Nothing Then Exit Sub
 
-        DataService.cps(x.ACCOUNT_REF, x.NAME)
+        DataService.SendLetter(x.ACCOUNT_REF, x.NAME)
 
         DataService.RefreshDueListAfterLetter()
     End Sub

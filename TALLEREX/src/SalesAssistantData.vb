@@ -167,17 +167,17 @@ Friend Module DataService
     End Sub
 
     ''' <summary>Prints the document to the maker's server's PDF service.</summary>
-    Friend Sub cps(document As LedgerDocumentFunctions.LedgerDocument)
+    Friend Sub PrintDocument(document As LedgerDocumentFunctions.LedgerDocument)
         Ask(New DebtChaserRequestMessage With {.command = "SA_PRINT_" & document.getDocumentTypeAsString(False).Replace(" ", "_").ToUpper(), .objectValue = document})
     End Sub
 
     ''' <summary>E-mails the document, to the customer's chosen addresses or to the office.</summary>
-    Friend Sub cps(document As LedgerDocumentFunctions.LedgerDocument, target As EmailTarget)
+    Friend Sub EmailDocument(document As LedgerDocumentFunctions.LedgerDocument, target As EmailTarget)
         Ask(New DebtChaserRequestMessage With {.command = "SA_EMAIL_" & target.ToString(), .objectName = document.getDocumentTypeAsString(False), .objectValue = document})
     End Sub
 
     ''' <summary>Edits one of the sales assistant's templates, kept by the server.</summary>
-    Friend Sub cps(templateType As SalesAssistantTemplateTypes)
+    Friend Sub EditTemplate(templateType As SalesAssistantTemplateTypes)
         Dim name = "saTemplate_" & templateType.ToString()
         Dim html As String = Nothing
         Try
@@ -189,7 +189,7 @@ Friend Module DataService
     End Sub
 
     ''' <summary>Sends the credit-control letter to the account through the debt-chaser service.</summary>
-    Friend Sub cps(accountRef As String, accountName As String)
+    Friend Sub SendLetter(accountRef As String, accountName As String)
         Ask(New DebtChaserRequestMessage With {.command = "DC_SEND_LETTER", .objectName = accountRef, .objectValue = accountName})
     End Sub
 
