@@ -25,7 +25,7 @@ Public Class ProjectsPayrollAndReportsTests
 
     <Fact>
     Public Sub ProjectCostReportOpensItsCriteriaForm()
-        DialogsOpenedBy(Sub() RunOperation(OperationId.ProjectCostReport))
+        WhenOpened(Sub() RunOperation(OperationId.ProjectCostReport), Sub(w) If Not TypeOf w Is FrmProjectCostingReports Then w.Close())
         Application.OpenForms.OfType(Of FrmProjectCostingReports)().Single().Close()
     End Sub
 
