@@ -637,14 +637,7 @@ Partial Public NotInheritable Class LedgerDocumentForm
         ' totals are not recalculated. Valid text is rewritten in the same money format the grid
         ' uses before totals run.
         Try
-            ' A typed period, the only separator the keypress filter allows, is read as the
-            ' culture's decimal separator when that separator is not already present.
-            Dim inputText As String = sender.Text
-            Dim currentDecimalSeparator As String = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
-            If currentDecimalSeparator <> "." AndAlso Not inputText.Contains(currentDecimalSeparator) Then
-                inputText = inputText.Replace(".", currentDecimalSeparator)
-            End If
-            Dim rate As Decimal = Decimal.Parse(inputText)
+            Dim rate As Decimal = Decimal.Parse(NumericInputHelpers.WithCultureDecimalSeparator(sender.Text))
             sender.Text = Format(rate, StringTable.Lookup(-1251573808))
             Dim isHeaderDiscount As Boolean = False
             If sender Is txtHeaderDiscount Then

@@ -18,13 +18,7 @@ Friend Module NumericInputHelpers
             ' Keeps only digits and the culture's decimal separator, so "$1,234.50" parses as
             ' 1234.50 under a period-separator culture. The minus sign is dropped, so "-5" gives
             ' 5. The backslash makes the separator a literal inside the character class.
-            ' Typed entries use a period, the only separator the keypress filters allow, so it is
-            ' read as the culture's decimal separator when that separator is not already present.
-            Dim inputText As String = c.Text
-            If currentDecimalSeparator <> "." AndAlso Not inputText.Contains(currentDecimalSeparator) Then
-                inputText = inputText.Replace(".", currentDecimalSeparator)
-            End If
-            Dim regText As String = Regex.Replace(inputText, "[^0-9\" & currentDecimalSeparator & "]", String.Empty)
+            Dim regText As String = Regex.Replace(WithCultureDecimalSeparator(c.Text), "[^0-9\" & currentDecimalSeparator & "]", String.Empty)
             ParseControlDecimal = Decimal.Parse(regText)
 
         Catch ex As FormatException
@@ -45,6 +39,18 @@ Friend Module NumericInputHelpers
     End Function
 
     ''' <summary>
+    ''' Typed entries use a period, the only separator the keypress filters allow, so it is read as
+    ''' the culture's decimal separator when that separator is not already present.
+    ''' </summary>
+    Friend Function WithCultureDecimalSeparator(ByVal text As String) As String
+        Dim currentDecimalSeparator As String = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+        If currentDecimalSeparator <> "." AndAlso Not text.Contains(currentDecimalSeparator) Then
+            Return text.Replace(".", currentDecimalSeparator)
+        End If
+        Return text
+    End Function
+
+    ''' <summary>
     ''' Converts the text in c to a decimal value after removing everything
     ''' but numbers, the current decimal separator and the negative sign.
     ''' Shows a message and throws a RecoverableException if the result is not a number.
@@ -60,13 +66,7 @@ Friend Module NumericInputHelpers
             Dim currentNegativeSign As String = CultureInfo.CurrentCulture.NumberFormat.NegativeSign
             ' Unlike ParseControlDecimal, the culture's negative sign is kept, so "-$12.50"
             ' becomes "-12.50".
-            ' A typed period is read as the culture's decimal separator when that separator is not
-            ' already present, as in ParseControlDecimal.
-            Dim inputText As String = c
-            If currentDecimalSeparator <> "." AndAlso Not inputText.Contains(currentDecimalSeparator) Then
-                inputText = inputText.Replace(".", currentDecimalSeparator)
-            End If
-            Dim regText As String = Regex.Replace(inputText, "[^0-9\" & currentDecimalSeparator & currentNegativeSign & "]", String.Empty)
+            Dim regText As String = Regex.Replace(WithCultureDecimalSeparator(c), "[^0-9\" & currentDecimalSeparator & currentNegativeSign & "]", String.Empty)
             ParseDecimalText = Decimal.Parse(regText)
 
         Catch ex As FormatException
