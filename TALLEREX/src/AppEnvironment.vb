@@ -43,4 +43,10 @@ Friend Module AppEnvironment
 
 #End Region
 
+   ''' <summary>Disposes a closed status form, clearing MainForm when it still points at it.</summary>
+   Friend Sub ReleaseMainForm(ByVal form As Form)
+      If MainForm Is form Then MainForm = Nothing
+      form.Dispose()
+   End Sub
+
 End Module

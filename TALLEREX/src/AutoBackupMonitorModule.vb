@@ -203,10 +203,7 @@ Module AutoBackupMonitor
         Catch ex As RecoverableException
             'already handled.
         Finally
-            If AppEnvironment.MainForm Is serviceStatusForm Then
-                AppEnvironment.MainForm = Nothing
-            End If
-            serviceStatusForm.Dispose()
+            AppEnvironment.ReleaseMainForm(serviceStatusForm)
         End Try
         ' Clears any reported progress whether the dialog closed normally or with a
         ' RecoverableException.

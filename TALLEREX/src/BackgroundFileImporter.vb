@@ -67,10 +67,7 @@ Friend Module BackgroundFileImporter
         Try
             frm.ShowDialog()
         Finally
-            If AppEnvironment.MainForm Is frm Then
-                AppEnvironment.MainForm = Nothing
-            End If
-            frm.Dispose()
+            AppEnvironment.ReleaseMainForm(frm)
         End Try
 
     End Sub

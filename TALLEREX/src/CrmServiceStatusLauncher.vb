@@ -30,10 +30,7 @@ Module CrmServiceStatusLauncher
             'User may cancel this from changing which operation is about to occur.
 
         Finally
-            If AppEnvironment.MainForm Is serviceForm Then
-                AppEnvironment.MainForm = Nothing
-            End If
-            serviceForm.Dispose()
+            AppEnvironment.ReleaseMainForm(serviceForm)
         End Try
 
         ' Reached whether or not a RecoverableException was caught. Progress is reset to zero and

@@ -25,10 +25,7 @@ Module MailMergeServiceStatusLauncher
         Catch ex As RecoverableException
             'exception already displayed to the user
         Finally
-            If AppEnvironment.MainForm Is form Then
-                AppEnvironment.MainForm = Nothing
-            End If
-            form.Dispose()
+            AppEnvironment.ReleaseMainForm(form)
         End Try
 
         ' Progress is reset to zero after the dialog closes, whether or not a RecoverableException

@@ -64,10 +64,7 @@ Public Module OutstandingInvoiceJob
         Try
             monitorForm.ShowDialog()
         Finally
-            If AppEnvironment.MainForm Is monitorForm Then
-                AppEnvironment.MainForm = Nothing
-            End If
-            monitorForm.Dispose()
+            AppEnvironment.ReleaseMainForm(monitorForm)
         End Try
     End Sub
 

@@ -19,10 +19,7 @@ Friend Module PackageServiceStatusLauncher
         Catch ex As AdvantageCommonCode.RecoverableException
             'user alerted, do nothing more
         Finally
-            If AppEnvironment.MainForm Is ss Then
-                AppEnvironment.MainForm = Nothing
-            End If
-            ss.Dispose()
+            AppEnvironment.ReleaseMainForm(ss)
         End Try
 
         ' These steps follow the Try, so they also run after a caught RecoverableException; any

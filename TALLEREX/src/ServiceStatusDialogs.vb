@@ -22,10 +22,7 @@ Friend Module ServiceStatusDialog
             statusForm.ShowDialog()
         Catch ex As RecoverableException
         Finally
-            If AppEnvironment.MainForm Is statusForm Then
-                AppEnvironment.MainForm = Nothing
-            End If
-            statusForm.Dispose()
+            AppEnvironment.ReleaseMainForm(statusForm)
         End Try
         ' After the dialog, progress is reported with zero and empty values, and server
         ' communication is closed. This also happens when a RecoverableException was caught.
@@ -60,10 +57,7 @@ Friend Module AlternateStatusDialog
             statusForm.ShowDialog()
         Catch ex As RecoverableException
         Finally
-            If AppEnvironment.MainForm Is statusForm Then
-                AppEnvironment.MainForm = Nothing
-            End If
-            statusForm.Dispose()
+            AppEnvironment.ReleaseMainForm(statusForm)
         End Try
         Dim progress As Integer = 0
         Dim text As String = String.Empty

@@ -22,10 +22,7 @@ Friend Module WorkflowServiceStatusLauncher
         Catch ex As AdvantageCommonCode.RecoverableException
 
         Finally
-            If AppEnvironment.MainForm Is serviceStatus Then
-                AppEnvironment.MainForm = Nothing
-            End If
-            serviceStatus.Dispose()
+            AppEnvironment.ReleaseMainForm(serviceStatus)
         End Try
 
         ' Reached also after a RecoverableException, which is swallowed, so progress and the
