@@ -6,7 +6,6 @@ Public Class FrmRestrictProduct
     Private selectedCustomer As Object = Nothing
     Private suppressEvents As Boolean = False
     Private changesMade As Boolean = False
-    Private storedSelections As New Dictionary(Of String, Boolean)
 
 #End Region
 
@@ -108,7 +107,6 @@ Public Class FrmRestrictProduct
     End Sub
 
     Private Sub btnSelectAll_Click(sender As Object, e As EventArgs) Handles RightButton.Click
-        storedSelections = getSelectionsFromGrid()
         For Each dr As DataGridViewRow In dgvObjectsToRestrict.Rows
             dr.Cells(0).Value = True
         Next
