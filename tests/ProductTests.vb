@@ -69,6 +69,14 @@ Public Class ProductTests
             Assert.False(explorer.ItemsGrid.Rows(0).Visible)
             explorer.FilterBox.Text = "bracket"
             Assert.True(explorer.ItemsGrid.Rows(0).Visible)
+            ' a click on either grid's column header chooses nothing
+            Invoke(explorer, "OnGridCellClick", explorer.ItemsGrid, New DataGridViewCellMouseEventArgs(0, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+            Invoke(explorer, "OnStockRowClick", explorer.DetailsGrid, New DataGridViewCellMouseEventArgs(0, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+        End Using
+        ' a product list holding no BOM lists nothing
+        Using explorer As New BomExplorerForm
+            explorer.PopulateGrids(products.GetRange(1, 2))
+            Assert.Equal(0, explorer.ItemsGrid.Rows.Count)
         End Using
     End Sub
 

@@ -446,6 +446,7 @@ Partial Friend NotInheritable Class BomExplorerForm
     Private Sub OnStockRowClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DetailsGrid.CellMouseClick
         Dim grid As DataGridView = CType(sender, DataGridView)
         Dim rowIndex As Integer = e.RowIndex
+        If rowIndex < 0 Then Exit Sub
         Dim rowObject As Object = grid.Rows(rowIndex).Tag
         Dim clickedProduct As ProductCode = Nothing
         If rowObject.GetType = GetType(ProductCode) Then

@@ -136,7 +136,8 @@ Partial Friend NotInheritable Class BomExplorerForm
             Next
             'now add the breakdown of the componenets from the bom master product.
             Logger.WriteLog(Logger.LogLevel.TRACE, CommonUtilities.GetTimeStamp() & "tablet form add product codes for boms from bom master component", 0, 0, 0)
-            For Each component In bomMasterList.components.Values
+            ' With no BOM among the products there is no breakdown to add.
+            For Each component In If(bomMasterList, New ProductCode).components.Values
                 Dim product As ProductCode = ProductCode.getProductInfoFromList(component.componentCode)
                 Dim r As Integer = detailsGrid.Rows.Add(product.STOCK_CODE, product.DESCRIPTION)
 
@@ -368,6 +369,7 @@ Partial Friend NotInheritable Class BomExplorerForm
     Private Sub OnGridCellClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles ItemsGrid.CellMouseClick
         Dim grid As DataGridView = CType(sender, DataGridView)
         Dim rowIndex = e.RowIndex
+        If rowIndex < 0 Then Exit Sub
         Dim value As Object = grid.Rows(rowIndex).Tag
 
         'check if value is returned as expected.'
