@@ -96,4 +96,25 @@ Public Class NominalAndDepartmentCodeTests
         Assert.Equal(AppEnvironment.MergeStep.CANCELLED, AppEnvironment.ModuleState)
     End Sub
 
+    <Fact>
+    Public Sub DepartmentMergeReopenedFromTheConfirmationKeepsTheChosenCodes()
+        ' North still holds the new reference a code edit typed for it
+        DepartmentCode.setDepartmentCodes(New List(Of DepartmentCode) From {New DepartmentCode With {.DEPT_REF = 1, .NAME = "North", .new_DEPT_REF = "9"}, New DepartmentCode With {.DEPT_REF = 2, .NAME = "South"}})
+        Dim confirmations = 0
+        Dim opened = Drive(Of WizardDialog)(GetType(DepartmentMerge), "SelectCodesForMerging", Sub(d)
+                                                                                      If TypeOf d Is FrmMergeCodeList Then
+                                                                                          Dim merge = CType(d, FrmMergeCodeList)
+                                                                                          merge.lvCodeToMerge.SelectedItems.Clear()
+                                                                                          merge.lvMergeIntoCode.SelectedItems.Clear()
+                                                                                          merge.lvCodeToMerge.Items(0).Selected = True
+                                                                                          merge.lvMergeIntoCode.Items(1).Selected = True
+                                                                                      End If
+                                                                                      If TypeOf d Is FrmConfirmation Then confirmations += 1
+                                                                                      d.Finish(If(confirmations = 1 AndAlso TypeOf d Is FrmConfirmation, AppEnvironment.MergeStep.GO_BACK, If(confirmations = 2, AppEnvironment.MergeStep.CANCELLED, AppEnvironment.MergeStep.ACCEPTED)))
+                                                                                  End Sub)
+        ' back from the confirmation, the same choice is made again and confirmed once more
+        Assert.Equal({"FrmMergeCodeList", "FrmConfirmation", "FrmMergeCodeList", "FrmConfirmation"}, opened)
+        Assert.Equal(AppEnvironment.MergeStep.CANCELLED, AppEnvironment.ModuleState)
+    End Sub
+
 End Class

@@ -146,7 +146,7 @@ Module CustomerMerge
             Dim item As ListViewItem = New ListViewItem
 
             If historyMode = True Then
-                item.Text = customer.new_ACCOUNT_REF
+                item.Text = customer.ACCOUNT_REF
                 If mergedCustomers.Contains(customer) = True Then
                     item.Selected = True
                 End If

@@ -13,8 +13,8 @@ Friend Module DepartmentMerge
     Private departmentsToMerge As List(Of DepartmentCode) = Nothing
     Private mergeIntoDepartment As DepartmentCode = Nothing
     ''' <summary>
-    ''' True only when the selection dialog is reopened from the confirmation step, so FillMergeForm shows
-    ''' new_DEPT_REF and reselects the earlier choice.
+    ''' True only when the selection dialog is reopened from the confirmation step, so FillMergeForm
+    ''' reselects the earlier choice.
     ''' </summary>
     Private previouslyRan As Boolean = False
     Private mergedSuccessfully As Boolean = False
@@ -152,10 +152,10 @@ Friend Module DepartmentMerge
         'Add codes for first list view
         For Each deptCode In allCodes
             Dim listViewItem As New ListViewItem
-            'When the selection is reopened from the confirmation step,
-            'the new code is displayed; otherwise the old code is displayed.
+            'The code is displayed as DEPT_REF, by which the selected rows are looked up,
+            'also when the selection is reopened from the confirmation step.
             If previouslyRan Then
-                listViewItem.Text = deptCode.new_DEPT_REF
+                listViewItem.Text = deptCode.DEPT_REF
                 'This code selects the previously merged codes in the
                 'source listview
                 If departmentsToMerge.Contains(deptCode) Then

@@ -139,7 +139,7 @@ Module NominalMergeWorkflow
         For Each SDO As NominalFunctions.NominalCode In NominalFunctions.NominalCode.getNominalCodes(TALLEREX.Constants.AccountFilter.All, False, False, Nothing)
             CodeListItem = New ListViewItem
             If isSecondPass = True Then
-                CodeListItem.Text = SDO.new_ACCOUNT_REF 'in the second run, we want to see the new account code...
+                CodeListItem.Text = SDO.ACCOUNT_REF 'in the second run too, the code by which the selected rows are looked up...
                 If selectedUserCodes.Contains(SDO) Then 'And have the Selected checked
                     CodeListItem.Selected = True
                 End If

@@ -179,7 +179,7 @@ Module SupplierMergeHelper
 
             If returnedFromConfirmation Then
                 ' A/C number
-                item.Text = code.new_ACCOUNT_REF
+                item.Text = code.ACCOUNT_REF
 
                 If selectedCodes.Contains(code) Then
                     item.Selected = True
