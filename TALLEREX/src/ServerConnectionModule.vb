@@ -37,9 +37,11 @@ Friend Module ServerConnectionModule
 		End Try
 
 		' Only RecoverableException is caught here; others propagate, and Finally still restores
-		' the cursor.
+		' the cursor and, when the work did not finish, closes the connection.
+		Dim workDone As Boolean = False
 		Try
 			firstDelegate.Invoke()
+			workDone = True
 		Catch ex As RecoverableException
 			ProgressReporter.ReportProgress(0, "There was an error during processing: " + ex.Message, Nothing, Nothing, Nothing)
 			' A RecoverableException with an empty message aborts after the status update, with no
@@ -50,6 +52,7 @@ Friend Module ServerConnectionModule
 			Return
 		Finally
 			Cursor.Current = Cursors.Arrow
+			If Not workDone Then AppEnvironment.CommonLibrary.closeServerCommunication()
 		End Try
 
 		ProgressReporter.ReportProgress(100, "Sending data to the server...", Nothing, Nothing, Nothing)

@@ -176,7 +176,7 @@ Friend Module TransactionMatchingFlow
             transactionMatchingFile.Dispose()
         End Try
 
-        updateTransactionMatchingFile(transactionMatches)
+        If Not updateTransactionMatchingFile(transactionMatches) Then Return False
 
         ProgressReporter.ReportProgress(100, My.Resources.SUCCESS_IMPORT_MATCHES, frmTransactionMatching.progress, frmTransactionMatching.lblProgress, frmTransactionMatching)
 
@@ -341,13 +341,15 @@ Friend Module TransactionMatchingFlow
     End Sub
 
     ''' <summary>
-    ''' Uses its own session. Errors are shown and logged here and are not rethrown.
+    ''' Uses its own session. Errors are shown and logged here and are not rethrown; the result is
+    ''' False after any of them.
     ''' </summary>
-    Private Sub updateTransactionMatchingFile(ByVal transactionMatches As List(Of MatchGroup))
+    Private Function updateTransactionMatchingFile(ByVal transactionMatches As List(Of MatchGroup)) As Boolean
         Try
             SageAccountsSession.OpenSession(Constants.AccountFilter.Concurrent, False, 0, 0, False, False)
 
             updateTransactionMatchingFileInSage(transactionMatches)
+            Return True
         Catch ex As SageAccountsExclusiveModeException
             MessageBox.Show(My.Resources.MSG_SAGEASLOCKED, My.Resources.CAPTION_SAGEASLOCKED, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
@@ -370,7 +372,7 @@ Friend Module TransactionMatchingFlow
             frmTransactionMatching.panelFooter.Hide()
             SageAccountsSession.CloseSession(False, True, False)
         End Try
-    End Sub
+    End Function
 
     Private Sub updateTransactionMatchingFileInSage(ByVal transactionMatches As List(Of MatchGroup))
         ' Nothing is converted or allocated when ShowDemoWarning returns True.
