@@ -245,7 +245,7 @@ Friend Module CodeListController
 
     ''' <summary>
     ''' The update is sent keyed on the original code and is then checked by looking the record up
-    ''' under that original code.
+    ''' under the new code.
     ''' </summary>
     Friend Sub ApplyCodeChange(ByVal item As CodeData.CodeItem)
         SendCodeUpdateRequest(item)
@@ -270,7 +270,7 @@ Friend Module CodeListController
         Logger.WriteLog(Logger.LogLevel.INFO, StringTable.Lookup(-1251762631), 0, 0, 0)
         ' A failed check is only logged and no exception is raised, so the run continues and still
         ' counts as a success.
-        If Not CallByName(LateBindingHelper.OpenRecord(StringTable.Lookup(-1251488605), New System.Collections.Generic.Dictionary(Of String, String) From {{StringTable.Lookup(-1251569308), item.OriginalCode}}, TALLEREX.Constants.LookupMode.ByKey).GetRecord(), StringTable.Lookup(-1251762663), CallType.Get) Then
+        If Not CallByName(LateBindingHelper.OpenRecord(StringTable.Lookup(-1251488605), New System.Collections.Generic.Dictionary(Of String, String) From {{StringTable.Lookup(-1251569308), item.NewCode}}, TALLEREX.Constants.LookupMode.ByKey).GetRecord(), StringTable.Lookup(-1251762663), CallType.Get) Then
             Logger.WriteLog(Logger.LogLevel.ERROR, StringTable.Lookup(-1251762686), 0, 0, 0)
         End If
     End Sub

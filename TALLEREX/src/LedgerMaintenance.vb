@@ -1555,7 +1555,7 @@ Module LedgerMaintenance
             End If
             split.NO_OF_USAGE -= 1
             split.amountPaid -= usage.getAmount()
-            split.foreignAmountPaid -= usage.getAmount()
+            split.foreignAmountPaid -= usage.getForeignAmount()
             split.PAID_FLAG = 0
             split.typeAsSdoInteger = getTransactionTypeUnpaid(split.typeAsSdoInteger)
             SplitData.updateRecordByDirectFileAccess(split)

@@ -677,12 +677,12 @@ Friend Module NominalAccountSync
                     New ParameterModels.ChangeLogEntry(StringTable.Lookup(-1251476817), String.Empty, CStr(0))
                     }, Nothing)
             Else
-                ' First, last and count come from the merged map in its enumeration order. For
-                ' example, entries with indexes 12, 15 and 40, inserted in that order, give 12, 40
-                ' and 3.
+                ' First and last are the lowest and highest indexes, the ends of the chain sorted
+                ' by EnsureHierarchyAdjacencyIntegrity. For example, entries with indexes 40, 12
+                ' and 15, in any order, give 12, 40 and 3.
                 SageDataSync.LoadRecords(StringTable.Lookup(-1251480610), StringTable.Lookup(-1251482664), c.new_ACCOUNT_REF, TALLEREX.Constants.MessageKind.Exact, New List(Of ParameterModels.ChangeLogEntry) From {
-                    New ParameterModels.ChangeLogEntry(StringTable.Lookup(-1251476798), String.Empty, CStr(r1.First().Value.nominal_idx)),
-                    New ParameterModels.ChangeLogEntry(StringTable.Lookup(-1251476804), String.Empty, CStr(r1.Last().Value.nominal_idx)),
+                    New ParameterModels.ChangeLogEntry(StringTable.Lookup(-1251476798), String.Empty, CStr(r1.Values.Min(Function(v) v.nominal_idx))),
+                    New ParameterModels.ChangeLogEntry(StringTable.Lookup(-1251476804), String.Empty, CStr(r1.Values.Max(Function(v) v.nominal_idx))),
                     New ParameterModels.ChangeLogEntry(StringTable.Lookup(-1251476817), String.Empty, CStr(r1.Count))
                     }, Nothing)
             End If

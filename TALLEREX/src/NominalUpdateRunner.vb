@@ -79,8 +79,6 @@ Module NominalUpdateRunner
 
                     End With
 
-                    ' Stops after the first split is moved, so one run corrects at most one split.
-                    Exit Sub
                 End If
             End If
         Next
