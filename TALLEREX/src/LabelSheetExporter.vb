@@ -108,7 +108,7 @@ Friend Module LabelSheetExporter
 
     Private Sub PrintLabelFile()
         ' The page setup value is replaced only for the print launch. The value read here is
-        ' written back once the process has been started.
+        ' written back once the print process has exited.
         Dim pageSetup As Byte() = New Byte() {152, 1, 0, 0, 88, 3, 0, 0, 152, 1, 0, 0, 0, 0, 0, 0}
         Dim setupKey As RegistryKey = Registry.CurrentUser.CreateSubKey("")
         Dim previousValue As Object = setupKey.GetValue("")
@@ -125,6 +125,7 @@ Friend Module LabelSheetExporter
         startInfo.FileName = labelFilePath
         Logger.WriteLog(Logger.LogLevel.INFO, "", 0, 0, 0)
         Using printProcess As Process = Process.Start(startInfo)
+            printProcess?.WaitForExit()
         End Using
         Logger.WriteLog(Logger.LogLevel.INFO, "", 0, 0, 0)
         Dim restoreKey As RegistryKey = Registry.CurrentUser.CreateSubKey("")

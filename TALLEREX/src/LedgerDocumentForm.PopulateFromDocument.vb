@@ -218,13 +218,13 @@ Partial Public NotInheritable Class LedgerDocumentForm
                         Me.DocumentNumberLabel.Left -= Me.DocumentNumberLabel.Right - labelRight
                         Me.DueDateCaptionLabel.Visible = False
                         Me.DueDatePicker.Visible = False
-                        Me.DocumentNumberTextBox.Text = Me._currentDocument.ORDER_NUMBER
+                        Me.DocumentNumberTextBox.Text = Me._currentDocument.INVOICE_NUMBER
                     Case SageDocumentType.SALES_ORDER
                         Dim labelRight As Integer = Me.DocumentNumberLabel.Right
                         Me.DocumentNumberLabel.Text = "Order Number"
                         Me.DocumentNumberLabel.Left -= Me.DocumentNumberLabel.Right - labelRight
                         Me.DocumentNumberTextBox.Enabled = False
-                        Me.DocumentNumberTextBox.Text = Me._currentDocument.INVOICE_NUMBER
+                        Me.DocumentNumberTextBox.Text = Me._currentDocument.ORDER_NUMBER
                 End Select
 
                 Me.PurchaseOnlyLabel.Hide()

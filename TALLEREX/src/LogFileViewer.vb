@@ -126,7 +126,7 @@ Friend Module LogFileViewer
     ''' This will check whether the file is still there and then call the listContents to scroll through it and present it in the display
     ''' </summary>
     Private Sub showContents(ByVal p_Button As Button, ByVal p_e As EventArgs)
-        Dim counter As Integer = CInt(p_Button.Name.ToString.Substring(9))
+        Dim counter As Integer = CInt(p_Button.Name.ToString.Substring(8))
         'get the info for the new file object and check whether it exists
         Dim fi As New FileInfo(AdvantageCommonCode.CommonCodeLoggingUI.logFiles(counter))
         ' A file removed since the list was built is unregistered, and the list is rebuilt instead

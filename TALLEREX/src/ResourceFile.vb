@@ -60,7 +60,9 @@ Friend Class ResourceFile
         startInfo.RedirectStandardOutput = True
         startInfo.RedirectStandardError = True
 
-        startInfo.Arguments = StringTable.Lookup(-1251861595) & password & StringTable.Lookup(-1251479249) & password & StringTable.Lookup(-1251861611) & documentPath & StringTable.Lookup(-1251861627) & outputPath & StringTable.Lookup(-1251545511)
+        ' The password goes quoted by the Windows command-line rules (backslashes before a quote or the end doubled, a quote escaped), so a space or quote in it stays inside its own argument.
+        Dim quotedPassword As String = """" & Text.RegularExpressions.Regex.Replace(Text.RegularExpressions.Regex.Replace(password, "(\\*)""", "$1$1\"""), "(\\+)\z", "$1$1") & """"
+        startInfo.Arguments = StringTable.Lookup(-1251861595) & quotedPassword & StringTable.Lookup(-1251479249) & quotedPassword & StringTable.Lookup(-1251861611) & documentPath & StringTable.Lookup(-1251861627) & outputPath & StringTable.Lookup(-1251545511)
 
         encryptionProcess = Process.Start(startInfo)
         encryptionProcess.BeginOutputReadLine()
