@@ -145,13 +145,11 @@ Module CustomerMerge
         For Each customer As TALLEREX.CustomerFunctions.Customer In customers
             Dim item As ListViewItem = New ListViewItem
 
+            item.Text = customer.ACCOUNT_REF
             If historyMode = True Then
-                item.Text = customer.ACCOUNT_REF
                 If mergedCustomers.Contains(customer) = True Then
                     item.Selected = True
                 End If
-            Else
-                item.Text = customer.ACCOUNT_REF
             End If
             '--- Name ---
             item.SubItems.Add(customer.NAME)

@@ -154,15 +154,13 @@ Friend Module DepartmentMerge
             Dim listViewItem As New ListViewItem
             'The code is displayed as DEPT_REF, by which the selected rows are looked up,
             'also when the selection is reopened from the confirmation step.
+            listViewItem.Text = deptCode.DEPT_REF
             If previouslyRan Then
-                listViewItem.Text = deptCode.DEPT_REF
                 'This code selects the previously merged codes in the
                 'source listview
                 If departmentsToMerge.Contains(deptCode) Then
                     listViewItem.Selected = True
                 End If
-            Else
-                listViewItem.Text = deptCode.DEPT_REF
             End If
             listViewItem.SubItems.Add(deptCode.NAME)
             form.lvCodeToMerge.Items.Add(listViewItem)

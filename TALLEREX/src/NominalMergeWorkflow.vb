@@ -138,13 +138,11 @@ Module NominalMergeWorkflow
 
         For Each SDO As NominalFunctions.NominalCode In NominalFunctions.NominalCode.getNominalCodes(TALLEREX.Constants.AccountFilter.All, False, False, Nothing)
             CodeListItem = New ListViewItem
+            CodeListItem.Text = SDO.ACCOUNT_REF 'in the second run too, the code by which the selected rows are looked up
             If isSecondPass = True Then
-                CodeListItem.Text = SDO.ACCOUNT_REF 'in the second run too, the code by which the selected rows are looked up...
                 If selectedUserCodes.Contains(SDO) Then 'And have the Selected checked
                     CodeListItem.Selected = True
                 End If
-            Else
-                CodeListItem.Text = SDO.ACCOUNT_REF 'otherwise, we should see the old one as normal
             End If
             CodeListItem.SubItems.Add(SDO.NAME)
             CodeListItem.SubItems.Add(NominalFunctions.NominalCode.nominalAccountTypeToString(SDO.ACCOUNT_TYPE))

@@ -177,15 +177,12 @@ Module SupplierMergeHelper
 
             Dim item As New ListViewItem()
 
+            ' A/C number
+            item.Text = code.ACCOUNT_REF
             If returnedFromConfirmation Then
-                ' A/C number
-                item.Text = code.ACCOUNT_REF
-
                 If selectedCodes.Contains(code) Then
                     item.Selected = True
                 End If
-            Else
-                item.Text = code.ACCOUNT_REF
             End If
             ' Supplier name
             item.SubItems.Add(code.NAME)
