@@ -2,9 +2,11 @@ Partial Public Class FrmBulkInvoicing
     Inherits AdvantageControls.FrmAdvantageBaseForm
 
     Private _hasUnsavedChanges As Boolean
+    Private _shownMonth As Date = Today
 
     Private Sub OnRouteCellClick(sender As Object, e As DataGridViewCellEventArgs)
-        If e.ColumnIndex = 0 Then
+        ' A click on the column header comes with row -1 and has no route.
+        If e.ColumnIndex = 0 AndAlso e.RowIndex >= 0 Then
             Dim r As BulkInvoicingFunctions.Route = LineItemGrid.Rows(e.RowIndex).Tag
             Try
                 Dim editedRoute As BulkInvoicingFunctions.Route = BulkInvoicing.EditRoute(r)
@@ -51,6 +53,7 @@ Partial Public Class FrmBulkInvoicing
 
         If GetRouteFilterBox.SelectedItem Is Nothing = False Then
             Dim r As BulkInvoicingFunctions.Route = GetRouteFilterBox.SelectedItem
+            _shownMonth = dtpMonth.Value
             Dim y As Integer = dtpMonth.Value.Year
             Dim m As Integer = dtpMonth.Value.Month
             Try
@@ -75,7 +78,10 @@ Partial Public Class FrmBulkInvoicing
 
     Private Overloads Sub OnFormClosing(sender As Object, e As FormClosingEventArgs)
         If tbSave.Visible = True Then
-            MessageBox.Show(StringTable.Lookup(-1251588062), StringTable.Lookup(-1251586049), MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+            ' Answering No keeps the form open with the unsaved edits, as OnMonthChanged keeps them.
+            If MessageBox.Show(StringTable.Lookup(-1251588062), StringTable.Lookup(-1251586049), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
+                e.Cancel = True
+            End If
         End If
     End Sub
 
@@ -84,9 +90,13 @@ Partial Public Class FrmBulkInvoicing
         If IsLoading = True Then Return
 
         If tbSave.Visible = True Then
-            ' Answering No keeps the unsaved edits on screen. Otherwise RefreshGrid reloads the
+            ' Answering No keeps the unsaved edits on screen, and the picker goes back to the month
+            ' they belong to, so a save writes them under it. Otherwise RefreshGrid reloads the
             ' grid and discards them.
             If MessageBox.Show(StringTable.Lookup(-1251588062), StringTable.Lookup(-1251586049), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
+                IsLoading = True
+                dtpMonth.Value = _shownMonth
+                IsLoading = False
                 Return
             End If
         End If
@@ -381,8 +391,8 @@ Partial Public Class FrmBulkInvoicing
             Dim fCollectionsInvoiced As New FrmShowCollection
 
             ' The price is refreshed from the site's product list only for rows not yet invoiced;
-            ' invoiced rows keep their stored price. An unknown product code throws before the
-            ' dialog opens.
+            ' invoiced rows keep their stored price. An unknown product code is shown, and the
+            ' dialog does not open.
             If bc.invoicesCreated = False Then
                 Dim site As BulkInvoicingFunctions.BinSite = BulkInvoicingFunctions.BinSite.getSiteById(bc.siteId)
                 Dim pp As BulkInvoicingFunctions.ProductPrice = Nothing
@@ -400,7 +410,8 @@ Partial Public Class FrmBulkInvoicing
                     'set price to be the unit price
                     bc.price = pp.price
                 Else
-                    Throw New AdvantageCommonCode.RecoverableException(StringTable.Lookup(-1251597159) + bc.productCode + StringTable.Lookup(-1251597175) + site.ref + StringTable.Lookup(-1251481103))
+                    MessageBox.Show(StringTable.Lookup(-1251597159) + bc.productCode + StringTable.Lookup(-1251597175) + site.ref + StringTable.Lookup(-1251481103), StringTable.Lookup(-1251479590), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    Return
                 End If
             End If
 
@@ -497,17 +508,23 @@ Partial Public Class FrmBulkInvoicing
         If MessageBox.Show(StringTable.Lookup(-1251597204), StringTable.Lookup(-1251597298), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
             Return
         End If
-        ' True picks rows already marked invoiced, which are then passed to ApplyBinCollections
-        ' with False.
-        siteCollections = GetCollectionsForMonth(year, month, True)
+        Try
+            ' True picks rows already marked invoiced, which are then passed to ApplyBinCollections
+            ' with False.
+            siteCollections = GetCollectionsForMonth(year, month, True)
 
-        If siteCollections.Count = 0 Then
-            MessageBox.Show(StringTable.Lookup(-1251591203), StringTable.Lookup(-1251591348), MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Return
-        End If
+            If siteCollections.Count = 0 Then
+                MessageBox.Show(StringTable.Lookup(-1251591203), StringTable.Lookup(-1251591348), MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Return
+            End If
 
-        ApplyBinCollections(siteCollections, year, month, False)
-        RefreshGrid()
+            ApplyBinCollections(siteCollections, year, month, False)
+            RefreshGrid()
+        Catch ex As AdvantageCommonCode.RecoverableException
+            If ex.Message <> String.Empty Then
+                MessageBox.Show(ex.Message, StringTable.Lookup(-1251479590), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            End If
+        End Try
     End Sub
 
     Private Sub OnSettingsClick(sender As Object, e As EventArgs)
