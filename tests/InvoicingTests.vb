@@ -105,6 +105,33 @@ Public Class InvoicingTests
     End Sub
 
     <Fact>
+    Public Sub TheCollectionsGridShowsItsStopsAsMessagesAndKeepsTheMonthOfUnsavedEdits()
+        Dim route = SetUpRoute(-1)
+        Dim invoiced = BulkInvoicingClient.LoadBinCollections(route, 2026, 11)
+        invoiced.ForEach(Sub(c) c.invoicesCreated = True)
+        BulkInvoicingClient.SaveBinCollections(route, 2026, 11, invoiced)
+        Dim handler = Function(name As String) GetType(FrmBulkInvoicing).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Using form As New FrmBulkInvoicing
+            form.Show()
+            form.MainTabControl.SelectedTab = form.ReviewTab
+            form.RouteFilterBox.Items.Add(route)
+            form.RouteFilterBox.SelectedItem = route
+            form.DatePicker.Value = New Date(2026, 11, 1)
+            ' a click on the route grid's column header, as .NET raises it (Mono's grid raises none)
+            handler("OnRouteCellClick").Invoke(form, {form.LineItemGrid, New DataGridViewCellEventArgs(0, -1)})
+            ' generating all again while a visit has no actuals: the confirmation, then the stop
+            Assert.Equal(2, DialogsOpenedBy(Sub() handler("OnGenerateAllClick").Invoke(form, {Nothing, EventArgs.Empty})).Count)
+            handler("OnResetInvoicesClick").Invoke(form, {Nothing, EventArgs.Empty})
+            BinSite.getSites().ForEach(Sub(s) s.products.Clear())
+            Dim opened = DialogsOpenedBy(Sub() GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form.PreviewGrid, {New DataGridViewCellEventArgs(0, 0)}))
+            Assert.Equal({"MessageBoxForm"}, opened.Select(Function(w) w.Split(":"c)(0)))
+            ' the reset left unsaved edits: answering No to a new month keeps the edits' month
+            WhenOpened(Sub() form.DatePicker.Value = New Date(2026, 12, 1), Sub(w) AllControls(w).OfType(Of Button)().First(Function(b) b.Text = "No").PerformClick())
+            Assert.Equal(11, form.DatePicker.Value.Month)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheServerRefusesToDeleteASiteThatHasCollections()
         SetUpRoute(2)
         Dim response = BulkInvoicingClient.FetchBinSiteResponse(BinSite.getSites()(0))
@@ -202,6 +229,17 @@ Public Class InvoicingTests
     End Sub
 
     <Fact>
+    Public Sub AnUnreadablePageInTheMiddleStopsTheFileWithItsMessage()
+        Dim invoiceFile = Path.Combine(DataFolder, "unreadable.txt")
+        Dim unreadable = InvoicePageLines(InvoiceItem("SKIP", 1, 3, "45.00"))
+        unreadable(17) = String.Empty.PadRight(71) & "SI X"
+        File.WriteAllLines(invoiceFile, InvoicePageLines(InvoiceItem("SKIP", 2, 6, "90.00")).Concat({""}).Concat(unreadable).Concat({""}).Concat(InvoicePageLines(InvoiceItem("SKIP", 1, 3, "45.00"))))
+        Dim read = GetType(InvoiceImporter).Assembly.GetType("TALLEREX.InvoiceImportFunctions").GetMethod("readInvoiceFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim failure = Assert.Throws(Of Reflection.TargetInvocationException)(Function() read.Invoke(Nothing, {invoiceFile}))
+        Assert.IsType(Of RecoverableException)(failure.InnerException)
+    End Sub
+
+    <Fact>
     Public Sub AnInvoicePageBecomesAnInvoiceWithItsItemsAndCarriage()
         ProductFunctions.ProductCode.setProductCodes(New List(Of ProductFunctions.ProductCode) From {New ProductFunctions.ProductCode With {.STOCK_CODE = "SKP"}}, True)
         Dim invoice = CType(InvoicePage(InvoiceItem("SKP", 2, 6, "90.00"), InvoiceItem("SKP", 1, 3, "45.00")).BuildInvoice(), SalesInvoiceFunctions.Invoice)
@@ -280,11 +318,26 @@ Public Class InvoicingTests
     <Fact>
     Public Sub AClientsNewAccountIsWrittenBackToTheService()
         Using service = StartInvoicingService("secret")
-            Dim client As New OpInvoiceraIntegration.InvoiceraClient With {.client_id = 8, .name = "Bolt plc"}
+            Dim client As New OpInvoiceraIntegration.InvoiceraClient With {.client_id = 8, .name = "Bolt & Sons plc"}
             client.setExtraField(OpInvoiceraIntegration.InvoiceraCustomField.INVOICERA_EXTRA_FIELD_UCN, "B-OLTPLC")
             CallPrivate("updateClientOnline", client)
         End Using
-        Assert.Contains("""VAT"": ""B-OLTPLC""", File.ReadAllText(Path.Combine(DataFolder, "invoicing-service.json")))
+        Dim saved = File.ReadAllText(Path.Combine(DataFolder, "invoicing-service.json"))
+        Assert.Contains("""VAT"": ""B-OLTPLC""", saved)
+        Assert.Contains("""name"": ""Bolt & Sons plc""", saved)
+    End Sub
+
+    <Fact>
+    Public Sub AClientWhoseLongNameWasCutForItsCustomerKeepsItsAccount()
+        Dim longName = "Bolt and Sons Plant, Tool and Scaffold Hire of the North Riding"
+        CustomerFunctions.Customer.setCustomers(New List(Of CustomerFunctions.Customer) From {New CustomerFunctions.Customer With {.ACCOUNT_REF = "B-OLTAND", .NAME = longName.Substring(0, 57) & "..."}}, True, False)
+        Dim client As New OpInvoiceraIntegration.InvoiceraClient With {.client_id = 8, .name = longName}
+        client.setExtraField(OpInvoiceraIntegration.InvoiceraCustomField.INVOICERA_EXTRA_FIELD_UCN, "B-OLTAND")
+        Using service = StartInvoicingService("secret")
+            Dim missing = CType(CallPrivate("MakeSureClientExists", New List(Of OpInvoiceraIntegration.InvoiceraInvoice) From {New OpInvoiceraIntegration.InvoiceraInvoice With {.number = "INV:-102", .client = client}}), Dictionary(Of Integer, List(Of String)))
+            Assert.Empty(missing)
+        End Using
+        Assert.Equal("B-OLTAND", client.getExtraField(OpInvoiceraIntegration.InvoiceraCustomField.INVOICERA_EXTRA_FIELD_UCN))
     End Sub
 
 End Class

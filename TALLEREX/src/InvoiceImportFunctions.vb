@@ -91,8 +91,10 @@ Module InvoiceImportFunctions
       Loop
       reader.Close()
     Catch ex As Exception
-      ' Errors are logged and the records parsed so far are still returned.
+      ' Errors are logged, and the import stops with the message rather than going on with the
+      ' records parsed so far.
       Logger.WriteLog(Logger.LogLevel.ERROR, "" & ex.Message, 0, 0, 0)
+      Throw New RecoverableException(ex.Message)
     Finally
       If reader IsNot Nothing Then
         reader.Close()

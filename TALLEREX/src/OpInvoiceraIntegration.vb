@@ -153,8 +153,9 @@ Public Module OpInvoiceraIntegration
                     Try
                         Dim theCustomer As CustomerFunctions.Customer = CustomerFunctions.Customer.findByAccountRef(theUcn)
                         ' When the names differ, a new reference is generated and replaces the
-                        ' existing UCN on the client.
-                        If invoice.client.name <> theCustomer.NAME Then
+                        ' existing UCN on the client. The client's name is cut as toCustomer cuts
+                        ' it when it creates the customer.
+                        If If(Len(invoice.client.name) > 60, invoice.client.name.Substring(0, 57) + "...", invoice.client.name) <> theCustomer.NAME Then
                             Try
                                 createUcnForClient(invoice, theUcn, clientsMissingUcn)
                             Catch ex As RecoverableException
@@ -318,10 +319,11 @@ Public Module OpInvoiceraIntegration
     End Sub
 
     Private Function getInvoiceRaPayloadForClient(theClient As InvoiceraClient) As String
-        ' CR LF pairs are stripped from the finished string so that multi-line fields such as
-        ' address do not break the query onto several lines.
-        Return ("clients?client_id=" + CStr(theClient.client_id) + "&name=" + theClient.name + "&organization=" + theClient.organization + "&email=" + theClient.email + "&address=" + theClient.address + "&country=" + theClient.country + "&currency=" + theClient.currency + "&VAT=" + theClient.getExtraField(InvoiceraCustomField.INVOICERA_EXTRA_FIELD_UCN) + "&patch=true").
-            Replace(Chr(13) + Chr(10), String.Empty)
+        ' CR LF pairs are stripped from each value so that multi-line fields such as address keep
+        ' their lines joined, and each value is encoded so that an ampersand or equals sign in it
+        ' cannot split the query.
+        Dim encode = Function(value As String) System.Web.HttpUtility.UrlEncode(If(value, String.Empty).Replace(Chr(13) + Chr(10), String.Empty))
+        Return "clients?client_id=" + CStr(theClient.client_id) + "&name=" + encode(theClient.name) + "&organization=" + encode(theClient.organization) + "&email=" + encode(theClient.email) + "&address=" + encode(theClient.address) + "&country=" + encode(theClient.country) + "&currency=" + encode(theClient.currency) + "&VAT=" + encode(theClient.getExtraField(InvoiceraCustomField.INVOICERA_EXTRA_FIELD_UCN)) + "&patch=true"
     End Function
 
     Private Function translateInvoiceraIntoSageTransactions(items As List(Of InvoiceraInvoice)) As List(Of HeaderData)
