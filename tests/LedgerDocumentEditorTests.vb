@@ -119,6 +119,25 @@ Public Class LedgerDocumentEditorTests
     End Sub
 
     <Fact>
+    Public Sub ALineSplitAfterADeletionTakesANumberNoLineHas()
+        Dim po As New PurchaseOrderFunctions.PurchaseOrder
+        For Each code In {"PART-A", "PART-B", "PART-C"}
+            po.lineItems.Add(New LineItem With {.STOCK_CODE = code, .QTY_ORDER = 2})
+        Next
+        Dim editor = EditorOn(po)
+        Dim rightClickFirstLine = Sub() Invoke(editor, "OnLineItemRightClickSelect", editor.LineItemsGrid, New DataGridViewCellMouseEventArgs(0, 0, 1, 1, New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0)))
+        rightClickFirstLine()
+        editor.LineItemsGrid.ContextMenuStrip.Items(1).PerformClick()
+        rightClickFirstLine()
+        WhenOpened(Sub() editor.LineItemsGrid.ContextMenuStrip.Items(0).PerformClick(),
+                   Sub(w)
+                       CType(w, FrmSplitLineItem).splitLine(1)
+                       w.DialogResult = DialogResult.OK
+                   End Sub)
+        Assert.Equal(3, po.lineItems.Select(Function(l) l.ITEM_NUMBER).Distinct().Count())
+    End Sub
+
+    <Fact>
     Public Sub ARestrictedUserSeesOnlyTheProjectsAndCostCodesAllowed()
         PurchaseOrderModule.SetUserRights(New PurchaseOrderFunctions.PurchaseOrderUserRights With {.userRightsSet = True, .areProjectsRestricted = True, .allowedProjectCodes = New List(Of String) From {"P2"}, .areCostCodesRestricted = True})
         Dim editor = EditorOn(New PurchaseOrderFunctions.PurchaseOrder)

@@ -322,9 +322,9 @@ Partial Public NotInheritable Class LedgerDocumentForm
 
                 ' Gets the new line item and adds it to the Lines collection
                 newItem = splitWindow.newLine
-                ' The new line is numbered by the count before it is added. For example, with 3
-                ' lines it gets ITEM_NUMBER 3 and becomes lineItems(3).
-                newItem.ITEM_NUMBER = _currentDocument.lineItems.Count
+                ' The new line is numbered one above the highest line number, which an earlier
+                ' deletion can leave above the count. For example, lines 0 and 2 give 3.
+                newItem.ITEM_NUMBER = _currentDocument.lineItems.Max(Function(l) l.ITEM_NUMBER) + 1
                 ' The line goes into the list before the grid row is added. That way the RowsAdded
                 ' handler's recalculation already includes it, and the new row finds its data when
                 ' painted.
