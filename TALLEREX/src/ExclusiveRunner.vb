@@ -199,6 +199,9 @@ Friend NotInheritable Class ExclusiveRunner
                         attempts += 1
                     Finally
                         processMutex.ReleaseMutex()
+                        ' A failed pass closes the session it may have opened, so the next pass
+                        ' can open it again.
+                        If Not succeeded Then SageAccountsSession.CloseSession(False, True, False)
                     End Try
                 End Using
             Catch ex As MutexNotObtainedException

@@ -101,8 +101,12 @@ Module HttpFetcher
             ' Start the asynchronous request.
             httpRequest.BeginGetResponse(New AsyncCallback(AddressOf RespCallback), myRequestState)
 
-            ' The work processing will happen in the callback function.
-            ResponseSignal.WaitOne()
+            ' The work processing will happen in the callback function. The request's Timeout
+            ' does not apply to asynchronous calls, so the wait applies it.
+            If Not ResponseSignal.WaitOne(httpRequest.Timeout) Then
+                httpRequest.Abort()
+                Throw New WebException(WebExceptionStatus.Timeout.ToString(), WebExceptionStatus.Timeout)
+            End If
 
             If myRequestState.HasError Then
                 returncode = StringTable.Lookup(-1251975960) & myRequestState.[Error].Message

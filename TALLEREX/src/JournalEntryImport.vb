@@ -227,8 +227,9 @@ Module JournalEntryImport
     ''' Retrieves the common data and hides the popup panel.
     ''' </summary>
     Private Sub processNewSpreadsheet()
-        ' getCommonData loads only while commonDataRetrieved is False. Once the flag is set, this
-        ' call does not fetch the lists again.
+        ' getCommonData loads only while commonDataRetrieved is False, so the flag is cleared
+        ' first and the lists are fetched again.
+        commonDataRetrieved = False
         getCommonData()
         ProgressReporter.ReportProgress(0, String.Empty, popupProgress, popupPanelLabel, JournalEntryForm)
         JournalEntryForm.ProgressPanel.Hide()
@@ -285,8 +286,9 @@ Module JournalEntryImport
     ''' Retrieves the common journal data.
     ''' </summary>
     Private Sub getCommonData()
-        ' The lookup lists are loaded at most once per module lifetime, because nothing shown here
-        ' resets the flag. getAndImportSpreadsheet calls this before any row is read.
+        ' The lookup lists are loaded once per module lifetime, and again when
+        ' RefreshReferenceData clears the flag. getAndImportSpreadsheet calls this before any row
+        ' is read.
         If commonDataRetrieved = False Then
             ProgressReporter.ReportProgress(10, "Load common data.", popupProgress, popupPanelLabel, JournalEntryForm)
             DepartmentFunctions.DepartmentCode.getDepartmentCodes(TALLEREX.Constants.AccountFilter.Nominal_Journal, False, False, False, Nothing)
@@ -440,11 +442,12 @@ Module JournalEntryImport
         ' row at index 1 is reported as row 2.
         header.spreadsheetRowNumber = currentRow + 1
         header.splits(0).nominalCode = spreadsheet.getCellValueString(currentRow, spreadsheet.getMatchedColumn(SpreadsheetImportFields.JournalNominalAccountNominalCodeColumn))
-        ' This conversion sits outside any Try. Text that is not a whole number from 0 to 65535
-        ' raises an exception out of this function rather than adding a line error.
-        ' processSpreadsheetData catches only RecoverableException, so that exception ends the
-        ' whole import and ImportSpreadsheet reports it.
-        header.splits(0).departmentCode = CUShort(spreadsheet.getCellValueString(currentRow, spreadsheet.getMatchedColumn(SpreadsheetImportFields.JournalNominalAccountDepartmentCodeColumn)))
+        Try
+            ' Text that is not a whole number from 0 to 65535 adds a line error for this row.
+            header.splits(0).departmentCode = CUShort(spreadsheet.getCellValueString(currentRow, spreadsheet.getMatchedColumn(SpreadsheetImportFields.JournalNominalAccountDepartmentCodeColumn)))
+        Catch
+            header.lineErrors.Add("Department code of " & spreadsheet.getCellValueString(currentRow, spreadsheet.getMatchedColumn(SpreadsheetImportFields.JournalNominalAccountDepartmentCodeColumn)) & " is not recognised")
+        End Try
         Try
             checkString = spreadsheet.getCellValueString(currentRow, spreadsheet.getMatchedColumn(SpreadsheetImportFields.JournalNominalDateColumn))
             ' A blank date defaults to today. IsDate and CDate parse with the current culture, so
@@ -617,32 +620,34 @@ Module JournalEntryImport
                     importJournalEntry.splits(0).projectOnlyTransactionType = String.Empty
                 End If
                 Dim selectedProject As ProjectFunctions.Project = ProjectFunctions.Project.getProjectFromListByReference(importJournalEntry.splits(0).projectRef)
-                ' A row whose project is not enabled for postings gets no grid line. It still
-                ' stays in importJournalEntryList, which is the list CreateAndPostTransactions
-                ' posts from.
+                ' A row whose project is not enabled for postings takes the defaults of a row
+                ' without a project, in the list entry and on its grid line.
                 If selectedProject.StatusPostings = False Then
                     MessageBox.Show("Project Info: " & selectedProject.ToString & " is not enabled for Journal Postings. Default values will be applied for this project record.", "Spreadsheet Import Note", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                Else
-                    Dim dataList As Object() = {NominalFunctions.NominalCode.getNominalAccountInfoFromList(importJournalEntry.splits(0).nominalCode).ToString(),
-                                                DepartmentFunctions.DepartmentCode.getDepartmentFromList(CStr(importJournalEntry.splits(0).departmentCode)).ToString,
-                                                CharityFundFunctions.CharityFund.getCharityFundFromList(importJournalEntry.splits(0).fundNumber, True).ToString,
-                                                selectedProject.ToString,
-                                                CostCodeFunctions.CostCode.getCostCodeFromListByReference(importJournalEntry.splits(0).costCodeRef).ToString(),
-                                                importJournalEntry.splits(0).projectOnlyTransactionType,
-                                                importJournalEntry.splits(0).details,
-                                                TaxFunctions.TaxCode.getTaxCodeFromList(CStr(importJournalEntry.splits(0).taxCode)).ToString(),
-                                                Nothing, Nothing}
-                    ' Index 8 is the debit column and index 9 the credit column, matching the
-                    ' grid's column order. A zero amount leaves its cell empty.
-                    If importJournalEntry.splits(0).netAmountDebit > 0D Then dataList(8) = importJournalEntry.splits(0).netAmountDebit
-                    If importJournalEntry.splits(0).netAmountCredit > 0D Then dataList(9) = importJournalEntry.splits(0).netAmountCredit
-                    JournalEntryForm.EntriesGrid.Rows.Add(dataList)
-                    If importJournalEntry.splits(0).projectRef = String.Empty Then
-                        ' Cells 4 and 5 are the cost code and journal type, which have no meaning
-                        ' without a project.
-                        JournalEntryForm.EntriesGrid.Rows(JournalEntryForm.EntriesGrid.RowCount - 1).Cells(4).ReadOnly = True
-                        JournalEntryForm.EntriesGrid.Rows(JournalEntryForm.EntriesGrid.RowCount - 1).Cells(5).ReadOnly = True
-                    End If
+                    importJournalEntry.splits(0).projectRef = String.Empty
+                    importJournalEntry.splits(0).costCodeRef = String.Empty
+                    importJournalEntry.splits(0).projectOnlyTransactionType = String.Empty
+                    selectedProject = ProjectFunctions.Project.getProjectFromListByReference(String.Empty)
+                End If
+                Dim dataList As Object() = {NominalFunctions.NominalCode.getNominalAccountInfoFromList(importJournalEntry.splits(0).nominalCode).ToString(),
+                                            DepartmentFunctions.DepartmentCode.getDepartmentFromList(CStr(importJournalEntry.splits(0).departmentCode)).ToString,
+                                            CharityFundFunctions.CharityFund.getCharityFundFromList(importJournalEntry.splits(0).fundNumber, True).ToString,
+                                            selectedProject.ToString,
+                                            CostCodeFunctions.CostCode.getCostCodeFromListByReference(importJournalEntry.splits(0).costCodeRef).ToString(),
+                                            importJournalEntry.splits(0).projectOnlyTransactionType,
+                                            importJournalEntry.splits(0).details,
+                                            TaxFunctions.TaxCode.getTaxCodeFromList(CStr(importJournalEntry.splits(0).taxCode)).ToString(),
+                                            Nothing, Nothing}
+                ' Index 8 is the debit column and index 9 the credit column, matching the
+                ' grid's column order. A zero amount leaves its cell empty.
+                If importJournalEntry.splits(0).netAmountDebit > 0D Then dataList(8) = importJournalEntry.splits(0).netAmountDebit
+                If importJournalEntry.splits(0).netAmountCredit > 0D Then dataList(9) = importJournalEntry.splits(0).netAmountCredit
+                JournalEntryForm.EntriesGrid.Rows.Add(dataList)
+                If importJournalEntry.splits(0).projectRef = String.Empty Then
+                    ' Cells 4 and 5 are the cost code and journal type, which have no meaning
+                    ' without a project.
+                    JournalEntryForm.EntriesGrid.Rows(JournalEntryForm.EntriesGrid.RowCount - 1).Cells(4).ReadOnly = True
+                    JournalEntryForm.EntriesGrid.Rows(JournalEntryForm.EntriesGrid.RowCount - 1).Cells(5).ReadOnly = True
                 End If
             Next
         End If
@@ -672,6 +677,7 @@ Module JournalEntryImport
         Dim i As Integer = 0
         Dim errorOccured As Boolean = False
         Dim transactionsToPost As New List(Of String)
+        Dim failedHeaders As New List(Of HeaderData)
         For Each transactionHeader As HeaderData In importJournalEntryList
             i += 1
             ' The first pass fills progress 0–50 and the second fills 50–100. For example, with 4
@@ -682,7 +688,9 @@ Module JournalEntryImport
                 ' A line with zero net and zero tax is skipped here and in the reversal pass, so
                 ' it is neither posted nor reversed.
                 If transactionHeader.splits(0).netAmount = 0D And transactionHeader.splits(0).taxAmount = 0D Then Continue For
-                transactionsToPost.AddRange(transactionHeader.createTransactionPost(TALLEREX.Constants.AccountFilter.Nominal_Journal, True))
+                Dim problems As List(Of String) = transactionHeader.createTransactionPost(TALLEREX.Constants.AccountFilter.Nominal_Journal, True)
+                If problems.Count > 0 Then failedHeaders.Add(transactionHeader)
+                transactionsToPost.AddRange(problems)
                 ' Only a RecoverableException from createTransactionPost skips the project-only
                 ' posting for this line. Returned error strings do not skip it.
                 If transactionHeader.splits(0).projectOnlyTransactionType <> String.Empty Then
@@ -690,19 +698,20 @@ Module JournalEntryImport
                 End If
             Catch ex As RecoverableException
                 Logger.WriteLog(Logger.LogLevel.ERROR, "Standard Journal Transactions Failed", 0, 0, 0)
+                failedHeaders.Add(transactionHeader)
                 errorOccured = True
             End Try
         Next
 
-        ' Reversals run in a separate pass after every standard journal has been attempted. This
-        ' pass does not check the first pass's outcome for a line.
+        ' Reversals run in a separate pass after every standard journal has been attempted. A line
+        ' whose standard journal failed in the first pass is not reversed.
         i = 0
         For Each transactionHeader As HeaderData In importJournalEntryList
             i += 1
             ProgressReporter.ReportProgress(CInt(50 + (i * 50) / importJournalEntryList.Count), "Enter Reversal Journals", popupProgress, popupPanelLabel, JournalEntryForm)
             Try
                 If transactionHeader.splits(0).netAmount = 0D And transactionHeader.splits(0).taxAmount = 0D Then Continue For
-                If transactionHeader.doReversal Then
+                If transactionHeader.doReversal AndAlso Not failedHeaders.Contains(transactionHeader) Then
                     Dim reversalHeader As HeaderData = transactionHeader.reverseJournal("REV", "Rev")
                     transactionsToPost.AddRange(reversalHeader.createTransactionPost(TALLEREX.Constants.AccountFilter.Nominal_Journal, False))
                     If reversalHeader.splits(0).projectOnlyTransactionType <> String.Empty Then

@@ -102,12 +102,13 @@ Friend Module LogFileViewer
     End Sub
 
     ''' <summary>
-    ''' Gets the log level for this line. Each line should begin with a full text log level. If no
-    ''' level is found then NONE is returned.
+    ''' Gets the log level for this line. Each line should begin, after the timestamp and " - "
+    ''' that WriteToFile puts first, with a full text log level. If no level is found then NONE is
+    ''' returned.
     ''' </summary>
     Private Function getLogLevel(ByVal p_line As String) As Logger.LogLevel
-        ' The match is case-sensitive and only at the very start of the line, so leading spaces
-        ' give NONE.
+        ' The match is case-sensitive and only at the start of the text after the timestamp.
+        If p_line.Contains(" - ") Then p_line = p_line.Substring(p_line.IndexOf(" - ") + 3)
         If p_line.StartsWith(Logger.LogLevel.SEVERE.ToString) Then
             Return Logger.LogLevel.SEVERE
         ElseIf p_line.StartsWith(Logger.LogLevel.ERROR.ToString) Then

@@ -941,11 +941,8 @@ Friend Module NominalAccountSync
                     link.nominal_orig_usd_range_end = CInt(record.GetFieldValue(StringTable.Lookup(-1251491202)))
                     link.nominal_seq_no = CInt(record.GetFieldValue(StringTable.Lookup(-1251491276)))
                     retItm.Add(link.nominal_idx, link)
-                    ' A matching link whose end is 0 is the tail of the chain, so the whole scan
-                    ' stops there. Leaf scans always read every batch.
-                    If link.nominal_orig_usd_range_end = 0 Then
-                        Exit While
-                    End If
+                    ' The tail of the chain (end 0) need not be the last record read, so link
+                    ' scans, like leaf scans, read every batch.
                 End If
             Next
 

@@ -339,7 +339,8 @@ Module OpportunityImporter
                     Select Case columnKey
 
                         ' These empty cases only keep these columns out of the branches below. The
-                        ' value still reaches SetContactField after the Select.
+                        ' value still reaches SetContactField after the Select, which the compared
+                        ' and opportunity columns skip.
                         Case StringTable.Lookup(-1251718655)
                         Case StringTable.Lookup(-1251718676)
                         Case StringTable.Lookup(-1251718517)
@@ -370,9 +371,11 @@ Module OpportunityImporter
                                 End If
                                 SetContactField(targetContact, StringTable.Lookup(-1251718940), previousValues)
                             End If
+                            Continue For
                         Case StringTable.Lookup(-1251718801), StringTable.Lookup(-1251718859), StringTable.Lookup(-1251718892)
 
                             SetOpportunityField(opp, fieldName, FldValue)
+                            Continue For
                     End Select
 
                     SetContactField(targetContact, fieldName, FldValue)
