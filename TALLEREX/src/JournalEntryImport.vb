@@ -286,19 +286,19 @@ Module JournalEntryImport
     ''' Retrieves the common journal data.
     ''' </summary>
     Private Sub getCommonData()
-        ' The lookup lists are loaded once per module lifetime, and again when
+        ' The lookup lists are read from the accounts once per module lifetime, and again when
         ' RefreshReferenceData clears the flag. getAndImportSpreadsheet calls this before any row
         ' is read.
         If commonDataRetrieved = False Then
             ProgressReporter.ReportProgress(10, "Load common data.", popupProgress, popupPanelLabel, JournalEntryForm)
-            DepartmentFunctions.DepartmentCode.getDepartmentCodes(TALLEREX.Constants.AccountFilter.Nominal_Journal, False, False, False, Nothing)
-            NominalFunctions.NominalCode.getNominalCodes(TALLEREX.Constants.AccountFilter.Nominal_Journal, False, False, Nothing)
-            TaxFunctions.TaxCode.getTaxCodes(TALLEREX.Constants.AccountFilter.Nominal_Journal, False)
-            CharityFundFunctions.CharityFund.getCharityFunds(TALLEREX.Constants.AccountFilter.Nominal_Journal, False, False, False, Nothing)
-            ProjectFunctions.Project.getProjects(TALLEREX.Constants.AccountFilter.Nominal_Journal, False, True, False, Nothing, Nothing)
-            CostCodeFunctions.CostCode.getCostCodes(TALLEREX.Constants.AccountFilter.Nominal_Journal, False, True, False, Nothing)
-            CurrencyFunctions.Currency.getCurrencies(TALLEREX.Constants.AccountFilter.Nominal_Journal, False)
-            SetupDataFunctions.SetupData.getSetupData(TALLEREX.Constants.AccountFilter.Nominal_Journal, False)
+            DepartmentFunctions.DepartmentCode.getDepartmentCodes(TALLEREX.Constants.AccountFilter.Nominal_Journal, True, False, False, Nothing)
+            NominalFunctions.NominalCode.getNominalCodes(TALLEREX.Constants.AccountFilter.Nominal_Journal, True, False, Nothing)
+            TaxFunctions.TaxCode.getTaxCodes(TALLEREX.Constants.AccountFilter.Nominal_Journal, True)
+            CharityFundFunctions.CharityFund.getCharityFunds(TALLEREX.Constants.AccountFilter.Nominal_Journal, True, False, False, Nothing)
+            ProjectFunctions.Project.getProjects(TALLEREX.Constants.AccountFilter.Nominal_Journal, True, True, False, Nothing, Nothing)
+            CostCodeFunctions.CostCode.getCostCodes(TALLEREX.Constants.AccountFilter.Nominal_Journal, True, True, False, Nothing)
+            CurrencyFunctions.Currency.getCurrencies(TALLEREX.Constants.AccountFilter.Nominal_Journal, True)
+            SetupDataFunctions.SetupData.getSetupData(TALLEREX.Constants.AccountFilter.Nominal_Journal, True)
             ' The flag is set only after all eight loads succeed. If any load throws, the next
             ' call retries all of them.
             commonDataRetrieved = True
